@@ -1,0 +1,56 @@
+Partial Class EditModificationForm
+  Inherits EditRunEntityForm
+
+  Friend WithEvents AbandonmentGroupBox As GroupBox
+  Public WithEvents AbandonmentGasRateTextBox As TextBox
+  Public WithEvents AbandonmentOilRateTextBox As TextBox
+  Public WithEvents AbandonmentGasRateUnitsLabel As Label
+  Public WithEvents AbandonmentOilRateUnitsLabel As Label
+  Public WithEvents AbandonmentGasRateLabel As Label
+  Public WithEvents AbandonmentOilRateLabel As Label
+  Public WithEvents AbandonmentPgorTextBox As TextBox
+  Public WithEvents AbandonmentWaterCutTextBox As TextBox
+  Public WithEvents AbandonmentPgorUnitsLabel As Label
+  Public WithEvents AbandonmentWaterCutUnitsLabel As Label
+  Public WithEvents AbandonmentGORLabel As Label
+  Public WithEvents AbandonmentCutLabel As Label
+  Friend WithEvents PressureTabPage As System.Windows.Forms.TabPage
+  Friend WithEvents PressureConstraintsGroupBox As System.Windows.Forms.GroupBox
+  Friend WithEvents Label16 As System.Windows.Forms.Label
+  Friend WithEvents ThpTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents BhpTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents Label18 As System.Windows.Forms.Label
+  Friend WithEvents Label21 As System.Windows.Forms.Label
+  Friend WithEvents BhpUnitsLabel As System.Windows.Forms.Label
+  Friend WithEvents ThpUnitsLabel As System.Windows.Forms.Label
+  Friend WithEvents PipelineGroupBox As System.Windows.Forms.GroupBox
+  Friend WithEvents tubingNameBrowseButton As System.Windows.Forms.Button
+  Public WithEvents tubingNameTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents Label7 As System.Windows.Forms.Label
+  Friend WithEvents CarryThroughGroupBox As System.Windows.Forms.GroupBox
+  Friend WithEvents UdfFractionToStepParentTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents Label4 As System.Windows.Forms.Label
+  Friend WithEvents Label23 As System.Windows.Forms.Label
+  Friend WithEvents OilFractionToStepParentTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents GasFractionToStepParentTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents Label19 As System.Windows.Forms.Label
+  Friend WithEvents Label20 As System.Windows.Forms.Label
+  Friend WithEvents WaterFractionToStepParentTextBox As System.Windows.Forms.TextBox
+  Friend WithEvents Label22 As System.Windows.Forms.Label
+  Friend WithEvents minTGLRGroupBox As System.Windows.Forms.GroupBox
+  Friend WithEvents minTGLRLabel As System.Windows.Forms.Label
+  Friend WithEvents minTGLRunitsLabel As System.Windows.Forms.Label
+  Friend WithEvents minTGLRbox As System.Windows.Forms.TextBox
+  Friend WithEvents changeStepparentComboBox As System.Windows.Forms.ComboBox
+  Friend WithEvents Label1 As System.Windows.Forms.Label
+  Public WithEvents GHGMultiplierTextBox As System.Windows.Forms.TextBox
+  Public WithEvents GHGMultiplierLabel As System.Windows.Forms.Label
+  Public WithEvents PowerUsedMultiplierTextBox As System.Windows.Forms.TextBox
+  Public WithEvents PowerUsedMultiplierLabel As System.Windows.Forms.Label
+  Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+  Friend WithEvents OmitFromImpactReportCheckBox As System.Windows.Forms.CheckBox
+  Public WithEvents FuelConsumptionMultiplierTextBox As System.Windows.Forms.TextBox
+  Public WithEvents FuelConsumptionMultiplierLabel As System.Windows.Forms.Label
+  Friend WithEvents ProjectFromActivityGroupLabel As Label
+  Friend WithEvents Label6 As Label
+End Class

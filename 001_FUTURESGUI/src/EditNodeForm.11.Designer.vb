@@ -1,0 +1,4 @@
+Partial Class EditNodeForm
+    Inherits FUTURES.GUI.EditRunEntityForm
+
+End Class

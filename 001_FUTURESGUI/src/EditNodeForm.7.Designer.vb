@@ -1,0 +1,4 @@
+Partial Class EditNodeForm
+    Inherits EditRunEntityForm
+
+End Class

@@ -1,0 +1,41 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class EditReservoirForm
+    Inherits FUTURES.GUI.EditRunEntityForm
+
+    'Required by the Windows Form Designer
+
+    Friend WithEvents CalculateSGButton As System.Windows.Forms.Button
+    Friend WithEvents ProductionModelGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents NoneOptionButton As System.Windows.Forms.RadioButton
+    Friend WithEvents DeclineOptionButton As System.Windows.Forms.RadioButton
+    Friend WithEvents TableOptionButton As System.Windows.Forms.RadioButton
+    Friend WithEvents TableModelGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents SetJoinHistToPredStartButton As System.Windows.Forms.Button
+    ''' <summary>
+    ''' A DateTimePicker rejects a Value outside its MinDate to MaxDate range with
+    ''' ArgumentOutOfRangeException, so a date loaded from data must fall in that range before it is
+    ''' assigned here.
+    ''' </summary>
+    Friend WithEvents JoinHistoryDateTimePicker As System.Windows.Forms.DateTimePicker
+    ''' <summary>
+    ''' The same MinDate and MaxDate rule applies to this picker, and it is set separately from the
+    ''' one above.
+    ''' </summary>
+    Friend WithEvents JoinTableDateTimePicker As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DeclineModelGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
+
+    ''' <summary>
+    ''' Like any VB Boolean field, this starts as False when the form is constructed.
+    ''' </summary>
+    Private m_initialising As Boolean
+
+    ''' <summary>
+    ''' No list is created here, so this is Nothing until something assigns it, and reading it
+    ''' before then throws NullReferenceException. Because it is a plain field and not WithEvents,
+    ''' Handles clauses cannot bind to the text boxes it holds; their events have to be attached
+    ''' with AddHandler or through their own WithEvents fields.
+    ''' </summary>
+    Public GasC_Text As List(Of TextBox)
+
+End Class

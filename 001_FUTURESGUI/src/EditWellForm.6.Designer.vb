@@ -1,0 +1,50 @@
+Partial Class EditWellForm
+    Inherits EditRunEntityForm
+
+    Friend WithEvents CgrWgrStartOptionWellTestRadioButton As RadioButton
+    Friend WithEvents CgrWgrStartOptionHistoricalsRadioButton As RadioButton
+    Friend WithEvents CgrWgrStartUserSpecifiedRadioButton As RadioButton
+    Friend WithEvents CgrWgrAtEndGroupBox As GroupBox
+    Public WithEvents WgrAtEndTextBox As TextBox
+    Public WithEvents CgrAtEndTextBox As TextBox
+    Public WithEvents WgrAtEndLabel As Label
+    Public WithEvents CgrAtEndLabel As Label
+    Friend WithEvents tubingNameBrowseButton As Button
+    Public WithEvents tubingNameTextBox As TextBox
+    Friend WithEvents FprDataCheckBox As CheckBox
+    Public WithEvents gorAtStartTextBox As TextBox
+    Public WithEvents gorAtStartLabel As Label
+    Public WithEvents rateDeclineWithLiquidTrendRadioButton As RadioButton
+    Public WithEvents DeclineRateOrUrGroupBox As GroupBox
+    Public WithEvents EnterDeclineRateRadioButton As RadioButton
+    Public WithEvents EnterUrRadioButton As RadioButton
+    Public WithEvents DeclineFitComboBox As ComboBox
+    Friend WithEvents CalculateInflowParametersButton As Button
+    Friend WithEvents PrimaryControlGroupBox As GroupBox
+    Friend WithEvents PrimaryControlByPressuresRadioButton As RadioButton
+    Friend WithEvents PrimaryControlByRatesRadioButton As RadioButton
+    Friend WithEvents AutoScaleOnWellChangeCheckBox As CheckBox
+    Friend WithEvents ActivityGroupBox As GroupBox
+    Public WithEvents ActivityGroupLinkComboBox As ComboBox
+    Public WithEvents ActivityGroupComboBox As ComboBox
+    Public WithEvents ActivityGroupLagTextBox As TextBox
+    Friend WithEvents LagLabel As Label
+    Public WithEvents ReservoirToWellShiftTextBox As TextBox
+    Public WithEvents PointInTableLabel As Label
+    Friend WithEvents PressuresTabPage As TabPage
+    Friend WithEvents LinearInflowGroupBox As GroupBox
+    Friend WithEvents THPGroupBox As GroupBox
+    Friend WithEvents LocalReservoirGroupBox As GroupBox
+    Friend WithEvents PResFromTHPOption As RadioButton
+    Friend WithEvents PResFromBHPOption As RadioButton
+    Friend WithEvents PResFromReservoirOption As RadioButton
+    Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
+    Friend WithEvents CalculateLinearInflowParametersButton As Button
+    Friend WithEvents FlowLayoutPanel2 As FlowLayoutPanel
+    Friend WithEvents VFPInputGroupBox As GroupBox
+    Friend WithEvents PipelineNameLabel As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents PowerTabPage As TabPage
+    Public WithEvents powerUsedGroupBox As GroupBox
+    Public WithEvents powerForLiftGasTextBox As TextBox
+End Class

@@ -1,0 +1,456 @@
+Imports FUTURES.Core
+Imports FUTURES.Core.Utilities
+
+
+Partial Friend Class EditWellForm
+    Inherits EditRunEntityForm
+
+
+    '*****************************************************************************************
+    Private Sub AddReservoirButton_Click(sender As System.Object, e As System.EventArgs) Handles AddReservoirButton.Click
+        Try
+            Dim newElement As Reservoir =
+                    CType(frmMainV2.Instance.GUIAddNewEntity(GetType(Reservoir), MyModelEntity.ParentModel, True),
+                        Reservoir)
+            ' Nothing or a deleted entity means no usable reservoir came back, and the segment
+            ' keeps its current reservoir.
+            If newElement IsNot Nothing AndAlso Not newElement.IsDeleted Then
+                ' The combo is rebuilt first, and only then is the segment pointed at the new
+                ' reservoir.
+                Call SetUpReservoirComboBox()
+
+                GUIWellSegment.ParentReservoir = newElement
+            End If
+
+            ' Completion events are raised even when no reservoir was added.
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            ' Every handler reports the error and then raises the completion events in their
+            ' exception-handling form, so listeners hear about the action even when it failed.
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+#Region " Gas prediction model options "
+    '**********************************************************************************
+    Private Sub GasRateStartOptions_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles GasRateStartUserSpecified.CheckedChanged, GasRateStartHonorLastWellTest.CheckedChanged, GasRateStartHonorLastHistorical.CheckedChanged
+        Try
+            ' This skips work while the form is initialising or being filled from the entity, so
+            ' loading controls writes nothing back and raises no events.
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            ' CheckedChanged fires for the button being cleared as well as the one being set. Only
+            ' the newly checked button continues, so the model is written and events are raised
+            ' once per switch.
+            If Not CType(sender, RadioButton).Checked Then Exit Sub
+
+            With DataWellSegment.ProductionModel.GasDeclineModel
+                ' Only one button in the group is checked, so exactly one of these assignments
+                ' takes effect.
+                If GasRateStartUserSpecified.Checked Then .PredictionStartOption = ParameterSpecification.UserSpecified
+                If GasRateStartHonorLastHistorical.Checked Then .PredictionStartOption = ParameterSpecification.LastHistorical
+                If GasRateStartHonorLastWellTest.Checked Then .PredictionStartOption = ParameterSpecification.LastWellTest
+            End With
+
+            ' This runs after the new start option has been stored on the gas decline model.
+            Call WriteGasRateURandPredictionStartToDeclineModel()
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+    '******************************************************************************************
+    Private Sub CgrWgrStartOptions_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CgrWgrStartUserSpecifiedRadioButton.CheckedChanged, CgrWgrStartOptionWellTestRadioButton.CheckedChanged, CgrWgrStartOptionHistoricalsRadioButton.CheckedChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            If Not CType(sender, RadioButton).Checked Then Exit Sub
+
+            With DataWellSegment.ProductionModel.GasDeclineModel
+                If CgrWgrStartUserSpecifiedRadioButton.Checked Then
+                    ' All three branches write the same UsePresentRates_ChangePredStart entry.
+                    ' Unlike the gas, oil and cut handlers, no Write...ToDeclineModel call follows
+                    ' here.
+                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                        = ParameterSpecification.UserSpecified
+                End If
+                If CgrWgrStartOptionHistoricalsRadioButton.Checked Then
+                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                        = ParameterSpecification.LastHistorical
+                End If
+                If CgrWgrStartOptionWellTestRadioButton.Checked Then
+                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                        = ParameterSpecification.LastWellTest
+                End If
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+#End Region
+
+#Region " Oil prediction model options "
+    '*******************************************************************************************
+    Private Sub LiquidRateAtStartOptions_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles LiquidRateAtStartUserSpecifiedRadioButton.CheckedChanged, LiquidRateAtStartLastWelltestRadioButton.CheckedChanged, LiquidRateAtStartLastHistoricalRadioButton.CheckedChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            If Not CType(sender, RadioButton).Checked Then Exit Sub
+
+            With DataWellSegment.ProductionModel.OilWaterDeclineModel
+                If LiquidRateAtStartUserSpecifiedRadioButton.Checked Then
+                    ' All three branches write the same UsePresentRates_ChangePredStart entry, and
+                    ' no Write...ToDeclineModel call follows.
+                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                        = ParameterSpecification.UserSpecified
+                End If
+                If LiquidRateAtStartLastHistoricalRadioButton.Checked Then
+                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                        = ParameterSpecification.LastHistorical
+                End If
+                If LiquidRateAtStartLastWelltestRadioButton.Checked Then
+                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                        = ParameterSpecification.LastWellTest
+                End If
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+    '*******************************************************************************************
+    Private Sub OilRateStartOptions_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OilRateStartUserSpecified.CheckedChanged, OilRateStartHonorLastWellTest.CheckedChanged, OilRateStartHonorLastHistorical.CheckedChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            If Not CType(sender, RadioButton).Checked Then Exit Sub
+
+            With DataWellSegment.ProductionModel.OilWaterDeclineModel
+                If OilRateStartUserSpecified.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.UserSpecified
+                If OilRateStartHonorLastHistorical.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.LastHistorical
+                If OilRateStartHonorLastWellTest.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.LastWellTest
+            End With
+
+            ' This runs after the rate model's start option has been stored.
+            Call WriteOilRateURandPredictionStartToDeclineModel()
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+    '*****************************************************************************************
+    Private Sub WcStartOptions_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles WcStartUserSpecified.CheckedChanged, WcStartHonorLastWellTest.CheckedChanged, WcStartHonorLastHistorical.CheckedChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            If Not CType(sender, RadioButton).Checked Then Exit Sub
+
+            With DataWellSegment.ProductionModel.OilWaterDeclineModel.CutModel
+                If WcStartUserSpecified.Checked Then .PredictionStartOption = ParameterSpecification.UserSpecified
+                If WcStartHonorLastHistorical.Checked Then .PredictionStartOption = ParameterSpecification.LastHistorical
+                If WcStartHonorLastWellTest.Checked Then .PredictionStartOption = ParameterSpecification.LastWellTest
+            End With
+
+            ' This runs after the cut model's start option has been stored.
+            Call WriteCutURandPredictionStartToDeclineModel()
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+
+    End Sub
+
+#End Region
+
+    '*****************************************************************************************
+    Private Sub cumsAtStartTextBoxes_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles oilCumAtStartTextBox.Validating, gasCumAtStartTextBox.Validating, waterCumAtStartTextBox.Validating
+        Try
+            ' While cums come from history, typed values are ignored and no completion events are
+            ' raised.
+            If GUIWellSegment.ReadCumsAtPredStartFromHistFlag Then Exit Sub
+
+            If sender Is oilCumAtStartTextBox Then
+                If IsNumeric(oilCumAtStartTextBox.Text) Then
+                    ' The converted value is multiplied by 1,000,000 before storing. For example,
+                    ' a converted 2.5 is stored as 2,500,000. Water does the same, while gas
+                    ' passes its scaling as factor arguments to the conversion.
+                    GUIWellSegment.CumOilAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(oilCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_HydrocarbonProductionPlusInjection, 1, 1))
+                Else
+                    ' Non-numeric text, including a blank box, sets the cum to zero rather than
+                    ' keeping the previous value.
+                    GUIWellSegment.CumOilAtPredStart = 0
+                End If
+            End If
+
+            If sender Is gasCumAtStartTextBox Then
+                If IsNumeric(gasCumAtStartTextBox.Text) Then
+                    ' A production network stores the gas cum as produced gas and zeroes the
+                    ' injection cum. Every other network type does the reverse, so only one of the
+                    ' two is ever nonzero after an edit.
+                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.production Then
+                        GUIWellSegment.CumProdGasAtPredStart = ftCDbl(ConvertFromGuiStringToFieldUnits(gasCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_Volume, 1000000000, 1000000))
+                        'Required to ensure that the GasInj cums are set to zero when the GUI data are converted to the model
+                        GUIWellSegment.CumGasInjAtPredStart = 0
+                    Else
+                        GUIWellSegment.CumProdGasAtPredStart = 0
+                        GUIWellSegment.CumGasInjAtPredStart = ftCDbl(ConvertFromGuiStringToFieldUnits(gasCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_Volume, 1000000000, 1000000))
+                    End If
+                Else
+                    ' Non-numeric or blank gas text zeroes both the production and injection cums,
+                    ' whatever the network type.
+                    GUIWellSegment.CumProdGasAtPredStart = 0
+                    GUIWellSegment.CumGasInjAtPredStart = 0
+                End If
+            End If
+
+            If sender Is waterCumAtStartTextBox Then
+                If IsNumeric(waterCumAtStartTextBox.Text) Then
+                    ' The same box feeds the production or the injection water cum, depending on
+                    ' the network type.
+                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.production Then
+                        GUIWellSegment.CumWaterAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(waterCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_HydrocarbonProductionPlusInjection, 1, 1))
+                    Else
+                        GUIWellSegment.CumWaterInjAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(waterCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_HydrocarbonProductionPlusInjection, 1, 1))
+                    End If
+                Else
+                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.production Then
+                        GUIWellSegment.CumWaterAtPredStart = 0
+                    Else
+                        GUIWellSegment.CumulativeWaterInj(0) = 0
+                    End If
+                End If
+            End If
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+
+    End Sub
+
+
+    '****************************************************************************************
+    Private Sub numericTextBox_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles powerForTotalGasTextBox.Validating, PowerForWaterTextBox.Validating, powerForOilTextBox.Validating, powerForInjWaterTextBox.Validating, powerForInjGasTextBox.Validating, powerForLiftGasTextBox.Validating, powerBaseLoadTextBox.Validating, _wf1_maxrates_1.Validating, _wf1_maxrates_2.Validating, _wf1_maxrates_3.Validating, _wf1_maxrates_4.Validating, _wf1_maxrates_5.Validating, _wf1_maxrates_6.Validating
+        Try
+            Dim result As String
+            Dim theText As TextBox
+            theText = CType(sender, TextBox)
+
+            ' Non-numeric text, including blank, is passed on as vbNullString instead of being
+            ' rejected. e.Cancel is never set, so focus always moves on.
+            If Not IsNumeric(theText.Text) Then
+                result = vbNullString
+            Else
+                result = theText.Text
+            End If
+
+            With DataWellSegment
+                ' The match is by control Name, so each Case uses the control's own Name property
+                ' and follows a designer rename. Every handled box has a Case here.
+                Select Case theText.Name
+                    Case _wf1_maxrates_1.Name
+                        .OilConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_LiquidRate, 1, 1)
+                    Case _wf1_maxrates_2.Name
+                        .WaterConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_LiquidRate, 1, 1)
+                    Case _wf1_maxrates_3.Name
+                        .LiquidConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_LiquidRate, 1, 1)
+                    Case _wf1_maxrates_4.Name
+                        ' Gas-rate limits pass factor 1000 to the conversion, while liquid-rate
+                        ' limits pass 1.
+                        .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_GasRate, 1000, 1)
+                    Case _wf1_maxrates_5.Name
+                        .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_GasRate, 1000, 1)
+                    Case _wf1_maxrates_6.Name
+                        .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_GasRate, 1000, 1)
+                    Case powerBaseLoadTextBox.Name
+                        ' The base-load power uses the rotating-equipment power quantity. The
+                        ' per-fluid values use specific power: rotating equipment for liquids and
+                        ' compression for gases.
+                        .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_PowerForRotatingEquipment, 1, 1)
+                    Case powerForOilTextBox.Name
+                        .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForRotatingEquipment, 1, 1)
+                    Case PowerForWaterTextBox.Name
+                        .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForRotatingEquipment, 1, 1)
+                    Case powerForTotalGasTextBox.Name
+                        .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForCompression, 1, 1)
+                    Case powerForLiftGasTextBox.Name
+                        .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForCompression, 1, 1)
+                    Case powerForInjWaterTextBox.Name
+                        .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForRotatingEquipment, 1, 1)
+                    Case powerForInjGasTextBox.Name
+                        .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForCompression, 1, 1)
+                End Select
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+
+    End Sub
+
+
+    '*****************************************************************************************
+    Private Sub wf2_entityName_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tableEntityNameCombo.SelectedIndexChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            ' The profile entity name applies only to a non-adjustable table model. Or evaluates
+            ' both conditions.
+            If DataWellSegment.ProductionModel.ProductionModelType <> ProductionModel.ProductionModelTypes.Table Or DataWellSegment.ProductionModel.TableIsAdjustable Then
+                Exit Sub 'This probably should never occur, however some event ordering creates problems
+            End If
+
+            DataWellSegment.ProductionModel.TableFromProfile.EntityName = tableEntityNameCombo.Text
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+    '****************************************************************************************
+    Private Sub AdjustableTablePointsBox_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles AdjustableTablePointsBox.Validating
+        Try
+            With DataWellSegment
+                ' Text that is not numeric leaves the point count unchanged. IsNumeric accepts
+                ' forms such as "1e3", which CInt turns into 1000. CInt rounds halves to even, so
+                ' "2.5" gives 2 and "3.5" gives 4.
+                If IsNumeric(AdjustableTablePointsBox.Text) Then .ProductionModel.AdjTable.NumberOfAdjustablePoints = CInt(AdjustableTablePointsBox.Text)
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub wf1_weight_Validating(sender As Object, e As EventArgs) Handles wf1_weight.Validating
+        Try
+            DataWellSegment.ShareOfReservoirProductionUserSpecified = TextToNumericVar(wf1_weight.Text, 1, Double.NaN)
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+
+    End Sub
+
+    '******************************************************************************************
+    Private Sub honourTableShutInPeriodsCheckBox_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles honourTableShutInPeriodsCheckBox.CheckedChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            ' The checkbox state is copied to the table profile as is; unchecking writes False.
+            DataWellSegment.ProductionModel.TableFromProfile.HonourShutInPeriods = honourTableShutInPeriodsCheckBox.Checked
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+    '*****************************************************************************************
+    Private Sub ControllablePressureDropCheckBox_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles ControllablePressureDropCheckBox.CheckedChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            DataWellSegment.TopChoke.ControllablePressureDrop = ControllablePressureDropCheckBox.Checked
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '*****************************************************************************************
+    Private Sub ProjectsComboBox_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles ProjectsComboBox.Validating
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            With GUIWellSegment
+                ' The project is looked up from the combo text only when the combo loses focus,
+                ' not on every selection change.
+                .Project = .ParentModel.ProjectFoundFromName(ProjectsComboBox.Text, False)
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+    '******************************************************************************************************************
+    Private Sub wf1_pi_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles wf1_pi.Validating
+        Try
+            With DataWellSegment
+                If Trim(wf1_pi.Text) <> "" Then
+                    ' Production-well PI units, with factor 1000, apply when the network type is
+                    ' undefined or the model is a decline model. Any other case uses
+                    ' injection-well PI units with factor 1. Or evaluates both sides, so
+                    ' .Well.ParentNetwork and .ProductionModel must both be set.
+                    If .Well.ParentNetwork.NetworkType = NetworkTypeList.undefined _
+                        Or .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Then
+                        .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.fundamental_ProdWellPIOil, 1000, 1)
+                    Else
+                        .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.fundamental_InjectionWellPI, 1, 1)
+                    End If
+                Else
+                    .InitialLiquidPI = 1.0E+20
+                End If
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub tubingNameTextBox_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles tubingNameTextBox.Validating
+        Try
+            ' The pipeline is built from the long name each time the box loses focus, even when
+            ' the text is unchanged.
+            DataWellSegment.CreatePipelineFromLongName(tubingNameTextBox.Text)
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+
+End Class

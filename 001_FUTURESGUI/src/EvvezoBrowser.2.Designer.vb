@@ -1,0 +1,52 @@
+Partial Class EvvezoBrowser
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TreeView As System.Windows.Forms.TreeView
+    Friend WithEvents ListView As System.Windows.Forms.ListView
+    Friend WithEvents RunSpectreContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents RunPrivilegeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RunViewHistoryToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LockUnlockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CutRunSpectreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyRunSpectreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PasteRunSpectreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DeleteRunSpectreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameRunSpectreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PlotResultsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PropertiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents NewRunSpectreToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FolderNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RunNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpectreNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HistoricalRunNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HistoricalSpectreNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AssetGroupNewToolStripSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CountryNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LeaseNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FieldNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PlatformNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WellNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReservoirNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FutureUserContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ViewUserPrivilegesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CutUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PasteUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DeleteUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator21 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents NewUserOrUserGroupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewUserGroupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TreeNodeImageList As System.Windows.Forms.ImageList
+    Friend WithEvents ListViewSmallImageList As System.Windows.Forms.ImageList
+    Friend WithEvents ListViewLargeImageList As System.Windows.Forms.ImageList
+    Friend WithEvents ListViewContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ViewListViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

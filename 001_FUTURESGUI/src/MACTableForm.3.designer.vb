@@ -1,0 +1,51 @@
+Partial Class MACTableForm
+  Inherits ModelViewControl
+
+  Friend WithEvents NodesDGV As EvvezoDataGridView
+  Friend WithEvents ModificationsTabPage As TabPage
+  Friend WithEvents ModificationsDGV As EvvezoDataGridView
+  Friend WithEvents NodesHeadersDGV As EvvezoDataGridView
+  Friend WithEvents ModificationsHeadersDGV As EvvezoDataGridView
+  Friend WithEvents DataGridViewTextBoxColumn1 As DataGridViewTextBoxColumn
+  Friend WithEvents DataGridViewTextBoxColumn2 As DataGridViewTextBoxColumn
+  Friend WithEvents DataGridViewTextBoxColumn3 As DataGridViewTextBoxColumn
+  Friend WithEvents DataGridViewTextBoxColumn7 As DataGridViewTextBoxColumn
+  Friend WithEvents FilterApprovalDoesNotEqualToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents ClearFilterOnColumnToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+  Friend WithEvents ToolStripSeparator11 As ToolStripSeparator
+  Friend WithEvents ClearFilterOnApprovalToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator12 As ToolStripSeparator
+  Friend WithEvents FilterEnabledEqualsToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents FilterEnabledDoesNotEqualToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents ClearFilterOnEnabledToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents AssignToCategoryToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents SaveReadSelectionToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents SaveCurrentSelectionToFileToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents ReadSelectionFromFileToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents clmEntities As DataGridViewTextBoxColumn
+  Friend WithEvents clmMaturity As DataGridViewTextBoxColumn
+  Friend WithEvents clmCumulatives As DataGridViewTextBoxColumn
+  Friend WithEvents clmHistoricalRates As DataGridViewTextBoxColumn
+  Friend WithEvents clmOilReserves As DataGridViewTextBoxColumn
+  Friend WithEvents clmGasReserves As DataGridViewTextBoxColumn
+  Friend WithEvents clmOilStartingRates As DataGridViewTextBoxColumn
+  Friend WithEvents clmGasStartingRates As DataGridViewTextBoxColumn
+  Friend WithEvents clmStartDate As DataGridViewTextBoxColumn
+  Friend WithEvents clmAutoFit As DataGridViewTextBoxColumn
+  Friend WithEvents clmRemarks As DataGridViewTextBoxColumn
+  Friend WithEvents ModHeaderBasicColumn As DataGridViewTextBoxColumn
+  Friend WithEvents ModHeaderMaturityColumn As DataGridViewTextBoxColumn
+  Friend WithEvents ModHeaderImplementationColumn As DataGridViewTextBoxColumn
+  Friend WithEvents ModHeaderTerminationColumn As DataGridViewTextBoxColumn
+  Friend WithEvents ModHeaderRemarksColumn As DataGridViewTextBoxColumn
+  Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+  Friend WithEvents ReadSettingsFromSavedScenarioToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+  Friend WithEvents WellSplitPanel As EvvezoCollapsibleSplitContainer
+  Friend WithEvents WellsLegendPanel As Panel
+  Friend WithEvents FlowLayoutPanel2 As FlowLayoutPanel
+  Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
+  Friend WithEvents ShowHideSummaryAndApprovalPDetailsToolStripMenuItem As ToolStripMenuItem
+  Friend WithEvents NodesSplitPanel As EvvezoCollapsibleSplitContainer
+End Class

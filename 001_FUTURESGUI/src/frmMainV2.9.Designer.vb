@@ -1,0 +1,52 @@
+Partial Class frmMainV2
+    Inherits Syncfusion.Windows.Forms.Tools.RibbonForm
+
+    Friend WithEvents BackstageHomeNewFTRSButton As Button
+    Friend WithEvents BackstageHomeNewModelButton As Button
+    Friend WithEvents Label6 As Label
+    Friend WithEvents BackstageNewFTRLButton As Button
+    Friend WithEvents BackstageNewFTRSButton As Button
+    Friend WithEvents BackstageNewModelButton As Button
+    Friend WithEvents BackstageBrowseForDatabaseButton As Button
+    Friend WithEvents BackstageBrowseForModelButton As Button
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents BackstageSaveAsBrowseForDBButton As Button
+    Friend WithEvents BackstageSaveAsInCurrentDBButton As Button
+    Friend WithEvents HelpProvider1 As HelpProvider
+    Friend WithEvents ToolStripProgressBar As Syncfusion.Windows.Forms.Tools.StatusStripProgressBar
+    Friend WithEvents ToolStripStatusLabel As Syncfusion.Windows.Forms.Tools.StatusStripLabel
+    Friend WithEvents BackstageSaveButton As Button
+    Friend WithEvents BackstageOptionsButton As Button
+    Friend WithEvents BackstageExitButton As Button
+    Friend WithEvents FileToolStripTabItem As Syncfusion.Windows.Forms.Tools.ToolStripTabItem
+    Friend WithEvents ToolStripEx28 As Syncfusion.Windows.Forms.Tools.ToolStripEx
+    Friend WithEvents NewModelToolStripButton As ToolStripButton
+    Friend WithEvents ToolStripPanelItem17 As Syncfusion.Windows.Forms.Tools.ToolStripPanelItem
+    Friend WithEvents NewFTRSToolStripButton As ToolStripButton
+    Friend WithEvents NewFTRLToolStripButton As ToolStripButton
+    Friend WithEvents ToolStripEx29 As Syncfusion.Windows.Forms.Tools.ToolStripEx
+    Friend WithEvents OpenModelToolStripDropDownButton As ToolStripDropDownButton
+    Friend WithEvents OpenModelBrowseToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpenModelBrowseSeparator As ToolStripSeparator
+    Friend WithEvents OpenDatabaseToolStripDropDownButton As ToolStripDropDownButton
+    Friend WithEvents OpenDatabaseBrowseToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpenDatabaseBrowseSeparator As ToolStripSeparator
+    Friend WithEvents ToolStripEx30 As Syncfusion.Windows.Forms.Tools.ToolStripEx
+    Friend WithEvents QuickSaveToolStripButton As ToolStripButton
+    Friend WithEvents SaveAsToolStripDropDownButton As ToolStripDropDownButton
+    Friend WithEvents SaveAsBrowseToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SaveAsBrowseSeparator As ToolStripSeparator
+    Friend WithEvents ToolStripEx32 As Syncfusion.Windows.Forms.Tools.ToolStripEx
+    Friend WithEvents ExitToolStripButton As ToolStripButton
+    Friend WithEvents FuturesImageListAdv As Syncfusion.Windows.Forms.Tools.ImageListAdv
+    Friend WithEvents CreateFromExcelToolStripDropDownButton As ToolStripDropDownButton
+End Class

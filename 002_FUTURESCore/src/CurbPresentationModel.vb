@@ -1,0 +1,55 @@
+''' <summary>
+''' Exposes a Curb and its per-scenario CurbProperties for editing. Loss of uptime is exposed as
+''' text so a blank or unparseable entry can be handled here.
+''' </summary>
+Public Class CurbPresentationModel
+    Inherits ModificationPresentationModel
+
+    Private ReadOnly Property MyCurb As Curb
+        Get
+            Return DirectCast(ModelEntity, Curb)
+        End Get
+    End Property
+
+    Private ReadOnly Property MyCurbProperties As CurbProperties
+        Get
+            Return DirectCast(ScenarioEntity, CurbProperties)
+        End Get
+    End Property
+
+    Public Property InStochasticDurations As Boolean
+        Get
+            Return MyCurb.InStochasticDurations
+        End Get
+        Set
+            MyCurb.InStochasticDurations = Value
+        End Set
+    End Property
+
+    Public Property LossOfUptime As String
+        Get
+            Return MyCurbProperties.LossOfUptime.ToString
+        End Get
+        Set
+            ' Blank input clears the value to zero instead of keeping the previous one.
+            If String.IsNullOrWhiteSpace(Value) Then
+                MyCurbProperties.LossOfUptime = 0
+                Exit Property
+            End If
+
+            ' Unparseable text also ends as zero, because TryParse writes 0 on failure and VB
+            ' copies that back into the property. Parsing uses the current culture, matching
+            ' the getter's ToString.
+            Double.TryParse(Value, MyCurbProperties.LossOfUptime)
+        End Set
+    End Property
+
+    Public Property UseRamping As Boolean
+        Get
+            Return MyCurbProperties.UseRamping
+        End Get
+        Set
+            MyCurbProperties.UseRamping = Value
+        End Set
+    End Property
+End Class
