@@ -1,4 +1,4 @@
-Public Class GalmeliaDatabase
+Partial Public Class GalmeliaDatabase
     Inherits GenericWriteableDatabase
 
     ''' <summary>

@@ -639,23 +639,8 @@ Public Class HcFieldProperties
 
 End Class
 
-Public Class GalmeliaDatabase
+Partial Public Class GalmeliaDatabase
     Inherits GenericWriteableDatabase
-
-    Private Shared ReadOnly Property TABLEOWNER As String
-        Get
-            Return "GALMELIA."
-        End Get
-    End Property
-
-    ' Done this way to match style of GuiDBTables
-    Public Shared ReadOnly Property LOWDBTableName As String
-        Get
-            ' A separate annual table alongside the 1P1C one; delete and count both visit it
-            ' for the level whose value is 0.
-            Return $"{TABLEOWNER}HF_FORECAST_ANNUAL_LOW"
-        End Get
-    End Property
 
     Public Shared Function GetDBTableName(targetScenarioLevel As GALMELIAUncertaintyLevel, isAnnualData As Boolean) As String
         Dim dataType As String = If(isAnnualData, "ANNUAL", "MONTHLY")
@@ -674,10 +659,6 @@ Public Class GalmeliaDatabase
         Return $"{TABLEOWNER}HF_FORECAST_{dataType}_{scenarioType}"
     End Function
 
-
-    Public Sub New(DatabaseAddress As String)
-        MyBase.New(DatabaseAddress)
-    End Sub
 
     Public Function DeleteProfilesFromGALMELIADatabase(versionIDToDelete As Integer) As List(Of InfoForDeleteInChunks)
         ' versionIDToDelete is an Integer, so the clause contains only digits.
@@ -720,23 +701,6 @@ Public Class GalmeliaDatabase
             End If
         Next
         Return N
-    End Function
-
-    Private Function GetNumberOfRecordsForVersionIDInSingleTable(tableName As String, versionIdSql As String) As Integer
-        Dim resultTable As DataTable = Nothing
-        Try
-            resultTable = OpenDataTable($"SELECT COUNT(*) AS N FROM {tableName} WHERE VERSIONID = {versionIdSql}", Nothing)
-
-            ' COUNT(*) returns one row; this only guards an empty result.
-            If resultTable.Rows.Count = 0 Then
-                Return 0
-            End If
-            Return CInt(resultTable.Rows(0)(0))
-
-        Finally
-            ' Runs on every path, including when the query or conversion throws.
-            If resultTable IsNot Nothing Then resultTable.Dispose()
-        End Try
     End Function
 
 End Class
