@@ -6,11 +6,41 @@ Partial Friend Class EditReservoirForm
     ''' Every component box recomputes the remainder shown in OtherGasLabel. The save check relies
     ''' on that label being current.
     ''' </summary>
-    Private Sub GasC_Text_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _GasC_Text_0.TextChanged, _GasC_Text_1.TextChanged, _GasC_Text_2.TextChanged, _GasC_Text_3.TextChanged, _GasC_Text_4.TextChanged, _GasC_Text_5.TextChanged, _GasC_Text_6.TextChanged
+    Private Sub GasC_Text_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _GasC_Text_0.TextChanged, _GasC_Text_1.TextChanged, _GasC_Text_2.TextChanged, _GasC_Text_3.TextChanged, _GasC_Text_4.TextChanged, _GasC_Text_5.TextChanged, _GasC_Text_6.TextChanged, CO2_Text.TextChanged
         Try
             CalculateOtherGasMoleFraction()
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Fills C1 to C7+ from the correlation on specific gravity, CO2, N2 and H2S (ppm, as shown),
+    ''' and marks the composition as estimated. The reservoir takes them when the form is written.
+    ''' </summary>
+    Private Sub CorrelationButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CorrelationButton.Click
+        Try
+            Dim comp() As Double = FUTUREApplication.Instance.GasCompositionFunction(Core.Utilities.ftCDbl(SpecGrav_Text.Text),
+                Core.Utilities.ftCDbl(CO2_Text.Text), Core.Utilities.ftCDbl(N2_Text.Text), Core.Utilities.ftCDbl(H2S_Text.Text))
+            For i As Integer = 1 To 7
+                GasC_Text(i - 1).Text = CStr(comp(i))
+            Next
+            EstimatedGasCompCheck.CheckState = CheckState.Checked
+        Catch ex As Exception
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        End Try
+    End Sub
+    Private Sub equationCombo_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles equationCombo.SelectedIndexChanged
+        Try
+            If m_initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+            ' The list texts are the descriptions of the decline equations. The inputs that
+            ' apply to the chosen equation are then enabled.
+            Dim equation As DeclineModel.DeclineEquation
+            If EnumDescriptorUtilities.TryParseEnumDescription(equationCombo.Text, equation) Then DataReservoir.ProductionModel.OilWaterDeclineModel.CutModel.Equation = equation
+            SetEnablingAndCaptions()
+            MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
         End Try
     End Sub
     Private Sub H2S_Text_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles H2S_Text.TextChanged

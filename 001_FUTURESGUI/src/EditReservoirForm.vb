@@ -38,4 +38,10 @@ Partial Class EditReservoirForm
     ''' </summary>
     Public GasC_Text As List(Of TextBox)
 
+    Public Sub New()
+        InitializeComponent()
+        ' Box i-1 shows component C(i); the list is made once the designer has made the boxes.
+        GasC_Text = New List(Of TextBox) From {_GasC_Text_0, _GasC_Text_1, _GasC_Text_2, _GasC_Text_3, _GasC_Text_4, _GasC_Text_5, _GasC_Text_6}
+    End Sub
+
 End Class

@@ -190,12 +190,16 @@ Partial Class EditWellForm
     ''' triggering when other transgressing controls control if not in consistent set
     ''' </summary>
     Private Sub OilRateAtDeclineStartTextBox_Validating(eventSender As Object, eventArgs As System.ComponentModel.CancelEventArgs) _
-    Handles OilRateAtDeclineStartTextBox.Validating, GasRateAtDeclineStartTextBox.Validating
+    Handles OilRateAtDeclineStartTextBox.Validating, GasRateAtDeclineStartTextBox.Validating, urOrDeclineRateTextBox.Validating,
+        urOrDeclineGasRateTextBox.Validating, urOrDeclineCutTextBox.Validating, WcAtStartTextBox.Validating
         Try
-            ' One handler serves both rate-at-start boxes, and the sender picks oil or gas. The
-            ' event is never cancelled, so focus always moves on.
-            If eventSender Is OilRateAtDeclineStartTextBox Then
+            ' One handler serves the UR-or-decline and start-value boxes of the three decline
+            ' curves, and the sender picks oil rate, oil cut or gas. The event is never
+            ' cancelled, so focus always moves on.
+            If eventSender Is OilRateAtDeclineStartTextBox OrElse eventSender Is urOrDeclineRateTextBox Then
                 WriteOilRateURandPredictionStartToDeclineModel()
+            ElseIf eventSender Is urOrDeclineCutTextBox OrElse eventSender Is WcAtStartTextBox Then
+                WriteCutURandPredictionStartToDeclineModel()
             Else
                 WriteGasRateURandPredictionStartToDeclineModel()
             End If

@@ -242,10 +242,10 @@ Partial Friend Class EditWellForm
         'Production Model options
         Select Case DataWellSegment.ProductionModel.ProductionModelType
             ' Decline fitting is enabled only for gas and decline-defined models.
-            Case ProductionModel.ProductionModelTypes.FromParentReservoir : wf2_opt_res.Checked = True : DeclineFitComboBox.Enabled = False
-            Case ProductionModel.ProductionModelTypes.HistoricalVolumes : wf2_opt_table.Checked = True : DeclineFitComboBox.Enabled = False
-            Case ProductionModel.ProductionModelTypes.Gas : wf2_opt_gas.Checked = True : DeclineFitComboBox.Enabled = True
-            Case ProductionModel.ProductionModelTypes.InclineDefinedByDecline : wf2_opt_decline.Checked = True : DeclineFitComboBox.Enabled = True
+            Case ProductionModel.ProductionModelTypes.Reservoir : wf2_opt_res.Checked = True : DeclineFitComboBox.Enabled = False
+            Case ProductionModel.ProductionModelTypes.Table : wf2_opt_table.Checked = True : DeclineFitComboBox.Enabled = False
+            Case ProductionModel.ProductionModelTypes.GasOnly : wf2_opt_gas.Checked = True : DeclineFitComboBox.Enabled = True
+            Case ProductionModel.ProductionModelTypes.Decline : wf2_opt_decline.Checked = True : DeclineFitComboBox.Enabled = True
             Case ProductionModel.ProductionModelTypes.ConstantPi : ConstantPIOption.Checked = True : DeclineFitComboBox.Enabled = False
         End Select
 
@@ -447,7 +447,7 @@ Partial Friend Class EditWellForm
         End If
 
         'active (non-frozen) check
-        If DataWellSegment.Status = NodeStates.StaticModel Then wf1_activecheck.CheckState = CheckState.Unchecked Else wf1_activecheck.CheckState = CheckState.Checked
+        If DataWellSegment.Status = NodeStates.Disabled Then wf1_activecheck.CheckState = CheckState.Unchecked Else wf1_activecheck.CheckState = CheckState.Checked
 
         ' Runs after every radio button and checkbox is set, because enabling follows their
         ' states.

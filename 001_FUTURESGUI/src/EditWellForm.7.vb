@@ -452,5 +452,181 @@ Partial Friend Class EditWellForm
         End Try
     End Sub
 
+    '****************************************************************************************
+    Private Sub wf1_uptime_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles wf1_uptime.Validating
+        Try
+            ' Refused, like the node form's uptime, unless the text is a number from 0 to 1.
+            Dim uptime As Double = TextToNumericVar(wf1_uptime.Text)
+            If Not (uptime >= 0 AndAlso uptime <= 1) Then Throw New ApplicationException("Uptime must be between 0 and 1.")
+            DataWellSegment.UptimeFactor = uptime
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub FglrTextBoxes_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles wf1_freeglr.Validating, equilFGLRbox.Validating, gasBreakStartTextBox.Validating, wf1_gasbreakthrough.Validating
+        Try
+            Dim box As TextBox = CType(sender, TextBox)
+            ' Only the equilibrium box may be left blank (NaN: the well converges to the
+            ' reservoir's equilibrium FGLR); other text that is not a number is refused.
+            If Not IsNumeric(box.Text) AndAlso Not (box Is equilFGLRbox AndAlso Trim(box.Text) = "") Then Throw New ApplicationException("Please enter a number.")
+            With DataWellSegment.ProductionModel.FGLRmodel
+                ' Ratios in the GOR units shown; the two liquid cumulatives are entered in millions.
+                If box Is wf1_freeglr Then
+                    .InitialFGLR = ConvertFromGuiStringToFieldUnits(box.Text, PhysicalQuantityList.ftGOR)
+                ElseIf box Is equilFGLRbox Then
+                    .EquilibriumFGLR = ConvertFromGuiStringToFieldUnits(box.Text, PhysicalQuantityList.ftGOR)
+                ElseIf box Is gasBreakStartTextBox Then
+                    .GasBreakThroughStart = ConvertFromGuiStringToFieldUnits(box.Text, PhysicalQuantityList.ftLiquidCumulative, 1000000.0, 1000000.0)
+                Else
+                    .GasBreakThroughHalfLife = ConvertFromGuiStringToFieldUnits(box.Text, PhysicalQuantityList.ftLiquidCumulative, 1000000.0, 1000000.0)
+                End If
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub wf1_activecheck_CheckStateChanged(sender As Object, e As EventArgs) Handles wf1_activecheck.CheckStateChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            DataWellSegment.Status = If(wf1_activecheck.Checked, NodeStates.Enabled, NodeStates.Disabled)
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub ParentCombos_SelectedIndexChanged(sender As Object, e As EventArgs) Handles wf1_par.SelectedIndexChanged, wf1_res.SelectedIndexChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            ' A name that matches nothing (e.g. while the list is refilled) or the present parent
+            ' changes nothing.
+            With GUIWellSegment
+                If sender Is wf1_res Then
+                    Dim res As Reservoir = .ParentModel.ReservoirFoundFromName(wf1_res.Text)
+                    If res Is Nothing OrElse res Is .ParentReservoir Then Exit Sub
+                    .ParentReservoir = res
+                Else
+                    Dim newParent As Node = .ParentModel.NodeFoundFromName(wf1_par.Text, False)
+                    If newParent Is Nothing OrElse newParent Is .ParentNode Then Exit Sub
+                    .ParentNode = newParent
+                End If
+            End With
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub ProductionModelOptions_Click(sender As Object, e As EventArgs) Handles wf2_opt_res.Click, wf2_opt_table.Click, wf2_opt_decline.Click, wf2_opt_gas.Click, ConstantPIOption.Click
+        Try
+            Dim modelType As ProductionModel.ProductionModelTypes = ProductionModel.ProductionModelTypes.ConstantPI
+            If sender Is wf2_opt_res Then modelType = ProductionModel.ProductionModelTypes.Reservoir
+            If sender Is wf2_opt_table Then modelType = ProductionModel.ProductionModelTypes.Table
+            If sender Is wf2_opt_decline Then modelType = ProductionModel.ProductionModelTypes.Decline
+            If sender Is wf2_opt_gas Then modelType = ProductionModel.ProductionModelTypes.GasOnly
+            If DataWellSegment.ProductionModel.ProductionModelType = modelType Then Exit Sub
+
+            DataWellSegment.ProductionModel.ProductionModelType = modelType
+
+            ' The form is read again on completion, which switches the table and decline pages.
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            Call MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub ShowPlannedChangesButton_Click(sender As Object, e As EventArgs) Handles ShowPlannedChangesButton.Click
+        Try
+            ' As on the node form: the planned changes on this well, with added rows pointed at it.
+            Dim plnChForm As New TableEditPlannedChangeForm(MyModelEntity.ParentModel) With {
+                .SetInitialParametersForAddedEntity = AddressOf SetNodeToModifyToThisNode
+            }
+            plnChForm.EntitiesCollection.Clear()
+            plnChForm.EntitiesCollection.AddRange(GUIWellSegment.PlannedChanges)
+            plnChForm.DGVEditTable.Columns("EntityForModificationName").ReadOnly = True
+            plnChForm.ShowDialog(frmMainV2.Instance)
+            plnChForm.Close()
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub tableBrowse_Click(sender As Object, e As EventArgs) Handles tableBrowse.Click
+        Try
+            ' The chosen run lands in tableRunNameBox, whose TextChanged sets it on the table.
+            FileUtilities.ShowOpenRunDialog(tableRunNameBox, ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.OpenSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub tableRunNameBox_TextChanged(sender As Object, e As EventArgs) Handles tableRunNameBox.TextChanged
+        Try
+            If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
+
+            ' As on the reservoir form: the entity chosen before is kept if the new run has it,
+            ' else the well's own name; otherwise none stays attached, and no completion events
+            ' are raised while a run name is still being typed.
+            Dim prevEntityName As String = Trim(tableEntityNameCombo.Text)
+            If String.IsNullOrWhiteSpace(tableRunNameBox.Text) Then tableEntityNameCombo.Items.Clear() _
+            Else Utilities.FillEntityNameComboBox(ParentModel.Database.Address, tableEntityNameCombo.Items, tableRunNameBox.Text)
+            DataWellSegment.ProductionModel.TableFromProfile.SpecifyRunFromLongName(tableRunNameBox.Text)
+
+            If prevEntityName <> "" AndAlso tableEntityNameCombo.Items.Contains(prevEntityName) Then
+                tableEntityNameCombo.SelectedItem = prevEntityName
+            ElseIf tableEntityNameCombo.Items.Contains(GUIWellSegment.Name) Then
+                tableEntityNameCombo.SelectedItem = GUIWellSegment.Name
+            Else
+                tableEntityNameCombo.Text = ""
+                DataWellSegment.ProductionModel.TableFromProfile.EntityName = ""
+                Exit Sub
+            End If
+
+            Call MyModelEntity.RaiseUserActionCompletionEvents(Me)
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+            tableEntityNameCombo.Text = ""
+        End Try
+    End Sub
+
+    '****************************************************************************************
+    Private Sub viewChartButton_Click(sender As Object, e As EventArgs) Handles viewChartButton.Click
+        Try
+            ' A chart needs both a run and an entity name.
+            If String.IsNullOrWhiteSpace(tableRunNameBox.Text) OrElse String.IsNullOrWhiteSpace(tableEntityNameCombo.Text) Then
+                EvvezoTaskDialog.ShowInformationMessage(Me, "Please specify Spectre and entity name to view the chart.", "", "", "")
+                Exit Sub
+            End If
+            Dim run As DatabaseRun = ParentModel.Database.DatabaseRunFromLongName(tableRunNameBox.Text, True)
+            Using frm As New frmFutureProfileChart
+                frm.SingleTypeOfEntities = GetType(Well)
+                If frm.AddProfilesForOneEntity(run, tableEntityNameCombo.Text) Then frm.ShowAsModalDialog(frmMainV2.Instance)
+            End Using
+        Catch ex As Exception
+            Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        End Try
+    End Sub
 
 End Class

@@ -76,6 +76,9 @@ Partial Class EditWellForm
 
         dgvAdjTable.NeverIncludeHeaderText_Evvezo = True
 
+        ' The base form's name handler writes the well's name, as on the other entity forms.
+        AddHandler wf1_name.Validating, AddressOf EntityName_Validating
+
         ' Gives the base form access to this form's remarks box.
         m_RemarksTextBox_EditRunEntityFormPointerToDerivedFormObject = RemarksTextBox
 
@@ -349,7 +352,7 @@ Partial Class EditWellForm
 
     Private chartsCollection As List(Of InteractiveChartForm)
 
-    Private mainChart As InteractiveChartForm
+    Private m_mainChart As InteractiveChartForm
 
     Private tableControls As New List(Of Control)
 

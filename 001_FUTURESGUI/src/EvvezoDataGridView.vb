@@ -2145,7 +2145,7 @@ ByVal sortMode As DataGridViewColumnSortMode)
             If IncrementNameIfNotUnique Then
                 DuplicateFound = True
             Else
-                FUTURES.GUI.EvvezoTaskDialog.EvvezoMessageBox.Show("Please enter a valid name", "Run Setup", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                EvvezoTaskDialog.EvvezoMessageBox.Show("Please enter a valid name", "Run Setup", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
         End If
@@ -2188,7 +2188,7 @@ ByVal sortMode As DataGridViewColumnSortMode)
                 Return TableNameCheck(NameToCheck, ParentRun, DuplicateTypeToCheck, MoreStringsToCheck, True)
             Else
                 'Name already exists 
-                FUTURES.GUI.EvvezoTaskDialog.EvvezoMessageBox.Show("The name '" & NameToCheck & "' is already used by a " & _
+                EvvezoTaskDialog.EvvezoMessageBox.Show("The name '" & NameToCheck & "' is already used by a " & _
                                     TypeOfDuplicationFound.ToString)
                 Return False
             End If

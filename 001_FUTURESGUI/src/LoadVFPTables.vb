@@ -151,7 +151,7 @@ Friend Class LoadVFPTables
             Else
                 ' The default button is No. An existing pipeline is deleted only after
                 ' confirmation, and a fresh object is then built for the same name at 326.
-                If FUTURES.GUI.EvvezoTaskDialog.EvvezoMessageBox.Show("Are you sure you want to overwrite the existing pipeline?", "Confirm Overwrite", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.Yes Then
+                If EvvezoTaskDialog.EvvezoMessageBox.Show("Are you sure you want to overwrite the existing pipeline?", "Confirm Overwrite", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.Yes Then
                     dbPipe.DeleteFromDatabase()
                 Else
                     Throw New FUTURES.Core.FUTUREException("Please specify a different pipeline name or folder in the database.")

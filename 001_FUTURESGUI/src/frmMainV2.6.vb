@@ -406,8 +406,8 @@ Partial Public Class frmMainV2
             Call FUTUREApplication.Instance.DBForUndoChanges()
             Call RefreshMenuItemsAndToolstrips()
 
-            ' The user is warned when the process is not running with server garbage collection.
-            If System.Runtime.GCSettings.IsServerGC = False Then EvvezoTaskDialog.EvvezoMsgBox("Problem with memory management (i.e. IsServerGC = FALSE). Please contact Evvezo - tel +44 20 7946 0000 or email helpdesk@vendor.example. ",
+            ' The user is warned when the process is not running with server garbage collection (Mono has none).
+            If System.Runtime.GCSettings.IsServerGC = False AndAlso Type.GetType("Mono.Runtime") Is Nothing Then EvvezoTaskDialog.EvvezoMsgBox("Problem with memory management (i.e. IsServerGC = FALSE). Please contact Evvezo - tel +44 20 7946 0000 or email helpdesk@vendor.example. ",
                                                                     MsgBoxStyle.Critical, "Evvezo FUTURES")
 
         Catch ex As Exception

@@ -117,7 +117,7 @@ Public MustInherit Class ActivityProperties
     Public Sub New()
     End Sub
 
-    Friend Sub New(ByVal Parent_Scenario As Scenario, ByVal ParentMsEntity As FutureModel.EntityInModel)
+    Friend Sub New(ByVal Parent_Scenario As Scenario, ByVal ParentMsEntity As EntityInModel)
         ' ConstraintDefaultValue is read here, before the derived constructor body runs. An
         ' override must not depend on fields the derived class sets up.
         MyBase.New(Parent_Scenario, ParentMsEntity)

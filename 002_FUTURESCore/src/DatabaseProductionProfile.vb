@@ -46,7 +46,7 @@ Partial Public Class DatabaseProductionProfile
 	Public Composition As DatabaseCompositionProfile
 	Private m_DateTimeReadFromDatabase As Date
 
-	Private m_CumulativesAsXYfnsOfTime, m_CumulativesAsXYfnsOfOil, m_RatesAsXYfnsOfTime, m_CapacitiesAsXYfnsOfTime As Utilities.SetOfCumulativesOrRatesAsXYFns
+	Private m_CumulativesAsXYfnsOfTime, m_CumulativesAsXYfnsOfOil, m_RatesAsXYfnsOfTime, m_CapacitiesAsXYfnsOfTime As SetOfCumulativesOrRatesAsXYFns
 
 	Private m_ParentRunName As String
 

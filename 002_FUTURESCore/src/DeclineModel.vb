@@ -367,7 +367,7 @@ Public MustInherit Class DeclineModel : Implements IDisposable
     Get
       ' Well tests are used for a well segment that is autofitting well-test data or manually
       ' fitted to honour the last prior well test. Otherwise history is used.
-      If ParentModel.ParentMsEntity.AsWellSegment IsNot Nothing And (ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.AutoFitWellTestData Or (ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.ManualFit And PredictionStartOption = ParameterSpecification.HonorLastPriorWellTest)) Then
+      If ParentModel.ParentMsEntity.AsWellSegment IsNot Nothing And (ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.AutoFitWellTestData Or (ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters And PredictionStartOption = ParameterSpecification.HonorLastPriorWellTest)) Then
         Return ParentModel.ParentMsEntity.AsWellSegment.WellTestProfile
       Else
         Return ParentModel.ParentMsEntity.HistoricalProductionProfile

@@ -836,7 +836,7 @@ Public Class DeclineModel_OilWater
             ' 1000 gives 0.3.
             OilCut(p) = RateVals(p) / (LiquidRate * Me.ParentModel.FactorToConvertFromOperatingDayRateToChartRate)
             If OilCut(p) > 1 Then OilCut(p) = 1.0#
-            OilCumFromStartOfPlateau(p) = CutModel.CumulativeLiquid
+            OilCumFromStartOfPlateau(p) = CutModel.CumulativeLiquidFromStartOfPlateau
             Dim dOilCumFromStartOfPlateau As Double = OADates(p) - DateOfCurrentPointOnCurve.ToOADate
             ' If the curve could not reach the requested date exactly, cum liquid is extrapolated
             ' at the current liquid rate × uptime per calendar day.

@@ -79,7 +79,7 @@ Public Class FGLRmodel
             ProdGasCum(index) = CumProdGas
             ' UpdateFGLR carries state from the previous call, so the points have to be visited in
             ' increasing cumulative liquid. The state is reset once the loop ends.
-            Me.UpdateFGLR(OilWaterProdModel.PrimaryDeclineModel.CumulativeLiquid)
+            Me.UpdateFGLR(OilWaterProdModel.PrimaryDeclineModel.CumulativeLiquidFromStartOfPlateau)
             ProdGasRate(index) = Me.FGLR * OilWaterProdModel.LiquidRate + SolutionGOR * OilWaterProdModel.HydrocarbonRate
             Dim CGR As Double = ProdGasRate(index) / (OilWaterProdModel.HydrocarbonRate)
             CumHC += DeltaCumHC

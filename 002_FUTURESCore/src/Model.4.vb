@@ -476,7 +476,7 @@ Partial Public Class Model
                                         ' Decline models are reset to honour their prediction
                                         ' start options once their data is loaded.
                                         .OilWaterDeclineModel.SetAllValuesToHonorPredictionStartOptions()
-                                        If .GasOptionWithDecline = GasOptionsWithDeclineModels.wellUsesOwnGasDeclineModel Then .GasDeclineModel.Set_dQ_dX_ToHonorPredictionStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)
+                                        If .GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.DeclineModel Then .GasDeclineModel.Set_dQ_dX_ToHonorPredictionStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)
 
                                     Case ProductionModel.ProductionModelTypes.GasOnly
                                         .GasDeclineModel.Set_dQ_dX_ToHonorPredictionStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)

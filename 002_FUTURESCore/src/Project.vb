@@ -275,7 +275,7 @@ Public Class Project
             Return True
         End Function
 
-        Friend Overrides Function GetSqlInsertion(ByVal Database As Utilities.FUTUREDatabase) As SqlInsertion
+        Friend Overrides Function GetSqlInsertion(ByVal Database As FUTUREDatabase) As SqlInsertion
             Dim Ins As New SqlInsertion(Database)
             Ins.TableName = "Projects"
             ' Only the field layout is declared here, with no values.
@@ -308,7 +308,7 @@ Public Class Project
             End With
         End Sub
 
-        Friend Overrides Sub ReadPropertiesFromRecordSet(ByVal RS As Utilities.FutureRecordSet, ByVal RunID As String, ByVal DatabaseToRead As Utilities.FUTUREDatabase)
+        Friend Overrides Sub ReadPropertiesFromRecordSet(ByVal RS As FutureRecordSet, ByVal RunID As String, ByVal DatabaseToRead As FUTUREDatabase)
             Me.Name = Utilities.RemoveDBNullsFromString(RS.Fields("Project").Value, "")
             Me.Description = Utilities.RemoveDBNullsFromString(RS.Fields("Description").Value, "")
             Me.Color = Utilities.RemoveDBNullsFromHTMLColorString(RS.Fields("Color").Value, Color.Empty)

@@ -497,7 +497,7 @@ Partial Public Class Reservoir
                     With .OilWaterDeclineModel
                         'Wells use a different routine to adjust for THP, so no adjustments needed here
                         Qliq = .LiquidRate
-                        If .LiquidCalculationType = ProductionModel.DeclineBasedLiquidCalculationTypes.UseDeclineModel_LiquidRate Then
+                        If .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                             Qoil = Qliq * .CutModel.HydrocarbonCut
                         Else
                             Qoil = .RateModel.HydrocarbonRate

@@ -939,7 +939,7 @@ Public Class WellProperties : Inherits NodeProperties
         CompletionLinkage = [Enum].Parse(GetType(ActivityProperties.LinkageToGroup), Utilities.RemoveDBNullsFromString(RS.Fields("CompletionLinkage").Value, ActivityProperties.LinkageToGroup.ToGroupEnd.ToString))
         CompletionLag = Utilities.RemoveDBNulls(RS.Fields("CompletionLag").Value, 0.0)
 
-        ProductionModel.DeclineFitOption = [Enum].Parse(GetType(ProductionModel.DeclineFitOptions), Utilities.RemoveDBNullsFromString(RS.Fields("DeclineFitMethod").Value, ProductionModel.DeclineFitOptions.ManualFit.ToString))
+        ProductionModel.DeclineFitOption = [Enum].Parse(GetType(ProductionModel.DeclineFitOptions), Utilities.RemoveDBNullsFromString(RS.Fields("DeclineFitMethod").Value, ProductionModel.DeclineFitOptions.UserSpecifiesParameters.ToString))
         ProductionModel.AutoFitFailed_ReadFromDatabase(Utilities.RemoveDBNullsFromBoolean(RS.Fields("AutoFitFailed").Value, False))
         'Note that AutoFitWouldNeedRefreshing is set to True in the ProductionModel constructor. This setting applies until the user makes an update.
 
