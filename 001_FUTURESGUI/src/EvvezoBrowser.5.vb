@@ -390,7 +390,7 @@ Partial Public Class EvvezoBrowser
                 If m_DatabaseItem.GetType Is GetType(DatabaseRun) Or m_DatabaseItem.GetType Is GetType(DatabasePipeline) Then
                     ' In the default role the item is opened here. In the open-dialog role the
                     ' host decides what to do, through the event.
-                    If BrowserRole = ftBrowserRoles.ftDefault Then
+                    If BrowserRole = ftBrowserRoles.ftExplore Then
                         SetMicePointers(Cursors.WaitCursor)
                         FUTUREApplicationInGui.Instance.OpenDBItem(m_DatabaseItem)
                         SetMicePointers(Cursors.Default)

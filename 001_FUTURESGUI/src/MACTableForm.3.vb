@@ -8,10 +8,8 @@ Partial Friend Class MACTableForm
     ' GENERAL: TEMPLATES AND VARIABLES -----------------------------------------
 
     ' Variables pointing at template columns in the DGVs, for faster access.
-    Private m_FieldClm, m_ReservoirClm, m_W_NodeClm, m_WellClm, m_W_ActivityGpClm, _
-        m_W_ProjectGroupClm, m_W_ProjectClm, m_W_RemarksClm As DataGridViewColumn
-    Private m_M_TypeClm, m_M_ModificationClm, m_M_EntityAffectedClm, m_M_ActivityGpClm, _
-        m_M_ProjectClm, m_M_ProjectGpClm, m_M_RemarksClm As DataGridViewColumn
+    Private m_FieldClm As DataGridViewColumn
+    Private m_M_TypeClm As DataGridViewColumn
 
     ' GENERAL: DGV OPERATIONS -------------------------------------------------
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class OpenRunExplorer
-    Inherits Syncfusion.Windows.Forms.FutureBaseModalForm
+    Inherits FutureBaseModalForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()>
@@ -97,7 +97,7 @@ Partial Class OpenRunExplorer
         Me.OpenRunEvvezoBrowser.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.OpenRunEvvezoBrowser.BrowserRole = FUTURES.Core.ftBrowserRoles.ftExplore
+        Me.OpenRunEvvezoBrowser.BrowserRole = ftBrowserRoles.ftExplore
         Me.OpenRunEvvezoBrowser.DatabaseAddress = Nothing
         Me.OpenRunEvvezoBrowser.Location = New System.Drawing.Point(15, 13)
         Me.OpenRunEvvezoBrowser.Margin = New System.Windows.Forms.Padding(2)

@@ -440,6 +440,32 @@ Public Class DeclineModel_Gas
             Return CumWaterAtPlateauEnd + QingGWaterSincePlateauEnd
         End Get
     End Property
+
+    ''' <summary>
+    ''' Condensate and water produced from the plateau start to the present point.
+    ''' </summary>
+    Friend Overrides ReadOnly Property CumulativeLiquidFromStartOfPlateau As Double
+        Get
+            Return LiquidSincePlateauEnd(CumHydrocarbon - CumHydrocarbonAtPlateauEnd) - LiquidSincePlateauEnd(CumHydrocarbonAtPlateauStart - CumHydrocarbonAtPlateauEnd)
+        End Get
+    End Property
+    Private Function LiquidSincePlateauEnd(CumGasSincePlateauEnd As Double) As Double
+        Return CumOilSincePlateauEnd(CumGasSincePlateauEnd) + CumWaterSincePlateauEnd(CumGasSincePlateauEnd)
+    End Function
+
+    ''' <summary>
+    ''' Moves to the cumulative gas at which the given liquid has been produced since the plateau
+    ''' start, found by bisection between the plateau start and the technical UR.
+    ''' </summary>
+    Friend Overrides Sub MoveToPointOnCurves_CumLiqFromPlateauStart(CumulativeLiquidFromPlateauStart As Double)
+        Dim Low As Double = CumHydrocarbonAtPlateauStart, High As Double = TechnicalUR
+        Dim Target As Double = CumulativeLiquidFromPlateauStart + LiquidSincePlateauEnd(Low - CumHydrocarbonAtPlateauEnd)
+        For i As Integer = 1 To 60
+            Dim Mid As Double = 0.5 * (Low + High)
+            If LiquidSincePlateauEnd(Mid - CumHydrocarbonAtPlateauEnd) < Target Then Low = Mid Else High = Mid
+        Next
+        MoveToPointOnCurves_CumHC(0.5 * (Low + High))
+    End Sub
 #End Region
 
     Private ReadOnly Property Cgr_m() As Double

@@ -158,7 +158,7 @@ Public Class DeclineModel_OilWater
     ''' This is the default property, so Me(...) elsewhere refers to it. The getter ignores
     ''' MaintainOption; the setter passes it on to honouring.
     ''' </summary>
-    Default Public Property GorStartOption(Optional ByVal MaintainOption As OptionsWhenSettingRatesToHonourPredStartOption = OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) As ParameterSpecification
+    Default Public Property GorStartOption(ByVal MaintainOption As OptionsWhenSettingRatesToHonourPredStartOption) As ParameterSpecification
         Get
             Return m_GorStartOption
         End Get

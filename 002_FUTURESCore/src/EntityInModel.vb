@@ -38,6 +38,8 @@ Public MustInherit Class EntityInModel
     Private m_ScenarioEntities As New List(Of EntityInScenario)
     Private m_Remarks As New System.Text.StringBuilder
     Protected m_UserEditSpecificallyForDeletingThisEntity As UserEdit
+    ''' <summary>Set on a temporary entity so that deleting it records nothing for undo.</summary>
+    Public OmitUndoWhenDeleting As Boolean
     Public SubmittedBy As String = "", ApprovedBy As String = "", EndorsedBy As String = ""
     Public SubmittedDate, ApprovedDate, EndorsedDate As Date
 
@@ -137,20 +139,24 @@ Public MustInherit Class EntityInModel
     End Property
 
     ''' <summary>
-    ''' This entity's properties in the given scenario (Nothing if it has none there).
+    ''' This entity's properties in the given scenario, made (with their defaults) if the entity
+    ''' has scenario properties but none there yet.
     ''' </summary>
-    Default Public ReadOnly Property ScenarioEntity(InScenario As Scenario) As EntityInScenario
+    Default Public ReadOnly Property Item(InScenario As Scenario) As EntityInScenario
         Get
             For Each ScEntity In m_ScenarioEntities
                 If ScEntity.ParentScenario Is InScenario Then Return ScEntity
             Next
-            Return Nothing
+            If Not HasScenarioProperties OrElse InScenario Is Nothing Then Return Nothing
+            Dim NewScEntity As EntityInScenario = AddNewScenarioEntity(InScenario)
+            NewScEntity?.New_SetupProperties()
+            Return NewScEntity
         End Get
     End Property
 
     Public ReadOnly Property EntityInActiveScenario As EntityInScenario
         Get
-            Return ScenarioEntity(ParentModel.ActiveScenario)
+            Return Item(ParentModel.ActiveScenario)
         End Get
     End Property
 
@@ -201,6 +207,111 @@ Public MustInherit Class EntityInModel
         End Get
     End Property
 
+    ''' <summary>
+    ''' In a forecast run, the same entity in the model the forecast was made from.
+    ''' </summary>
+    Friend ReadOnly Property MeInParentModel_ForEntityInForecastRun As EntityInModel
+        Get
+            If m_MeInParentModel Is Nothing AndAlso ParentModel.MeAsForecastRun IsNot Nothing Then
+                m_MeInParentModel = ParentModel.MeAsForecastRun.ParentModel.EntityFoundFromNameAndType(Name, Me.GetType, False)
+            End If
+            Return m_MeInParentModel
+        End Get
+    End Property
+    Private m_MeInParentModel As EntityInModel
+    ''' <summary>
+    ''' In a forecast run, the properties of the same entity in the model's scenario that the forecast uses.
+    ''' </summary>
+    Friend ReadOnly Property PropertiesInScenarioInModel As EntityInScenario
+        Get
+            Return MeInParentModel_ForEntityInForecastRun(ParentModel.MeAsForecastRun.ForecastDefinition.ScenarioRun)
+        End Get
+    End Property
+
+    Public ReadOnly Property AsWellSegment As Well
+        Get
+            Return TryCast(Me, Well)
+        End Get
+    End Property
+    Public ReadOnly Property AsNode As Node
+        Get
+            Return TryCast(Me, Node)
+        End Get
+    End Property
+    Public ReadOnly Property AsReservoir As Reservoir
+        Get
+            Return TryCast(Me, Reservoir)
+        End Get
+    End Property
+    Public ReadOnly Property AsHCField As HCField
+        Get
+            Return TryCast(Me, HCField)
+        End Get
+    End Property
+    Public ReadOnly Property AsProject As Project
+        Get
+            Return TryCast(Me, Project)
+        End Get
+    End Property
+    Public ReadOnly Property AsProjectGroup As ProjectGroup
+        Get
+            Return TryCast(Me, ProjectGroup)
+        End Get
+    End Property
+    Public ReadOnly Property AsReportingGroup As ReportingGroup
+        Get
+            Return TryCast(Me, ReportingGroup)
+        End Get
+    End Property
+    Public ReadOnly Property AsNetwork As Network
+        Get
+            Return TryCast(Me, Network)
+        End Get
+    End Property
+    Public ReadOnly Property AsPlannedChange As PlannedChange
+        Get
+            Return TryCast(Me, PlannedChange)
+        End Get
+    End Property
+    Public ReadOnly Property AsCurb As Curb
+        Get
+            Return TryCast(Me, Curb)
+        End Get
+    End Property
+    Public ReadOnly Property AsRecurrentPayment As RecurrentPayment
+        Get
+            Return TryCast(Me, RecurrentPayment)
+        End Get
+    End Property
+    Public ReadOnly Property AsConnector As Connector
+        Get
+            Return TryCast(Me, Connector)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Writes the entity under its model's run and its properties in each scenario under that
+    ''' scenario's run; returns the number of writes that failed (each is reported).
+    ''' </summary>
+    Friend Function WritePropertiesAndScenarioPropertiesToDatabase() As Integer
+        Dim Errors As Integer
+        Try
+            WritePropertiesToDatabase(ParentModel.Database, ParentModel.ID)
+        Catch ex As Exception
+            Errors += 1
+            Utilities.ErrorsFromCoreApp(False, ex, "Error when saving '" & Name & "'.", Me)
+        End Try
+        For Each ScEntity In m_ScenarioEntities
+            Try
+                ScEntity.WritePropertiesToDatabase(ParentModel.Database, ScEntity.ParentScenario.ID)
+            Catch ex As Exception
+                Errors += 1
+                Utilities.ErrorsFromCoreApp(False, ex, "Error when saving '" & Name & "' in scenario '" & ScEntity.ParentScenario.ScenarioName & "'.", Me)
+            End Try
+        Next
+        Return Errors
+    End Function
+
     Friend Overrides Sub ReadPropertiesFromRecordSet(RS As FutureRecordSet)
         ReadPropertiesFromRecordSet(RS, ParentModel.ID, ParentModel.Database)
     End Sub
@@ -212,7 +323,7 @@ Public MustInherit Class EntityInModel
     ''' </summary>
     Public Sub Delete(Optional ParentEdit As UserEdit = Nothing)
         If m_IsDeleted Then Return
-        If ParentEdit IsNot Nothing AndAlso Not ParentModel.IsUndoingUserEdits Then
+        If ParentEdit IsNot Nothing AndAlso Not OmitUndoWhenDeleting AndAlso Not ParentModel.IsUndoingUserEdits Then
             m_UserEditSpecificallyForDeletingThisEntity = New UserEdit(Me, ParentEdit)
             m_UserEditSpecificallyForDeletingThisEntity.ItemDeleted = True
         End If

@@ -417,7 +417,7 @@ Public MustInherit Class Entity
     ''' <param name="RunID">The ID of the run to which the entity belongs</param>
     Friend Overridable Sub WritePropertiesToDatabase(Database As FUTUREDatabase, RunID As String)
         Dim RS As SqlInsertion
-        RS = Database.Item(Me)
+        RS = Database(Me)
         WritePropertiesToSqlInsertion(RS)
         ' Run is set after the properties, so RunID always overrides any property with that
         ' name.

@@ -411,7 +411,7 @@ Partial Public Class Node
 		End Get
 	End Property
 
-	Public ReadOnly Property Name As String Implements IEntityWithGUI.Name
+	Private ReadOnly Property IEntityWithGUI_Name As String Implements IEntityWithGUI.Name
 		Get
 			Return MyBase.Name
 		End Get

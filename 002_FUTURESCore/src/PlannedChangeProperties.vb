@@ -625,23 +625,23 @@ Public Class PlannedChangeProperties
         If ActualNewStepParent <> "" Then Me.NewStepParent = Me.ParentModel.NodeFoundFromName(ActualNewStepParent, True, False)
 
 
-        Me.MaxWellCount = RemoveDBNulls(RS.Fields("MaxWellCount").Value, DEFAULTNULLVALUE)
-        Me.OilConstraint = RemoveDBNulls(RS.Fields("MaxOilRate").Value, DEFAULTNULLVALUE)
-        Me.WaterConstraint = RemoveDBNulls(RS.Fields("MaxWaterRate").Value, DEFAULTNULLVALUE)
-        Me.LiquidConstraint = RemoveDBNulls(RS.Fields("MaxLiquidRate").Value, DEFAULTNULLVALUE)
-        Me.TotalGasConstraint = RemoveDBNulls(RS.Fields("MaxGasRate").Value, DEFAULTNULLVALUE)
-        Me.LiftGasConstraint = RemoveDBNulls(RS.Fields("MaxLiftGasRate").Value, DEFAULTNULLVALUE)
-        Dim DefaultLiftGasUsedConstraint As Double = DEFAULTNULLVALUE
+        Me.MaxWellCount = RemoveDBNulls(RS.Fields("MaxWellCount").Value, ConstraintDefaultValue)
+        Me.OilConstraint = RemoveDBNulls(RS.Fields("MaxOilRate").Value, ConstraintDefaultValue)
+        Me.WaterConstraint = RemoveDBNulls(RS.Fields("MaxWaterRate").Value, ConstraintDefaultValue)
+        Me.LiquidConstraint = RemoveDBNulls(RS.Fields("MaxLiquidRate").Value, ConstraintDefaultValue)
+        Me.TotalGasConstraint = RemoveDBNulls(RS.Fields("MaxGasRate").Value, ConstraintDefaultValue)
+        Me.LiftGasConstraint = RemoveDBNulls(RS.Fields("MaxLiftGasRate").Value, ConstraintDefaultValue)
+        Dim DefaultLiftGasUsedConstraint As Double = ConstraintDefaultValue
         If Me.ParentModel.IsReadingFromDatabaseWithOlderFormat(587) Then DefaultLiftGasUsedConstraint = VALUEFORUNCHANGED 'Versions 7.0.27.0 and before should have 0 which represent the value of the used lift gas constraint NOT set (any string this indicates that the program set an appropriate constraint, such as 0 or the sensible default)
         Me.LiftGasUsedConstraint = RemoveDBNulls(RS.Fields("LiftGasUsedConstraint").Value, DefaultLiftGasUsedConstraint)
-        Me.ProdGasConstraint = RemoveDBNulls(RS.Fields("MaxProdGasRate").Value, DEFAULTNULLVALUE)
+        Me.ProdGasConstraint = RemoveDBNulls(RS.Fields("MaxProdGasRate").Value, ConstraintDefaultValue)
 
-        Me.TGLRConstraint = RemoveDBNulls(RS.Fields("GasLiftTargetTGLR").Value, DEFAULTNULLVALUE)
-        Me.CO2FractionConstraint = RemoveDBNulls(RS.Fields("CO2FractionConstraint").Value, DEFAULTNULLVALUE)
-        Me.H2SFractionConstraint = RemoveDBNulls(RS.Fields("H2SFractionConstraint").Value, DEFAULTNULLVALUE)
-        Me.UdfConstraint = RemoveDBNulls(RS.Fields("UdfConstraint").Value, DEFAULTNULLVALUE)
-        Dim DefaultInjectionGasConstraint As Double = DEFAULTNULLVALUE
-        Dim DefaultInjectionWaterConstraint As Double = DEFAULTNULLVALUE
+        Me.TGLRConstraint = RemoveDBNulls(RS.Fields("GasLiftTargetTGLR").Value, ConstraintDefaultValue)
+        Me.CO2FractionConstraint = RemoveDBNulls(RS.Fields("CO2FractionConstraint").Value, ConstraintDefaultValue)
+        Me.H2SFractionConstraint = RemoveDBNulls(RS.Fields("H2SFractionConstraint").Value, ConstraintDefaultValue)
+        Me.UdfConstraint = RemoveDBNulls(RS.Fields("UdfConstraint").Value, ConstraintDefaultValue)
+        Dim DefaultInjectionGasConstraint As Double = ConstraintDefaultValue
+        Dim DefaultInjectionWaterConstraint As Double = ConstraintDefaultValue
         ' Older-format rows derive the injection defaults from the total gas and water
         ' constraints. Those constraints must therefore already be read above, before this block.
         ' A gathering-network node gets the unchanged marker instead.
@@ -657,21 +657,21 @@ Public Class PlannedChangeProperties
         Me.InjectionGasConstraint = RemoveDBNulls(RS.Fields("InjectionGasConstraint").Value, DefaultInjectionGasConstraint)
         Me.InjectionWaterConstraint = RemoveDBNulls(RS.Fields("InjectionWaterConstraint").Value, DefaultInjectionWaterConstraint)
 
-        Me.PowerSuppliedConstraint = RemoveDBNulls(RS.Fields("PowerConstraint").Value, DEFAULTNULLVALUE)
-        Me.GhgConstraint = RemoveDBNulls(RS.Fields("GhgConstraint").Value, DEFAULTNULLVALUE)
-        Me.WaterCutConstraint = RemoveDBNulls(RS.Fields("WaterCutConstraint").Value, DEFAULTNULLVALUE)
-        Me.TGORConstraint = RemoveDBNulls(RS.Fields("TGORConstraint").Value, DEFAULTNULLVALUE)
-        Me.PGORConstraint = RemoveDBNulls(RS.Fields("PGORConstraint").Value, DEFAULTNULLVALUE)
+        Me.PowerSuppliedConstraint = RemoveDBNulls(RS.Fields("PowerConstraint").Value, ConstraintDefaultValue)
+        Me.GhgConstraint = RemoveDBNulls(RS.Fields("GhgConstraint").Value, ConstraintDefaultValue)
+        Me.WaterCutConstraint = RemoveDBNulls(RS.Fields("WaterCutConstraint").Value, ConstraintDefaultValue)
+        Me.TGORConstraint = RemoveDBNulls(RS.Fields("TGORConstraint").Value, ConstraintDefaultValue)
+        Me.PGORConstraint = RemoveDBNulls(RS.Fields("PGORConstraint").Value, ConstraintDefaultValue)
 
-        Me.AbandonmentOilRate = RemoveDBNulls(RS.Fields("AbandonmentOilRate").Value, DEFAULTNULLVALUE)
-        Me.AbandonmentGasRate = RemoveDBNulls(RS.Fields("AbandonmentGasRate").Value, DEFAULTNULLVALUE)
-        Me.AbandonmentWaterCut = RemoveDBNulls(RS.Fields("AbandonmentWaterCut").Value, DEFAULTNULLVALUE)
-        Me.AbandonmentPGOR = RemoveDBNulls(RS.Fields("AbandonmentGOR").Value, DEFAULTNULLVALUE)
+        Me.AbandonmentOilRate = RemoveDBNulls(RS.Fields("AbandonmentOilRate").Value, ConstraintDefaultValue)
+        Me.AbandonmentGasRate = RemoveDBNulls(RS.Fields("AbandonmentGasRate").Value, ConstraintDefaultValue)
+        Me.AbandonmentWaterCut = RemoveDBNulls(RS.Fields("AbandonmentWaterCut").Value, ConstraintDefaultValue)
+        Me.AbandonmentPGOR = RemoveDBNulls(RS.Fields("AbandonmentGOR").Value, ConstraintDefaultValue)
 
-        ' Unlike the other fields, a null NewPi reads as 1E+20 and not as DEFAULTNULLVALUE.
+        ' Unlike the other fields, a null NewPi reads as 1E+20 and not as ConstraintDefaultValue.
         Me.NewPi = RemoveDBNulls(RS.Fields("NewPi").Value, 10 ^ 20)             'This will be amended when saving the data to the database
-        Me.NewBhp = RemoveDBNulls(RS.Fields("NewBhp").Value, DEFAULTNULLVALUE)
-        Me.NewThp = RemoveDBNulls(RS.Fields("NewThp").Value, DEFAULTNULLVALUE)
+        Me.NewBhp = RemoveDBNulls(RS.Fields("NewBhp").Value, ConstraintDefaultValue)
+        Me.NewThp = RemoveDBNulls(RS.Fields("NewThp").Value, ConstraintDefaultValue)
 
         ' Null multipliers read as 1, and the setters then raise anything below
         ' MINIMUM_MULTIPLIER.
@@ -738,7 +738,7 @@ Public Class PlannedChangeProperties
 
         'Set the repeat dates
         If IsDBNull(RS.Fields("RepeatEveryNTimeSteps").Value) Then
-            Me.RepeatInterval = RemoveDBNulls(RS.Fields("RepeatInterval").Value, DEFAULTNULLVALUE)
+            Me.RepeatInterval = RemoveDBNulls(RS.Fields("RepeatInterval").Value, ConstraintDefaultValue)
             [Enum].TryParse(Of DateInterval)(RemoveDBNullsFromString(RS.Fields("RepeatTimeUnit").Value, "Month"), Me.RepeatTimeUnit)
         Else
             Dim NRepeatEveryNTimeSteps As Integer
@@ -753,7 +753,7 @@ Public Class PlannedChangeProperties
         End If
         Me.HasRepeatEndDate = RemoveDBNullsFromBoolean(RS.Fields("HasRepeatEndDate").Value, False)
         Me.RepeatEndDate = RemoveDBNullsFromDate(RS.Fields("RepeatEndDate").Value, Utilities.DateUndefined)
-        Me.Cost = RemoveDBNulls(RS.Fields("Cost").Value, DEFAULTNULLVALUE)
+        Me.Cost = RemoveDBNulls(RS.Fields("Cost").Value, ConstraintDefaultValue)
         Dim ReadCompletionLinkage As String = RemoveDBNullsFromString(RS.Fields("CompletionLinkage").Value, LinkageToGroup.ToGroupEnd.ToString)
         ' Enum.Parse throws if the stored text names no LinkageToGroup member. A null reads as
         ' ToGroupEnd.

@@ -16,7 +16,7 @@ Public MustInherit Class Term '  classes used as BaseClasses of specific FUTURE 
     End Sub
 
     '''<summary>Returns the Current Value of the Term.</summary>
-    Public Overridable ReadOnly Property CurrentValue(Optional ByVal DoEvaluateNow As Boolean = False) As Double
+    Public Overridable ReadOnly Property CurrentValue(ByVal DoEvaluateNow As Boolean) As Double
         Get
             ' Without DoEvaluateNow this returns whatever the last Evaluate stored, which may be
             ' stale after the term's inputs change.

@@ -309,7 +309,7 @@ Namespace MindFusion.Diagramming.WinForms
                 Not (TypeOf n Is ContainerNode AndAlso Not If(m_linkEnd = 0, DirectCast(n, ContainerNode).AllowOutgoingLinks, DirectCast(n, ContainerNode).AllowIncomingLinks)))
             If target Is Nothing OrElse target Is old Then m_link.UpdateIntersections() : Return
             If m_linkEnd = 0 Then m_link.Origin = target Else m_link.Destination = target
-            m_diagram.OnLinkModified(New LinkEventArgs(m_link, MouseButton.Left, If(m_linkEnd = 0, 0, m_link.GetPoints().Length - 1)))
+            m_diagram.OnLinkModified(New LinkEventArgs(m_link, MouseButton.Left, m_linkEnd))
         End Sub
 
         Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
@@ -342,7 +342,7 @@ Namespace MindFusion.Diagramming.WinForms
         End Sub
     End Class
 
-    ''' <summary>A view of the current page of a document (the page tabs are not drawn).</summary>
+    ''' <summary>A view of the current page of a document, which falls back to the first page when it has none (the page tabs are not drawn).</summary>
     Public Class TabbedDiagramView
         Inherits DiagramView
         Private m_doc As DiagramDocument
@@ -359,10 +359,15 @@ Namespace MindFusion.Diagramming.WinForms
                 Return m_doc
             End Get
             Set(value As DiagramDocument)
+                If m_doc IsNot Nothing Then RemoveHandler m_doc.Changed, AddressOf PagesChanged
                 m_doc = value
-                CurrentPage = value?.Pages.FirstOrDefault()
+                If value IsNot Nothing Then AddHandler value.Changed, AddressOf PagesChanged
+                PagesChanged(Me, EventArgs.Empty)
             End Set
         End Property
+        Private Sub PagesChanged(sender As Object, e As EventArgs)
+            If m_doc IsNot Nothing AndAlso (CurrentPage Is Nothing OrElse Not m_doc.Pages.Contains(CurrentPage)) Then CurrentPage = m_doc.Pages.FirstOrDefault()
+        End Sub
         Public Property CurrentPage As DiagramPage
             Get
                 Return TryCast(Diagram, DiagramPage)

@@ -290,10 +290,10 @@ Namespace MindFusion.Diagramming
             m_doc = doc
         End Sub
         Protected Overrides Sub InsertItem(index As Integer, item As DiagramPage)
-            MyBase.InsertItem(index, item) : item.Doc = m_doc
+            MyBase.InsertItem(index, item) : item.Doc = m_doc : m_doc.Touch()
         End Sub
         Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).Doc = Nothing : MyBase.RemoveItem(index)
+            Me(index).Doc = Nothing : MyBase.RemoveItem(index) : m_doc.Touch()
         End Sub
     End Class
 

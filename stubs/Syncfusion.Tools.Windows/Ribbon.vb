@@ -222,6 +222,10 @@ Namespace Syncfusion.Windows.Forms.Tools
         Public Property LauncherStyle As LauncherStyle
         Public ReadOnly Property ThemeStyle As New ToolStripExThemeStyle
 
+        Public Sub New()
+            MyBase.New()
+        End Sub
+
         Public Property ShowLauncher As Boolean
             Get
                 Return m_Launcher IsNot Nothing

@@ -62,7 +62,7 @@ Namespace Steema.TeeChart
         Inherits Shape
         Private m_Left, m_Top As Integer
         Public Property Lines As String() = {}
-        Public Property Alignment As StringAlignment = StringAlignment.Center
+        Public Property Alignment As Drawing.StringAlignment = Drawing.StringAlignment.Center
         Public Property CustomPosition As Boolean
         Public Property Width As Integer
         Public Property Height As Integer
@@ -436,7 +436,7 @@ Namespace Steema.TeeChart
         End Function
         Private Function NiceStep(raw As Double) As Double
             If raw <= 0 OrElse Double.IsNaN(raw) OrElse Double.IsInfinity(raw) Then Return 0
-            If IsDateTime AndAlso raw >= 1 Then Return {1, 2, 7, 14, 365.25 / 12, 365.25 / 4, 365.25 / 2, 365.25, 730.5, 1826.25, 3652.5, 36525}.FirstOrDefault(Function(d) d >= raw, raw)
+            If IsDateTime AndAlso raw >= 1 Then Return {1, 2, 7, 14, 365.25 / 12, 365.25 / 4, 365.25 / 2, 365.25, 730.5, 1826.25, 3652.5, 36525}.Where(Function(d) d >= raw).DefaultIfEmpty(raw).First()
             Dim p = Math.Pow(10, Math.Floor(Math.Log10(raw)))
             Return {1, 2, 5, 10}.Select(Function(m) m * p).First(Function(d) d >= raw * 0.999999)
         End Function
