@@ -72,7 +72,7 @@ Public Class ActivityGroupProperties
                     End If
                 Next
                 If OtherAct IsNot Nothing AndAlso OtherAct.ApprovalStatus = EntityInModel.ApprovalStates.Working Then
-                    oP = OtherAct.Props(otherScen)
+                    oP = OtherAct(otherScen)
                     aP.CopyActivityGroupRelatedSettingsTo(oP)
                 End If
             Next
@@ -87,7 +87,7 @@ Public Class ActivityGroupProperties
         Dim ActvProps As New List(Of ActivityProperties)
         Dim ActvProp As ActivityProperties
         For Each actv In ActivityGroup.Activities
-            ActvProp = CType(actv.Props(ParentScenario), ActivityProperties)
+            ActvProp = CType(actv(ParentScenario), ActivityProperties)
             ActvProps.Add(ActvProp)
         Next
         Return ActvProps

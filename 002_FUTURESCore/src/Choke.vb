@@ -54,7 +54,7 @@ Public Class Choke
             If ParentNode.Node.StepParentNode Is Nothing Then
                 'no stepparent -- always over 100% fraction allowed to the user
                 Return FractionToStepParentOptions.Fixed  'metered choke
-            ElseIf ParentNode.Node.ParentNetwork.NetworkType = Network.NetworkTypes.StandAlone Then
+            ElseIf ParentNode.Node.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 'SP relationship, list network: we have options now
                 Return m_FractionToStepParent
             Else

@@ -172,7 +172,7 @@ Public Class Constraint
 
         SolutionIsOkay = True
 
-        Dim ValueOfLHS As Double = m_OriginalConstraintFunction.ValueForMethods(True)
+        Dim ValueOfLHS As Double = m_OriginalConstraintFunction.CurrentValue(True)
 
         Select Case m_OriginalConstraintType
             Case ConstraintTypes.MoreThanOrEquals

@@ -181,21 +181,21 @@ Partial Public Class DatabaseProductionProfile
                         If ThisRunsDateIndex >= 0 AndAlso .DatesArray(ThisRunsDateIndex) <> Dates(J) Then ThisRunsDateIndex = -1
                         If ThisRunsDateIndex >= 0 Then
                             If Not RatesCalculatedFromCumulatives Then
-                                SumOfOilPotentialRates = .Oil.Rate(ThisRunsDateIndex) * ThisEntityWeight.Oil
-                                Oil.Rate(J) += SumOfOilPotentialRates
-                                TotalGas.Rate(J) += .TotalGas.Rate(ThisRunsDateIndex) * ThisEntityWeight.TotalGas
-                                LiftGas.Rate(J) += .LiftGas.Rate(ThisRunsDateIndex) * ThisEntityWeight.LiftGas
-                                SumOfProdGasPotentialRates = .ProdGas.Rate(ThisRunsDateIndex) * ThisEntityWeight.ProducedGas
-                                ProdGas.Rate(J) += SumOfProdGasPotentialRates
-                                SumOfWaterPotentialRates = .Water.Rate(ThisRunsDateIndex) * ThisEntityWeight.Water
-                                Water.Rate(J) += SumOfWaterPotentialRates
-                                Liquid.Rate(J) += SumOfWaterPotentialRates + SumOfOilPotentialRates
-                                SumOfInjGasPotentialRates = .InjectionGas.Rate(ThisRunsDateIndex) * ThisEntityWeight.InjectionGas
-                                InjectionGas.Rate(J) += SumOfInjGasPotentialRates
-                                SumOfInjWaterPotentialRates = .InjectionWater.Rate(ThisRunsDateIndex) * ThisEntityWeight.InjectionWater
-                                InjectionWater.Rate(J) += SumOfInjWaterPotentialRates
-                                SumOfUserDefinedFluidPotentialRates = .UserDefinedFluid.Rate(ThisRunsDateIndex) * ThisEntityWeight.UserDefinedFluid
-                                UserDefinedFluid.Rate(J) += SumOfUserDefinedFluidPotentialRates
+                                SumOfOilPotentialRates = .Oil.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.Oil
+                                Oil.RatePerCalendarDay(J) += SumOfOilPotentialRates
+                                TotalGas.RatePerCalendarDay(J) += .TotalGas.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.TotalGas
+                                LiftGas.RatePerCalendarDay(J) += .LiftGas.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.LiftGas
+                                SumOfProdGasPotentialRates = .ProdGas.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.ProducedGas
+                                ProdGas.RatePerCalendarDay(J) += SumOfProdGasPotentialRates
+                                SumOfWaterPotentialRates = .Water.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.Water
+                                Water.RatePerCalendarDay(J) += SumOfWaterPotentialRates
+                                Liquid.RatePerCalendarDay(J) += SumOfWaterPotentialRates + SumOfOilPotentialRates
+                                SumOfInjGasPotentialRates = .InjectionGas.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.InjectionGas
+                                InjectionGas.RatePerCalendarDay(J) += SumOfInjGasPotentialRates
+                                SumOfInjWaterPotentialRates = .InjectionWater.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.InjectionWater
+                                InjectionWater.RatePerCalendarDay(J) += SumOfInjWaterPotentialRates
+                                SumOfUserDefinedFluidPotentialRates = .UserDefinedFluid.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.UserDefinedFluid
+                                UserDefinedFluid.RatePerCalendarDay(J) += SumOfUserDefinedFluidPotentialRates
                                 ' Accrue the value of the potential rate for calculating the average production rate during period
                                 AddOnReferenceFluidPeriodAverage = DoubleFluidSet.ReferenceFluidQuantityFromOilGasAndInjectionQuantities(
                                        SumOfOilPotentialRates, SumOfProdGasPotentialRates, SumOfInjGasPotentialRates,
@@ -209,18 +209,18 @@ Partial Public Class DatabaseProductionProfile
                                 ' 0.67. An uptime outside (0.00001, 1] counts as 1.
                                 ReferenceFluidPeriodDuration += AddOnReferenceFluidPeriodAverage / CurUptimeFraction
 
-                                Condensate.Rate(J) += .Condensate.Rate(ThisRunsDateIndex) * ThisEntityWeight.Condensate
-                                SolutionGas.Rate(J) += .SolutionGas.Rate(ThisRunsDateIndex) * ThisEntityWeight.SolutionGas
-                                PowerSupplied.Rate(J) += .PowerSupplied.Rate(ThisRunsDateIndex) * ThisEntityWeight.PowerSupplied
-                                PowerUsed.Rate(J) += .PowerUsed.Rate(ThisRunsDateIndex) * ThisEntityWeight.PowerUsed
-                                PowerGenerated.Rate(J) += .PowerGenerated.Rate(ThisRunsDateIndex) * ThisEntityWeight.PowerGenerated
-                                GHG.Rate(J) += .GHG.Rate(ThisRunsDateIndex) * ThisEntityWeight.GHG
-                                LiftGasUsed.Rate(J) += .LiftGasUsed.Rate(ThisRunsDateIndex) * ThisEntityWeight.LiftGasUsed
-                                Voidage.Rate(J) += .Voidage.Rate(ThisRunsDateIndex) * ThisEntityWeight.Voidage
-                                Replacement.Rate(J) += .Replacement.Rate(ThisRunsDateIndex) * ThisEntityWeight.Replacement
-                                Flare.Rate(J) += .Flare.Rate(ThisRunsDateIndex) * ThisEntityWeight.Flare
-                                FuelGas.Rate(J) += .FuelGas.Rate(ThisRunsDateIndex) * ThisEntityWeight.FuelGas
-                                FuelOil.Rate(J) += .FuelOil.Rate(ThisRunsDateIndex) * ThisEntityWeight.FuelOil
+                                Condensate.RatePerCalendarDay(J) += .Condensate.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.Condensate
+                                SolutionGas.RatePerCalendarDay(J) += .SolutionGas.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.SolutionGas
+                                PowerSupplied.RatePerCalendarDay(J) += .PowerSupplied.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.PowerSupplied
+                                PowerUsed.RatePerCalendarDay(J) += .PowerUsed.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.PowerUsed
+                                PowerGenerated.RatePerCalendarDay(J) += .PowerGenerated.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.PowerGenerated
+                                GHG.RatePerCalendarDay(J) += .GHG.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.GHG
+                                LiftGasUsed.RatePerCalendarDay(J) += .LiftGasUsed.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.LiftGasUsed
+                                Voidage.RatePerCalendarDay(J) += .Voidage.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.Voidage
+                                Replacement.RatePerCalendarDay(J) += .Replacement.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.Replacement
+                                Flare.RatePerCalendarDay(J) += .Flare.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.Flare
+                                FuelGas.RatePerCalendarDay(J) += .FuelGas.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.FuelGas
+                                FuelOil.RatePerCalendarDay(J) += .FuelOil.RatePerCalendarDay(ThisRunsDateIndex) * ThisEntityWeight.FuelOil
                             End If
 
                             ' Now add together the maximum rate times uptime for each of the run and entity here

@@ -247,28 +247,28 @@ Partial Public Class DatabaseProductionProfile
 
             ' A stored per-calendar-day value overrides the computed rate, which is only the
             ' default.
-            Oil.Rate(j) = RemoveDBNulls(RS.Fields("OilPerCalendarDay").Value, Oil01)
-            Condensate.Rate(j) = RemoveDBNulls(RS.Fields("CondensatePerCalendarDay").Value, Cond01)
-            TotalGas.Rate(j) = RemoveDBNulls(RS.Fields("GasPerCalendarDay").Value, Gas01)
-            SolutionGas.Rate(j) = RemoveDBNulls(RS.Fields("SolutionGasPerCalendarDay").Value, SolnGas01)
-            LiftGas.Rate(j) = RemoveDBNulls(RS.Fields("LiftGasPerCalendarDay").Value, LiftGas01)
-            LiftGasUsed.Rate(j) = RemoveDBNulls(RS.Fields("LiftGasUsedPerCalendarDay").Value, LiftGasUsed01)
-            Voidage.Rate(j) = RemoveDBNulls(RS.Fields("VoidagePerCalendarDay").Value, Voidage01)
-            Replacement.Rate(j) = RemoveDBNulls(RS.Fields("ReplacementPerCalendarDay").Value, Replacement01)
+            Oil.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("OilPerCalendarDay").Value, Oil01)
+            Condensate.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("CondensatePerCalendarDay").Value, Cond01)
+            TotalGas.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("GasPerCalendarDay").Value, Gas01)
+            SolutionGas.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("SolutionGasPerCalendarDay").Value, SolnGas01)
+            LiftGas.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("LiftGasPerCalendarDay").Value, LiftGas01)
+            LiftGasUsed.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("LiftGasUsedPerCalendarDay").Value, LiftGasUsed01)
+            Voidage.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("VoidagePerCalendarDay").Value, Voidage01)
+            Replacement.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("ReplacementPerCalendarDay").Value, Replacement01)
             ' Must follow this record's TotalGas and LiftGas rates, which its default uses.
-            ProdGas.Rate(j) = RemoveDBNulls(RS.Fields("ProducedGasPerCalendarDay").Value, TotalGas.Rate(j) - LiftGas.Rate(j))
-            InjectionGas.Rate(j) = RemoveDBNulls(RS.Fields("InjectionGasPerCalendarDay").Value, InjectionGas01)
-            InjectionWater.Rate(j) = RemoveDBNulls(RS.Fields("InjectionWaterPerCalendarDay").Value, InjectionWater01)
-            Water.Rate(j) = RemoveDBNulls(RS.Fields("WaterPerCalendarDay").Value, Water01)
-            Liquid.Rate(j) = Oil.Rate(j) + Water.Rate(j)
-            UserDefinedFluid.Rate(j) = RemoveDBNulls(RS.Fields("UserFluidPerCalendarDay").Value, UserFluid01)
-            PowerSupplied.Rate(j) = RemoveDBNulls(RS.Fields("PowerSuppliedPerCalendarDay").Value, PowerSupplied01)
-            PowerUsed.Rate(j) = RemoveDBNulls(RS.Fields("PowerUsedPerCalendarDay").Value, PowerUsed01)
-            PowerGenerated.Rate(j) = RemoveDBNulls(RS.Fields("PowerGeneratedPerCalendarDay").Value, PowerGenerated01)
-            GHG.Rate(j) = RemoveDBNulls(RS.Fields("GHGPerCalendarDay").Value, GHG01)
-            FuelGas.Rate(j) = RemoveDBNulls(RS.Fields("FuelGasPerCalendarDay").Value, FuelGas01)
-            FuelOil.Rate(j) = RemoveDBNulls(RS.Fields("FuelOilPerCalendarDay").Value, FuelOil01)
-            Flare.Rate(j) = RemoveDBNulls(RS.Fields("FlarePerCalendarDay").Value, Flare01)
+            ProdGas.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("ProducedGasPerCalendarDay").Value, TotalGas.RatePerCalendarDay(j) - LiftGas.RatePerCalendarDay(j))
+            InjectionGas.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("InjectionGasPerCalendarDay").Value, InjectionGas01)
+            InjectionWater.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("InjectionWaterPerCalendarDay").Value, InjectionWater01)
+            Water.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("WaterPerCalendarDay").Value, Water01)
+            Liquid.RatePerCalendarDay(j) = Oil.RatePerCalendarDay(j) + Water.RatePerCalendarDay(j)
+            UserDefinedFluid.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("UserFluidPerCalendarDay").Value, UserFluid01)
+            PowerSupplied.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("PowerSuppliedPerCalendarDay").Value, PowerSupplied01)
+            PowerUsed.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("PowerUsedPerCalendarDay").Value, PowerUsed01)
+            PowerGenerated.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("PowerGeneratedPerCalendarDay").Value, PowerGenerated01)
+            GHG.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("GHGPerCalendarDay").Value, GHG01)
+            FuelGas.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("FuelGasPerCalendarDay").Value, FuelGas01)
+            FuelOil.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("FuelOilPerCalendarDay").Value, FuelOil01)
+            Flare.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("FlarePerCalendarDay").Value, Flare01)
             ' The default uptime is operating days over calendar days: 15 of 30 gives 0.5.
             UptimeFraction(j) = RemoveDBNulls(RS.Fields("UptimeFraction").Value, DeltaDaysOper / Days01)
 
@@ -277,25 +277,25 @@ Partial Public Class DatabaseProductionProfile
             ' forward difference within 0.000001. ProdGas and Liquid rates are not compared. The
             ' last record is skipped because its computed rates are forced to 0.
             If RatesCalculatedFromCumulatives And (j < UB) Then
-                RatesCalculatedFromCumulatives = Utilities.IsWithinTolerance(Oil.Rate(j), Oil01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(Condensate.Rate(j), Cond01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(TotalGas.Rate(j), Gas01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(SolutionGas.Rate(j), SolnGas01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(LiftGas.Rate(j), LiftGas01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(LiftGasUsed.Rate(j), LiftGasUsed01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(Voidage.Rate(j), Voidage01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(Replacement.Rate(j), Replacement01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(InjectionGas.Rate(j), InjectionGas01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(InjectionWater.Rate(j), InjectionWater01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(Water.Rate(j), Water01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(UserDefinedFluid.Rate(j), UserFluid01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(PowerSupplied.Rate(j), PowerSupplied01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(PowerUsed.Rate(j), PowerUsed01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(PowerGenerated.Rate(j), PowerGenerated01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(GHG.Rate(j), GHG01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(FuelGas.Rate(j), FuelGas01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(FuelOil.Rate(j), FuelOil01, 0.000001) And
-                                                  Utilities.IsWithinTolerance(Flare.Rate(j), Flare01, 0.000001)
+                RatesCalculatedFromCumulatives = Utilities.IsWithinTolerance(Oil.RatePerCalendarDay(j), Oil01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(Condensate.RatePerCalendarDay(j), Cond01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(TotalGas.RatePerCalendarDay(j), Gas01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(SolutionGas.RatePerCalendarDay(j), SolnGas01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(LiftGas.RatePerCalendarDay(j), LiftGas01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(LiftGasUsed.RatePerCalendarDay(j), LiftGasUsed01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(Voidage.RatePerCalendarDay(j), Voidage01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(Replacement.RatePerCalendarDay(j), Replacement01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(InjectionGas.RatePerCalendarDay(j), InjectionGas01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(InjectionWater.RatePerCalendarDay(j), InjectionWater01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(Water.RatePerCalendarDay(j), Water01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(UserDefinedFluid.RatePerCalendarDay(j), UserFluid01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(PowerSupplied.RatePerCalendarDay(j), PowerSupplied01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(PowerUsed.RatePerCalendarDay(j), PowerUsed01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(PowerGenerated.RatePerCalendarDay(j), PowerGenerated01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(GHG.RatePerCalendarDay(j), GHG01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(FuelGas.RatePerCalendarDay(j), FuelGas01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(FuelOil.RatePerCalendarDay(j), FuelOil01, 0.000001) And
+                                                  Utilities.IsWithinTolerance(Flare.RatePerCalendarDay(j), Flare01, 0.000001)
             End If
 
             j = j + 1

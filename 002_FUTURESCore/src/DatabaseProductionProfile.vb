@@ -357,7 +357,7 @@ Partial Public Class DatabaseProductionProfile
 				With RateAndCumulativeArrays(kk)
 					If .DatabaseReadWriteFlag Then
 						CurrentRow(jj) = .Cumulative(ii) : jj += 1
-						CurrentRow(jj) = .Rate(ii) : jj += 1
+						CurrentRow(jj) = .RatePerCalendarDay(ii) : jj += 1
 						If .HasUnspecifiedRateCapacity = False Then
 							CurrentRow(jj) = .RateCapacity(ii) : jj += 1
 						End If
@@ -443,7 +443,7 @@ Partial Public Class DatabaseProductionProfile
 
 				For ii = 0 To 20
 					RateAndCumulativeArrays(ii).Cumulative(0) = .RateAndCumulativeArrays(ii).Cumulative(Index)
-					RateAndCumulativeArrays(ii).Rate(0) = .RateAndCumulativeArrays(ii).Rate(Index)
+					RateAndCumulativeArrays(ii).RatePerCalendarDay(0) = .RateAndCumulativeArrays(ii).RatePerCalendarDay(Index)
 					RateAndCumulativeArrays(ii).RateCapacity(0) = .RateAndCumulativeArrays(ii).RateCapacity(Index)
 				Next
 
@@ -546,8 +546,8 @@ Partial Public Class DatabaseProductionProfile
 		'When summing the production over each time step, we want the number of days defined by the difference in start and end dates and not derived
 		'from the calendar days
 		Dim deltaDays As Double = (Dates(StartTimeIndex + 1) - Dates(StartTimeIndex)).TotalDays
-		Return deltaDays * FluidSet(Of Object).ReferenceFluidQuantityFromOilGasAndInjectionQuantities(Oil.Rate(StartTimeIndex), ProdGas.Rate(StartTimeIndex), _
-		 InjectionGas.Rate(StartTimeIndex), InjectionWater.Rate(StartTimeIndex), BoePerKscfProdGas)
+		Return deltaDays * FluidSet(Of Object).ReferenceFluidQuantityFromOilGasAndInjectionQuantities(Oil.RatePerCalendarDay(StartTimeIndex), ProdGas.RatePerCalendarDay(StartTimeIndex), _
+		 InjectionGas.RatePerCalendarDay(StartTimeIndex), InjectionWater.RatePerCalendarDay(StartTimeIndex), BoePerKscfProdGas)
 	End Function
 	Public ReadOnly Property ReferenceFluidActualInPeriod(ByVal StartTimeIndex As Integer) As Double
 		Get

@@ -39,7 +39,7 @@ Public Class DeclineModel_OilRate
 			ElseIf Me.ParentOilWaterDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend Then
 				' Liquid scales oil by the liquid-to-oil rate ratio, e.g. 1000 oil at 2000
 				' liquid / 1000 oil gives 2000.
-				Dim CumLiquidDuringPlateau = Me.CumHydrocarbon_AmountDuringPlateau * Me.ParentOilWaterDeclineModel.LiquidRate_Initial / Me.Rate(False)
+				Dim CumLiquidDuringPlateau = Me.CumHydrocarbon_AmountDuringPlateau * Me.ParentOilWaterDeclineModel.LiquidRate_Initial / Me(False)
 				' The 0.5 averages the initial and current liquid rates across the
 				' post-plateau oil.
 				Dim CumLiquidAfterPlateau = 0.5 * Me.CumHydrocarton_AmountAfterPlateau * (Me.ParentOilWaterDeclineModel.LiquidRate + Me.ParentOilWaterDeclineModel.LiquidRate_Initial)
@@ -70,11 +70,11 @@ Public Class DeclineModel_OilRate
 				Exit Sub
 			End If
 		Else
-			Dim CumLiquidDuringPlateau = (Me.CumHydrocarbonAtPlateauEnd - Me.CumHydrocarbonAtPlateauStart) * Me.ParentOilWaterDeclineModel.LiquidRate_Initial / Me.Rate(False)
+			Dim CumLiquidDuringPlateau = (Me.CumHydrocarbonAtPlateauEnd - Me.CumHydrocarbonAtPlateauStart) * Me.ParentOilWaterDeclineModel.LiquidRate_Initial / Me(False)
 			If ValueOfCumulativeLiquidFromPlateauStart <= CumLiquidDuringPlateau Then
 				' Inverse of the plateau ratio: liquid times oil rate over initial liquid
 				' rate.
-				Dim DeltaOilDuringPlateau = ValueOfCumulativeLiquidFromPlateauStart * Me.Rate(False) / Me.ParentOilWaterDeclineModel.LiquidRate_Initial
+				Dim DeltaOilDuringPlateau = ValueOfCumulativeLiquidFromPlateauStart * Me(False) / Me.ParentOilWaterDeclineModel.LiquidRate_Initial
 				Me.MoveToPointOnCurves_CumHC(DeltaOilDuringPlateau + Me.CumHydrocarbonAtPlateauStart)
 				Exit Sub
 			Else

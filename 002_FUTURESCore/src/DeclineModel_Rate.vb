@@ -180,12 +180,12 @@ GetOut:
             If .NoDataFound Then Return Double.NaN
             Dim Qlast, CumQ As Double
             If Me.HydrocarbonFluid = DeclineModel.HydrocarbonFluids.Oil Then
-                CumQ = .Oil.Item(0)
+                CumQ = .Oil.Cumulative(0)
                 Qlast = .Oil.RatePerProductionDay(0)
             Else
-                CumQ = .ProdGas.Item(0)
+                CumQ = .ProdGas.Cumulative(0)
                 ' Gas falls back to total gas minus lift gas when produced gas is zero or NaN.
-                If Math.Abs(CumQ) = 0 Or Double.IsNaN(CumQ) Then CumQ = .TotalGas.Item(0) - .LiftGas.Item(0)
+                If Math.Abs(CumQ) = 0 Or Double.IsNaN(CumQ) Then CumQ = .TotalGas.Cumulative(0) - .LiftGas.Cumulative(0)
                 Qlast = .ProdGas.RatePerProductionDay(0)
                 If Math.Abs(Qlast) = 0 Or Double.IsNaN(Qlast) Then Qlast = .TotalGas.RatePerProductionDay(0) - .LiftGas.RatePerProductionDay(0)
             End If

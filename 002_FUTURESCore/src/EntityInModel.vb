@@ -69,7 +69,6 @@ Public MustInherit Class EntityInModel
         CollectionOfParentModel?.Add(Me)
         Setup()
         AddScenarioEntitiesForAllScenarios()
-        If CollectionOfParentModel IsNot Nothing Then Parent_Model.RaiseEntityAdded(New FUTURESEventArgs(Me))
     End Sub
 
     ''' <summary>
@@ -337,7 +336,6 @@ Public MustInherit Class EntityInModel
         ParentModel.EntitiesByLowerCaseIds.Remove(m_Id.ToLower)
         m_IsDeleted = True
         m_UserEditSpecificallyForDeletingThisEntity = Nothing
-        ParentModel.RaiseEntityRemoved(New FUTURESEventArgs(Me))
     End Sub
 
     ''' <summary>

@@ -688,7 +688,7 @@ Public MustInherit Class EntityInModelWithForecastProfile
         End Get
     End Property
 
-    Default Friend ReadOnly Property CumulativeIndexVariableAtPredStart(ByVal IndexVariable As TableIndexVariables) As Double
+    Friend ReadOnly Property CumulativeIndexVariableAtPredStart(ByVal IndexVariable As TableIndexVariables) As Double
         Get
             Select Case IndexVariable
                 Case TableIndexVariables.ftOil
@@ -941,7 +941,7 @@ Public MustInherit Class EntityInModelWithForecastProfile
                     If ProductionFromWellGasIncrement > 0 Then
                         With Node_Weight_Pair.Key.ResultsProfile.Composition.CompositionArrays
                             For CI As Integer = 1 To 7
-                                ResultsProfile.Composition.CompositionArrays.CiArray(CI)(TimeIndexPrevious) += (.CiArray(CI)(TimeIndexPrevious) * ProductionFromWellGasIncrement)
+                                ResultsProfile.Composition.CompositionArrays.Item(CI)(TimeIndexPrevious) += (.Item(CI)(TimeIndexPrevious) * ProductionFromWellGasIncrement)
                             Next CI
                             ResultsProfile.Composition.CompositionArrays.Gas_CO2(TimeIndexPrevious) += (.Gas_CO2(TimeIndexPrevious) * ProductionFromWellGasIncrement)
                             ResultsProfile.Composition.CompositionArrays.Gas_N2(TimeIndexPrevious) += (.Gas_N2(TimeIndexPrevious) * ProductionFromWellGasIncrement)
@@ -1254,33 +1254,33 @@ Public MustInherit Class EntityInModelWithForecastProfile
 
     Public Overridable Sub ReadSolutionValuesFromVariablesAndExpressions()
         For i = 0 To 20
-            RatesCD.Item(i) = RateExpressions(i).GetValue(True)
+            RatesCD.Item(i) = RateExpressions(i).CurrentValue(True)
         Next
         If ParentModel.TrackOilAndGasComposition Then
-            CO2CD = RateCompositionExpressions.CO2.GetValue(True)
+            CO2CD = RateCompositionExpressions.CO2.CurrentValue(True)
             ' The sum of gas components covers CO2, H2S, Other, N2 and C1 to C7. Gas mass and oil
             ' mass are kept apart.
             SumOfGasComponentsCD = CO2CD
-            H2SCD = RateCompositionExpressions.H2S.GetValue(True)
+            H2SCD = RateCompositionExpressions.H2S.CurrentValue(True)
             SumOfGasComponentsCD += H2SCD
-            OtherCD = RateCompositionExpressions.Other.GetValue(True)
+            OtherCD = RateCompositionExpressions.Other.CurrentValue(True)
             SumOfGasComponentsCD += OtherCD
-            N2CDRate = RateCompositionExpressions.N2.GetValue(True)
+            N2CDRate = RateCompositionExpressions.N2.CurrentValue(True)
             SumOfGasComponentsCD += N2CDRate
             ' CiCDRate is used at indices 1 to 7 only. Element 0 is never written by these
             ' methods.
-            CiCDRate(1) = RateCompositionExpressions.C1.GetValue(True)
-            CiCDRate(2) = RateCompositionExpressions.C2.GetValue(True)
-            CiCDRate(3) = RateCompositionExpressions.C3.GetValue(True)
-            CiCDRate(4) = RateCompositionExpressions.C4.GetValue(True)
-            CiCDRate(5) = RateCompositionExpressions.C5.GetValue(True)
-            CiCDRate(6) = RateCompositionExpressions.C6.GetValue(True)
-            CiCDRate(7) = RateCompositionExpressions.C7.GetValue(True)
+            CiCDRate(1) = RateCompositionExpressions.C1.CurrentValue(True)
+            CiCDRate(2) = RateCompositionExpressions.C2.CurrentValue(True)
+            CiCDRate(3) = RateCompositionExpressions.C3.CurrentValue(True)
+            CiCDRate(4) = RateCompositionExpressions.C4.CurrentValue(True)
+            CiCDRate(5) = RateCompositionExpressions.C5.CurrentValue(True)
+            CiCDRate(6) = RateCompositionExpressions.C6.CurrentValue(True)
+            CiCDRate(7) = RateCompositionExpressions.C7.CurrentValue(True)
             For i = 1 To 7
                 SumOfGasComponentsCD += CiCDRate(i)
             Next
-            GasMassCDRate = RateCompositionExpressions.GasMass.GetValue(True)
-            OilMassCDRate = RateCompositionExpressions.OilMass.GetValue(True)
+            GasMassCDRate = RateCompositionExpressions.GasMass.CurrentValue(True)
+            OilMassCDRate = RateCompositionExpressions.OilMass.CurrentValue(True)
         End If
     End Sub
 

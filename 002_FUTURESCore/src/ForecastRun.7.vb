@@ -197,7 +197,7 @@ Partial Public Class ForecastRun
                 Next
 
                 For Each CurrentNetwork In Networks
-                    If CurrentNetwork.NetworkType = Network.NetworkTypes.FacilityNetwork Then
+                    If CurrentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         For Each ImportedWellNode In CurrentNetwork.ProducibleBaseNodes
                             ' The InfillAccelerationAllocated flag keeps the allocation to once
                             ' per infill node.
@@ -491,7 +491,7 @@ Partial Public Class ForecastRun
                 ' Abandonment is checked after this step's results are recorded, so it affects the
                 ' following steps only.
                 For Each CurrentNetwork In Networks
-                    If CurrentNetwork.NetworkType = Network.NetworkTypes.FacilityNetwork Then
+                    If CurrentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         For Each NonbaseProducible In CurrentNetwork.ProducibleNonbaseNodes
                             NonbaseProducible.CheckForAbandonment()
                         Next

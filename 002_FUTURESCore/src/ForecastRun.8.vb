@@ -43,7 +43,7 @@ Partial Public Class ForecastRun
             ' TimeIndex - 1 and closes the cumulative at TimeIndex, so TimeIndex must be at least
             ' 1. For example, a rate of 100 over 31 days adds 3100.
             With SalesIncrementWell.ResultsProfileForReporting.RateAndCumulativeArrays(FluidIndex)
-                .Rates(TimeIndex - 1) = ScaledRate
+                .RatePerCalendarDay(TimeIndex - 1) = ScaledRate
                 .Cumulative(TimeIndex) = .Cumulative(TimeIndex - 1) + ScaledRate * CalDaysInPeriod
             End With
 

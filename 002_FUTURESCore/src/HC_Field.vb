@@ -65,6 +65,10 @@ Public Class GasComposition
     ''' Hydrocarbon percentage by mass. Hydrocarbon index of 1 is mmethane. 2 is ethane etc
     ''' Not necessarily a proper C7+ but whatever comprises C7+ (i.e. all HC that aren't C1-6), e.g. heptane etc
     ''' </summary>
+    ''' <summary>Hydrocarbon index of each component, for C(Component.C1, step) etc.</summary>
+    Public Enum Component
+        C1 = 1 : C2 : C3 : C4 : C5 : C6 : C7plus
+    End Enum
     Default Property C(HydrocarbonIndex As Integer, TimeStepIndex As Integer) As Double
         Get
             ' Only the component index is checked here. An out-of-range TimeStepIndex surfaces
@@ -84,7 +88,7 @@ Public Class GasComposition
     Private m_C(7, 0) As Double
 
 
-    Public Property H2S(TimeStepIndex As Integer) As Double
+    Public Property H2S(Optional TimeStepIndex As Integer = 0) As Double
         Get
             Return m_H2S(TimeStepIndex)
         End Get
@@ -94,7 +98,7 @@ Public Class GasComposition
     End Property
 
 
-    Public Property CO2(TimeStepIndex As Integer) As Double
+    Public Property CO2(Optional TimeStepIndex As Integer = 0) As Double
         Get
             Return m_CO2(TimeStepIndex)
         End Get
@@ -104,7 +108,7 @@ Public Class GasComposition
     End Property
 
 
-    Public Property N2(TimeStepIndex As Integer) As Double
+    Public Property N2(Optional TimeStepIndex As Integer = 0) As Double
         Get
             Return m_N2(TimeStepIndex)
         End Get
@@ -116,7 +120,7 @@ Public Class GasComposition
     ''' <summary>
     ''' The proportion of the gas composition (by mass) that is non HC, which currently at least can only mean H2S, CO2 and N2
     ''' </summary>
-    Public ReadOnly Property Other(TimeStepIndex As Integer) As Double
+    Public ReadOnly Property Other(Optional TimeStepIndex As Integer = 0) As Double
         Get
             Dim I As Integer
             Dim sng As Double
@@ -135,7 +139,7 @@ Public Class GasComposition
         End Get
     End Property
 
-    Public Property SpecificGravity(TimeStepIndex As Integer) As Double
+    Public Property SpecificGravity(Optional TimeStepIndex As Integer = 0) As Double
         Get
             Dim lValue As Double
             lValue = m_SpecificGravity(TimeStepIndex)

@@ -114,10 +114,10 @@ Partial Public Class Model
     Friend Function GetNetworksWithProductionFirst() As List(Of Network)
         Dim ReturnList As New List(Of Network)
         For Each ThisNetwork In Networks
-            If ThisNetwork.NetworkType = Network.NetworkTypes.ProductionNetwork Then ReturnList.Add(ThisNetwork)
+            If ThisNetwork.NetworkType = NetworkTypeList.ftProduction Then ReturnList.Add(ThisNetwork)
         Next
         For Each ThisNetwork In Networks
-            If ThisNetwork.NetworkType <> Network.NetworkTypes.ProductionNetwork Then ReturnList.Add(ThisNetwork)
+            If ThisNetwork.NetworkType <> NetworkTypeList.ftProduction Then ReturnList.Add(ThisNetwork)
         Next
         Return ReturnList
     End Function
@@ -438,7 +438,7 @@ Partial Public Class Model
         End Get
     End Property
 
-    Default Public ReadOnly Property CategorisationsApplyingToType(ByVal EntityType As Type) As ReadOnlyCollection(Of Categorisation)
+    Public ReadOnly Property CategorisationsApplyingToType(ByVal EntityType As Type) As ReadOnlyCollection(Of Categorisation)
         Get
             Dim EntitiesList As New List(Of Categorisation)
             For Each theCategorisation In Categorisations

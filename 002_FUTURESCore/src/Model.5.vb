@@ -412,7 +412,7 @@ Partial Public Class Model
 
 
         For Each aNetwork As Network In Networks
-            If aNetwork.NetworkType = NetworkRunTypes.SingleReservoir Then
+            If aNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 For Each aNode In aNetwork.Nodes
                     Try
                         aNode.SetUpCategoryForSalesAllocationFromNameIfNecessary()

@@ -355,7 +355,7 @@ Partial Public Class Node
             ' A producer sweeps down from the highest reservoir pressure. An injector sweeps from
             ' above the manifold down to the lowest reservoir pressure. Either way the sweep goes
             ' MINIMUM_DBHP_DTHP of the drawdown beyond the manifold.
-            If Me.ParentNetwork.NetworkType = NetworkTypes.Producer Then
+            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 ReservoirBoundaryPressure = MaxReservoirPressure
                 MinWellPressure = ManifoldPressure - MINIMUM_DBHP_DTHP * (MaxReservoirPressure - ManifoldPressure)
             Else
@@ -366,7 +366,7 @@ Partial Public Class Node
             If MinWellPressure < 100 Then MinWellPressure = 100
             Dim ReservoirPresStep As Double
             Dim ReservoirPressureForAllCalculations As Double
-            If Me.ParentNode.ParentNetwork.NetworkType = NetworkTypes.Producer Then
+            If Me.ParentNode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 ReservoirPressureForAllCalculations = MaxReservoirPressure
                 ReservoirPresStep = 1.0R
             Else

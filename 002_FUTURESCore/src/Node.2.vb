@@ -431,7 +431,7 @@ Partial Public Class Node
     ''' <param name="WaterRate">water rate into node (not code date, but direction based on network and node)</param>
     ''' <param name="THP">THP of node</param>
     ''' <param name="LiftGasRate">Lift gas rate into node (not code date)</param>
-    Default Friend ReadOnly Property ManifoldPressure_LinearApproximation(OilRate As Double, GasRate As Double, WaterRate As Double, THP As Double, Optional LiftGasRate As Double = 0) As Double
+    Friend ReadOnly Property ManifoldPressure_LinearApproximation(OilRate As Double, GasRate As Double, WaterRate As Double, THP As Double, Optional LiftGasRate As Double = 0) As Double
         Get
             ' Linear in each rate and in THP. Callers pass operating-day rates, not calendar-day
             ' rates.

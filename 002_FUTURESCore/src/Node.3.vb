@@ -58,7 +58,7 @@ Partial Public Class Node : Inherits Activity
                 ' only: in a production network this node's pressure must be at least the
                 ' step-parent's, in an injection network at most.
                 If ForecastProperties.TopChoke.ControllablePressureDrop = True Then
-                    If ParentNetwork.NetworkType = Network.NetworkTypes.ProductionNetwork Then
+                    If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         BhpEqualsStepParentBhp.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
                     Else
                         BhpEqualsStepParentBhp.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals

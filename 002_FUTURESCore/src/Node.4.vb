@@ -81,7 +81,7 @@ Partial Public Class Node
             ' In gas-production networks the lift-gas, injection, fuel, flare and GHG
             ' expressions are rebuilt here. This must run after the head-node expressions
             ' above and before fuel and flare are added below.
-            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftGasProduction Then
+            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 Me.RateExpressions.LiftGasUsed = New LinearExpression(Me.Name & " lift-gas used")
                 ' Each lift-gas allocation variable enters LiftGasUsed, LiftGas and TotalGas
                 ' with coefficient 1.
@@ -338,7 +338,7 @@ Partial Public Class Node
 
                         If effectiveSplitOption = Choke.FractionToStepParentOptions.VariableFractions Then
                             'remaining split between Parent and Step-Parent is determined in apportionment algorithm 
-                            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftGasProduction Then
+                            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                                 'then add in variables etc. 
                                 'Note that there need to be keys in the spreadsheets for step-children (a reverse flow constraint in space is only dealt with in a variable-split for a step-child which flows into the ref node in the Gas GatheringS system)
 
@@ -596,7 +596,7 @@ Partial Public Class Node
 
 #Region "Special lift-gas, injection and power rates"
 
-            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftGasProduction Then
+            If Me.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 ' The lift-gas source and generator output are taken out of what passes to the
                 ' parent.
                 If Not Me.LiftGasSourceExpression Is Nothing Then ' then remove lift-gas source rate from parent's LiftGas to parent expression:

@@ -92,7 +92,7 @@ Partial Public Class Node
                 H2SGasRate += TotalGasRateForWell * Well.ParentReservoir.ForecastProperties.GasComposition.H2S
                 OtherGasRate += TotalGasRateForWell * Well.ParentReservoir.ForecastProperties.GasComposition.Other
                 For GasComponentIndex As Integer = 1 To 7
-                    CiGasRate(GasComponentIndex) += TotalGasRateForWell * Well.ParentReservoir.ForecastProperties.GasComposition.Ci(GasComponentIndex)
+                    CiGasRate(GasComponentIndex) += TotalGasRateForWell * Well.ParentReservoir.ForecastProperties.GasComposition.C(GasComponentIndex, 0)
                 Next
                 N2GasRate += TotalGasRateForWell * Well.ParentReservoir.ForecastProperties.GasComposition.N2
                 ' Sums volume times specific gravity, so the prior specific gravity is this
@@ -104,7 +104,7 @@ Partial Public Class Node
                     ' ProducedWater here is the oil plus water fraction, so StandardGOR is
                     ' produced gas per unit of that liquid.
                     Dim StandardGOR As Double = Well.PGFR / ProducedWater 'm3/m3, produced GOR
-                    Dim CurrentGOR As Double = Well(False) '[TotalGas] = [ProdWater] * StandardGOR + [TopUpLift]
+                    Dim CurrentGOR As Double = Well.GasLiftMinimumTGLR(False) '[TotalGas] = [ProdWater] * StandardGOR + [TopUpLift]
                     'Ensure the gas rate within our total gas rate uses the standard GOR, but limit the addition by [TopUp_Lift]
                     If CurrentGOR > StandardGOR Then
                         'need to see if the current gas lift rate set by the user is limited by [TopUp Lift] so add this 
@@ -172,7 +172,7 @@ Partial Public Class Node
                 RateToFromStepParentCompositionExpresssions.H2S = RateCompositionExpressions.H2S
                 RateToFromStepParentCompositionExpresssions.Other = RateCompositionExpressions.Other
                 For GasComponentIndex As Integer = 1 To 7
-                    RateToFromStepParentCompositionExpresssions.Ci(GasComponentIndex) = RateCompositionExpressions.Ci(GasComponentIndex)
+                    RateToFromStepParentCompositionExpresssions.C(GasComponentIndex) = RateCompositionExpressions.C(GasComponentIndex)
                 Next
                 RateToFromStepParentCompositionExpresssions.N2 = RateCompositionExpressions.N2
                 RateToFromStepParentCompositionExpresssions.GasMass = RateCompositionExpressions.GasMass

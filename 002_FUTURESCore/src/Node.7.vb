@@ -32,7 +32,7 @@ Partial Public Class Node
             End With
             ' Non-production networks store NaN for the production-fluid capacities. Power and
             ' injection capacities are stored for every network type.
-            If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+            If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 With ResultsProfile
                     .Oil.RateCapacity(TimeIndex - 1) = MaxOilRateInCalculations * TimeFactor
                     .TotalGas.RateCapacity(TimeIndex - 1) = MaxTotalGasRateInCalculations * TimeFactor
@@ -77,27 +77,27 @@ Partial Public Class Node
         ' Variant forecasts store step rates only. No cumulatives or operating days are
         ' accumulated for them.
         If ParentModel.MeAsForecastRun.ForecastDefinition.IsVariant Then
-            ResultsProfile.UserDefinedFluid.Rate(TimeIndex - 1) = RatesCD.UserDefinedFluid
-            ResultsProfile.PowerSupplied.Rate(TimeIndex - 1) = RatesCD.PowerSupplied
-            ResultsProfile.PowerUsed.Rate(TimeIndex - 1) = RatesCD.PowerUsed
-            ResultsProfile.PowerGenerated.Rate(TimeIndex - 1) = RatesCD.PowerGenerated
-            ResultsProfile.InjectionGas.Rate(TimeIndex - 1) = RatesCD.InjectionGas
-            ResultsProfile.InjectionWater.Rate(TimeIndex - 1) = RatesCD.InjectionWater
-            If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then 'For injection, assume those below are undefined
-                ResultsProfile.Oil.Rate(TimeIndex - 1) = RatesCD.Oil
-                ResultsProfile.Condensate.Rate(TimeIndex - 1) = RatesCD.Condensate
-                ResultsProfile.TotalGas.Rate(TimeIndex - 1) = RatesCD.TotalGas
-                ResultsProfile.ProdGas.Rate(TimeIndex - 1) = RatesCD.ProducedGas 'Need the ProducedGas (ie the solution gas is zero here)
-                ResultsProfile.SolutionGas.Rate(TimeIndex - 1) = RatesCD.SolutionGas
-                ResultsProfile.Water.Rate(TimeIndex - 1) = RatesCD.Water
-                ResultsProfile.LiftGas.Rate(TimeIndex - 1) = RatesCD.LiftGas
-                ResultsProfile.LiftGasUsed.Rate(TimeIndex - 1) = RatesCD.LiftGasUsed
+            ResultsProfile.UserDefinedFluid.RatePerCalendarDay(TimeIndex - 1) = RatesCD.UserDefinedFluid
+            ResultsProfile.PowerSupplied.RatePerCalendarDay(TimeIndex - 1) = RatesCD.PowerSupplied
+            ResultsProfile.PowerUsed.RatePerCalendarDay(TimeIndex - 1) = RatesCD.PowerUsed
+            ResultsProfile.PowerGenerated.RatePerCalendarDay(TimeIndex - 1) = RatesCD.PowerGenerated
+            ResultsProfile.InjectionGas.RatePerCalendarDay(TimeIndex - 1) = RatesCD.InjectionGas
+            ResultsProfile.InjectionWater.RatePerCalendarDay(TimeIndex - 1) = RatesCD.InjectionWater
+            If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then 'For injection, assume those below are undefined
+                ResultsProfile.Oil.RatePerCalendarDay(TimeIndex - 1) = RatesCD.Oil
+                ResultsProfile.Condensate.RatePerCalendarDay(TimeIndex - 1) = RatesCD.Condensate
+                ResultsProfile.TotalGas.RatePerCalendarDay(TimeIndex - 1) = RatesCD.TotalGas
+                ResultsProfile.ProdGas.RatePerCalendarDay(TimeIndex - 1) = RatesCD.ProducedGas 'Need the ProducedGas (ie the solution gas is zero here)
+                ResultsProfile.SolutionGas.RatePerCalendarDay(TimeIndex - 1) = RatesCD.SolutionGas
+                ResultsProfile.Water.RatePerCalendarDay(TimeIndex - 1) = RatesCD.Water
+                ResultsProfile.LiftGas.RatePerCalendarDay(TimeIndex - 1) = RatesCD.LiftGas
+                ResultsProfile.LiftGasUsed.RatePerCalendarDay(TimeIndex - 1) = RatesCD.LiftGasUsed
                 ' Liquid rate is defined here as oil plus water.
-                ResultsProfile.Liquid.Rate(TimeIndex - 1) = RatesCD.Oil + RatesCD.Water
-                ResultsProfile.GHG.Rate(TimeIndex - 1) = RatesCD.GHG
-                ResultsProfile.FuelGas.Rate(TimeIndex - 1) = RatesCD.FuelGas
-                ResultsProfile.FuelOil.Rate(TimeIndex - 1) = RatesCD.FuelOil
-                ResultsProfile.Flare.Rate(TimeIndex - 1) = RatesCD.Flare
+                ResultsProfile.Liquid.RatePerCalendarDay(TimeIndex - 1) = RatesCD.Oil + RatesCD.Water
+                ResultsProfile.GHG.RatePerCalendarDay(TimeIndex - 1) = RatesCD.GHG
+                ResultsProfile.FuelGas.RatePerCalendarDay(TimeIndex - 1) = RatesCD.FuelGas
+                ResultsProfile.FuelOil.RatePerCalendarDay(TimeIndex - 1) = RatesCD.FuelOil
+                ResultsProfile.Flare.RatePerCalendarDay(TimeIndex - 1) = RatesCD.Flare
 
             End If
         Else
@@ -111,7 +111,7 @@ Partial Public Class Node
             'Update voidage and cumulative voidage by timestep
             ResultsProfile.Voidage.Cumulative(TimeIndex) += RatesCD.Voidage * FactorForEachStreamInTimestep
             ResultsProfile.Replacement.Cumulative(TimeIndex) += RatesCD.Replacement * FactorForEachStreamInTimestep
-            If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then 'For injection, assume those below are undefined
+            If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then 'For injection, assume those below are undefined
                 CumulativeOil(TimeIndex) += RatesCD.Oil * FactorForEachStreamInTimestep
                 ResultsProfile.Condensate.Cumulative(TimeIndex) += RatesCD.Condensate * FactorForEachStreamInTimestep
                 CumulativeTotalGas(TimeIndex) += RatesCD.TotalGas * FactorForEachStreamInTimestep
@@ -144,7 +144,7 @@ Partial Public Class Node
 
         'If a MultiCompletion Well has choked and the choke has throttled Down then what is displayed as the outlet pressure need not be the outlet pressure of this Node beyond that choke:  it must be
         'the pressure into the parent network
-        If (NodeTypeIsBase() Or ForecastProperties.IsMultiCompletionWell) AndAlso ParentNetwork.NetworkType = Network.NetworkTypes.Production AndAlso (ManifoldPressure - OutletPressureToUse) < 1 Then
+        If (NodeTypeIsBase() Or ForecastProperties.IsMultiCompletionWell) AndAlso ParentNetwork.NetworkType = NetworkTypeList.ftProduction AndAlso (ManifoldPressure - OutletPressureToUse) < 1 Then
             OutletPressureToUse = OutletPressureBeyondChoke
         End If
         m_ResultsProfile.OutPressure(TimeIndex - 1) = OutletPressureToUse
@@ -170,7 +170,7 @@ Partial Public Class Node
                         ResultsProfile.ActiveWells(TimeIndex - 1) = contribution
                         If Not RatesCD.IsAllZero(0.000001) Then
                             ResultsProfile.FlowingWells(TimeIndex - 1) = contribution
-                            If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+                            If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                                 ResultsProfile.ProducingWells(TimeIndex - 1) = contribution
                             Else
                                 ResultsProfile.InjectingWells(TimeIndex - 1) = contribution
@@ -195,7 +195,7 @@ Partial Public Class Node
                                         ResultsProfile.ActiveWells(TimeIndex - 1) += contribution
                                         If Not subnode.RatesCD.IsAllZero(0.000001) Then
                                             ResultsProfile.FlowingWells(TimeIndex - 1) += contribution
-                                            If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+                                            If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                                                 ResultsProfile.ProducingWells(TimeIndex - 1) += contribution
                                             Else
                                                 ResultsProfile.InjectingWells(TimeIndex - 1) += contribution
@@ -345,7 +345,7 @@ Partial Public Class Node
         End If
 
 
-        If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+        If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
             ' These two rates are rebuilt from the lower nodes below with +=, so they must start
             ' from zero.
             RatesCD.SolutionGas = 0.0
@@ -393,7 +393,7 @@ Partial Public Class Node
     End Sub
 
     Friend Overridable Sub CheckIfConstraintsHit()
-        If ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+        If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
             CheckCalculatedVsConstraintRate(RatesCD.Oil, MaxOilRateInCalculations, "Oil", "stb/day")
             CheckCalculatedVsConstraintRate(RatesCD.TotalGas, MaxTotalGasRateInCalculations, "Total Gas", "kscf/day")
             CheckCalculatedVsConstraintRate(RatesCD.ProducedGas, MaxProdGasRateInCalculations, "Produced Gas", "kscf/day")

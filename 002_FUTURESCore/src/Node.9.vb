@@ -114,7 +114,7 @@ Partial Public Class Node
             RatesToParentCD.Item(i) = RateToFromParentExpressions(i)(True)
         Next
 
-        If ParentNetwork.NetworkType = Network.NetworkTypes.InSeries Then
+        If ParentNetwork.NetworkType <> NetworkTypeList.ftProduction Then
             If ProdGasIsIndeterminate Then
                 RatesCD.ProducedGas = RatesCD.TotalGas
                 RatesToParentCD.ProducedGas = RatesToParentCD.TotalGas
@@ -139,13 +139,13 @@ Partial Public Class Node
         ' WriteLinearPipeFlowPressureRelation treat 0 as "no solved pressure" and fall back to
         ' the boundary pressure.
         If Not (ManifoldPressureLinearExpression Is Nothing) Then
-            ManifoldPressure = ManifoldPressureLinearExpression.Value(True)
+            ManifoldPressure = ManifoldPressureLinearExpression.CurrentValue(True)
         Else
             ManifoldPressure = 0
         End If
 
         If Not (PipelineEndPressureExpression Is Nothing) Then
-            OutletPressure = PipelineEndPressureExpression.Value(True)
+            OutletPressure = PipelineEndPressureExpression.CurrentValue(True)
         Else
             OutletPressure = 0
         End If
@@ -510,13 +510,13 @@ Partial Public Class Node
                 ' ReadSolutionValuesFromVariablesAndExpressions leaves when the parent has no
                 ' manifold expression or is not producible. Outside in-series networks this
                 ' falls back to the boundary pressure.
-                If Pressure = 0 And ParentNetwork.NetworkType <> Network.NetworkTypes.InSeries Then
+                If Pressure = 0 And ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                     Pressure = ParentNetwork.ForecastProperties.BoundaryPressure
                 End If
                 If ForecastProperties.ThpLimitIsRateLimiting And Not Double.IsNaN(ForecastProperties.ThpLimit) Then
                     ' In series the THP limit acts as a floor on the pressure; in other
                     ' networks it acts as a ceiling.
-                    If ParentNetwork.NetworkType = Network.NetworkTypes.InSeries Then
+                    If ParentNetwork.NetworkType <> NetworkTypeList.ftProduction Then
                         If Pressure < ForecastProperties.ThpLimit Then Pressure = ForecastProperties.ThpLimit
                     ElseIf Pressure > ForecastProperties.ThpLimit Then
                         Pressure = ForecastProperties.ThpLimit

@@ -130,6 +130,17 @@ Partial Public Class Node
         'Nothing happens till the Node is added to the collection
     End Sub
 
+    ''' <summary>
+    ''' A node of the model, in no network until it is given a parent node or made a head node.
+    ''' SetUpPropertyValues gives its scenario properties their defaults at once; a well does it
+    ''' itself once its parents are set.
+    ''' </summary>
+    Public Sub New(ParentRun As Model, NameOfNode As String, SetUpPropertyValues As Boolean)
+        MyBase.New(ParentRun, NameOfNode)
+        m_PictogramProps = New PictogramModel(Me)
+        If SetUpPropertyValues Then SetUpPropertyValuesForAllScenarios()
+    End Sub
+
     Protected Overrides ReadOnly Property IsAssignableToReportingGroup As Boolean
         Get
             Return True

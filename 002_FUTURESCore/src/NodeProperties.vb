@@ -172,7 +172,7 @@ Public Class NodeProperties : Inherits ActivityProperties
             Dim Sum As Double
             For Each ChildNode In Node.ChildNodes
                 If ChildNode.NodeTypeIsBase Then
-                    Sum += DirectCast(ChildNode, Well).Properties(Me.ParentScenario).WellCountContribution
+                    Sum += DirectCast(ChildNode, Well)(Me.ParentScenario).WellCountContribution
                 End If
             Next
             Return Sum
@@ -184,7 +184,7 @@ Public Class NodeProperties : Inherits ActivityProperties
             Dim Sum As Double
             For Each ChildNode In Node.ChildNodes
                 If ChildNode.NodeTypeIsBase Then
-                    Dim ChildWellProperties As WellProperties = ChildNode.Properties(Me.ParentScenario)
+                    Dim ChildWellProperties As WellProperties = ChildNode(Me.ParentScenario)
                     ' Ancestor-disabled, shut-in and abandoned wells still count here.
                     If ChildWellProperties.Status <> NodeStates.Disabled Then
                         Sum += ChildWellProperties.WellCountContribution
@@ -236,7 +236,7 @@ Public Class NodeProperties : Inherits ActivityProperties
                     End If
                 End If
             ElseIf Node.NodeTypeIsBase Then
-                If DirectCast(Node, Well)(False) > 0 Then Return 1
+                If DirectCast(Node, Well).GasLiftMinimumTGLR(False) > 0 Then Return 1
             ElseIf TGLRConstraint > 0 Then
                 Return 1
             End If

@@ -345,7 +345,7 @@ Partial Class Node
 
                 ' +1 for production networks and -1 for every other network type, so one
                 ' comparison serves both flow directions.
-                If Me.Node.ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+                If Me.Node.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                     FlowDirection = 1
                 Else
                     FlowDirection = -1
@@ -393,7 +393,7 @@ Partial Class Node
 
             ' A production network rejects injection tables. Any other network type rejects
             ' production tables.
-            If Node.ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+            If Node.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 If Pipeline_Table.TableType = DatabasePipeline.VFPTableTypes.Inj Then
                     Me.Node.Abandon("An injection lift table has been assigned, instead of a production lift table. ")
                     Exit Sub
@@ -564,7 +564,7 @@ Partial Class Node
             Dim isInUnstableFlow As Boolean = False
 
             ' Production needs a positive slope and injection a negative one.
-            If Node.ParentNetwork.NetworkType = Network.NetworkTypes.Production Then
+            If Node.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 ' If increasing the flow decreases the manifold pressure, 
                 ' the flow is unstable.
                 If dBhpdFlo < 0 Then

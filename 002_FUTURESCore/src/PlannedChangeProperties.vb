@@ -646,7 +646,7 @@ Public Class PlannedChangeProperties
         ' constraints. Those constraints must therefore already be read above, before this block.
         ' A gathering-network node gets the unchanged marker instead.
         If Me.ParentModel.IsReadingFromDatabaseWithOlderFormat(570) Then
-            If Me.PlannedChange.EntityForModification.AsNode.ParentNetwork.NetworkType = FUTURES.Core.Network.NetworkTypes.GatheringNetwork Then
+            If Me.PlannedChange.EntityForModification.AsNode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 DefaultInjectionGasConstraint = VALUEFORUNCHANGED
                 DefaultInjectionWaterConstraint = VALUEFORUNCHANGED
             Else

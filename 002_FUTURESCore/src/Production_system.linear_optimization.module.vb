@@ -235,7 +235,7 @@ Public MustInherit Class LinearOptimizationProblem
                     ' this check that the constraint is not part of the cross-time dependency. 
                     ' Note that the constraints can be part of the cross-time dependency and yet be bounding constraints if
                     ' the slacks are zero. This is a numerical method used to work around possibly infeasible constraints. 
-                    If expr.ParentConstraint.SlackVariable Is Nothing OrElse expr.ParentConstraint.SlackVariable.Value = 0.0 Then
+                    If expr.ParentConstraint.SlackVariable Is Nothing OrElse expr.ParentConstraint.SlackVariable.CurrentValue(False) = 0.0 Then
                         ' we ignore negative production constraints when the greater than side is a known zero.
                         myBoundingConstraints.Add(expr.ParentConstraint)
                     End If
@@ -358,10 +358,10 @@ Public MustInherit Class LinearOptimizationProblem
     End Sub
 
     Private Sub VerifyDualSolution(AcceptSolutionEvenIfDualObjectiveNotEqual As Boolean)
-        Dim myDualObjectiveValue = Me.DualObjective.CalculateValue
+        Dim myDualObjectiveValue = Me.DualObjective.CurrentValue(True)
         ' The primal value comes from the original objective, not from the restricted or
         ' perturbed one.
-        Dim myPrimaObjectiveValue = Me.m_OriginalObjectiveFunction.CalculateValue
+        Dim myPrimaObjectiveValue = Me.m_OriginalObjectiveFunction.CurrentValue(True)
 
         ' The solution is kept as found when primal and dual objective differ by less than 0.1
         ' or pass IsWithinFractionalTolerance.

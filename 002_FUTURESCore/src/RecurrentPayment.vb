@@ -207,7 +207,7 @@ Public Class RecurrentPayment
         Get
             If Me.m_CaseProperties Is Nothing Then
                 ' Only the first scenario is used, and it is cached on first access.
-                Me.m_CaseProperties = CType(Me.Properties(Me.ParentModel.Scenarios(0)), RecurrentPaymentProperties)
+                Me.m_CaseProperties = CType(Me(Me.ParentModel.Scenarios(0)), RecurrentPaymentProperties)
             End If
 
             Return Me.m_CaseProperties

@@ -197,6 +197,11 @@ Partial Public Class Reservoir
 
     End Sub
 
+    Public Sub New(ParentRun As Model, NameOfReservoir As String)
+        MyBase.New(ParentRun, NameOfReservoir)
+        m_PictogramProps = New PictogramModel(Me)
+    End Sub
+
     Public UptimeRefersToGasNotOil As Boolean
     Private m_WarningAboutNegativeTableRatesAlreadyGiven As Boolean
 

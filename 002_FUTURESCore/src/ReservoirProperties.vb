@@ -107,7 +107,7 @@ Public Class ReservoirProperties
             ' This gives one entry per well segment of the reservoir, taken from this scenario. A
             ' segment whose scenario object is not a WellProperties makes CType throw.
             For Each W In Reservoir.WellSegments
-                ListOfWellProperties.Add(CType(W.WellInScenario(ParentScenario), WellProperties))
+                ListOfWellProperties.Add(CType(W(ParentScenario), WellProperties))
             Next
             Return ListOfWellProperties
         End Get
@@ -133,7 +133,7 @@ Public Class ReservoirProperties
             ' Only index 0 of each composition array is copied. The values are written into the
             ' other reservoir's existing composition objects, so the two reservoirs do not share
             ' them.
-            OtherResPropGasComposition.ChainLink(i, 0) = GasComposition.ChainLink(i, 0)
+            OtherResPropGasComposition.C(i, 0) = GasComposition.C(i, 0)
         Next
         OtherResPropGasComposition.CO2(0) = GasComposition.CO2(0)
         OtherResPropGasComposition.N2(0) = GasComposition.N2(0)
@@ -331,13 +331,13 @@ Public Class ReservoirProperties
         R.ChangeValue("ReservesPressureDependency", ReservesPressureDependency)
 
 
-        R.ChangeValue("Gas_C1", GasComposition.ChainLink(1, 0))
-        R.ChangeValue("Gas_C2", GasComposition.ChainLink(2, 0))
-        R.ChangeValue("Gas_C3", GasComposition.ChainLink(3, 0))
-        R.ChangeValue("Gas_C4", GasComposition.ChainLink(4, 0))
-        R.ChangeValue("Gas_C5", GasComposition.ChainLink(5, 0))
-        R.ChangeValue("Gas_C6", GasComposition.ChainLink(6, 0))
-        R.ChangeValue("Gas_C7", GasComposition.ChainLink(7, 0))
+        R.ChangeValue("Gas_C1", GasComposition.C(1, 0))
+        R.ChangeValue("Gas_C2", GasComposition.C(2, 0))
+        R.ChangeValue("Gas_C3", GasComposition.C(3, 0))
+        R.ChangeValue("Gas_C4", GasComposition.C(4, 0))
+        R.ChangeValue("Gas_C5", GasComposition.C(5, 0))
+        R.ChangeValue("Gas_C6", GasComposition.C(6, 0))
+        R.ChangeValue("Gas_C7", GasComposition.C(7, 0))
         R.ChangeValue("Gas_CO2", GasComposition.CO2(0))
         R.ChangeValue("Gas_N2", GasComposition.N2(0))
         R.ChangeValue("Gas_H2S", GasComposition.H2S(0))
@@ -397,7 +397,7 @@ Public Class ReservoirProperties
             For j = 1 To 7
                 ' This builds the column names Gas_C1 to Gas_C7, which must match the fields in
                 ' GetSqlInsertion. ChainLink index j corresponds to Gas_Cj.
-                .ChainLink(j, 0) = Utilities.RemoveDBNulls(RS.Fields("Gas_C" & j).Value, 0.0#)
+                .C(j, 0) = Utilities.RemoveDBNulls(RS.Fields("Gas_C" & j).Value, 0.0#)
             Next
             .CO2(0) = Utilities.RemoveDBNulls(RS.Fields("Gas_CO2").Value, 0.0#)
             .N2(0) = Utilities.RemoveDBNulls(RS.Fields("Gas_N2").Value, 0.0#)
@@ -554,7 +554,7 @@ Public Class ReservoirProperties
             Dim ListOfWellProperties As New List(Of WellProperties)
             Dim W As Well
             For Each W In Reservoir.WellSegments
-                ListOfWellProperties.Add(CType(W.WellInScenario(ParentScenario), WellProperties))
+                ListOfWellProperties.Add(CType(W(ParentScenario), WellProperties))
             Next
             Return ListOfWellProperties
         End Get

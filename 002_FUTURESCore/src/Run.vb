@@ -309,6 +309,12 @@ Public MustInherit Class Run
 	''' <remarks>
 	''' Cannot be used in as blocking propertpy in main application because GUI can freeze due to long time required to access database.
 	''' </remarks>
+	''' <summary>The run's database entry, as DatabaseRunOpenedFrom gives it; Run(False) reads it.</summary>
+	Default Public ReadOnly Property Item(RefreshOnlyInBackground As Boolean) As DatabaseRun
+		Get
+			Return DatabaseRunOpenedFrom(RefreshOnlyInBackground)
+		End Get
+	End Property
 	Public ReadOnly Property DatabaseRunOpenedFrom(Optional RefreshOnlyInBackground As Boolean = False) As DatabaseRun
 		Get
 			' With no database there is nothing to look up, so no cached value is returned either.

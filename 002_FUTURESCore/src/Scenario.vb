@@ -49,8 +49,8 @@ Public Class Scenario
     Public Sub CopySettingsTo(ByVal AnotherScenarioInSameModel As Scenario)
         If AnotherScenarioInSameModel.ParentModel IsNot ParentModel Then Throw New ApplicationException("Scenario.CopySettingsTo should only be used between two scenarios in the same model. Please contact support - tel 555-0100 or email support@vendor.example. ")
         For Each ModelEl As EntityInModel In ParentModel.GetAllModelEntitiesThatUseScenarioProperties
-            Dim ScEl1 As EntityInScenario = ModelEl.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me)
-            Dim ScEl2 As EntityInScenario = ModelEl.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, AnotherScenarioInSameModel)
+            Dim ScEl1 As EntityInScenario = ModelEl(Me)
+            Dim ScEl2 As EntityInScenario = ModelEl(AnotherScenarioInSameModel)
             ScEl1.CopySettingsTo(ScEl2)
         Next
     End Sub
@@ -325,8 +325,8 @@ Public Class Scenario
                 Try
                     ' An unknown node name gives Nothing, and the next line throws inside the Try,
                     ' so it is counted.
-                    Dim ThisEntity As EntityInModel = ParentModel.NodeFoundFromName(RS.Fields("Node").Value)
-                    Dim ThisEntityInScenario As EntityInScenario = ThisEntity.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me)
+                    Dim ThisEntity As EntityInModel = ParentModel.NodeFoundFromName(RS.Fields("Node").Value, False)
+                    Dim ThisEntityInScenario As EntityInScenario = ThisEntity(Me)
                     ThisEntityInScenario.ReadPropertiesFromRecordSet(RS)
                 Catch ex As Exception
                     ErrCount += 1
@@ -785,49 +785,49 @@ Public Class Scenario
     End Function
 
     Public Function NodePropsFoundFromName(ByVal NameOfNode As String) As NodeProperties
-        Return ParentModel.NodeFoundFromName(NameOfNode).ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me)
+        Return ParentModel.NodeFoundFromName(NameOfNode, False)(Me)
     End Function
 
     Public Function ActivityBasePropertiesFoundFromName(ByVal NameOfActivity As String) As ActivityBaseProperties
         Dim ThisChg As ActivityBase = ParentModel.ActivityBaseFoundFromName(NameOfActivity)
         If ThisChg Is Nothing Then Return Nothing
-        Return CType(ThisChg.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), ActivityBaseProperties)
+        Return CType(ThisChg(Me), ActivityBaseProperties)
     End Function
 
     Public Function WellPropertiesFoundFromName(ByVal NameOfWellSegment As String) As WellProperties
         Dim ThisSegment As Well = ParentModel.WellSegmentFoundFromName(NameOfWellSegment)
         If ThisSegment Is Nothing Then Return Nothing
-        Return CType(ThisSegment.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), WellProperties)
+        Return CType(ThisSegment(Me), WellProperties)
     End Function
 
     Public Function ReservoirPropsFoundFromName(ByVal NameOfReservoir As String) As ReservoirProperties
         Dim ThisReservoir As Reservoir = ParentModel.ReservoirFoundFromName(NameOfReservoir)
         If ThisReservoir Is Nothing Then Return Nothing
-        Return CType(ThisReservoir.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), ReservoirProperties)
+        Return CType(ThisReservoir(Me), ReservoirProperties)
     End Function
 
     Public Function ActivityGroupPropsFoundFromName(ByVal NameOfActivityGroup As String) As ActivityGroupProperties
         Dim ThisActivityGroup As ActivityGroup = ParentModel.ActivityGroupFoundFromName(NameOfActivityGroup)
         If ThisActivityGroup Is Nothing Then Return Nothing
-        Return CType(ThisActivityGroup.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), ActivityGroupProperties)
+        Return CType(ThisActivityGroup(Me), ActivityGroupProperties)
     End Function
 
     Public Function NetworkPropsFoundFromName(ByVal NameOfNetwork As String) As NetworkProperties
         Dim ThisNetwork As Network = ParentModel.NetworkFoundFromName(NameOfNetwork)
         If ThisNetwork Is Nothing Then Return Nothing
-        Return CType(ThisNetwork.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), NetworkProperties)
+        Return CType(ThisNetwork(Me), NetworkProperties)
     End Function
 
     Public Function WorkSequencePropsFoundFromName(ByVal NameOfWorkSequence As String) As WorkSequenceProperties
         Dim ThisWorkSequence As WorkSequence = ParentModel.WorkSequenceFoundFromName(NameOfWorkSequence)
         If ThisWorkSequence Is Nothing Then Return Nothing
-        Return CType(ThisWorkSequence.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), WorkSequenceProperties)
+        Return CType(ThisWorkSequence(Me), WorkSequenceProperties)
     End Function
 
     Public Function PlannedChangePropsFoundFromName(ByVal NameOfPlannedChange As String) As PlannedChangeProperties
         Dim ThisPlannedChange As PlannedChange = ParentModel.PlannedChangeFoundFromName(NameOfPlannedChange)
         If ThisPlannedChange Is Nothing Then Return Nothing
-        Return CType(ThisPlannedChange.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), PlannedChangeProperties)
+        Return CType(ThisPlannedChange(Me), PlannedChangeProperties)
     End Function
 
     ''' <summary>
@@ -837,25 +837,25 @@ Public Class Scenario
     ''' </summary>
     Public Function CurbPropsFoundFromName(ByVal NameOfCurb As String) As CurbProperties
         Dim ThisCurb As Curb = ParentModel.CurbFoundFromName(NameOfCurb)
-        Return CType(ThisCurb.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), CurbProperties)
+        Return CType(ThisCurb(Me), CurbProperties)
     End Function
 
     Public Function InterTankFlowPropsFoundFromName(ByVal NameOfFlow As String) As InterTankFlowProperties
         Dim ThisFlow As InterTankFlow = ParentModel.InterTankFlowFoundFromName(NameOfFlow)
-        Return CType(ThisFlow.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), InterTankFlowProperties)
+        Return CType(ThisFlow(Me), InterTankFlowProperties)
     End Function
 
     Public Function ConnectorPropsFoundFromName(ByVal NameOfConnector As String) As ConnectorProperties
         Dim ThisConnector As Connector = ParentModel.ConnectorFoundFromName(NameOfConnector)
-        Return CType(ThisConnector.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), ConnectorProperties)
+        Return CType(ThisConnector(Me), ConnectorProperties)
     End Function
 
     Public Function RecurrentPaymentPropsFoundFromName(ByVal NameOfRecurrentPayment As String) As RecurrentPaymentProperties
         Dim ThisSegment As RecurrentPayment = ParentModel.RecurrentPaymentFoundFromName(NameOfRecurrentPayment)
-        Return CType(ThisSegment.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), RecurrentPaymentProperties)
+        Return CType(ThisSegment(Me), RecurrentPaymentProperties)
     End Function
     Public Overridable Function HCFieldPropsFoundFromName(ByVal NameOfHCField As String) As HcFieldProperties
-        Return CType(ParentModel.HCFieldFoundFromName(NameOfHCField).ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), HcFieldProperties)
+        Return CType(ParentModel.HCFieldFoundFromName(NameOfHCField)(Me), HcFieldProperties)
     End Function
 
 #Region "Assign probability to Rates Durations and Reserves"
@@ -894,7 +894,7 @@ Public Class Scenario
     ''' </summary>
     Friend Sub SetAllDeclineAutoFitsToNeedRefreshing()
         For Each aw As Well In ParentModel.WellElements
-            CType(aw.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), WellProperties).ProductionModel.AutoFitWouldNeedRefreshing = True
+            CType(aw(Me), WellProperties).ProductionModel.AutoFitWouldNeedRefreshing = True
         Next
     End Sub
 
@@ -903,7 +903,7 @@ Public Class Scenario
     ''' </summary>
     Public Sub AutoFitAllDeclineIfNecessary()
         For Each aw As Well In ParentModel.WellElements
-            CType(aw.ScenarioEntities.FindUniqueItemFromCondition(AddressOf FindScenarioEntityForGivenParentScenario, Me), WellProperties).ProductionModel.AutoFitDeclinesNowIfNecessary()
+            CType(aw(Me), WellProperties).ProductionModel.AutoFitDeclinesNowIfNecessary()
         Next
     End Sub
 

@@ -212,7 +212,7 @@ Public Class SpreadsheetOutput
                                     ' interval. Example: a rate of 100 per day at step 4, with
                                     ' dates 30 days apart, gives cumulative(5) = cumulative(4) +
                                     ' 3000. Equal dates add nothing.
-                                    .Cumulative([Step]) = .Cumulative([Step] - 1) + .Rate([Step] - 1) * DurationInDays
+                                    .Cumulative([Step]) = .Cumulative([Step] - 1) + .RatePerCalendarDay([Step] - 1) * DurationInDays
                                 End With
                             Next
                             ' Example: an uptime fraction of 0.9 read at the previous step, over
@@ -243,7 +243,7 @@ Public Class SpreadsheetOutput
                             Dim DurationInDays As Double = (.Dates([Step]) - .Dates([Step] - 1)).TotalDays
                             For i = 0 To 20
                                 With .RateAndCumulativeArrays(i)
-                                    .Cumulative([Step]) = .Cumulative([Step] - 1) + .Rate([Step] - 1) * DurationInDays
+                                    .Cumulative([Step]) = .Cumulative([Step] - 1) + .RatePerCalendarDay([Step] - 1) * DurationInDays
                                 End With
                             Next
                             .CumulativeOperatingDays([Step]) = .CumulativeOperatingDays([Step] - 1) _

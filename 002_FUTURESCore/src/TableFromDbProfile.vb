@@ -1547,7 +1547,7 @@ Public Class TableFromDbProfile
 				JoinOption = TableJoinOptions.StandardJoin
 			Else
 				JoinOption = TableJoinOptions.SpecifyPoints
-				Dim HistoricalCum As Double = Me.Parent.ParentMsEntity(IndexVariable)
+				Dim HistoricalCum As Double = Me.Parent.ParentMsEntity.CumulativeIndexVariableAtPredStart(IndexVariable)
 				JoinHistoricalCumulative = HistoricalCum
 				' Run-start cumulatives give equal join points, so there is no offset. This is
 				' also the default when the start option is missing.

@@ -247,7 +247,7 @@ Partial Public Class Well
             PressureResidual = MyResidual
         Else
             Dim OriginalPressureDifference As Double = Math.Abs(OutletPressure - OutletPressureBeyondChoke)
-            Dim NewDifference As Double = Math.Abs(ManifoldPressure - ManifoldPressureLinearExpression.Value(False))
+            Dim NewDifference As Double = Math.Abs(ManifoldPressure - ManifoldPressureLinearExpression.CurrentValue(False))
             ' From the second simplex iteration on, the residual is 0 if the linearised
             ' pressure has come closer than the choke difference and the choke difference is
             ' larger than the base residual.
@@ -324,7 +324,7 @@ Partial Public Class Well
             If UptimeForIncrementalWell_Expression Is Nothing Then
                 Return 0
             Else
-                Return UptimeForIncrementalWell_Expression.Value(True)
+                Return UptimeForIncrementalWell_Expression.CurrentValue(True)
             End If
         End Get
     End Property
@@ -335,7 +335,7 @@ Partial Public Class Well
             If RateCdFromIncrementExpressions Is Nothing Then
                 Return 0
             Else
-                Return RateCdFromIncrementExpressions.Oil.Value(True)
+                Return RateCdFromIncrementExpressions.Oil.CurrentValue(True)
             End If
         End Get
     End Property
@@ -345,7 +345,7 @@ Partial Public Class Well
             If RateCdFromIncrementExpressions Is Nothing Then
                 Return 0
             Else
-                Return RateCdFromIncrementExpressions.UserDefinedFluid.Value(True)
+                Return RateCdFromIncrementExpressions.UserDefinedFluid.CurrentValue(True)
             End If
         End Get
     End Property
@@ -354,7 +354,7 @@ Partial Public Class Well
     Public ReadOnly Property ProdGasRateCdFromIncrement As Double
         Get
             If ParentNetwork.NetworkType = NetworkTypeList.ftProduction And RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.ProducedGas.Value(True)
+                Return RateCdFromIncrementExpressions.ProducedGas.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -364,7 +364,7 @@ Partial Public Class Well
     Public ReadOnly Property InjectionGasRateCdFromIncrement As Double
         Get
             If ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection And RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.InjectionGas.Value(True)
+                Return RateCdFromIncrementExpressions.InjectionGas.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -375,7 +375,7 @@ Partial Public Class Well
     Public ReadOnly Property VoidageRateCdFromIncrement As Double
         Get
             If RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.Voidage.Value(True)
+                Return RateCdFromIncrementExpressions.Voidage.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -385,7 +385,7 @@ Partial Public Class Well
     Public ReadOnly Property ReplacementRateCdFromIncrement As Double
         Get
             If RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.Replacement.Value(True)
+                Return RateCdFromIncrementExpressions.Replacement.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -395,7 +395,7 @@ Partial Public Class Well
     Public ReadOnly Property SolGasRateCdFromIncrement As Double
         Get
             If ParentNetwork.NetworkType = NetworkTypeList.ftProduction And RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.SolutionGas.Value(True)
+                Return RateCdFromIncrementExpressions.SolutionGas.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -405,7 +405,7 @@ Partial Public Class Well
     Public ReadOnly Property CondensateRateCdFromIncrement As Double
         Get
             If ParentNetwork.NetworkType = NetworkTypeList.ftProduction And RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.Condensate.Value(True)
+                Return RateCdFromIncrementExpressions.Condensate.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -415,7 +415,7 @@ Partial Public Class Well
     Public ReadOnly Property WaterRateCdFromIncrement As Double
         Get
             If ParentNetwork.NetworkType = NetworkTypeList.ftProduction And RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.Water.Value(True)
+                Return RateCdFromIncrementExpressions.Water.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -425,7 +425,7 @@ Partial Public Class Well
     Public ReadOnly Property InjectionWaterRateCdFromIncrement As Double
         Get
             If ParentNetwork.NetworkType = NetworkTypeList.ftWaterInjection And RateCdFromIncrementExpressions IsNot Nothing Then
-                Return RateCdFromIncrementExpressions.InjectionWater.Value(True)
+                Return RateCdFromIncrementExpressions.InjectionWater.CurrentValue(True)
             Else
                 Return 0
             End If
@@ -2933,14 +2933,14 @@ Partial Public Class Well
                 If IsAfterIncrement And FluidRateVariable IsNot Nothing And FluidRateExpressionAfterIncrements IsNot Nothing Then
                     OilWaterRelativeFlowRate = OFR_AI + WFR_AI
                     GasRelativeFlowRate = PGFR_AI
-                    Dim MaxFluidBeforeReflation As Double = FluidRateVariable.Value(False)
+                    Dim MaxFluidBeforeReflation As Double = FluidRateVariable.CurrentValue(False)
                     If FluidRateVariableIsFluidShutIn <> FluidRateVariable.IsSwitched Then
                         'this will usually be the case where the well has no potential due to constraints after increments have been allocated
                         FluidRateVariable.SetValue(0)
                     Else 'can happen if a partner is inactive
                         FluidRateVariable.SetValue(MaxFluidRateCD)
                     End If
-                    Q_Max = FluidRateExpressionAfterIncrements.Value(True)
+                    Q_Max = FluidRateExpressionAfterIncrements.CurrentValue(True)
                     FluidRateVariable.SetValue(MaxFluidBeforeReflation)
                 Else
                     OilWaterRelativeFlowRate = OFR + WFR
@@ -3132,16 +3132,16 @@ Partial Public Class Well
         MyBase.ReadSolutionValuesFromVariablesAndExpressions()
 
         If ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
-            RatesCD.Voidage = RateExpressions.Voidage.Value(True)
-            RatesCD.Condensate = RateExpressions.Condensate.Value(True)
-            RatesCD.SolutionGas = RateExpressions.SolutionGas.Value(True)
+            RatesCD.Voidage = RateExpressions.Voidage.CurrentValue(True)
+            RatesCD.Condensate = RateExpressions.Condensate.CurrentValue(True)
+            RatesCD.SolutionGas = RateExpressions.SolutionGas.CurrentValue(True)
         Else
-            RatesCD.Replacement = RateExpressions.Replacement.Value(True)
+            RatesCD.Replacement = RateExpressions.Replacement.CurrentValue(True)
         End If
 
         Dim AiFluidRateWithoutMultiplier As Double = 0
         If FluidRateExpressionAfterIncrements IsNot Nothing Then
-            AiFluidRateWithoutMultiplier = FluidRateExpressionAfterIncrements.Value(False)
+            AiFluidRateWithoutMultiplier = FluidRateExpressionAfterIncrements.CurrentValue(False)
         End If
         ' Manifold pressure comes from the full inflow relation at the solved rate, not from
         ' the straight line used by the solver.
@@ -3186,16 +3186,16 @@ Partial Public Class Well
             m_FluidRateExpressionAfterIncrements.AddLinearExpression(1, RateExpressions.Water)
             ' The variable's value is saved and put back, so sampling leaves the solver state
             ' as it was.
-            Dim MaxFluidBeforeReflation As Double = FluidRateVariable.Value(False)
+            Dim MaxFluidBeforeReflation As Double = FluidRateVariable.CurrentValue(False)
             If Not Double.IsNaN(MaxFluidRateCD) Then
                 FluidRateVariable.SetValue(0.5 * MaxFluidRateCD) 'gets the fractional flows when significantly above zero rate but does not impact much on other wells
             Else
                 ' An unbounded potential is sampled at a fluid rate of 1.
                 FluidRateVariable.SetValue(1)
             End If
-            Dim AiOilRate As Double = RateExpressions.Oil.Value(False)
-            Dim AiWaterRate As Double = RateExpressions.Water.Value(False)
-            Dim AiProdGasRate As Double = RateExpressions.ProducedGas.Value(False)
+            Dim AiOilRate As Double = RateExpressions.Oil.CurrentValue(False)
+            Dim AiWaterRate As Double = RateExpressions.Water.CurrentValue(False)
+            Dim AiProdGasRate As Double = RateExpressions.ProducedGas.CurrentValue(False)
             FluidRateVariable.SetValue(MaxFluidBeforeReflation)
             Dim AiTotalFluidRate As Double = AiOilRate + AiWaterRate + AiProdGasRate
             If AiTotalFluidRate > 0 Then

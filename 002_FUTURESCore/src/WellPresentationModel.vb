@@ -756,7 +756,7 @@ Public Class WellPresentationModel
                Select Case MyWell.ParentNetwork.NetworkType
                    Case NetworkTypeList.ftGasInjection
                        Return "0"
-                   Case NetworkTypeList.ftDevelopmentOptionEconomics
+                   Case NetworkTypeList.ftProduction
                        ' The stored value is divided by 10^6 and shown with factors of 1
                        ' (10^6/10^6), so a stored 2,500,000 shows as 2.5. The setter multiplies
                        ' by 10^6 to reverse this.
@@ -769,7 +769,7 @@ Public Class WellPresentationModel
            Set(value As String)
                'Does not apply to injection wells
                Select Case MyWell.ParentNetwork.NetworkType
-                   Case NetworkTypeList.ftDevelopmentOptionEconomics
+                   Case NetworkTypeList.ftProduction
                        ' Only economics networks store cumulative oil at start; every other
                        ' network type drops the entry.
                        MyWell.CumOilAtPredStart = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidCumulative, _
@@ -785,7 +785,7 @@ Public Class WellPresentationModel
                        ' stored 2.5E+9 shows as 2.5.
                        Return ConvertFromFieldToGuiUnitsString(MyWell.CumGasInjAtPredStart, PhysicalQuantityList.ftGasCumulative, _
                                                                1 / 10 ^ 9, 1 / 10 ^ 6, , 10)
-                   Case NetworkTypeList.ftDevelopmentOptionEconomics
+                   Case NetworkTypeList.ftProduction
                        Return ConvertFromFieldToGuiUnitsString(MyWell.CumTotalGasAtPredStart / 10 ^ 6, PhysicalQuantityList.ftGasCumulative, _
                                                                1 / 10 ^ 9, 1 / 10 ^ 6, , 10)
                    Case Else
@@ -796,7 +796,7 @@ Public Class WellPresentationModel
                ' Economics networks write CumProdGasAtPredStart, and every other network type
                ' writes CumGasInjAtPredStart.
                Select Case MyWell.ParentNetwork.NetworkType
-                   Case NetworkTypeList.ftDevelopmentOptionEconomics
+                   Case NetworkTypeList.ftProduction
                        MyWell.CumProdGasAtPredStart = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGasCumulative, _
                                                                10 ^ 9, 10 ^ 6)
                    Case Else
@@ -810,7 +810,7 @@ Public Class WellPresentationModel
                Select Case MyWell.ParentNetwork.NetworkType
                    Case NetworkTypeList.ftGasInjection
                        Return "0"
-                   Case NetworkTypeList.ftDevelopmentOptionEconomics
+                   Case NetworkTypeList.ftProduction
                        Return ConvertFromFieldToGuiUnitsString(MyWell.CumWaterAtPredStart / 10 ^ 6, PhysicalQuantityList.ftLiquidCumulative, _
                                                                1 / (10 ^ 6 / 10 ^ 6), 1 / (10 ^ 6 / 10 ^ 6), , 10)
                    Case Else
@@ -822,7 +822,7 @@ Public Class WellPresentationModel
                ' Economics networks write CumWaterAtPredStart, and every other network type
                ' writes CumWaterInjAtPredStart. Both use the same ×10^6 scaling as oil.
                Select Case MyWell.ParentNetwork.NetworkType
-                   Case NetworkTypeList.ftDevelopmentOptionEconomics
+                   Case NetworkTypeList.ftProduction
                        MyWell.CumWaterAtPredStart = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidCumulative, _
                                                                1 / (10 ^ 6 / 10 ^ 6), 1 / (10 ^ 6 / 10 ^ 6)) * 10 ^ 6
                    Case Else

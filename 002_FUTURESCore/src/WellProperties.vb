@@ -1034,7 +1034,7 @@ Public Class WellProperties : Inherits NodeProperties
                     ' IndependentCutAndRateDeclines. The writer saves both sets regardless.
                     If Not .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                         .RateModel.TechnicalUR_SetWithoutChecks(Utilities.RemoveDBNulls(RS.Fields("UR_rate").Value, 10000.0))
-                        .RateModel.RateOnPlateau(False) = Utilities.RemoveDBNulls(RS.Fields("OilRateOnPlateau").Value, 10000.0)
+                        .RateModel.HydrocarbonRateOnPlateau(False) = Utilities.RemoveDBNulls(RS.Fields("OilRateOnPlateau").Value, 10000.0)
                         If IsDBNull(RS.Fields("PlateauFraction_rate").Value) Then
                             .RateModel.UsePlateau = False
                             .RateModel.CumHydrocarbonAtPlateauEnd = Utilities.RemoveDBNulls(RS.Fields("CumOilAtPlateauStart_rate").Value, 0.0)
@@ -1182,7 +1182,7 @@ Public Class WellProperties : Inherits NodeProperties
         'Gas decline
         With ProductionModel.GasDeclineModel
             .TechnicalUR_SetWithoutChecks(Utilities.RemoveDBNulls(RS.Fields("UR_Gasrate").Value, 1000.0))
-            .RateOnPlateau(False) = Utilities.RemoveDBNulls(RS.Fields("GasRateOnPlateau").Value, 5000.0)
+            .HydrocarbonRateOnPlateau(False) = Utilities.RemoveDBNulls(RS.Fields("GasRateOnPlateau").Value, 5000.0)
             If IsDBNull(RS.Fields("PlateauFraction_Gasrate").Value) Then
                 .UsePlateau = False
                 .CumHydrocarbonAtPlateauEnd = Utilities.RemoveDBNulls(RS.Fields("CumGasAtPlateauStart_rate").Value, 0.0)
@@ -1417,7 +1417,7 @@ Public Class WellProperties : Inherits NodeProperties
                 .ChangeValue("PlateauFraction_rate", Nothing)
             End If
             .ChangeValue("CumOilAtPlateauStart_rate", ProductionModel.OilWaterDeclineModel.RateModel.CumHydrocarbonAtPlateauStart)
-            .ChangeValue("OilRateOnPlateau", ProductionModel.OilWaterDeclineModel.RateModel.RateOnPlateau(False))
+            .ChangeValue("OilRateOnPlateau", ProductionModel.OilWaterDeclineModel.RateModel.HydrocarbonRateOnPlateau(False))
 
             Select Case ProductionModel.OilWaterDeclineModel.RateModel.Equation
                 Case DeclineModel.DeclineEquation.ftExponential
@@ -1453,7 +1453,7 @@ Public Class WellProperties : Inherits NodeProperties
                 .ChangeValue("PlateauFraction_Gasrate", Nothing)
             End If
             .ChangeValue("CumGasAtPlateauStart_rate", ProductionModel.GasDeclineModel.CumHydrocarbonAtPlateauStart)
-            .ChangeValue("GasRateOnPlateau", ProductionModel.GasDeclineModel.RateOnPlateau(False))
+            .ChangeValue("GasRateOnPlateau", ProductionModel.GasDeclineModel.HydrocarbonRateOnPlateau(False))
 
             Select Case ProductionModel.GasDeclineModel.Equation
                 Case DeclineModel.DeclineEquation.ftExponential
