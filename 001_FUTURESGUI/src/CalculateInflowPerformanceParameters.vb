@@ -33,14 +33,14 @@ Public Class CalculateInflowPerformanceParameters
     ''' </summary>
     Private ReadOnly Property NetworkTypeDrawdownCorrectionFactor As Double
         Get
-            Return If(NetworkType = NetworkTypeList.Producer, 1.0, -1.0)
+            Return If(NetworkType = NetworkTypeList.ftProduction, 1.0, -1.0)
         End Get
     End Property
 
     Private ReadOnly Property IsGasPI As Boolean
         Get
             ' A gas PI is used for the gas correlation production model or a gas injector network.
-            Return If(Well_Properties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasCorrelation Or NetworkType = NetworkTypeList.GasInjector, True, False)
+            Return If(Well_Properties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Or NetworkType = NetworkTypeList.ftGasInjection, True, False)
         End Get
     End Property
 
@@ -80,7 +80,7 @@ Public Class CalculateInflowPerformanceParameters
         Dim h As Double
         If IsNumeric(hTextBox.Text) Then
             ' Only h goes through unit conversion; k, skin and viscosity are taken as entered.
-            h = Well_Properties.Well.ParentModel.ConvertFromGuiStringToFieldUnits(hTextBox.Text, PhysicalQuantityList.Length, 1.0, 1.0)
+            h = Well_Properties.Well.ParentModel.ConvertFromGuiStringToFieldUnits(hTextBox.Text, PhysicalQuantityList.ftLength, 1.0, 1.0)
         Else
             h = Double.NaN
         End If
@@ -95,7 +95,7 @@ Public Class CalculateInflowPerformanceParameters
         End If
 
         Dim vis As Double
-        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.ProductivityIndex Then
+        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.Linear Then
             If IsNumeric(oilOrGasViscosityTextBox.Text) Then
                 vis = CDbl(oilOrGasViscosityTextBox.Text)
             Else
@@ -125,7 +125,7 @@ Public Class CalculateInflowPerformanceParameters
         If aodp < 0 Then
             aodp = 0
         End If
-        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.Pseudopressure Then
+        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure Then
             Dim ResTempInRankine As Double = Well_Properties.ParentReservoirProperties.MaterialBalance.ResTempInRankine
             GPP_A = 1422 * ResTempInRankine * aodp / (k * h)
             Dim beta As Double = 2.73 * (10 ^ 10) * (k ^ -1.1045)
@@ -230,7 +230,7 @@ Public Class CalculateInflowPerformanceParameters
         ' The drawdown must have the sign that NetworkTypeDrawdownCorrectionFactor turns positive.
         ' Producers need reservoir pressure above bottom-hole pressure, and everything else needs
         ' it below.
-        If NetworkType = NetworkTypeList.Producer Then
+        If NetworkType = NetworkTypeList.ftProduction Then
             If ReservoirPressure <= AsPipFieldUnits Then
                 ResultsLabel.Text = "Nothing (reservoir pressure cannot be less than bottom-hole pressure)"
                 m_ConversionSuccessful = False
@@ -245,7 +245,7 @@ Public Class CalculateInflowPerformanceParameters
         End If
 
 
-        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.Pseudopressure Then
+        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure Then
             Dim Pr_Psi As Double
 
             Dim Asep1 As Double = Reservoir_Properties.MaterialBalance.PseudoPressure(AsPipFieldUnits)
@@ -275,7 +275,7 @@ Public Class CalculateInflowPerformanceParameters
             Dim BubblePointPressure As Double = Reservoir_Properties.MaterialBalance.BubblePointPressure
             ' Vogel is applied only to producers with a positive bubble point. Otherwise a
             ' straight-line PI over the drawdown is used.
-            If NetworkType = NetworkTypeList.Producer And BubblePointPressure > 0 Then
+            If NetworkType = NetworkTypeList.ftProduction And BubblePointPressure > 0 Then
                 FluidPI = Well.Vogel_ProductivityIndex(ReservoirPressure, BubblePointPressure, AsPipFieldUnits, LiquidRateFieldUnits)
             Else
                 FluidPI = LiquidRateFieldUnits / (NetworkTypeDrawdownCorrectionFactor * (ReservoirPressure - AsPipFieldUnits))
@@ -431,14 +431,14 @@ Public Class CalculateInflowPerformanceParameters
     Private Sub ActOnSuccessfulConversion()
         m_ConversionSuccessful = True
 
-        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.Pseudopressure Then
-            ResultsLabel.Text = "A = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(GPP_A, PhysicalQuantityList.GasPPParamA, 1.0, 1.0, "G12", 0) & " " & m_GppA_units & vbLf & vbLf &
-                                "F = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(GPP_F, PhysicalQuantityList.GasPPParamF, 1.0, 1.0, "G12", 0) & " " & m_GppF_units
+        If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure Then
+            ResultsLabel.Text = "A = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(GPP_A, PhysicalQuantityList.ftGpp_A, 1.0, 1.0, "G12", 0) & " " & m_GppA_units & vbLf & vbLf &
+                                "F = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(GPP_F, PhysicalQuantityList.ftGpp_F, 1.0, 1.0, "G12", 0) & " " & m_GppF_units
         ElseIf IsGasPI Then
-            ResultsLabel.Text = "Gas Productivity Index = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(FluidPI, PhysicalQuantityList.GasProductivityIndex, 1.0, 1.0, "G12", 0) & " " & GasPI_Units
+            ResultsLabel.Text = "Gas Productivity Index = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(FluidPI, PhysicalQuantityList.ftGasProdIndex, 1.0, 1.0, "G12", 0) & " " & GasPI_Units
 
         Else
-            ResultsLabel.Text = "Liquid Productivity Index = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(FluidPI, PhysicalQuantityList.Productivity, 1.0, 1.0, "G12", 0) & " " & LiquidPI_Units
+            ResultsLabel.Text = "Liquid Productivity Index = " & Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(FluidPI, PhysicalQuantityList.ftLiquidProdIndex, 1.0, 1.0, "G12", 0) & " " & LiquidPI_Units
         End If
 
 
@@ -553,10 +553,10 @@ Public Class CalculateInflowPerformanceParameters
             End If
 
 
-            ReferencePressureTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(RefPres, PhysicalQuantityList.Pressure, 1.0, 1.0, "G12", 0)
+            ReferencePressureTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(RefPres, PhysicalQuantityList.ftPressure, 1.0, 1.0, "G12", 0)
             ' Reservoir pressure is shown shifted by the reservoir-to-well datum shift, and
             ' ConvertRate uses it as entered.
-            ReservoirPressureTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(Pres + Well_Properties.ReservoirWellDatumShift, PhysicalQuantityList.Pressure, 1.0, 1.0, "G12", 0)
+            ReservoirPressureTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(Pres + Well_Properties.ReservoirWellDatumShift, PhysicalQuantityList.ftPressure, 1.0, 1.0, "G12", 0)
 
             Dim PotentialGasRate As Double
             Dim PotentialOilRate As Double
@@ -589,16 +589,16 @@ Public Class CalculateInflowPerformanceParameters
             End If
             ' Gas rates use a 0.001 factor to match the k-prefixed gas rate units on the labels,
             ' while liquid rates use 1.0.
-            ProdGasRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(PotentialGasRate, PhysicalQuantityList.GasRate, 0.001, 1.0, "G12", 0)
-            LiftGasRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(LiftGas, PhysicalQuantityList.GasRate, 0.001, 1.0, "G12", 0)
+            ProdGasRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(PotentialGasRate, PhysicalQuantityList.ftGasRate, 0.001, 1.0, "G12", 0)
+            LiftGasRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(LiftGas, PhysicalQuantityList.ftGasRate, 0.001, 1.0, "G12", 0)
 
 
-            OilRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(PotentialOilRate, PhysicalQuantityList.LiquidRate, 1.0, 1.0, "G12", 0)
-            WaterRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(PotentialWaterRate, PhysicalQuantityList.LiquidRate, 1.0, 1.0, "G12", 0)
+            OilRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(PotentialOilRate, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0, "G12", 0)
+            WaterRateTextBox.Text = Well_Properties.Well.ParentModel.ConvertFromFieldToGuiUnitsString(PotentialWaterRate, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0, "G12", 0)
 
             ''''NOne of remainder regarded as essential and unlikely to throw exception - ok.
 
-            If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.Pseudopressure Then
+            If Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure Then
                 Text = "Calculate gas pseudo-pressure A and F factors"
                 OilRateLabel.Text = "Condensate"
                 ' A large Other fraction in the gas composition only warns the user; it does not

@@ -107,7 +107,7 @@ Friend Class ChangeDbItemGUID
     Private Sub BrowseSpectreButton_Click(sender As Object, e As EventArgs) Handles BrowseSpectreButton.Click
 
         Try
-            FileUtilities.ShowOpenRunDialog(spectreNameBox, DBLocationBox.Text, FUTUREDatabase.RecentFolderTypes.Runs, EvvezoBrowser.TypesToOpen.Spectres, False)
+            FileUtilities.ShowOpenRunDialog(spectreNameBox, DBLocationBox.Text, FUTUREDatabase.RecentFolderTypes.OpenSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try

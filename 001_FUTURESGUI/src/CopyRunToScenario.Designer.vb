@@ -119,8 +119,8 @@ Partial Class CopyRunToScenario
         Me.DBItemBrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DBItemBrowseControl.DBItemFilter = FUTURES.GUI.EvvezoBrowser.TypesToOpen.All
-        Me.DBItemBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Sessions
-        Me.DBItemBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenMode
+        Me.DBItemBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
+        Me.DBItemBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DBItemBrowseControl.FileDialogTitle = "Open"
         Me.DBItemBrowseControl.Location = New System.Drawing.Point(85, 50)
         Me.DBItemBrowseControl.Name = "DBItemBrowseControl"
@@ -133,8 +133,8 @@ Partial Class CopyRunToScenario
         Me.DatabaseBrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DatabaseBrowseControl.DBItemFilter = FUTURES.GUI.EvvezoBrowser.TypesToOpen.All
-        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Sessions
-        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenMode
+        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
+        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DatabaseBrowseControl.FileDialogTitle = "Open"
         Me.DatabaseBrowseControl.Location = New System.Drawing.Point(85, 19)
         Me.DatabaseBrowseControl.Name = "DatabaseBrowseControl"

@@ -50,7 +50,7 @@ Partial Public Class CopyRunToScenario
             Else
                 ' Standard stuff. Check database run is a scenario and a compatible version
                 Select Case DBRun.RunType
-                    Case DatabaseRun.RunTypes.Spectre, DatabaseRun.RunTypes.Tornado, DatabaseRun.RunTypes.CalibrationRun
+                    Case DatabaseRun.RunTypes.Spectre, DatabaseRun.RunTypes.HistoricalSpectre, DatabaseRun.RunTypes.WellTestSpectre
                         EvvezoTaskDialog.ShowWarningMessage(Me, $"'{DBRun.Name}' is a Spectre. Please select a valid Scenario.", "", "", "")
                         Return
                     Case DatabaseRun.RunTypes.Model
@@ -393,8 +393,8 @@ Partial Public Class CopyRunToScenario
         ' Set up form pointers to parent model and scenario
         Me.CopyToGroupBox.Text = "Copy to '" & initialModel.Name & "'"
 
-        Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.OpenMode, "")
-        Me.DBItemBrowseControl.Initialize(ftrBrowserMode.OpenMode, "", FUTUREDatabase.RecentFolderTypes.Sessions, EvvezoBrowser.TypesToOpen.Scenarios, False)
+        Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
+        Me.DBItemBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Scenarios, False)
         ' The database box is pre-filled only when the model's database is not the same instance
         ' as the one used for new runs.
         If m_Model.Database IsNot FUTUREApplication.Instance.DBForNewRuns Then

@@ -58,7 +58,7 @@ Partial Friend Class CreateActivityGroupsFromExcel
                     Else
                         ' A clashing name is counted once, however many rows repeat it.
                         problemCounter += 1
-                        LogEntry.WriteToLog("Unable to create an Activity Group called '" & nameFromExcel & "' since the name already in use by a " & entityFound.GetType.Name, False, frmMainV2.Instance.GetActiveModel(True), LogEntryTypes.GUIError)
+                        LogEntry.WriteToLog("Unable to create an Activity Group called '" & nameFromExcel & "' since the name already in use by a " & entityFound.GetType.Name, False, frmMainV2.Instance.GetActiveModel(True), LogEntryTypes.Input_Error)
                     End If
                 End If
             Next
@@ -78,7 +78,7 @@ Partial Friend Class CreateActivityGroupsFromExcel
                     thisActivity = activeModel.ActivityFoundFromName(activityNameFromExcel, False)
                     If thisActivity Is Nothing Then
                         problemCounter += 1
-                        LogEntry.WriteToLog("Unable to find an Activity called '" & activityNameFromExcel & "'.", False, frmMainV2.Instance.GetActiveModel(True), LogEntryTypes.GUIError)
+                        LogEntry.WriteToLog("Unable to find an Activity called '" & activityNameFromExcel & "'.", False, frmMainV2.Instance.GetActiveModel(True), LogEntryTypes.Input_Error)
                     Else
                         'the group should be assigned a project based on its dependent activity if a project is not already specified
                         If thisActivityGroup.Project Is Nothing And thisActivity.Project IsNot Nothing Then
@@ -119,7 +119,7 @@ Partial Friend Class CreateActivityGroupsFromExcel
                         ' row's lag.
                         For Each scenarioProperties As ActivityProperties In thisActivity.ScenarioEntities
                             'if no new completion date, set up in link. if there is a new completion date, this will be overwritten by the setting of the new dates.
-                            scenarioProperties.CompletionLinkage = ActivityProperties.LinkageToGroup.Termination
+                            scenarioProperties.CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd
                             scenarioProperties.CompletionLag = lagFromExcel
                         Next
                     End If

@@ -96,7 +96,7 @@ Partial Friend Class CreateCurbsFromExcel
                         thisCurb.Remarks.Append(CStr(dataArray(row, 4)))
                         listToDo.Add(thisCurb)
                     Else
-                        LogEntry.WriteToLog("Unable to create Curb '" & nameFromExcel & "' - " & problemList, False, frmMainV2.Instance.GetActiveModel(True), LogEntryTypes.GUIUnsuccessful)
+                        LogEntry.WriteToLog("Unable to create Curb '" & nameFromExcel & "' - " & problemList, False, frmMainV2.Instance.GetActiveModel(True), LogEntryTypes.Input_Error)
 
                     End If
                 End If

@@ -8,7 +8,7 @@ Partial Public Class CreateJobForm
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        ServerDBDropdownBrowseControl.Initialize("Databases", ftrBrowserMode.ChooseDatabase, "")
+        ServerDBDropdownBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
         ServerDBDropdownBrowseControl.Text = FUTUREApplication.Instance.CoreSettings.ServerDropboxDBAddress
 
         InitializeDataGridView(JobCommandsDGV)
@@ -178,7 +178,7 @@ Partial Public Class CreateJobForm
             ' Column 0 is the Task combo and -1 means no current cell, so browsing only fills
             ' parameter cells of an existing row.
             If (JobCommandsDGV.CurrentCellAddress.X < 1 OrElse JobCommandsDGV.CurrentCellAddress.Y < 0) Then Exit Sub
-            Dim strFileName As String = FileUtilities.ShowOpenDBItemDialog(m_serverDB, FUTUREDatabase.RecentFolderTypes.None,
+            Dim strFileName As String = FileUtilities.ShowOpenDBItemDialog(m_serverDB, FUTUREDatabase.RecentFolderTypes.OpenRun,
                                                     EvvezoBrowser.TypesToOpen.All,
                                                     "", "", False)
             If (Not String.IsNullOrWhiteSpace(strFileName)) Then

@@ -91,7 +91,7 @@ Friend Class CreatePlannedChangesFromExcel
                         newPlannedChange.Remarks.Append(CType(dataArray(i, 3), String))
                         newEntityList.Add(newPlannedChange)
                     Else
-                        LogEntry.WriteToLog("Unable to create planned change '" & nameToCheck & "' - " & errorText, False, frmMainV2.Instance.GetActiveModel(True), Core.LogEntryTypes.Warning)
+                        LogEntry.WriteToLog("Unable to create planned change '" & nameToCheck & "' - " & errorText, False, frmMainV2.Instance.GetActiveModel(True), Core.LogEntryTypes.Input_Error)
                     End If
                 End If
             Next

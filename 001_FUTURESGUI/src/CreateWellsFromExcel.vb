@@ -88,7 +88,7 @@ Friend Class CreateWellsFromExcel
                     ' Only a numeric 0 makes the well inactive. Blank or text cells leave its
                     ' status unchanged.
                     If IsNumeric(dataArray(i, 4)) AndAlso CDbl(dataArray(i, 4)) = 0 Then '0 is passed for the active flag
-                        newWell.SetStatusForAllScenarios(NodeStates.Inactive)
+                        newWell.SetStatusForAllScenarios(NodeStates.Disabled)
                     End If
                     ' This runs after the start dates and status have been set on all scenarios.
                     newWell.ReadCumsAtPredStartFromHistIfNecessary()

@@ -71,11 +71,11 @@ Public Class DBItemPropertiesWindow
     End Sub
     Private Function GetPermissionRuleString(xPermissionRule As DatabaseItem.RunPermissionRules) As String
         Select Case xPermissionRule
-            Case DatabaseItem.RunPermissionRules.IsPublic
+            Case DatabaseItem.RunPermissionRules.ftPublic
                 Return "(public)"
-            Case DatabaseItem.RunPermissionRules.IsRestricted
+            Case DatabaseItem.RunPermissionRules.ftList
                 Return "(restricted list)"
-            Case DatabaseItem.RunPermissionRules.IsPrivate
+            Case DatabaseItem.RunPermissionRules.ftPrivate
                 Return "(private)"
             Case Else
                 ' An unrecognised rule shows no label text.
@@ -162,31 +162,31 @@ Public Class DBItemPropertiesWindow
         Select Case dbItem.GetType
             Case GetType(DatabaseRun)
                 Select Case (TryCast(dbItem, DatabaseRun)).RunType
-                    Case DatabaseRun.RunTypes.cRun
-                        newImageIndex = ImageIndexForDbItem.cRun
-                    Case DatabaseRun.RunTypes.CXCalc
-                        newImageIndex = ImageIndexForDbItem.CX
-                    Case DatabaseRun.RunTypes.Finite_Element
-                        newImageIndex = ImageIndexForDbItem.FE
-                    Case DatabaseRun.RunTypes.Combined, DatabaseRun.RunTypes.Combined_FE
-                        newImageIndex = ImageIndexForDbItem.Combined
-                    Case DatabaseRun.RunTypes.Shear_Wall
-                        newImageIndex = ImageIndexForDbItem.Shear_Wall
+                    Case DatabaseRun.RunTypes.Model
+                        newImageIndex = ImageIndexForDbItem.Model
+                    Case DatabaseRun.RunTypes.Scenario
+                        newImageIndex = ImageIndexForDbItem.Scenario
+                    Case DatabaseRun.RunTypes.Forecast
+                        newImageIndex = ImageIndexForDbItem.Forecast
+                    Case DatabaseRun.RunTypes.HistoricalSpectre, DatabaseRun.RunTypes.WellTestSpectre
+                        newImageIndex = ImageIndexForDbItem.HistoricalOrWellTestSpectre
+                    Case DatabaseRun.RunTypes.Spectre
+                        newImageIndex = ImageIndexForDbItem.Spectre
                     Case Else
-                        newImageIndex = ImageIndexForDbItem.Generic
+                        newImageIndex = ImageIndexForDbItem.Unknown
                 End Select
             Case GetType(DatabaseSpreadsheet)
-                newImageIndex = ImageIndexForDbItem.Generic_XL
+                newImageIndex = ImageIndexForDbItem.Spreadsheet
             Case GetType(DatabasePipeline)
-                newImageIndex = ImageIndexForDbItem.Generic_Pipeline
+                newImageIndex = ImageIndexForDbItem.Pipeline
             Case GetType(DatabaseImage)
-                newImageIndex = ImageIndexForDbItem.Generic_Image
+                newImageIndex = ImageIndexForDbItem.Image
             Case GetType(DatabaseAutoImport)
-                newImageIndex = ImageIndexForDbItem.Generic_AdHoc
+                newImageIndex = ImageIndexForDbItem.AutoImport
             Case GetType(DatabaseFolder)
-                newImageIndex = ImageIndexForDbItem.Closed_Folder
+                newImageIndex = ImageIndexForDbItem.Folder
             Case Else
-                newImageIndex = ImageIndexForDbItem.Generic
+                newImageIndex = ImageIndexForDbItem.Unknown
         End Select
         Using br = New EvvezoBrowser()
             Return br.ListViewLargeImageList.Images(newImageIndex)

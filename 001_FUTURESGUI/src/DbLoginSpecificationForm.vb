@@ -106,9 +106,9 @@ Friend Class DbLoginSpecificationForm
             ' box accepts free text.
             Select Case DatabaseTypeComboBox.Text
                 Case "Oracle"
-                    theFtrlContent.DatabaseType = DatabaseType.Oracle
+                    theFtrlContent.DatabaseType = DatabaseType.ftOracle
                 Case "Microsoft SQL Server"
-                    theFtrlContent.DatabaseType = DatabaseType.MicrosoftSqlServer
+                    theFtrlContent.DatabaseType = DatabaseType.ftMicrosoftSQLServer
             End Select
 
             ' One checkbox serves both meanings: Oracle direct mode or an explicit SQL Server
@@ -124,7 +124,7 @@ Friend Class DbLoginSpecificationForm
                 theFtrlContent.Port = 0
             End If
 
-            If theFtrlContent.DatabaseType = DatabaseType.MicrosoftSqlServer And WindowsAuthenticationRadioButton.Checked Then
+            If theFtrlContent.DatabaseType = DatabaseType.ftMicrosoftSQLServer And WindowsAuthenticationRadioButton.Checked Then
                 theFtrlContent.UseWindowsLogin = True
                 ' "Interactive", or no selection, falls to Case Else and is stored as NotAzure.
                 ' The selection is read even when the combo box is hidden.
@@ -134,14 +134,14 @@ Friend Class DbLoginSpecificationForm
                     Case "Default"
                         theFtrlContent.AzureAuthenticationMode = FtrlContent.SqlServerAzureAuthenticationMode.Default
                     Case Else
-                        theFtrlContent.AzureAuthenticationMode = FtrlContent.SqlServerAzureAuthenticationMode.NotAzure
+                        theFtrlContent.AzureAuthenticationMode = FtrlContent.SqlServerAzureAuthenticationMode.Interactive
                 End Select
                 ' Windows sign-in saves an empty file password and no user name or database
                 ' password.
                 theFtrlContent.FilePassword = ""
             Else
                 theFtrlContent.UseWindowsLogin = False
-                theFtrlContent.AzureAuthenticationMode = FtrlContent.SqlServerAzureAuthenticationMode.NotAzure
+                theFtrlContent.AzureAuthenticationMode = FtrlContent.SqlServerAzureAuthenticationMode.Interactive
                 theFtrlContent.UserName = UserNameTextBox.Text
                 theFtrlContent.DatabasePassword = DbPasswordTextBox.Text
                 theFtrlContent.FilePassword = ftrlPasswordTextBox.Text

@@ -63,7 +63,7 @@ Friend Class EditConnectorForm
         ' Source nodes come only from PowerMirror networks, and destination nodes from every other
         ' network type. Base nodes are never offered.
         For Each nwk As Core.Network In ParentModel.Networks
-            If nwk.NetworkType = Core.NetworkTypeList.PowerMirror Then
+            If nwk.NetworkType = Core.NetworkTypeList.ftProduction Then
                 sourceList.AddRange(nwk.NonBaseNodes.Select(Function(x) x.Name))
             Else
                 destList.AddRange(nwk.NonBaseNodes.Select(Function(x) x.Name))

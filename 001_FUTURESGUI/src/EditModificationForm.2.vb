@@ -397,10 +397,10 @@ Partial Friend Class EditModificationForm
                 End If
             End If
 
-            Me.minTGLRbox.Text = Me.ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.plRatio, 1.0, 1.0)
-            Me.WaterCutConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.WaterCutConstraint, PhysicalQuantityList.plFraction, 1.0, 1.0)
-            Me.TgorConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.TGORConstraint, PhysicalQuantityList.plRatio, 1.0, 1.0)
-            Me.PgorConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.PGORConstraint, PhysicalQuantityList.plRatio, 1.0, 1.0)
+            Me.minTGLRbox.Text = Me.ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.ftGOR, 1.0, 1.0)
+            Me.WaterCutConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.WaterCutConstraint, PhysicalQuantityList.ftOther, 1.0, 1.0)
+            Me.TgorConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.TGORConstraint, PhysicalQuantityList.ftGOR, 1.0, 1.0)
+            Me.PgorConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.PGORConstraint, PhysicalQuantityList.ftGOR, 1.0, 1.0)
 
 
             'group box with Rates multiplier
@@ -412,34 +412,34 @@ Partial Friend Class EditModificationForm
             Me.PowerUsedMultiplierTextBox.Text = .PowerUsedMultiplier.ToString
             Me.GHGMultiplierTextBox.Text = .GhgMultiplier.ToString
 
-            Me.AbandonmentOilRateTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.plLiquidRate, 1.0, 1.0)
+            Me.AbandonmentOilRateTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0)
             ' Gas rates pass 0.001 where liquid rates pass 1.0, matching the GasRate_k units
             ' labels set in UpdateFormLabels.
-            Me.AbandonmentGasRateTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.plGasRate, 0.001, 1.0)
-            Me.AbandonmentWaterCutTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentWaterCut, PhysicalQuantityList.plFraction, 1.0, 1.0)
-            Me.AbandonmentPgorTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.plRatio, 1.0, 1.0)
+            Me.AbandonmentGasRateTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, 0.001, 1.0)
+            Me.AbandonmentWaterCutTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentWaterCut, PhysicalQuantityList.ftOther, 1.0, 1.0)
+            Me.AbandonmentPgorTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.ftGOR, 1.0, 1.0)
 
-            Me.OilFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.OilFractionToStepParent, PhysicalQuantityList.plFraction, 1.0, 1.0)
-            Me.WaterFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.WaterFractionToStepParent, PhysicalQuantityList.plFraction, 1.0, 1.0)
-            Me.GasFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.GasFractionToStepParent, PhysicalQuantityList.plFraction, 1.0, 1.0)
-            Me.UdfFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.UdfFractionToStepParent, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.OilFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.OilFractionToStepParent, PhysicalQuantityList.ftOther, 1.0, 1.0)
+            Me.WaterFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.WaterFractionToStepParent, PhysicalQuantityList.ftOther, 1.0, 1.0)
+            Me.GasFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.GasFractionToStepParent, PhysicalQuantityList.ftOther, 1.0, 1.0)
+            Me.UdfFractionToStepParentTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.UdfFractionToStepParent, PhysicalQuantityList.ftOther, 1.0, 1.0)
 
-            Me.CO2FractionTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.CO2FractionConstraint, PhysicalQuantityList.plFraction, 1.0, 1.0)
-            Me.H2SFractionTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.H2SFractionConstraint, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.CO2FractionTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.CO2FractionConstraint, PhysicalQuantityList.ftOther, 1.0, 1.0)
+            Me.H2SFractionTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.H2SFractionConstraint, PhysicalQuantityList.ftOther, 1.0, 1.0)
 
-            Me.BhpTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.NewBhp, PhysicalQuantityList.plPressureAbs, 1.0, 1.0)
-            Me.ThpTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.NewThp, PhysicalQuantityList.plPressureAbs, 1.0, 1.0)
+            Me.BhpTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.NewBhp, PhysicalQuantityList.ftPressure, 1.0, 1.0)
+            Me.ThpTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.NewThp, PhysicalQuantityList.ftPressure, 1.0, 1.0)
         End With
     End Sub
 
     Private Sub ReadFormData_CurbSpecific()
         With MyCurbProperties
-            Me.change_uptime.Text = Me.ConvertFromFieldToGuiUnitsString(.LossOfUptime, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.change_uptime.Text = Me.ConvertFromFieldToGuiUnitsString(.LossOfUptime, PhysicalQuantityList.ftOther, 1.0, 1.0)
             ' For a curb the rate multiplier goes through the fraction conversion, while the
             ' planned-change path writes RateMultiplier.ToString directly.
-            Me.ratesMultiplierTextbox.Text = Me.ConvertFromFieldToGuiUnitsString(.RateMultiplier, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.ratesMultiplierTextbox.Text = Me.ConvertFromFieldToGuiUnitsString(.RateMultiplier, PhysicalQuantityList.ftOther, 1.0, 1.0)
             Me.UseRampingCheckBox.Checked = .UseRamping
-            If .StartLinkage = ActivityProperties.LinkageToGroup.Finish Then
+            If .StartLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd Then
                 Me.ActivityGroupStartLinkComboBox.Text = "Link to Group End"
             Else
                 Me.ActivityGroupStartLinkComboBox.Text = "Link to Group Start"
@@ -456,7 +456,7 @@ Partial Friend Class EditModificationForm
             Me.NameOfChangeBox.Text = .Name
 
             ' group box with boxes common to both CURB and planned change
-            Me.MaxWellCountTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(Me.MyModificationProperties.MaxWellCount, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.MaxWellCountTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(Me.MyModificationProperties.MaxWellCount, PhysicalQuantityList.ftOther, 1.0, 1.0)
             Me.OmitFromImpactReportCheckBox.Checked = Me.MyModification.OmitFromImpactReport
 
             If .EntityForModification IsNot Nothing Then
@@ -515,30 +515,30 @@ Partial Friend Class EditModificationForm
                 Me.CostGroupBox.Text = "Cost set in " & .ImplementationWork.ParentSequenceProperties.WorkSequence.Name
             End If
 
-            Me.RepeatIntervalBox.Text = Me.ConvertFromFieldToGuiUnitsString(.RepeatInterval, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.RepeatIntervalBox.Text = Me.ConvertFromFieldToGuiUnitsString(.RepeatInterval, PhysicalQuantityList.ftOther, 1.0, 1.0)
             Me.IntervalUnitComboBox.Text = .RepeatTimeUnit.ToString
             Me.HasRepeatEndDateCheckBox.Checked = .HasRepeatEndDate
             Me.RepeatEndDatePicker.Value = .RepeatEndDate
 
             ' Rates
-            Me._change_maxrates_1.Text = Me.ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.plLiquidRate, 1.0, 1.0)
-            Me._change_maxrates_2.Text = Me.ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.plLiquidRate, 1.0, 1.0)
-            Me._change_maxrates_3.Text = Me.ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.plLiquidRate, 1.0, 1.0)
-            Me._change_maxrates_4.Text = Me.ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.plGasRate, 0.001, 1.0)
-            Me._change_maxrates_5.Text = Me.ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.plGasRate, 0.001, 1.0)
-            Me.LiftGasUsedTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.LiftGasUsedConstraint, PhysicalQuantityList.plGasRate, 0.001, 1.0)
-            Me._change_maxrates_6.Text = Me.ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.plGasRate, 0.001, 1.0)
+            Me._change_maxrates_1.Text = Me.ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0)
+            Me._change_maxrates_2.Text = Me.ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0)
+            Me._change_maxrates_3.Text = Me.ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0)
+            Me._change_maxrates_4.Text = Me.ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1.0)
+            Me._change_maxrates_5.Text = Me.ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1.0)
+            Me.LiftGasUsedTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.LiftGasUsedConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1.0)
+            Me._change_maxrates_6.Text = Me.ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1.0)
             ' The UDF rate takes its physical quantity and conversion multiplier from the model,
             ' not from a fixed list entry.
             Me.UdfConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.UdfConstraint, Me.MyModification.ParentModel.UdfRatePhysicalQuantity, Me.MyModification.ParentModel.UdfRateFieldToMetricConversionMultiplier, 1.0)
 
-            Me.injGasConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.InjectionGasConstraint, PhysicalQuantityList.plGasRate, 0.001, 1.0)
-            Me.injWaterConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.InjectionWaterConstraint, PhysicalQuantityList.plLiquidRate, 1.0, 1.0)
-            Me.powerConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.PowerSuppliedConstraint, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.injGasConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.InjectionGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1.0)
+            Me.injWaterConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.InjectionWaterConstraint, PhysicalQuantityList.ftLiquidRate, 1.0, 1.0)
+            Me.powerConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.PowerSuppliedConstraint, PhysicalQuantityList.ftOther, 1.0, 1.0)
 
-            Me.GHGConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.GhgConstraint, PhysicalQuantityList.plFraction, 1.0, 1.0)
+            Me.GHGConstraintTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(.GhgConstraint, PhysicalQuantityList.ftOther, 1.0, 1.0)
 
-            If .CompletionLinkage = ActivityProperties.LinkageToGroup.Finish Then
+            If .CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd Then
                 Me.ActivityGroupEndLinkComboBox.Text = "Link to Group End"
             Else
                 Me.ActivityGroupEndLinkComboBox.Text = "Link to Group Start"

@@ -89,7 +89,7 @@ Partial Friend Class EditModificationForm
             CarryThroughGroupBox.Enabled = Me.MyPlannedChangeProperties.IsFractionsToStepParentChangeableConstants
             With MyPlannedChange.NodeForModification
                 ' The minimum TGLR constraint applies only to nodes in a production network.
-                If .ParentNetwork.NetworkType = NetworkTypeList.Production Then
+                If .ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                     minTGLRGroupBox.Enabled = True
                 Else
                     minTGLRGroupBox.Enabled = False
@@ -205,25 +205,25 @@ Partial Friend Class EditModificationForm
             Dim stringFromTextBox As String = DirectCast(sender, TextBox).Text
             With MyModificationProperties
                 If sender Is _change_maxrates_1 Then
-                    .OilConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Liquid_Volume_Rate, 1, 1)
+                    .OilConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftLiquidRate, 1, 1)
                 ElseIf sender Is _change_maxrates_2 Then
-                    .WaterConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Liquid_Volume_Rate, 1, 1)
+                    .WaterConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftLiquidRate, 1, 1)
                 ElseIf sender Is _change_maxrates_3 Then
-                    .LiquidConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Liquid_Volume_Rate, 1, 1)
+                    .LiquidConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftLiquidRate, 1, 1)
                 ElseIf sender Is _change_maxrates_4 Then
                     ' The gas rate boxes pass 1000 where the liquid rate boxes pass 1. Keep this
                     ' argument the same when adding another gas rate box.
-                    .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Gas_Volume_Rate, 1000, 1)
+                    .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftGasRate, 1000, 1)
                 ElseIf sender Is _change_maxrates_5 Then
-                    .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Gas_Volume_Rate, 1000, 1)
+                    .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftGasRate, 1000, 1)
                 ElseIf sender Is LiftGasUsedTextBox Then
-                    .LiftGasUsedConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Gas_Volume_Rate, 1000, 1)
+                    .LiftGasUsedConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftGasRate, 1000, 1)
                 ElseIf sender Is _change_maxrates_6 Then
-                    .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Gas_Volume_Rate, 1000, 1)
+                    .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftGasRate, 1000, 1)
                 ElseIf sender Is minTGLRbox Then
                     ' TGLR, CO2 and H2S write to the planned-change properties, not the shared
                     ' modification properties.
-                    MyPlannedChangeProperties.TGLRConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.TGLR_Gas_liquid_ratio, 1, 1)
+                    MyPlannedChangeProperties.TGLRConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftGOR, 1, 1)
                 ElseIf sender Is UdfConstraintTextBox Then
                     ' The UDF unit comes from the parent model. The model's field-to-metric
                     ' multiplier is passed inverted; for example, a multiplier of 2 is passed as
@@ -231,20 +231,20 @@ Partial Friend Class EditModificationForm
                     .UdfConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, MyModification.ParentModel.UdfRatePhysicalQuantity,
                                                                            1 / MyModification.ParentModel.UdfRateFieldToMetricConversionMultiplier, 1)
                 ElseIf sender Is CO2FractionTextBox Then
-                    MyPlannedChangeProperties.CO2FractionConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Fraction, 1, 1)
+                    MyPlannedChangeProperties.CO2FractionConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftOther, 1, 1)
                 ElseIf sender Is H2SFractionTextBox Then
-                    MyPlannedChangeProperties.H2SFractionConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Fraction, 1, 1)
+                    MyPlannedChangeProperties.H2SFractionConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftOther, 1, 1)
 
                 ElseIf sender Is injGasConstraintTextBox Then
-                    .InjectionGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Gas_Volume_Rate, 1000, 1)
+                    .InjectionGasConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftGasRate, 1000, 1)
                 ElseIf sender Is injWaterConstraintTextBox Then
-                    .InjectionWaterConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Liquid_Volume_Rate, 1, 1)
+                    .InjectionWaterConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftLiquidRate, 1, 1)
                 ElseIf sender Is powerConstraintTextBox Then
-                    .PowerSuppliedConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Fraction, 1, 1)
+                    .PowerSuppliedConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftOther, 1, 1)
                 ElseIf sender Is GHGConstraintTextBox Then
-                    .GhgConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Fraction, 1, 1)
+                    .GhgConstraint = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftOther, 1, 1)
                 ElseIf sender Is MaxWellCountTextBox Then
-                    .MaxWellCount = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.Fraction, 1, 1)
+                    .MaxWellCount = ConvertFromGuiStringToFieldUnits(stringFromTextBox, PhysicalQuantityList.ftOther, 1, 1)
                 End If
             End With
             Me.MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -263,7 +263,7 @@ Partial Friend Class EditModificationForm
             Dim box As TextBox = DirectCast(sender, TextBox) 'Just assume that any one validatng routine is called only by a sender that can be interpreted as a textbox
             ' The text is converted once and then written to whichever fraction matches the
             ' sender.
-            Dim carrythroughfraction As Double = ConvertFromGuiStringToFieldUnits(box.Text, PhysicalQuantityList.Fraction, 1, 1)
+            Dim carrythroughfraction As Double = ConvertFromGuiStringToFieldUnits(box.Text, PhysicalQuantityList.ftOther, 1, 1)
             With MyPlannedChangeProperties
                 If box Is OilFractionToStepParentTextBox Then
                     .OilFractionToStepParent = carrythroughfraction
@@ -387,7 +387,7 @@ Partial Friend Class EditModificationForm
             If ComboBox.Text = "Link to Group Start" Then
                 linkage = ActivityProperties.LinkageToGroup.ToGroupStart
             Else
-                linkage = ActivityProperties.LinkageToGroup.ToGroupCompletion
+                linkage = ActivityProperties.LinkageToGroup.ToGroupEnd
             End If
             With Me.MyModificationProperties
                 ' One handler serves both link combos, and the sender decides whether the start or
@@ -487,7 +487,7 @@ Partial Friend Class EditModificationForm
             ' The browse dialog fills the text box, and then the same pipeline update as a typed
             ' name runs.
             FileUtilities.ShowOpenRunDialog(Me.tubingNameTextBox, MyModelEntity.ParentModel.Database.Address,
-                                                     FUTUREDatabase.RecentFolderTypes.Pipeline, EvvezoBrowser.TypesToOpen.Pipelines, False)
+                                                     FUTUREDatabase.RecentFolderTypes.OpenPipeline, EvvezoBrowser.TypesToOpen.Pipelines, False)
             UpdateDBPipelineID(Me.tubingNameTextBox.Text)
             Me.MyModelEntity.RaiseUserActionCompletionEvents(Me)
 

@@ -84,7 +84,7 @@ Partial Friend Class EditModificationForm
             If IsEditingCurb Then Exit Sub
             ' The text is converted from display units to field units before storing, so the
             ' entity always holds field units whatever unit the user has chosen.
-            MyPlannedChangeProperties.NewBhp = ConvertFromGuiStringToFieldUnits(BhpTextBox.Text, Core.PhysicalQuantityList.Pressure, 1, 1)
+            MyPlannedChangeProperties.NewBhp = ConvertFromGuiStringToFieldUnits(BhpTextBox.Text, Core.PhysicalQuantityList.ftPressure, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
 
@@ -98,7 +98,7 @@ Partial Friend Class EditModificationForm
     Private Sub ThpTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ThpTextBox.Validating
         Try
             If IsEditingCurb Then Exit Sub
-            MyPlannedChangeProperties.NewThp = ConvertFromGuiStringToFieldUnits(ThpTextBox.Text, Core.PhysicalQuantityList.Pressure, 1, 1)
+            MyPlannedChangeProperties.NewThp = ConvertFromGuiStringToFieldUnits(ThpTextBox.Text, Core.PhysicalQuantityList.ftPressure, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
 
@@ -112,7 +112,7 @@ Partial Friend Class EditModificationForm
     Private Sub AbandonmentOilRateTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles AbandonmentOilRateTextBox.Validating
         Try
             If IsEditingCurb Then Exit Sub
-            MyPlannedChangeProperties.AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(AbandonmentOilRateTextBox.Text, Core.PhysicalQuantityList.OilRate, 1, 1)
+            MyPlannedChangeProperties.AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(AbandonmentOilRateTextBox.Text, Core.PhysicalQuantityList.ftLiquidRate, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -127,7 +127,7 @@ Partial Friend Class EditModificationForm
             If IsEditingCurb Then Exit Sub
             ' Unlike the other limits, this conversion passes 1000 as its third argument. Copying
             ' another handler's call here would change the stored value.
-            MyPlannedChangeProperties.AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(AbandonmentGasRateTextBox.Text, Core.PhysicalQuantityList.SalesGasRate, 1000, 1)
+            MyPlannedChangeProperties.AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(AbandonmentGasRateTextBox.Text, Core.PhysicalQuantityList.ftGasRate, 1000, 1)
 
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -143,7 +143,7 @@ Partial Friend Class EditModificationForm
             If IsEditingCurb Then Exit Sub
             ' The abandonment water cut and the water-cut constraint below convert with the same
             ' WaterCut quantity, so their units always match.
-            MyPlannedChangeProperties.AbandonmentWaterCut = ConvertFromGuiStringToFieldUnits(AbandonmentWaterCutTextBox.Text, Core.PhysicalQuantityList.WaterCut, 1, 1)
+            MyPlannedChangeProperties.AbandonmentWaterCut = ConvertFromGuiStringToFieldUnits(AbandonmentWaterCutTextBox.Text, Core.PhysicalQuantityList.ftOther, 1, 1)
 
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -158,7 +158,7 @@ Partial Friend Class EditModificationForm
         Try
             If IsEditingCurb Then Exit Sub
             ' The abandonment PGOR and the PGOR and TGOR constraints all convert as GOR.
-            MyPlannedChangeProperties.AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(AbandonmentPgorTextBox.Text, Core.PhysicalQuantityList.GOR, 1, 1)
+            MyPlannedChangeProperties.AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(AbandonmentPgorTextBox.Text, Core.PhysicalQuantityList.ftGOR, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -171,7 +171,7 @@ Partial Friend Class EditModificationForm
     Private Sub WaterCutConstraintTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles WaterCutConstraintTextBox.Validating
         Try
             If IsEditingCurb Then Exit Sub
-            MyPlannedChangeProperties.WaterCutConstraint = ConvertFromGuiStringToFieldUnits(WaterCutConstraintTextBox.Text, Core.PhysicalQuantityList.WaterCut, 1, 1)
+            MyPlannedChangeProperties.WaterCutConstraint = ConvertFromGuiStringToFieldUnits(WaterCutConstraintTextBox.Text, Core.PhysicalQuantityList.ftOther, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -184,7 +184,7 @@ Partial Friend Class EditModificationForm
     Private Sub TgorConstraintTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TgorConstraintTextBox.Validating
         Try
             If IsEditingCurb Then Exit Sub
-            MyPlannedChangeProperties.TGORConstraint = ConvertFromGuiStringToFieldUnits(TgorConstraintTextBox.Text, Core.PhysicalQuantityList.GOR, 1, 1)
+            MyPlannedChangeProperties.TGORConstraint = ConvertFromGuiStringToFieldUnits(TgorConstraintTextBox.Text, Core.PhysicalQuantityList.ftGOR, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -197,7 +197,7 @@ Partial Friend Class EditModificationForm
     Private Sub PgorConstraintTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles PgorConstraintTextBox.Validating
         Try
             If IsEditingCurb Then Exit Sub
-            MyPlannedChangeProperties.PGORConstraint = ConvertFromGuiStringToFieldUnits(PgorConstraintTextBox.Text, Core.PhysicalQuantityList.GOR, 1, 1)
+            MyPlannedChangeProperties.PGORConstraint = ConvertFromGuiStringToFieldUnits(PgorConstraintTextBox.Text, Core.PhysicalQuantityList.ftGOR, 1, 1)
             'Update the form data from entity
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception

@@ -16,11 +16,11 @@ Partial Friend Class EditNodeForm
         pf1_name.Text = tmpGUINode.Name
         NetworkNameLabel.Text = tmpGUINode.ParentNetwork.Name
         ' Any status other than Inactive shows as active.
-        If tmpDataNode.Status = NodeStates.Inactive Then pf1_activecheck.Checked = False Else pf1_activecheck.Checked = True
+        If tmpDataNode.Status = NodeStates.Disabled Then pf1_activecheck.Checked = False Else pf1_activecheck.Checked = True
         KeyNodeCheckBox.Checked = tmpGUINode.KeyNode
         IsSalesPointCheckBox.Checked = tmpGUINode.IsSalesPoint
         ' Any allocation method other than WellHeadRate selects the flow-from-well option.
-        If tmpGUINode.SalesAllocationMethod = Node.SalesAllocationMethods.WellHeadRate Then SalesAllocationByWellHeadRatesRadioButton.Checked = True Else SalesAllocationByFlowFromWellToNodeRadioButton.Checked = True
+        If tmpGUINode.SalesAllocationMethod = Node.SalesAllocationMethods.WellHeadRates Then SalesAllocationByWellHeadRatesRadioButton.Checked = True Else SalesAllocationByFlowFromWellToNodeRadioButton.Checked = True
         If tmpGUINode.CategoryForSalesAllocation IsNot Nothing Then
             AllocationCategoryComboBox.Text = tmpGUINode.CategoryForSalesAllocation.Name
         Else
@@ -29,14 +29,14 @@ Partial Friend Class EditNodeForm
         ' Nodes that are not sales points show blank sales fields, not their stored values.
         If tmpGUINode.IsSalesPoint Then
             With tmpDataNode
-                salesOilValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.OilValue, PhysicalQuantityList.MoneyPerOilVolume)
-                salesWaterValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.WaterValue, PhysicalQuantityList.MoneyPerOilVolume)
-                salesGasValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.GasValue, PhysicalQuantityList.MoneyPerGasVolume)
+                salesOilValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.OilValue, PhysicalQuantityList.ftInverseLiquid)
+                salesWaterValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.WaterValue, PhysicalQuantityList.ftInverseLiquid)
+                salesGasValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.GasValue, PhysicalQuantityList.ftInverseGas)
                 ' The UDF value uses the model's own inverse-rate quantity because the model
                 ' defines the UDF's units.
                 salesUDFValueTextBox.Text = ConvertFromFieldToGuiUnitsString(.UdfValue, .ParentModel.UdfInverseRatePhysicalQuantity)
-                salesPowerCostTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerCost, PhysicalQuantityList.Undefined)
-                salesGHGCostTextBox.Text = ConvertFromFieldToGuiUnitsString(.GhgCost, PhysicalQuantityList.Undefined)
+                salesPowerCostTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerCost, PhysicalQuantityList.ftOther)
+                salesGHGCostTextBox.Text = ConvertFromFieldToGuiUnitsString(.GhgCost, PhysicalQuantityList.ftOther)
             End With
         Else
             salesOilValueTextBox.Text = ""
@@ -72,7 +72,7 @@ Partial Friend Class EditNodeForm
             LinksCountLabel.Text = tmpGUINode.Connectors.Count.ToString + " additional links"
         End If
         ' Production networks link to injection, and any other network type links from production.
-        If tmpGUINode.ParentNetwork.NetworkType = NetworkTypeList.Production Then LinkDescriptionLabel.Text = "Links to injection:" Else LinkDescriptionLabel.Text = "Links from production:"
+        If tmpGUINode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then LinkDescriptionLabel.Text = "Links to injection:" Else LinkDescriptionLabel.Text = "Links from production:"
 
         'XY Coords Tab Page
         If Double.IsNaN(tmpGUINode.XCoordinate) Then
@@ -92,24 +92,24 @@ Partial Friend Class EditNodeForm
 
         'Fuel Tab Page
         With tmpDataNode
-            powerBaseLoadTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.Undefined)
+            powerBaseLoadTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.ftOther)
 
-            powerForOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.MoneyPerOilVolume)
-            PowerForWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.MoneyPerOilVolume)
-            powerForTotalGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.MoneyPerGasVolume)
-            powerForLiftGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.MoneyPerGasVolume)
-            powerForInjWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.MoneyPerOilVolume)
-            powerForInjGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.MoneyPerGasVolume)
+            powerForOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.ftInverseLiquid)
+            PowerForWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.ftInverseLiquid)
+            powerForTotalGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.ftInverseGas)
+            powerForLiftGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.ftInverseGas)
+            powerForInjWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.ftInverseLiquid)
+            powerForInjGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.ftInverseGas)
 
             GeneratesPowerCheckBox.Checked = .IsPowerGenerator
 
             'FUEL Tab Page
-            fuelGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelGas_Per_kW, PhysicalQuantityList.GasRate, 0.001)
-            fuelOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelOil_Per_kW, PhysicalQuantityList.OilRate)
-            BaseFuelGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelGasRateConstant, PhysicalQuantityList.GasRate, 0.001)
-            BaseFuelOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelOilRateConstant, PhysicalQuantityList.OilRate)
-            BaseFlareTextBox.Text = ConvertFromFieldToGuiUnitsString(.FlareRateConstant, PhysicalQuantityList.GasRate, 0.001)
-            FlarePerUnitTextBox.Text = ConvertFromFieldToGuiUnitsString(.FlareFraction, PhysicalQuantityList.Undefined)
+            fuelGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelGas_Per_kW, PhysicalQuantityList.ftGasRate, 0.001)
+            fuelOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelOil_Per_kW, PhysicalQuantityList.ftLiquidRate)
+            BaseFuelGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelGasRateConstant, PhysicalQuantityList.ftGasRate, 0.001)
+            BaseFuelOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.FuelOilRateConstant, PhysicalQuantityList.ftLiquidRate)
+            BaseFlareTextBox.Text = ConvertFromFieldToGuiUnitsString(.FlareRateConstant, PhysicalQuantityList.ftGasRate, 0.001)
+            FlarePerUnitTextBox.Text = ConvertFromFieldToGuiUnitsString(.FlareFraction, PhysicalQuantityList.ftOther)
         End With
 
         'artificial lift methods tab page
@@ -119,79 +119,79 @@ Partial Friend Class EditNodeForm
         'Emissions Tab Page
         GHGSourceCheckBox.Checked = tmpDataNode.IsGhgSource
         If tmpDataNode.CalculateGhgFromCompositionFlag Then CalculateGHGFromCompositionRadioButton.Checked = True Else SpecifyGHGValuesRadioButton.Checked = True
-        GHGfromGasTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.CO2_Per_Kscf, PhysicalQuantityList.MoneyPerGasVolume)
-        GHGfromOilTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.CO2_Per_Stb, PhysicalQuantityList.MoneyPerOilVolume)
+        GHGfromGasTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.CO2_Per_Kscf, PhysicalQuantityList.ftInverseGas)
+        GHGfromOilTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.CO2_Per_Stb, PhysicalQuantityList.ftInverseLiquid)
 
         'Uptime tab page
         pf1_uptime.Text = tmpDataNode.UptimeFactor
         ' An option value not listed here leaves all three buttons as they were. The same holds
         ' for the other Select Case blocks below that have no Case Else.
         Select Case tmpDataNode.UptimeOption
-            Case NodeProperties.UptimeOptions.Independent : IndependentUptimeRadioButton.Checked = True
-            Case NodeProperties.UptimeOptions.Dependent : DependentUptimeRadioButton.Checked = True
-            Case NodeProperties.UptimeOptions.MaxChild : MaxChildUptimeRadioButton.Checked = True
+            Case NodeProperties.UptimeOptions.UptimeFactorOnly : IndependentUptimeRadioButton.Checked = True
+            Case NodeProperties.UptimeOptions.ProductOfUptimeFactorAndParentalUptime : DependentUptimeRadioButton.Checked = True
+            Case NodeProperties.UptimeOptions.MaximumChildUptime : MaxChildUptimeRadioButton.Checked = True
         End Select
         Select Case tmpDataNode.TwoParentUptimeOption
             Case NodeProperties.TwoParentUptimeOptions.FromSplit : UptimeFromSplitRadioButton.Checked = True
-            Case NodeProperties.TwoParentUptimeOptions.Minimum : UptimeMinimumRadioButton.Checked = True
-            Case NodeProperties.TwoParentUptimeOptions.Maximum : UptimeMaximumRadioButton.Checked = True
+            Case NodeProperties.TwoParentUptimeOptions.MinimumOfParentAndStepParent : UptimeMinimumRadioButton.Checked = True
+            Case NodeProperties.TwoParentUptimeOptions.MaximumOfParentAndStepParent : UptimeMaximumRadioButton.Checked = True
         End Select
-        CurrentWellCountLabel.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.TotalWellCount, PhysicalQuantityList.Undefined)
-        MaxWellCountTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.MaxWellCount, PhysicalQuantityList.Undefined)
+        CurrentWellCountLabel.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.TotalWellCount, PhysicalQuantityList.ftOther)
+        MaxWellCountTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.MaxWellCount, PhysicalQuantityList.ftOther)
 
         If tmpDataNode.TopPipeline Is Nothing Then tubingNameTextBox.Text = "" Else tubingNameTextBox.Text = tmpDataNode.TopPipeline.DatabaseLongName
         AllowVfpExtrapolationCheckBox.Checked = tmpDataNode.IsAllowedToExtrapolatePipelineTable
         ControllablePressureDropCheckBox.Checked = tmpDataNode.TopChoke.ControllablePressureDrop
-        PressureResidualTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.MaxPressureResidual, PhysicalQuantityList.Pressure)
+        PressureResidualTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.MaxPressureResidual, PhysicalQuantityList.ftPressure)
         CalculatePressuresCheckBox.Checked = DataNode.IsCalculatingPressures
 
         Select Case tmpDataNode.PressureCalcType
-            Case NodeProperties.PressureCalcTypes.VfpTables : PCalcVFPTableOption.Checked = True
+            Case NodeProperties.PressureCalcTypes.VfpTable : PCalcVFPTableOption.Checked = True
             Case NodeProperties.PressureCalcTypes.Linear : PCalcLinearOption.Checked = True
             ' The head table and ratio table are loaded only when their own calc type is selected.
-            Case NodeProperties.PressureCalcTypes.HeadTables : PCalcHeadTableOption.Checked = True : ReadLiquidHeadTableFromEntity()
-            Case NodeProperties.PressureCalcTypes.GasCompressionRatioTables : PCalcRatioTableOption.Checked = True : ReadGasCompressionRatioTableFromEntity()
+            Case NodeProperties.PressureCalcTypes.HeadVsLiquidRateTable : PCalcHeadTableOption.Checked = True : ReadLiquidHeadTableFromEntity()
+            Case NodeProperties.PressureCalcTypes.CompressionRatioVsGasRateTable : PCalcRatioTableOption.Checked = True : ReadGasCompressionRatioTableFromEntity()
             ' This runs after the checkbox was set from IsCalculatingPressures. For a None calc
             ' type it clears the checkbox again, so the two steps must stay in this order.
             Case NodeProperties.PressureCalcTypes.None : CalculatePressuresCheckBox.Checked = False
         End Select
         FprDataCheckBox.Checked = GUINode.ReportFlowPressureRelationFlag
 
-        ManifoldPressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ManifoldPressureLimit, PhysicalQuantityList.Pressure)
+        ManifoldPressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ManifoldPressureLimit, PhysicalQuantityList.ftPressure)
         Select Case tmpDataNode.ManifoldPressureConstraintType
-            Case Constraint.ConstraintTypes.Min : ManifoldPressureIsMinRadioButton.Checked = True
+            Case Constraint.ConstraintTypes.MoreThanOrEquals : ManifoldPressureIsMinRadioButton.Checked = True
             Case Constraint.ConstraintTypes.Equality : ManifoldPressureIsEqualityRadioButton.Checked = True
-            Case Constraint.ConstraintTypes.Max : ManifoldPressureIsMaxRadioButton.Checked = True
+            Case Constraint.ConstraintTypes.LessThanOrEquals : ManifoldPressureIsMaxRadioButton.Checked = True
         End Select
 
-        PipeEndPressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ThpLimit, PhysicalQuantityList.Pressure) ' pressure under the top pipeline - i.e. Thp
+        PipeEndPressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ThpLimit, PhysicalQuantityList.ftPressure) ' pressure under the top pipeline - i.e. Thp
         Select Case tmpDataNode.ThpLimitType
-            Case Constraint.ConstraintTypes.Min : PipeEndPressureIsMinRadioButton.Checked = True
+            Case Constraint.ConstraintTypes.MoreThanOrEquals : PipeEndPressureIsMinRadioButton.Checked = True
             Case Constraint.ConstraintTypes.Equality : PipeEndPressureIsEqualityRadioButton.Checked = True
-            Case Constraint.ConstraintTypes.Max : PipeEndPressureIsMaxRadioButton.Checked = True
+            Case Constraint.ConstraintTypes.LessThanOrEquals : PipeEndPressureIsMaxRadioButton.Checked = True
         End Select
 
         With tmpDataNode
-            BHPconstantTextBox.Text = ConvertFromFieldToGuiUnitsString(.BhpConstant_Fixed, PhysicalQuantityList.Pressure)
-            dBHP_dTHPTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dThp_Fixed, PhysicalQuantityList.Undefined)
-            dBHP_dOilRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dOil_Fixed, PhysicalQuantityList.dPressure_dRate)
-            dBHP_dWaterRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dWater_Fixed, PhysicalQuantityList.dPressure_dRate)
-            dBHP_dGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dGas_Fixed, PhysicalQuantityList.dPressure_dGasRate)
+            BHPconstantTextBox.Text = ConvertFromFieldToGuiUnitsString(.BhpConstant_Fixed, PhysicalQuantityList.ftPressure)
+            dBHP_dTHPTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dThp_Fixed, PhysicalQuantityList.ftOther)
+            dBHP_dOilRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dOil_Fixed, PhysicalQuantityList.ftPressurePerLiquidRate)
+            dBHP_dWaterRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dWater_Fixed, PhysicalQuantityList.ftPressurePerLiquidRate)
+            dBHP_dGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.dBhp_dGas_Fixed, PhysicalQuantityList.ftPressurePerGasRate)
         End With
 
         'top choke
         ConstraintScalingCheckBox.Checked = tmpDataNode.TopChoke.IsProportionalToPressure
-        ReferencePressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.TopChoke.ReferencePressure, PhysicalQuantityList.Pressure)
-        FractionAtZeroPressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.TopChoke.FractionAtZeroPressure, PhysicalQuantityList.Undefined)
+        ReferencePressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.TopChoke.ReferencePressure, PhysicalQuantityList.ftPressure)
+        FractionAtZeroPressureTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.TopChoke.FractionAtZeroPressure, PhysicalQuantityList.ftOther)
         With tmpDataNode
-            _pf1_maxrates_1.Text = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.OilRate)
-            _pf1_maxrates_2.Text = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.OilRate)
-            _pf1_maxrates_3.Text = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.OilRate)
-            _pf1_maxrates_4.Text = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.GasRate, 0.001)
-            _pf1_maxrates_5.Text = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.GasRate, 0.001)
-            LiftGasUsedTextBox.Text = ConvertFromFieldToGuiUnitsString(.LiftGasUsedConstraint, PhysicalQuantityList.GasRate, 0.001)
-            GasLiftTargetTGLRbox.Text = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.CumGasPerOil)
-            _pf1_maxrates_6.Text = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.GasRate, 0.001)
+            _pf1_maxrates_1.Text = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.ftLiquidRate)
+            _pf1_maxrates_2.Text = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.ftLiquidRate)
+            _pf1_maxrates_3.Text = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.ftLiquidRate)
+            _pf1_maxrates_4.Text = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            _pf1_maxrates_5.Text = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            LiftGasUsedTextBox.Text = ConvertFromFieldToGuiUnitsString(.LiftGasUsedConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            GasLiftTargetTGLRbox.Text = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.ftGOR)
+            _pf1_maxrates_6.Text = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
             ' The UDF constraint takes its quantity and its field-to-metric multiplier from the
             ' model, not from PhysicalQuantityList.
             UdfConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.UdfConstraint, GUINode.ParentModel.UdfRatePhysicalQuantity, GUINode.ParentModel.UdfRateFieldToMetricConversionMultiplier)
@@ -204,19 +204,19 @@ Partial Friend Class EditNodeForm
             ' Minimum button.
             Select Case .TopChoke.ConstraintType
                 Case Constraint.ConstraintTypes.Equality : EqualitiesConstraintsRadioButton.Checked = True
-                Case Constraint.ConstraintTypes.Max : MaximumConstraintsRadioButton.Checked = True
+                Case Constraint.ConstraintTypes.LessThanOrEquals : MaximumConstraintsRadioButton.Checked = True
                 Case Else : MinimumConstraintsRadioButton.Checked = True
             End Select
 
-            WaterCutConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.WaterCutConstraint, PhysicalQuantityList.Undefined)
-            TgorConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.TGORConstraint, PhysicalQuantityList.CumGasPerOil)
-            PgorConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.PGORConstraint, PhysicalQuantityList.CumGasPerOil)
-            injWaterConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.InjectionWaterConstraint, PhysicalQuantityList.OilRate)
-            injGasConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.InjectionGasConstraint, PhysicalQuantityList.GasRate, 0.001)
-            powerConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerSuppliedConstraint, PhysicalQuantityList.Undefined)
-            GHGConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.GhgConstraint, PhysicalQuantityList.Undefined)
-            CO2FractionTextBox.Text = ConvertFromFieldToGuiUnitsString(.CO2FractionConstraint, PhysicalQuantityList.Undefined)
-            H2SFractionTextBox.Text = ConvertFromFieldToGuiUnitsString(.H2SFractionConstraint, PhysicalQuantityList.Undefined)
+            WaterCutConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.WaterCutConstraint, PhysicalQuantityList.ftOther)
+            TgorConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.TGORConstraint, PhysicalQuantityList.ftGOR)
+            PgorConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.PGORConstraint, PhysicalQuantityList.ftGOR)
+            injWaterConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.InjectionWaterConstraint, PhysicalQuantityList.ftLiquidRate)
+            injGasConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.InjectionGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            powerConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerSuppliedConstraint, PhysicalQuantityList.ftOther)
+            GHGConstraintTextBox.Text = ConvertFromFieldToGuiUnitsString(.GhgConstraint, PhysicalQuantityList.ftOther)
+            CO2FractionTextBox.Text = ConvertFromFieldToGuiUnitsString(.CO2FractionConstraint, PhysicalQuantityList.ftOther)
+            H2SFractionTextBox.Text = ConvertFromFieldToGuiUnitsString(.H2SFractionConstraint, PhysicalQuantityList.ftOther)
         End With
 
         'flows to step parent tab page (fixed or variable fractions)
@@ -224,12 +224,12 @@ Partial Friend Class EditNodeForm
             ' Outside fixed mode the same four boxes and labels are reused for values in money per
             ' volume instead of fractions. The UDF box is blanked because it has no value in this
             ' mode.
-            If (.FractionToStepParent <> Choke.FractionToStepParentOptions.None) Then
-                If (.FractionToStepParent = Choke.FractionToStepParentOptions.EqualizeParentStepParentDPs) Then VariableFractionsRadioButton.Checked = True Else SingleVariableFractionRadioButton.Checked = True
+            If (.FractionToStepParent <> Choke.FractionToStepParentOptions.Fixed) Then
+                If (.FractionToStepParent = Choke.FractionToStepParentOptions.VariableFractions) Then VariableFractionsRadioButton.Checked = True Else SingleVariableFractionRadioButton.Checked = True
 
-                OilCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ValueOfOilToStepParent, PhysicalQuantityList.MoneyPerOilVolume)
-                WaterCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ValueOfWaterToStepParent, PhysicalQuantityList.MoneyPerOilVolume)
-                GasCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ValueOfGasToStepParent, PhysicalQuantityList.MoneyPerGasVolume)
+                OilCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ValueOfOilToStepParent, PhysicalQuantityList.ftInverseLiquid)
+                WaterCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ValueOfWaterToStepParent, PhysicalQuantityList.ftInverseLiquid)
+                GasCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(tmpDataNode.ValueOfGasToStepParent, PhysicalQuantityList.ftInverseGas)
                 UdfCarryThroughTextBox.Text = "" ' not used here
                 OilFractionLabel.Text = "Oil Value"
                 GasFractionLabel.Text = "Gas Value"
@@ -240,10 +240,10 @@ Partial Friend Class EditNodeForm
                 ' Fixed mode shows one minus the stored carry-through factor, so a factor of 0.8
                 ' shows as 0.2. Anything that writes these boxes back must apply the same
                 ' inversion.
-                OilCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .OilCarryThroughFactor, PhysicalQuantityList.Undefined)
-                WaterCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .WaterCarryThroughFactor, PhysicalQuantityList.Undefined)
-                GasCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .GasCarryThroughFactor, PhysicalQuantityList.Undefined)
-                UdfCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .UdfCarryThroughFactor, PhysicalQuantityList.Undefined)
+                OilCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .OilCarryThroughFactor, PhysicalQuantityList.ftOther)
+                WaterCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .WaterCarryThroughFactor, PhysicalQuantityList.ftOther)
+                GasCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .GasCarryThroughFactor, PhysicalQuantityList.ftOther)
+                UdfCarryThroughTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - .UdfCarryThroughFactor, PhysicalQuantityList.ftOther)
                 OilFractionLabel.Text = "Oil Fraction"
                 GasFractionLabel.Text = "Gas Fraction"
                 WaterFractionLabel.Text = "Water Fraction"
@@ -252,10 +252,10 @@ Partial Friend Class EditNodeForm
             End If
 
             'choke abandonement tab page
-            AbandonmentOilRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.OilRate)
-            AbandonmentGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.GasRate, 0.001)
-            AbandonmentWaterCutTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentWaterCut, PhysicalQuantityList.Undefined)
-            AbandonmentGorTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.CumGasPerOil)
+            AbandonmentOilRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.ftLiquidRate)
+            AbandonmentGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, 0.001)
+            AbandonmentWaterCutTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentWaterCut, PhysicalQuantityList.ftOther)
+            AbandonmentGorTextBox.Text = ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.ftGOR)
         End With
 
         ConversionCheckBox.Checked = tmpDataNode.UseTransformationFactors

@@ -38,7 +38,7 @@ Partial Friend Class EditNodeForm
         ' The status cases set tab pages and basic data controls one way or the other, so each
         ' call gives a full result without depending on earlier calls.
         Select Case DataNode.Status
-            Case NodeStates.NodeOff
+            Case NodeStates.Disabled
                 'Disable all tab pages except the Settings and Remarks pages
                 For Each tp As TabPage In TabControl1.TabPages
                     tp.Enabled = False
@@ -117,7 +117,7 @@ Partial Friend Class EditNodeForm
                 GHGEmissionValuesPanel.Enabled = Not DataNode.CalculateGhgFromCompositionFlag
 
                 'Set pressure calculation tab enabled state according to tests performed earlier
-                If DataNode.PressureCalcType = NodeProperties.PressureCalcTypes.NoCalc Then
+                If DataNode.PressureCalcType = NodeProperties.PressureCalcTypes.None Then
                     pressureCalcSuccess = False
                 Else
                     pressureCalcSuccess = True
@@ -131,10 +131,10 @@ Partial Friend Class EditNodeForm
                 ' that every group is hidden. A type not listed here leaves the groups as they
                 ' were.
                 Select Case DataNode.PressureCalcType
-                    Case NodeProperties.PressureCalcTypes.NoCalc
+                    Case NodeProperties.PressureCalcTypes.None
                         'Nothing to do here as all controls already hidden, but best form to  include case to detect any other pressure calc types implemented in future
                         HideAllPressureCalcInputGroupsExcept(Nothing)
-                    Case NodeProperties.PressureCalcTypes.StandardMultiphaseVFP
+                    Case NodeProperties.PressureCalcTypes.VfpTable
                         HideAllPressureCalcInputGroupsExcept(VFPInputGroupBox)
                         'Allow VLP chart to be viewed if valid pipeline link has been made
                         If String.IsNullOrWhiteSpace(DataNode.TopPipelineId) = False Then
@@ -142,11 +142,11 @@ Partial Friend Class EditNodeForm
                         Else
                             viewVLPChartButton.Enabled = False
                         End If
-                    Case NodeProperties.PressureCalcTypes.LinearPipeline
+                    Case NodeProperties.PressureCalcTypes.Linear
                         HideAllPressureCalcInputGroupsExcept(PipelineLinearCoefficentsGroupBox)
-                    Case NodeProperties.PressureCalcTypes.LiquidHead
+                    Case NodeProperties.PressureCalcTypes.HeadVsLiquidRateTable
                         HideAllPressureCalcInputGroupsExcept(LiquidHeadDGV)
-                    Case NodeProperties.PressureCalcTypes.GasCompression
+                    Case NodeProperties.PressureCalcTypes.CompressionRatioVsGasRateTable
                         HideAllPressureCalcInputGroupsExcept(GasCompressionDGV)
                 End Select
 
@@ -178,7 +178,7 @@ Partial Friend Class EditNodeForm
                     StepParentLabel.Enabled = True
 
                     'Manage enabled state of carry through UDF settings
-                    If DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.UserDefinedFunction Then
+                    If DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed Then
                         UdfCarryThroughTextBox.Enabled = True
                         UdfFractionLabel.Enabled = True
                     Else
@@ -187,7 +187,7 @@ Partial Friend Class EditNodeForm
                     End If
 
                     'Manage visibility of single variable/fixed carry through radio buttons that only apply to networks
-                    If GUINode.ParentNetwork.NetworkType = NetworkTypeList.Network Then
+                    If GUINode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         SingleVariableFractionRadioButton.Enabled = True
                         FixedFractionsRadioButton.Enabled = True
                     Else
@@ -231,7 +231,7 @@ Partial Friend Class EditNodeForm
 
 
                 'Disable Two Parent Uptime settings if not relevant
-                If DataNode.UptimeOption <> NodeProperties.UptimeOptions.TwoParent Then TwoParentUptimeGroupBox.Enabled = False
+                If DataNode.UptimeOption <> NodeProperties.UptimeOptions.ProductOfUptimeFactorAndParentalUptime Then TwoParentUptimeGroupBox.Enabled = False
 
                 If DataNode.UptimeOption = NodeProperties.UptimeOptions.DependentOnTopChoke Then
                     'Uptime percentage is defined implicitly by the entered network choke forecast, and should not be user-editable
@@ -296,21 +296,21 @@ Partial Friend Class EditNodeForm
                 If pf1_activecheck.Checked = True Then
                     If Not .Node.IsHeadNode Then
                         'If its a non-head node, only turn back on if parent node is not turned off
-                        If .ParentNodeProperties.Status > NodeStates.NodeCalcsOff Then
+                        If .ParentNodeProperties.Status > NodeStates.AncestorDisabled Then
                             'If it's a dependent uptime node, it must be constrained
                             'Just turn on parent node without dependent calculation
-                            .Status = NodeStates.NodeOnConstrained
+                            .Status = NodeStates.Enabled
                         Else
                             'If parent node is not on or only on unconstrained, leave the child off as well
-                            .Status = NodeStates.NodeCalcsOff
+                            .Status = NodeStates.AncestorDisabled
                         End If
                     Else
                         'For head nodes, can just set status to node-on-constrained
-                        .Status = NodeStates.NodeOnConstrained
+                        .Status = NodeStates.Enabled
                     End If
                 Else
                     'Overall node is completely turned off
-                    .Status = NodeStates.NodeOff
+                    .Status = NodeStates.Disabled
                 End If
             End With
             ' Listeners are told the action finished on success. On failure the exception-handling

@@ -33,26 +33,26 @@ Partial Class EditNodeForm
                 ' without updating its Case silently stops that field from being stored.
                 Select Case ctrl.Name
                     Case _pf1_maxrates_1.Name
-                        .OilConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.liquidVolumeRate, 1, 1)
+                        .OilConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidRate, 1, 1)
                     Case _pf1_maxrates_2.Name
-                        .WaterConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.liquidVolumeRate, 1, 1)
+                        .WaterConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidRate, 1, 1)
                     Case _pf1_maxrates_3.Name
-                        .LiquidConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.liquidVolumeRate, 1, 1)
+                        .LiquidConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidRate, 1, 1)
                     Case _pf1_maxrates_4.Name
                         ' Gas volume rates pass 1000 as the third argument, where liquid rates
                         ' pass 1. New gas fields should follow the same pattern to stay consistent
                         ' with these.
-                        .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.gasVolumeRate, 1000, 1)
+                        .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case _pf1_maxrates_5.Name
-                        .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.gasVolumeRate, 1000, 1)
+                        .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case LiftGasUsedTextBox.Name
-                        .LiftGasUsedConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.gasVolumeRate, 1000, 1)
+                        .LiftGasUsedConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case GasLiftTargetTGLRbox.Name
                         ' TGLR is converted as a rateRatio, the same quantity the abandonment GOR
                         ' uses.
-                        .TGLRConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.rateRatio, 1, 1)
+                        .TGLRConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGOR, 1, 1)
                     Case _pf1_maxrates_6.Name
-                        .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.gasVolumeRate, 1000, 1)
+                        .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case UdfConstraintTextBox.Name
                         ' The UDF quantity and scale come from the parent model, not from a fixed
                         ' list. The scale is the reciprocal of the field-to-metric multiplier; for
@@ -62,64 +62,64 @@ Partial Class EditNodeForm
 
                     Case BHPconstantTextBox.Name
                         ' basics
-                        .BhpConstant_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.pressure, 1, 1)
+                        .BhpConstant_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressure, 1, 1)
 
                     Case dBHP_dTHPTextBox.Name
-                        .dBhp_dThp_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .dBhp_dThp_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
 
                     Case dBHP_dOilRateTextBox.Name
-                        .dBhp_dOil_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dLiquidVolumeRate, 1, 1)
+                        .dBhp_dOil_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressurePerLiquidRate, 1, 1)
 
                     Case dBHP_dWaterRateTextBox.Name
-                        .dBhp_dWater_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dLiquidVolumeRate, 1, 1)
+                        .dBhp_dWater_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressurePerLiquidRate, 1, 1)
 
                     Case dBHP_dGasRateTextBox.Name
-                        .dBhp_dGas_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dGasVolumeRate, 1, 1)
+                        .dBhp_dGas_Fixed = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressurePerGasRate, 1, 1)
 
                     ' The CO2 and H2S fractions, the power and GHG limits, the power base load and
                     ' the well count are all converted as dPressure_dPressure. Changing that
                     ' quantity changes how every one of them is scaled.
                     Case CO2FractionTextBox.Name
-                        .CO2FractionConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .CO2FractionConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
 
                     Case H2SFractionTextBox.Name
-                        .H2SFractionConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .H2SFractionConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
 
                     Case injWaterConstraintTextBox.Name
-                        .InjectionWaterConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.liquidVolumeRate, 1, 1)
+                        .InjectionWaterConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidRate, 1, 1)
 
                     Case injGasConstraintTextBox.Name
-                        .InjectionGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.gasVolumeRate, 1000, 1)
+                        .InjectionGasConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGasRate, 1000, 1)
 
                     Case powerConstraintTextBox.Name
-                        .PowerSuppliedConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .PowerSuppliedConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
 
                     Case GHGConstraintTextBox.Name
-                        .GhgConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .GhgConstraint = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
 
                     Case GHGfromOilTextBox.Name
                         ' Emission factors per oil and per gas are converted with the
                         ' power-per-rate quantities, liquid for oil and gas for gas.
-                        .CO2_Per_Stb = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerLiquidVolumeRate, 1, 1)
+                        .CO2_Per_Stb = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case GHGfromGasTextBox.Name
-                        .CO2_Per_Kscf = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerGasVolumeRate, 1, 1)
+                        .CO2_Per_Kscf = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseGas, 1, 1)
 
                     Case powerBaseLoadTextBox.Name
-                        .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
                     Case powerForOilTextBox.Name
-                        .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerLiquidVolumeRate, 1, 1)
+                        .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case PowerForWaterTextBox.Name
-                        .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerLiquidVolumeRate, 1, 1)
+                        .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case powerForTotalGasTextBox.Name
-                        .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerGasVolumeRate, 1, 1)
+                        .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseGas, 1, 1)
                     Case powerForLiftGasTextBox.Name
-                        .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerGasVolumeRate, 1, 1)
+                        .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseGas, 1, 1)
                     Case powerForInjWaterTextBox.Name
-                        .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerLiquidVolumeRate, 1, 1)
+                        .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case powerForInjGasTextBox.Name
-                        .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.powerPerGasVolumeRate, 1, 1)
+                        .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftInverseGas, 1, 1)
                     Case MaxWellCountTextBox.Name
-                        .MaxWellCount = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.dPressure_dPressure, 1, 1)
+                        .MaxWellCount = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1, 1)
 
                 End Select
 
@@ -147,17 +147,17 @@ Partial Class EditNodeForm
 
             ' In the variable modes the entered values are stored on the node itself. Only the
             ' fixed mode writes factors on the top choke.
-            If DataNode.TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.FixedCarryThroughFactor Then
+            If DataNode.TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.Fixed Then
 
                 With DataNode
                     If ctrl Is OilCarryThroughTextBox Then
                         ' Carry-through values are converted with the power-per-rate quantities,
                         ' liquid for oil and water and gas for gas.
-                        .ValueOfOilToStepParent = ConvertFromGuiStringToFieldUnits(ctrl.Text, PhysicalQuantityList.powerPerLiquidVolumeRate, 1, 1)
+                        .ValueOfOilToStepParent = ConvertFromGuiStringToFieldUnits(ctrl.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     ElseIf ctrl Is WaterCarryThroughTextBox Then
-                        .ValueOfWaterToStepParent = ConvertFromGuiStringToFieldUnits(ctrl.Text, PhysicalQuantityList.powerPerLiquidVolumeRate, 1, 1)
+                        .ValueOfWaterToStepParent = ConvertFromGuiStringToFieldUnits(ctrl.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     ElseIf ctrl Is GasCarryThroughTextBox Then
-                        .ValueOfGasToStepParent = ConvertFromGuiStringToFieldUnits(ctrl.Text, PhysicalQuantityList.powerPerGasVolumeRate, 1, 1)
+                        .ValueOfGasToStepParent = ConvertFromGuiStringToFieldUnits(ctrl.Text, PhysicalQuantityList.ftInverseGas, 1, 1)
                     End If
                 End With
             Else
@@ -243,11 +243,11 @@ Partial Class EditNodeForm
             ' set. Acting only on the checked one writes the option once.
             If rb.Checked Then
                 If sender Is FixedFractionsRadioButton Then
-                    DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FixedCarryThroughFactor
+                    DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed
                 ElseIf sender Is VariableFractionsRadioButton Then
-                    DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.VariableCarryThrough
+                    DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.VariableFractions
                 Else
-                    DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariable
+                    DataNode.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction
                 End If
 
                 MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -269,11 +269,11 @@ Partial Class EditNodeForm
                 ' This reads the whole group's state rather than the sender. If neither maximum
                 ' nor equality is checked, the type falls to the minimum constraint.
                 If MaximumConstraintsRadioButton.Checked Then
-                    DataNode.TopChoke.ConstraintType = Constraint.ConstraintTypes.MaxConstraintBinding
+                    DataNode.TopChoke.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
                 ElseIf EqualitiesConstraintsRadioButton.Checked Then
-                    DataNode.TopChoke.ConstraintType = Constraint.ConstraintTypes.EqualityConstraints
+                    DataNode.TopChoke.ConstraintType = Constraint.ConstraintTypes.Equality
                 Else
-                    DataNode.TopChoke.ConstraintType = Constraint.ConstraintTypes.MinConstraintBinding
+                    DataNode.TopChoke.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
                 End If
 
                 MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -345,7 +345,7 @@ Partial Class EditNodeForm
     Private Sub AbandonmentOilRateTextBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles AbandonmentOilRateTextBox.Validating
 
         Try
-            DataNode.TopChoke.AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(AbandonmentOilRateTextBox.Text, PhysicalQuantityList.liquidVolumeRate, 1, 1)
+            DataNode.TopChoke.AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(AbandonmentOilRateTextBox.Text, PhysicalQuantityList.ftLiquidRate, 1, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
@@ -359,7 +359,7 @@ Partial Class EditNodeForm
         Try
             ' The abandonment gas rate passes 1000 as the third argument, like the gas limits
             ' above.
-            DataNode.TopChoke.AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(AbandonmentGasRateTextBox.Text, PhysicalQuantityList.gasVolumeRate, 1000, 1)
+            DataNode.TopChoke.AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(AbandonmentGasRateTextBox.Text, PhysicalQuantityList.ftGasRate, 1000, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
@@ -371,7 +371,7 @@ Partial Class EditNodeForm
     Private Sub AbandonmentGorTextBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles AbandonmentGorTextBox.Validating
 
         Try
-            DataNode.TopChoke.AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(AbandonmentGorTextBox.Text, PhysicalQuantityList.rateRatio, 1, 1)
+            DataNode.TopChoke.AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(AbandonmentGorTextBox.Text, PhysicalQuantityList.ftGOR, 1, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)

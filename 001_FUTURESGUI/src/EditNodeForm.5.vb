@@ -11,7 +11,7 @@ Partial Friend Class EditNodeForm
     Private Sub AbandonmentWaterCutTextBox_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles AbandonmentWaterCutTextBox.Validating
 
         Try
-            DataNode.TopChoke.AbandonmentWaterCut = ConvertFromGuiStringToFieldUnits(AbandonmentWaterCutTextBox.Text, PhysicalQuantityList.Fraction, 1.0, 1.0)
+            DataNode.TopChoke.AbandonmentWaterCut = ConvertFromGuiStringToFieldUnits(AbandonmentWaterCutTextBox.Text, PhysicalQuantityList.ftOther, 1.0, 1.0)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             ' Errors are shown to the user, and the model is still told the action ended, through
@@ -48,11 +48,11 @@ Partial Friend Class EditNodeForm
             If selectedRadioButton.Checked = False Then Exit Sub
 
             If ManifoldPressureIsMaxRadioButton.Checked Then
-                DataNode.ManifoldPressureConstraintType = Constraint.ConstraintTypes.isMax
+                DataNode.ManifoldPressureConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
             ElseIf ManifoldPressureIsEqualityRadioButton.Checked Then
-                DataNode.ManifoldPressureConstraintType = Constraint.ConstraintTypes.isEquality
+                DataNode.ManifoldPressureConstraintType = Constraint.ConstraintTypes.Equality
             Else
-                DataNode.ManifoldPressureConstraintType = Constraint.ConstraintTypes.isMin
+                DataNode.ManifoldPressureConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
             End If
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -69,7 +69,7 @@ Partial Friend Class EditNodeForm
             ' Blank or non-numeric text stores NaN, so the limit reads as unset; whether a
             ' constraint applies is set by the radio buttons.
             If IsNumeric(ManifoldPressureTextBox.Text) Then
-                DataNode.ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(ManifoldPressureTextBox.Text, PhysicalQuantityList.Pressure, 1.0, 1.0)
+                DataNode.ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(ManifoldPressureTextBox.Text, PhysicalQuantityList.ftPressure, 1.0, 1.0)
             Else
                 'Assume that whether or not we write a constraint is controlled instead by radial radio buttons
                 ' and that a blank box means we have no value set.
@@ -89,11 +89,11 @@ Partial Friend Class EditNodeForm
             If selectedRadioButton.Checked = False Then Exit Sub
 
             If PipeEndPressureIsMaxRadioButton.Checked Then
-                DataNode.ThpLimitType = Constraint.ConstraintTypes.isMax
+                DataNode.ThpLimitType = Constraint.ConstraintTypes.LessThanOrEquals
             ElseIf PipeEndPressureIsEqualityRadioButton.Checked Then
-                DataNode.ThpLimitType = Constraint.ConstraintTypes.isEquality
+                DataNode.ThpLimitType = Constraint.ConstraintTypes.Equality
             Else
-                DataNode.ThpLimitType = Constraint.ConstraintTypes.isMin
+                DataNode.ThpLimitType = Constraint.ConstraintTypes.MoreThanOrEquals
             End If
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -108,7 +108,7 @@ Partial Friend Class EditNodeForm
         Try
             ' Same rule as the manifold box: text that is not numeric leaves the limit as NaN.
             If IsNumeric(PipeEndPressureTextBox.Text) Then
-                DataNode.ThpLimit = ConvertFromGuiStringToFieldUnits(PipeEndPressureTextBox.Text, PhysicalQuantityList.Pressure, 1.0, 1.0)
+                DataNode.ThpLimit = ConvertFromGuiStringToFieldUnits(PipeEndPressureTextBox.Text, PhysicalQuantityList.ftPressure, 1.0, 1.0)
             Else
                 'Assume that whether or not we write a constraint is controlled instead by radial radio buttons
                 ' and that a blank box means we have no value set.
@@ -141,7 +141,7 @@ Partial Friend Class EditNodeForm
             ' pipeline is then built from that text.
             FileUtilities.ShowOpenRunDialog(tubingNameTextBox,
                                             MyModelEntity.ParentModel.Database.Address,
-                                            FUTUREDatabase.RecentFolderTypes.Pipeline,
+                                            FUTUREDatabase.RecentFolderTypes.OpenPipeline,
                                             EvvezoBrowser.TypesToOpen.Pipelines,
                                             False)
             DataNode.CreatePipelineFromLongName(tubingNameTextBox.Text)
@@ -243,11 +243,11 @@ Partial Friend Class EditNodeForm
             ' Matches on the sender rather than on each button's Checked state; the early exit
             ' already ensures the sender is the checked one.
             If sender Is IndependentUptimeRadioButton Then
-                DataNode.UptimeOption = NodeProperties.UptimeOptions.Independent
+                DataNode.UptimeOption = NodeProperties.UptimeOptions.UptimeFactorOnly
             ElseIf sender Is DependentUptimeRadioButton Then
-                DataNode.UptimeOption = NodeProperties.UptimeOptions.Dependent
+                DataNode.UptimeOption = NodeProperties.UptimeOptions.ProductOfUptimeFactorAndParentalUptime
             ElseIf sender Is MaxChildUptimeRadioButton Then
-                DataNode.UptimeOption = NodeProperties.UptimeOptions.Greedy
+                DataNode.UptimeOption = NodeProperties.UptimeOptions.MaximumChildUptime
             End If
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -272,7 +272,7 @@ Partial Friend Class EditNodeForm
     Private Sub ReferencePressureTextBox_Validating(sender As Object, e As CancelEventArgs) Handles ReferencePressureTextBox.Validating
         Try
             If IsNumeric(ReferencePressureTextBox.Text) Then
-                DataNode.TopChoke.ReferencePressure = ConvertFromGuiStringToFieldUnits(ReferencePressureTextBox.Text, PhysicalQuantityList.Pressure, 1.0, 1.0)
+                DataNode.TopChoke.ReferencePressure = ConvertFromGuiStringToFieldUnits(ReferencePressureTextBox.Text, PhysicalQuantityList.ftPressure, 1.0, 1.0)
             Else
                 ' Blank or non-numeric text stores 1.0 rather than NaN, so this field always holds
                 ' a number.
@@ -290,7 +290,7 @@ Partial Friend Class EditNodeForm
     Private Sub PressureResidualTextBox_Validating(sender As Object, e As CancelEventArgs) Handles PressureResidualTextBox.Validating
         Try
             If IsNumeric(PressureResidualTextBox.Text) Then
-                DataNode.MaxPressureResidual = ConvertFromGuiStringToFieldUnits(PressureResidualTextBox.Text, PhysicalQuantityList.Pressure, 1.0, 1.0)
+                DataNode.MaxPressureResidual = ConvertFromGuiStringToFieldUnits(PressureResidualTextBox.Text, PhysicalQuantityList.ftPressure, 1.0, 1.0)
             Else
                 ' Blank or non-numeric text stores 50.0 in field units, not an unset value.
                 DataNode.MaxPressureResidual = 50.0
@@ -307,7 +307,7 @@ Partial Friend Class EditNodeForm
     Private Sub FractionAtZeroPressureTextBox_Validating(sender As Object, e As CancelEventArgs) Handles FractionAtZeroPressureTextBox.Validating
         Try
             ' Like the abandonment water cut, the text is converted with no IsNumeric check.
-            DataNode.TopChoke.FractionAtZeroPressure = ConvertFromGuiStringToFieldUnits(FractionAtZeroPressureTextBox.Text, PhysicalQuantityList.Fraction, 1.0, 1.0)
+            DataNode.TopChoke.FractionAtZeroPressure = ConvertFromGuiStringToFieldUnits(FractionAtZeroPressureTextBox.Text, PhysicalQuantityList.ftOther, 1.0, 1.0)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -335,12 +335,12 @@ Partial Friend Class EditNodeForm
             With DataNode
                 Select Case selectedTextBox.Name
                     Case WaterCutConstraintTextBox.Name
-                        .WaterCutConstraint = ConvertFromGuiStringToFieldUnits(GuiString, PhysicalQuantityList.Fraction, 1.0, 1.0)
+                        .WaterCutConstraint = ConvertFromGuiStringToFieldUnits(GuiString, PhysicalQuantityList.ftOther, 1.0, 1.0)
 
                     Case TgorConstraintTextBox.Name
-                        .TGORConstraint = ConvertFromGuiStringToFieldUnits(GuiString, PhysicalQuantityList.GasOilRatio, 1.0, 1.0)
+                        .TGORConstraint = ConvertFromGuiStringToFieldUnits(GuiString, PhysicalQuantityList.ftGOR, 1.0, 1.0)
                     Case PgorConstraintTextBox.Name
-                        .PGORConstraint = ConvertFromGuiStringToFieldUnits(GuiString, PhysicalQuantityList.GasOilRatio, 1.0, 1.0)
+                        .PGORConstraint = ConvertFromGuiStringToFieldUnits(GuiString, PhysicalQuantityList.ftGOR, 1.0, 1.0)
                 End Select
             End With
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -379,9 +379,9 @@ Partial Friend Class EditNodeForm
             ' Any checked button other than the wellhead-rates one selects allocation from
             ' downstream well flow rates.
             If SourceRadioButton Is SalesAllocationByWellHeadRatesRadioButton Then
-                GUINode.SalesAllocationMethod = Node.SalesAllocationMethods.FromWellHeadRates
+                GUINode.SalesAllocationMethod = Node.SalesAllocationMethods.WellHeadRates
             Else
-                GUINode.SalesAllocationMethod = Node.SalesAllocationMethods.FromDownstreamWellFlowRates
+                GUINode.SalesAllocationMethod = Node.SalesAllocationMethods.FlowFromWellToNode
             End If
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -420,9 +420,9 @@ Partial Friend Class EditNodeForm
         ElseIf SelectedPCalcRadioButton Is PCalcLinearOption Then
             Return (NodeProperties.PressureCalcTypes.Linear)
         ElseIf SelectedPCalcRadioButton Is PCalcHeadTableOption Then
-            Return (NodeProperties.PressureCalcTypes.LiquidHeadTable)
+            Return (NodeProperties.PressureCalcTypes.HeadVsLiquidRateTable)
         ElseIf SelectedPCalcRadioButton Is PCalcRatioTableOption Then
-            Return (NodeProperties.PressureCalcTypes.RatioTable)
+            Return (NodeProperties.PressureCalcTypes.CompressionRatioVsGasRateTable)
         Else
             Return (NodeProperties.PressureCalcTypes.None)
         End If
@@ -481,12 +481,12 @@ Partial Friend Class EditNodeForm
     ''' </summary>
     Private Sub ReadLiquidHeadTableFromEntity()
         Dim ReadData() As String
-        ReadData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcLiquidRates, PhysicalQuantityList.LiquidRate)
+        ReadData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcLiquidRates, PhysicalQuantityList.ftLiquidRate)
         LiquidHeadDGV.SetColumnDataFromArray(0, ReadData)
         ' One row more than the rate count allows for the grid's new-entry row; for example, three
         ' stored rates leave four rows.
         Dim LengthToWrite As Integer = ReadData.Count + 1
-        ReadData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcHeads, PhysicalQuantityList.Pressure)
+        ReadData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcHeads, PhysicalQuantityList.ftPressure)
         LiquidHeadDGV.SetColumnDataFromArray(1, ReadData)
         ' Rows left over from a longer earlier table are trimmed; the row count is judged from the
         ' rate column only.
@@ -498,11 +498,11 @@ Partial Friend Class EditNodeForm
     ''' </summary>
     Private Sub ReadGasCompressionRatioTableFromEntity()
         Dim readData() As String
-        readData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcGasRates, PhysicalQuantityList.GasRate)
+        readData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcGasRates, PhysicalQuantityList.ftGasRate)
         GasCompressionDGV.SetColumnDataFromArray(0, readData)
         ' Allows for the new-entry row, as in the liquid-head table.
         Dim LengthToWrite As Integer = readData.Count + 1
-        readData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcCompressionRatios, PhysicalQuantityList.Fraction)
+        readData = ParentModel.ConvertListOfFieldUnitDoublesToGUIStringArray(DataNode.PressureCalcCompressionRatios, PhysicalQuantityList.ftOther)
         GasCompressionDGV.SetColumnDataFromArray(1, readData)
         If GasCompressionDGV.RowCount > LengthToWrite Then GasCompressionDGV.RowCount = LengthToWrite
     End Sub
@@ -528,9 +528,9 @@ Partial Friend Class EditNodeForm
     Private Sub WriteLiquidHeadTableToEntity()
         Dim data() As String = LiquidHeadDGV.GetColumnDataAsStringArray(0)
 
-        DataNode.PressureCalcLiquidRates = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.LiquidRate)
+        DataNode.PressureCalcLiquidRates = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.ftLiquidRate)
         data = LiquidHeadDGV.GetColumnDataAsStringArray(1)
-        DataNode.PressureCalcHeads = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.Pressure)
+        DataNode.PressureCalcHeads = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.ftPressure)
 
     End Sub
 
@@ -541,9 +541,9 @@ Partial Friend Class EditNodeForm
     Private Sub WriteGasCompressionRatioTableToEntity()
         With GasCompressionDGV
             Dim data() As String = GasCompressionDGV.GetColumnDataAsStringArray(0)
-            DataNode.PressureCalcGasRates = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.GasRate)
+            DataNode.PressureCalcGasRates = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.ftGasRate)
             data = GasCompressionDGV.GetColumnDataAsStringArray(1)
-            DataNode.PressureCalcCompressionRatios = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.Fraction)
+            DataNode.PressureCalcCompressionRatios = ParentModel.ConvertGUIStringArrayToListOfFieldUnitDoubles(data, PhysicalQuantityList.ftOther)
         End With
 
     End Sub

@@ -33,19 +33,19 @@ Partial Class EditNodeForm
             Dim objTB = CType(sender, TextBox)
             Select Case objTB.Name
                 Case salesOilValueTextBox.Name
-                    DataNode.OilValue = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.OilPricePhysicalQuantity, 1, 1)
+                    DataNode.OilValue = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                 Case salesGasValueTextBox.Name
-                    DataNode.GasValue = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.GasPricePhysicalQuantity, 1, 1)
+                    DataNode.GasValue = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.ftInverseGas, 1, 1)
                 Case salesWaterValueTextBox.Name
-                    DataNode.WaterValue = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.OilPricePhysicalQuantity, 1, 1)
+                    DataNode.WaterValue = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                 Case salesUDFValueTextBox.Name
                     ' The UDF quantity comes from the parent model rather than a fixed list
                     ' entry, so this needs DataNode.ParentModel to be set.
                     DataNode.UdfValue = ConvertFromGuiStringToFieldUnits(objTB.Text, DataNode.ParentModel.UdfInverseRatePhysicalQuantity, 1, 1)
                 Case salesPowerCostTextBox.Name
-                    DataNode.PowerCost = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.FractionPhysicalQuantity, 1, 1)
+                    DataNode.PowerCost = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.ftOther, 1, 1)
                 Case salesGHGCostTextBox.Name
-                    DataNode.GhgCost = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.FractionPhysicalQuantity, 1, 1)
+                    DataNode.GhgCost = ConvertFromGuiStringToFieldUnits(objTB.Text, PhysicalQuantityList.ftOther, 1, 1)
             End Select
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -100,7 +100,7 @@ Partial Class EditNodeForm
     ''' </summary>
     Private Sub fuelGasTextBox_Validating(sender As Object, e As CancelEventArgs) Handles fuelGasTextBox.Validating
         Try
-            DataNode.FuelGas_Per_kW = ConvertFromGuiStringToFieldUnits(fuelGasTextBox.Text, PhysicalQuantityList.HydrocarbonVolumeFlowratePhysicalQuantity, 1000, 1)
+            DataNode.FuelGas_Per_kW = ConvertFromGuiStringToFieldUnits(fuelGasTextBox.Text, PhysicalQuantityList.ftGasRate, 1000, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -109,7 +109,7 @@ Partial Class EditNodeForm
     End Sub
     Private Sub fuelOilTextBox_Validating(sender As Object, e As CancelEventArgs) Handles fuelOilTextBox.Validating
         Try
-            DataNode.FuelOil_Per_kW = ConvertFromGuiStringToFieldUnits(fuelOilTextBox.Text, PhysicalQuantityList.HydrocarbonLiquidVolumeFlowratePhysicalQuantity, 1, 1)
+            DataNode.FuelOil_Per_kW = ConvertFromGuiStringToFieldUnits(fuelOilTextBox.Text, PhysicalQuantityList.ftLiquidRate, 1, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -140,7 +140,7 @@ Partial Class EditNodeForm
                     ' In a source network this node is the source end of its links, otherwise
                     ' the end node. That end's column is made read-only so it cannot be
                     ' changed from this dialog.
-                    If GUINode.ParentNetwork.NetworkType = NetworkTypeList.SourceNetwork Then
+                    If GUINode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         .DGVEditTable.Columns("SourceNodeName").ReadOnly = True
                     Else
                         .DGVEditTable.Columns("EndNodeName").ReadOnly = True
@@ -159,7 +159,7 @@ Partial Class EditNodeForm
     ''' </summary>
     Private Sub SetConnectorToThisNode(newEntity As EntityInModel)
         Dim conn = CType(newEntity, Connector)
-        If GUINode.ParentNetwork.NetworkType = NetworkTypeList.SourceNetwork Then
+        If GUINode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
             conn.SourceNode = GUINode
         Else
             conn.EndNode = GUINode
@@ -175,14 +175,14 @@ Partial Class EditNodeForm
         Try
             Dim chbx = CType(sender, CheckBox)
             If chbx.Checked Then
-                If DataNode.PressureCalcType <> NodeProperties.PressureCalcTypes.NoCalculation Then
+                If DataNode.PressureCalcType <> NodeProperties.PressureCalcTypes.None Then
                     EvvezoTaskDialog.ShowInformationMessage(Me, "Reversible flow is not valid when the pressure calculation option is active.", "", "", "")
                 ElseIf chbx Is ReversibleStepParentFlowCheckBox Then
                     Dim stepParentNode = GUINode.StepParentNode
                     If stepParentNode Is Nothing Then
                         EvvezoTaskDialog.ShowInformationMessage(Me, "Please specify a step-parent node.", "", "", "")
                     Else
-                        If DataNode.TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.VariableFraction Then
+                        If DataNode.TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.VariableFractions Then
                             EvvezoTaskDialog.ShowInformationMessage(Me, "Reversible flow is only valid when the 'variable split fraction' option to step-parent is selected.", "", "", "")
                         End If
                     End If
@@ -212,11 +212,11 @@ Partial Class EditNodeForm
             ' GHGEmissionsRadioButton_CheckedChanged.
             If CType(sender, RadioButton).Checked = False Then Exit Sub
             If sender Is UptimeFromSplitRadioButton Then
-                DataNode.TwoParentUptimeOption = NodeProperties.TwoParentUptimeOptions.UsesTotalFlowRateFraction
+                DataNode.TwoParentUptimeOption = NodeProperties.TwoParentUptimeOptions.FromSplit
             ElseIf sender Is UptimeMinimumRadioButton Then
-                DataNode.TwoParentUptimeOption = NodeProperties.TwoParentUptimeOptions.UsesMinimumOfParentUptimes
+                DataNode.TwoParentUptimeOption = NodeProperties.TwoParentUptimeOptions.MinimumOfParentAndStepParent
             Else
-                DataNode.TwoParentUptimeOption = NodeProperties.TwoParentUptimeOptions.UsesMaximumOfParentUptimes
+                DataNode.TwoParentUptimeOption = NodeProperties.TwoParentUptimeOptions.MaximumOfParentAndStepParent
             End If
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -241,7 +241,7 @@ Partial Class EditNodeForm
 
     Private Sub BaseFuelGasTextBox_Validating(sender As Object, e As CancelEventArgs) Handles BaseFuelGasTextBox.Validating
         Try
-            DataNode.FuelGasRateConstant = ConvertFromGuiStringToFieldUnits(BaseFuelGasTextBox.Text, PhysicalQuantityList.HydrocarbonVolumeFlowratePhysicalQuantity, 1000, 1)
+            DataNode.FuelGasRateConstant = ConvertFromGuiStringToFieldUnits(BaseFuelGasTextBox.Text, PhysicalQuantityList.ftGasRate, 1000, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -250,7 +250,7 @@ Partial Class EditNodeForm
     End Sub
     Private Sub BaseFuelOilTextBox_Validating(sender As Object, e As CancelEventArgs) Handles BaseFuelOilTextBox.Validating
         Try
-            DataNode.FuelOilRateConstant = ConvertFromGuiStringToFieldUnits(BaseFuelOilTextBox.Text, PhysicalQuantityList.HydrocarbonLiquidVolumeFlowratePhysicalQuantity, 1, 1)
+            DataNode.FuelOilRateConstant = ConvertFromGuiStringToFieldUnits(BaseFuelOilTextBox.Text, PhysicalQuantityList.ftLiquidRate, 1, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -260,7 +260,7 @@ Partial Class EditNodeForm
 
     Private Sub BaseFlareTextBox_Validating(sender As Object, e As CancelEventArgs) Handles BaseFlareTextBox.Validating
         Try
-            DataNode.FlareRateConstant = ConvertFromGuiStringToFieldUnits(BaseFlareTextBox.Text, PhysicalQuantityList.HydrocarbonVolumeFlowratePhysicalQuantity, 1000, 1)
+            DataNode.FlareRateConstant = ConvertFromGuiStringToFieldUnits(BaseFlareTextBox.Text, PhysicalQuantityList.ftGasRate, 1000, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -270,7 +270,7 @@ Partial Class EditNodeForm
 
     Private Sub FlarePerUnitTextBox_Validating(sender As Object, e As CancelEventArgs) Handles FlarePerUnitTextBox.Validating
         Try
-            DataNode.FlareFraction = ConvertFromGuiStringToFieldUnits(FlarePerUnitTextBox.Text, PhysicalQuantityList.FractionPhysicalQuantity, 1, 1)
+            DataNode.FlareFraction = ConvertFromGuiStringToFieldUnits(FlarePerUnitTextBox.Text, PhysicalQuantityList.ftOther, 1, 1)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)

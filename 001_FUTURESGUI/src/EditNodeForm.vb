@@ -24,9 +24,9 @@ Partial Friend Class EditNodeForm
                         ' throws InvalidCastException.
                         xDataNode.GasToGasTransFactor = CDbl(DataGrid(ColIdx, RowIdx).Value)
                     Case 1
-                        xDataNode.OilToGasTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.LiquidHead_withoutTimeDimension)
+                        xDataNode.OilToGasTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.ftGOR)
                     Case 2
-                        xDataNode.WaterToGasTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.LiquidHead_withoutTimeDimension)
+                        xDataNode.WaterToGasTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.ftGOR)
                     Case 3
                         xDataNode.UdfToGasTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), GUINode.ParentModel.UdfTransformationToGasPhysicalQuantity)
                 End Select
@@ -36,7 +36,7 @@ Partial Friend Class EditNodeForm
                         ' The 0.001 here undoes the 1000 used when the cell is filled. A cell
                         ' showing 5 is stored with 0.001 applied and shown again as 5 on reload,
                         ' so change both numbers together.
-                        xDataNode.GasToOilTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.GasRate_k, 0.001)
+                        xDataNode.GasToOilTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.ftCGR, 0.001)
                     Case 1
                         xDataNode.OilToOilTransFactor = CDbl(DataGrid(ColIdx, RowIdx).Value)
                     Case 2
@@ -49,7 +49,7 @@ Partial Friend Class EditNodeForm
             Case 2
                 Select Case RowIdx
                     Case 0
-                        xDataNode.GasToWaterTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.GasRate_k, 0.001)
+                        xDataNode.GasToWaterTransFactor = Me.ConvertFromGuiStringToFieldUnits(CStr(DataGrid(ColIdx, RowIdx).Value), PhysicalQuantityList.ftCGR, 0.001)
                     Case 1
                         xDataNode.OilToWaterTransFactor = CDbl(DataGrid(ColIdx, RowIdx).Value)
                     Case 2
@@ -86,14 +86,14 @@ Partial Friend Class EditNodeForm
         With Me.gridConversionFactors
             .Item(0, 0).Value = DataNode.GasToGasTransFactor
             ' Multiplier 1000 pairs with 0.001 in UpdateDataNodeFromGridCell.
-            .Item(1, 0).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.GasToOilTransFactor, PhysicalQuantityList.GasRate_k, 1000)
-            .Item(2, 0).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.GasToWaterTransFactor, PhysicalQuantityList.GasRate_k, 1000)
+            .Item(1, 0).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.GasToOilTransFactor, PhysicalQuantityList.ftCGR, 1000)
+            .Item(2, 0).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.GasToWaterTransFactor, PhysicalQuantityList.ftCGR, 1000)
             .Item(3, 0).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.GasToUdfTransFactor, GUINode.ParentModel.UdfGasWeightPhysicalQuantity, GUINode.ParentModel.UdfGasWeightFieldToMetricConversionMultiplier)
-            .Item(0, 1).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.OilToGasTransFactor, PhysicalQuantityList.LiquidHead_withoutTimeDimension)
+            .Item(0, 1).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.OilToGasTransFactor, PhysicalQuantityList.ftGOR)
             .Item(1, 1).Value = DataNode.OilToOilTransFactor
             .Item(2, 1).Value = DataNode.OilToWaterTransFactor
             .Item(3, 1).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.OilToUdfTransFactor, GUINode.ParentModel.UdfLiquidWeightPhysicalQuantity)
-            .Item(0, 2).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.WaterToGasTransFactor, PhysicalQuantityList.LiquidHead_withoutTimeDimension)
+            .Item(0, 2).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.WaterToGasTransFactor, PhysicalQuantityList.ftGOR)
             .Item(1, 2).Value = DataNode.WaterToOilTransFactor
             .Item(2, 2).Value = DataNode.WaterToWaterTransFactor
             .Item(3, 2).Value = Me.ConvertFromFieldToGuiUnitsString(DataNode.WaterToUdfTransFactor, GUINode.ParentModel.UdfLiquidWeightPhysicalQuantity)

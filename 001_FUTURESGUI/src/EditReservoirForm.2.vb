@@ -69,11 +69,11 @@ Partial Friend Class EditReservoirForm
             ' Acting only on the checked one keeps this to a single write and a single event.
             If (indexRadioButton.Checked) Then
                 If indexRadioButton Is oilIndexVariableOption Then
-                    DataReservoir.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.OilVol)
+                    DataReservoir.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOil)
                 ElseIf indexRadioButton Is gasIndexVariableOption Then
-                    DataReservoir.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.GasVol)
+                    DataReservoir.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftProdGas)
                 Else
-                    DataReservoir.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.Date)
+                    DataReservoir.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOADate)
                 End If
 
                 MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -96,7 +96,7 @@ Partial Friend Class EditReservoirForm
                 If buttonClicked Is TableOptionButton Then
                     DataReservoir.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table
                 ElseIf buttonClicked Is DeclineOptionButton Then
-                    DataReservoir.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.DCA
+                    DataReservoir.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline
                 Else
                     DataReservoir.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.None
                 End If
@@ -131,7 +131,7 @@ Partial Friend Class EditReservoirForm
         Select Case prodType
             Case ProductionModel.ProductionModelTypes.Table
                 Me.TableOptionButton.Checked = True
-            Case ProductionModel.ProductionModelTypes.DCA
+            Case ProductionModel.ProductionModelTypes.Decline
                 Me.DeclineOptionButton.Checked = True
             Case Else
                 Me.NoneOptionButton.Checked = True
@@ -146,20 +146,20 @@ Partial Friend Class EditReservoirForm
             Utilities.FillEntityNameComboBox(ParentModel.Database.Address, Me.resEntityNameCombo.Items, Me.tableRunNameBox.Text)
 
             Me.resEntityNameCombo.Text = resTableProfile.EntityName
-            If res_prod.Table.IndexVariable = TableIndexVariables.GasVol Then
+            If res_prod.Table.IndexVariable = TableIndexVariables.ftProdGas Then
                 Me.gasIndexVariableOption.Checked = True
                 ' Each index variable uses its own display factors. Date-indexed tables pass 1, 1,
                 ' so their join values are shown unscaled.
-                Me.JoinTableCumText.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.CumulativeGas, 0.000000001, 0.000001)
-                Me.JoinHistoryCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.CumulativeGas, 0.000000001, 0.000001)
-            ElseIf res_prod.Table.IndexVariable = TableIndexVariables.Date Then
+                Me.JoinTableCumText.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                Me.JoinHistoryCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+            ElseIf res_prod.Table.IndexVariable = TableIndexVariables.ftOADate Then
                 Me.DateIndexVariableOption.Checked = True
-                Me.JoinTableCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Dimensionless, 1, 1)
-                Me.JoinHistoryCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Dimensionless, 1, 1)
+                Me.JoinTableCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftOther, 1, 1)
+                Me.JoinHistoryCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftOther, 1, 1)
             Else
                 Me.oilIndexVariableOption.Checked = True
-                Me.JoinTableCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.CumulativeOil, 0.000001, 0.000001)
-                Me.JoinHistoryCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.CumulativeOil, 0.000001, 0.000001)
+                Me.JoinTableCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                Me.JoinHistoryCumText.Text = Me.ConvertFromFieldToGuiUnitsString(res_prod.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
             End If
             Me.JoinTableDateTimePicker.Value = res_prod.TableFromProfile.JoinTableDate
             Me.JoinHistoryDateTimePicker.Value = res_prod.TableFromProfile.JoinHistDate
@@ -167,9 +167,9 @@ Partial Friend Class EditReservoirForm
             Dim tableJoinOpt As TableFromDbProfile.TableJoinOptions
             tableJoinOpt = res_prod.TableFromProfile.JoinOption
             Select Case tableJoinOpt
-                Case TableFromDbProfile.TableJoinOptions.JoinAtStandardPosition
+                Case TableFromDbProfile.TableJoinOptions.StandardJoin
                     Me.TableJoinStandardRadioButton.Checked = True
-                Case TableFromDbProfile.TableJoinOptions.JoinAtSpecifiedDate
+                Case TableFromDbProfile.TableJoinOptions.SpecifyPoints
                     Me.TableJoinSpecifiedRadioButton.Checked = True
                 Case Else
                     ' Throws rather than leave both join buttons unchecked, which would show the
@@ -178,30 +178,30 @@ Partial Friend Class EditReservoirForm
             End Select
         End If
 
-        If res_prod.ProductionModelType = ProductionModel.ProductionModelTypes.DCA Then
+        If res_prod.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Then
             Dim cutdecl As DeclineModel_Cut
             cutdecl = res_prod.OilWaterDeclineModel.CutModel
             Me.res_plateau.Text = CStr(cutdecl.PlateauFraction)
             ' The box shows the non-hydrocarbon share: a cut of 0.85 shows as 0.15. The save
             ' reverses this with 1 minus the entered value.
-            Me.res_bsw.Text = Me.ConvertFromFieldToGuiUnitsString(1 - cutdecl.HydrocarbonCutOnPlateau, PhysicalQuantityList.Dimensionless, 1, 1)
+            Me.res_bsw.Text = Me.ConvertFromFieldToGuiUnitsString(1 - cutdecl.HydrocarbonCutOnPlateau, PhysicalQuantityList.ftOther, 1, 1)
             ' Stored in full units but shown in millions: 25,000,000 shows as 25. Every volume
             ' shown this way is multiplied by 1,000,000 on save.
             Me.res_techres.Text = _
-                 Me.ConvertFromFieldToGuiUnitsString(cutdecl.TechnicalUR / 1000000.0, PhysicalQuantityList.CumulativeOil, 1, 1)
-            Me.res_a.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.ac, PhysicalQuantityList.Dimensionless, 1, 1)
-            Me.res_b.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.bc, PhysicalQuantityList.Dimensionless, 1, 1)
-            Me.res_c.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.cc, PhysicalQuantityList.Dimensionless, 1, 1)
-            Me.res_area.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.Area, PhysicalQuantityList.Dimensionless, 1, 1)
+                 Me.ConvertFromFieldToGuiUnitsString(cutdecl.TechnicalUR / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
+            Me.res_a.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.ac, PhysicalQuantityList.ftOther, 1, 1)
+            Me.res_b.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.bc, PhysicalQuantityList.ftOther, 1, 1)
+            Me.res_c.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.cc, PhysicalQuantityList.ftOther, 1, 1)
+            Me.res_area.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.Area, PhysicalQuantityList.ftOther, 1, 1)
             Select Case cutdecl.Equation
-                Case DeclineModel.DeclineEquation.Exponential
+                Case DeclineModel.DeclineEquation.ftExponential
                     Me.equationCombo.Text = "Exponential"
-                Case DeclineModel.DeclineEquation.Hyperbolic
+                Case DeclineModel.DeclineEquation.ftHyperbolic
                     equationCombo.Text = "Hyperbolic"
                     ' Hyperbolic reuses res_b for bh, replacing the bc value set above. On save,
                     ' res_b goes to bh for Hyperbolic and to bc otherwise.
                     res_b.Text = CStr(cutdecl.bh)
-                Case DeclineModel.DeclineEquation.Harmonic
+                Case DeclineModel.DeclineEquation.ftHarmonic
                     Me.equationCombo.Text = "Harmonic"
                 ' Any equation other than the three named ones is shown as "C-curve". On save, any
                 ' unmatched combo text is stored as Power.
@@ -209,7 +209,7 @@ Partial Friend Class EditReservoirForm
                     Me.equationCombo.Text = "C-curve"
                     ' For C-curve the reserves box holds MovableHCIIP rather than TechnicalUR,
                     ' matching what the save writes back from it.
-                    res_techres.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.MovableHCIIP / 1000000.0, PhysicalQuantityList.CumulativeOil, 1, 1)
+                    res_techres.Text = Me.ConvertFromFieldToGuiUnitsString(cutdecl.MovableHCIIP / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
             End Select
             cutdecl = Nothing
         End If
@@ -221,44 +221,44 @@ Partial Friend Class EditReservoirForm
             Me.PressuresFromTableRadioButton.Checked = True
         End If
         If propsToEdit.MaterialBalance.FixedFGLR Then
-            Me.matbalfreegasliqratio.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.EquilibriumFreeGasLiquidRatio, PhysicalQuantityList.SolutionGOR, 1, 1)
+            Me.matbalfreegasliqratio.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.EquilibriumFreeGasLiquidRatio, PhysicalQuantityList.ftGOR, 1, 1)
         Else
             Me.matbalfreegasliqratio.Text = ""
         End If
-        Me.matbaloil.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.STOIIP / 1000000.0, PhysicalQuantityList.CumulativeOil, 1, 1)
+        Me.matbaloil.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.STOIIP / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
         ' Display factors here must stay the inverse of those in SetupOilGasWaterModel on save.
         ' Here it is 1/1000; there it is 1000.
-        Me.GIIPTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.GIIP / 1000000.0, PhysicalQuantityList.CumulativeGas, 1 / 1000, 1)
-        Me.FGIIPTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.FGIIP / 1000000.0, PhysicalQuantityList.CumulativeGas, 1 / 1000, 1)
+        Me.GIIPTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.GIIP / 1000000.0, PhysicalQuantityList.ftGasCumulative, 1 / 1000, 1)
+        Me.FGIIPTextBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.FGIIP / 1000000.0, PhysicalQuantityList.ftGasCumulative, 1 / 1000, 1)
         ' Shown in a label only. The save never reads SGIIP back.
-        Me.SGIIPvalueLabel.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.SGIIP / 1000000.0, PhysicalQuantityList.CumulativeGas, 1 / 1000, 1)
+        Me.SGIIPvalueLabel.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.SGIIP / 1000000.0, PhysicalQuantityList.ftGasCumulative, 1 / 1000, 1)
         Me.matbalwater.Text = _
-             Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.WIIP / 1000000.0, PhysicalQuantityList.CumulativeOil, 1, 1)
-        Me.matbalrestemp.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.ResTemp, PhysicalQuantityList.Temperature, 1, 1)
-        Me.matbalinitrespress.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.InitResPress, PhysicalQuantityList.Pressure, 1, 1)
-        Me.matbaloilfvf.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.OilFVF, PhysicalQuantityList.Dimensionless, 1, 1)
-        Me.matbalgor.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.InitialSolutionGOR, PhysicalQuantityList.SolutionGOR, 1, 1)
-        Me.matBalCgr.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.InitialCGR, PhysicalQuantityList.CGR, 1000.0R, 1000.0R)
-        Me.matbalbubble.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.BubblePointPressure, PhysicalQuantityList.Pressure, 1, 1)
+             Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.WIIP / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
+        Me.matbalrestemp.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.ResTemp, PhysicalQuantityList.ftTemperature, 1, 1)
+        Me.matbalinitrespress.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.InitResPress, PhysicalQuantityList.ftPressure, 1, 1)
+        Me.matbaloilfvf.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.OilFVF, PhysicalQuantityList.ftOther, 1, 1)
+        Me.matbalgor.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.InitialSolutionGOR, PhysicalQuantityList.ftGOR, 1, 1)
+        Me.matBalCgr.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.InitialCGR, PhysicalQuantityList.ftCGR, 1000.0R, 1000.0R)
+        Me.matbalbubble.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.BubblePointPressure, PhysicalQuantityList.ftPressure, 1, 1)
         ' 14.503774389728312 is the reciprocal of the 0.06894757 used on save, so the value
         ' round-trips unchanged.
-        Me.matbaloilcompressibility.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.OilCompressibilityAboveBubblePt, PhysicalQuantityList.Dimensionless, 14.503774389728312, 1)
-        Me.matbalporecompressibility.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.PoreCompressibility, PhysicalQuantityList.Dimensionless, 14.503774389728312, 1)
+        Me.matbaloilcompressibility.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.OilCompressibilityAboveBubblePt, PhysicalQuantityList.ftOther, 14.503774389728312, 1)
+        Me.matbalporecompressibility.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.MaterialBalance.PoreCompressibility, PhysicalQuantityList.ftOther, 14.503774389728312, 1)
 
-        Me.resoilvalue.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.OilValue, PhysicalQuantityList.ValuePerVolume, 1, 1)
-        Me.reswatervalue.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.WaterValue, PhysicalQuantityList.ValuePerVolume, 1, 1)
-        Me.resliftgascost.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.LiftGasCost, PhysicalQuantityList.CostPerGasVolume, 1, 1)
-        Me.resgasvalue.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.GasValue, PhysicalQuantityList.CostPerGasVolume, 1, 1)
+        Me.resoilvalue.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.OilValue, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+        Me.reswatervalue.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.WaterValue, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+        Me.resliftgascost.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.LiftGasCost, PhysicalQuantityList.ftInverseGas, 1, 1)
+        Me.resgasvalue.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.GasValue, PhysicalQuantityList.ftInverseGas, 1, 1)
 
-        WaterInjectionValueBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.WaterInjectionValue, PhysicalQuantityList.ValuePerVolume, 1, 1)
-        GasInjectionValueBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.GasInjectionValue, PhysicalQuantityList.CostPerGasVolume, 1, 1)
+        WaterInjectionValueBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.WaterInjectionValue, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+        GasInjectionValueBox.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.GasInjectionValue, PhysicalQuantityList.ftInverseGas, 1, 1)
 
         ' NaN is shown as a blank box. On save a non-numeric box stores 0, so an unset dependency
         ' becomes 0 once saved.
         If Not Double.IsNaN(propsToEdit.ReservesPressureDependency) Then
             ' Scaled by 1000 for display and by 0.001 on save, with the same reciprocal unit pair
             ' as the compressibilities.
-            Me.reservesPressDepText.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.ReservesPressureDependency * 1000, PhysicalQuantityList.Dimensionless, 14.503774, 1)
+            Me.reservesPressDepText.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.ReservesPressureDependency * 1000, PhysicalQuantityList.ftOther, 14.503774, 1)
         Else
             Me.reservesPressDepText.Text = ""
         End If
@@ -284,7 +284,7 @@ Partial Friend Class EditReservoirForm
             Me.EstimatedGasCompCheck.CheckState = CheckState.Unchecked
         End If
 
-        Me.OilGravityText.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.OilComposition.OilDensityAtSurface_API(0), PhysicalQuantityList.DensityAPI, 1, 1)
+        Me.OilGravityText.Text = Me.ConvertFromFieldToGuiUnitsString(propsToEdit.OilComposition.OilDensityAtSurface_API(0), PhysicalQuantityList.ftOilDensity, 1, 1)
         ' Runs after every value is set, so enabling and captions reflect the loaded model type
         ' and options.
         SetEnablingAndCaptions()
@@ -316,18 +316,18 @@ Partial Friend Class EditReservoirForm
         resMat = res.MaterialBalance
         ' Volume boxes hold millions, so they are scaled back to full units here. The divisor
         ' factors mirror those used when filling the form.
-        resMat.SetupOilGasWaterModel(1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.matbaloil.Text, PhysicalQuantityList.CumulativeOil, 1, 1), _
-        1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.GIIPTextBox.Text, PhysicalQuantityList.CumulativeGas, 1000.0R, 1), _
-        1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.matbalwater.Text, PhysicalQuantityList.CumulativeOil, 1, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbalrestemp.Text, PhysicalQuantityList.Temperature, 1, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbalinitrespress.Text, PhysicalQuantityList.Pressure, 1, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbaloilfvf.Text, PhysicalQuantityList.Dimensionless, 1, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbalgor.Text, PhysicalQuantityList.SolutionGOR, 1, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matBalCgr.Text, PhysicalQuantityList.CGR, 1 / 1000, 1 / 1000), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbalbubble.Text, PhysicalQuantityList.Pressure, 1, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbaloilcompressibility.Text, PhysicalQuantityList.Dimensionless, 0.06894757, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbalporecompressibility.Text, PhysicalQuantityList.Dimensionless, 0.06894757, 1), _
-        Me.ConvertFromGuiStringToFieldUnits(Me.matbalfreegasliqratio.Text, PhysicalQuantityList.SolutionGOR, 1, 1))
+        resMat.SetupOilGasWaterModel(1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.matbaloil.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1), _
+        1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.GIIPTextBox.Text, PhysicalQuantityList.ftGasCumulative, 1000.0R, 1), _
+        1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.matbalwater.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbalrestemp.Text, PhysicalQuantityList.ftTemperature, 1, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbalinitrespress.Text, PhysicalQuantityList.ftPressure, 1, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbaloilfvf.Text, PhysicalQuantityList.ftOther, 1, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbalgor.Text, PhysicalQuantityList.ftGOR, 1, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matBalCgr.Text, PhysicalQuantityList.ftCGR, 1 / 1000, 1 / 1000), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbalbubble.Text, PhysicalQuantityList.ftPressure, 1, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbaloilcompressibility.Text, PhysicalQuantityList.ftOther, 0.06894757, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbalporecompressibility.Text, PhysicalQuantityList.ftOther, 0.06894757, 1), _
+        Me.ConvertFromGuiStringToFieldUnits(Me.matbalfreegasliqratio.Text, PhysicalQuantityList.ftGOR, 1, 1))
 
         ' The pressure source is kept as a flag: MaterialBalanceRadioButton checked means material
         ' balance, unchecked means pressures from table.
@@ -336,15 +336,15 @@ Partial Friend Class EditReservoirForm
         Else
             res.MaterialBalance.UseForReservoirPressure = False
         End If
-        res.OilValue = Me.ConvertFromGuiStringToFieldUnits(Me.resoilvalue.Text, PhysicalQuantityList.ValuePerVolume, 1, 1)
-        res.WaterValue = Me.ConvertFromGuiStringToFieldUnits(Me.reswatervalue.Text, PhysicalQuantityList.ValuePerVolume, 1, 1)
-        res.LiftGasCost = Me.ConvertFromGuiStringToFieldUnits(Me.resliftgascost.Text, PhysicalQuantityList.CostPerGasVolume, 1, 1)
-        res.GasValue = Me.ConvertFromGuiStringToFieldUnits(Me.resgasvalue.Text, PhysicalQuantityList.CostPerGasVolume, 1, 1)
-        res.WaterInjectionValue = Me.ConvertFromGuiStringToFieldUnits(Me.WaterInjectionValueBox.Text, PhysicalQuantityList.ValuePerVolume, 1, 1)
-        res.GasInjectionValue = Me.ConvertFromGuiStringToFieldUnits(Me.GasInjectionValueBox.Text, PhysicalQuantityList.CostPerGasVolume, 1, 1)
+        res.OilValue = Me.ConvertFromGuiStringToFieldUnits(Me.resoilvalue.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+        res.WaterValue = Me.ConvertFromGuiStringToFieldUnits(Me.reswatervalue.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+        res.LiftGasCost = Me.ConvertFromGuiStringToFieldUnits(Me.resliftgascost.Text, PhysicalQuantityList.ftInverseGas, 1, 1)
+        res.GasValue = Me.ConvertFromGuiStringToFieldUnits(Me.resgasvalue.Text, PhysicalQuantityList.ftInverseGas, 1, 1)
+        res.WaterInjectionValue = Me.ConvertFromGuiStringToFieldUnits(Me.WaterInjectionValueBox.Text, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+        res.GasInjectionValue = Me.ConvertFromGuiStringToFieldUnits(Me.GasInjectionValueBox.Text, PhysicalQuantityList.ftInverseGas, 1, 1)
 
         If IsNumeric(Me.reservesPressDepText.Text) Then
-            res.ReservesPressureDependency = 0.001 * Me.ConvertFromGuiStringToFieldUnits(Me.reservesPressDepText.Text, PhysicalQuantityList.Dimensionless, 0.06894757, 1)
+            res.ReservesPressureDependency = 0.001 * Me.ConvertFromGuiStringToFieldUnits(Me.reservesPressDepText.Text, PhysicalQuantityList.ftOther, 0.06894757, 1)
         Else
             res.ReservesPressureDependency = 0
         End If
@@ -359,31 +359,31 @@ Partial Friend Class EditReservoirForm
             ' For non-table models the type is written again from the radio buttons, overwriting
             ' what the click handler stored.
             If Me.DeclineOptionButton.Checked Then
-                res.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.DCA
+                res.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline
                 Dim cutDecline As DeclineModel_Cut
                 cutDecline = res.ProductionModel.OilWaterDeclineModel.CutModel
                 ' Reverses the display conversion: a box value of 0.15 stores a cut of 0.85.
                 cutDecline.HydrocarbonCutOnPlateau = 1 - Core.Utilities.ftCDbl(Me.res_bsw.Text)
                 Select Case equationCombo.Text
                     Case "Exponential"
-                        cutDecline.Equation = DeclineModel.DeclineEquation.Exponential
-                        cutDecline.TechnicalUR = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.CumulativeOil, 1, 1)
+                        cutDecline.Equation = DeclineModel.DeclineEquation.ftExponential
+                        cutDecline.TechnicalUR = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                     Case "Hyperbolic"
-                        cutDecline.Equation = DeclineModel.DeclineEquation.Hyperbolic
+                        cutDecline.Equation = DeclineModel.DeclineEquation.ftHyperbolic
                         cutDecline.bh = Core.Utilities.ftCDbl(Me.res_b.Text)
-                        cutDecline.TechnicalUR = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.CumulativeOil, 1, 1)
+                        cutDecline.TechnicalUR = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                     Case "Harmonic"
-                        cutDecline.Equation = DeclineModel.DeclineEquation.Harmonic
-                        cutDecline.TechnicalUR = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.CumulativeOil, 1, 1)
+                        cutDecline.Equation = DeclineModel.DeclineEquation.ftHarmonic
+                        cutDecline.TechnicalUR = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                     ' Unmatched text, including "C-curve", saves as Power. The a, b, c and area
                     ' boxes are read only on this path.
                     Case Else
-                        cutDecline.Equation = DeclineModel.DeclineEquation.Power
+                        cutDecline.Equation = DeclineModel.DeclineEquation.ftCcurve
                         cutDecline.ac = Core.Utilities.ftCDbl(Me.res_a.Text)
                         cutDecline.bc = Core.Utilities.ftCDbl(Me.res_b.Text)
                         cutDecline.cc = Core.Utilities.ftCDbl(Me.res_c.Text)
                         cutDecline.Area = Core.Utilities.ftCDbl(Me.res_area.Text)
-                        cutDecline.MovableHCIIP = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.CumulativeOil, 1, 1)
+                        cutDecline.MovableHCIIP = 1000000.0R * Me.ConvertFromGuiStringToFieldUnits(Me.res_techres.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                 End Select
                 cutDecline.PlateauFraction = Core.Utilities.ftCDbl(Me.res_plateau.Text)
                 cutDecline = Nothing
@@ -409,7 +409,7 @@ Partial Friend Class EditReservoirForm
             res.GasCompBasedOnCorrelation = False
         End If
 
-        res.OilComposition.OilDensityAtSurface_API(0) = Me.ConvertFromGuiStringToFieldUnits(Me.OilGravityText.Text, PhysicalQuantityList.DensityAPI, 1, 1)
+        res.OilComposition.OilDensityAtSurface_API(0) = Me.ConvertFromGuiStringToFieldUnits(Me.OilGravityText.Text, PhysicalQuantityList.ftOilDensity, 1, 1)
         GUIReservoir.HCField = MyModelEntity.ParentModel.HCFieldFoundFromName(HCFieldComboBox.Text, False)
 
     End Sub

@@ -30,7 +30,7 @@ Partial Friend Class EditReservoirForm
 
             Select Case DataReservoir.ProductionModel.ProductionModelType
 
-                Case ProductionModel.ProductionModelTypes.TableModel
+                Case ProductionModel.ProductionModelTypes.Table
 
                     pressureGasCap = False
 
@@ -39,21 +39,21 @@ Partial Friend Class EditReservoirForm
 
                     Select Case DataReservoir.ProductionModel.Table.IndexVariable
 
-                        Case TableIndexVariables.CumulativeGasProduction
+                        Case TableIndexVariables.ftProdGas
                             JoinCumLabel.Text = "Cumulative gas"
 
                             JoinTableCumUnitsLabel.Text = UnitsLabel.GasVolume
                             JoinHistoryCumUnitsLabel.Text = JoinTableCumUnitsLabel.Text
 
 
-                        Case TableIndexVariables.CumulativeOilProduction
+                        Case TableIndexVariables.ftOil
                             JoinCumLabel.Text = "Cumulative oil"
 
                             JoinTableCumUnitsLabel.Text = UnitsLabel.LiqVolume
                             JoinHistoryCumUnitsLabel.Text = JoinTableCumUnitsLabel.Text
 
 
-                        Case TableIndexVariables.Time
+                        Case TableIndexVariables.ftOADate
                             JoinCumLabel.Text = ""
 
                             JoinHistoryCumUnitsLabel.Text = ""
@@ -71,7 +71,7 @@ Partial Friend Class EditReservoirForm
                     End Select
 
 
-                    If DataReservoir.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyDateAndCumulative Then
+                    If DataReservoir.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyPoints Then
                         JoinCumLabel.Enabled = Not pressureGasCap
                         JoinDateLabel.Enabled = True
                         PointInTableLabel.Enabled = True
@@ -118,8 +118,8 @@ Partial Friend Class EditReservoirForm
                     Dim declineEquation As DeclineModel.DeclineEquation = DataReservoir.ProductionModel.OilWaterDeclineModel.CutModel.Equation
                     ' FieldRate enables every decline input. Exponential enables only b. Any other
                     ' equation leaves them all disabled.
-                    Dim rateCapEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.FieldRate
-                    Dim cumAtRateEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.Exponential
+                    Dim rateCapEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.ftCcurve
+                    Dim cumAtRateEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.ftExponential
 
                     Label_area.Enabled = rateCapEnabled
                     Label_a.Enabled = rateCapEnabled
@@ -198,7 +198,7 @@ Partial Friend Class EditReservoirForm
 
     Private Sub tableBrowse_Click(sender As Object, e As EventArgs) Handles tableBrowse.Click
         Try
-            FileUtilities.ShowOpenRunDialog(tableRunNameBox, ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.DataForecast, EvvezoBrowser.TypesToOpen.Spectres, False)
+            FileUtilities.ShowOpenRunDialog(tableRunNameBox, ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.OpenSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try
@@ -232,19 +232,19 @@ Partial Friend Class EditReservoirForm
                 If IsNumeric(matbaloil.Text) Then
                     ' The converted value is in millions and is scaled up by 1e6 here. Results are
                     ' divided by the same factor before display.
-                    oilVolmcf = 1000000.0# * ConvertFromGuiStringToFieldUnits(matbaloil.Text, FUTURES.Core.PhysicalQuantityList.LiquidVolumeMCuM, 1.0, 1.0)
+                    oilVolmcf = 1000000.0# * ConvertFromGuiStringToFieldUnits(matbaloil.Text, FUTURES.Core.PhysicalQuantityList.ftLiquidCumulative, 1.0, 1.0)
                 Else
                     Exit Sub
                 End If
 
                 If IsNumeric(matbalgor.Text) Then
-                    gor = ConvertFromGuiStringToFieldUnits(matbalgor.Text, FUTURES.Core.PhysicalQuantityList.GOR, 1.0, 1.0)
+                    gor = ConvertFromGuiStringToFieldUnits(matbalgor.Text, FUTURES.Core.PhysicalQuantityList.ftGOR, 1.0, 1.0)
                 Else
                     Exit Sub
                 End If
 
                 If IsNumeric(matBalCgr.Text) Then
-                    cgr = ConvertFromGuiStringToFieldUnits(matBalCgr.Text, FUTURES.Core.PhysicalQuantityList.CGR, 0.001, 0.001)
+                    cgr = ConvertFromGuiStringToFieldUnits(matBalCgr.Text, FUTURES.Core.PhysicalQuantityList.ftCGR, 0.001, 0.001)
                 Else
                     Exit Sub
                 End If
@@ -255,15 +255,15 @@ Partial Friend Class EditReservoirForm
                 ' which recomputes from the same input box.
                 If inputGIIPoption.Checked Then
                     If IsNumeric(GIIPTextBox.Text) Then
-                        giip = 1000000.0# * ConvertFromGuiStringToFieldUnits(GIIPTextBox.Text, FUTURES.Core.PhysicalQuantityList.GasVolumeBcuM, 1000.0, 1.0)
+                        giip = 1000000.0# * ConvertFromGuiStringToFieldUnits(GIIPTextBox.Text, FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 1000.0, 1.0)
                     Else
                         Exit Sub
                     End If
                     sgiip = FUTURES.Core.MatBal.SolutionGasFromOilAndGas(oilVolmcf, giip, gor, cgr)
-                    FGIIPTextBox.Text = ConvertFromFieldToGuiUnitsString((giip - sgiip) / 1000000.0#, FUTURES.Core.PhysicalQuantityList.GasVolumeBcuM, 0.001, 1.0)
+                    FGIIPTextBox.Text = ConvertFromFieldToGuiUnitsString((giip - sgiip) / 1000000.0#, FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 0.001, 1.0)
                 Else
                     If IsNumeric(FGIIPTextBox.Text) Then
-                        fgiip = 1000000.0# * ConvertFromGuiStringToFieldUnits(FGIIPTextBox.Text, FUTURES.Core.PhysicalQuantityList.GasVolumeBcuM, 1000.0, 1.0)
+                        fgiip = 1000000.0# * ConvertFromGuiStringToFieldUnits(FGIIPTextBox.Text, FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 1000.0, 1.0)
 
                     Else
                         Exit Sub
@@ -280,9 +280,9 @@ Partial Friend Class EditReservoirForm
                     End If
                     sgiip = solutionGas * gor
 
-                    GIIPTextBox.Text = ConvertFromFieldToGuiUnitsString((sgiip + fgiip) / 1000000.0#, FUTURES.Core.PhysicalQuantityList.GasVolumeBcuM, 0.001, 1.0)
+                    GIIPTextBox.Text = ConvertFromFieldToGuiUnitsString((sgiip + fgiip) / 1000000.0#, FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 0.001, 1.0)
                 End If
-                SGIIPvalueLabel.Text = ConvertFromFieldToGuiUnitsString(sgiip / 1000000.0#, FUTURES.Core.PhysicalQuantityList.GasVolumeBcuM, 0.001, 1.0)
+                SGIIPvalueLabel.Text = ConvertFromFieldToGuiUnitsString(sgiip / 1000000.0#, FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 0.001, 1.0)
             End If
         Catch ex As Exception
             ErrorsFromGUI(False, ex, "", Nothing)
@@ -348,9 +348,9 @@ Partial Friend Class EditReservoirForm
             If btn.Checked Then
                 Dim tableFromProfile As TableFromDbProfile = DataReservoir.ProductionModel.TableFromProfile
                 If btn Is TableJoinStandardRadioButton Then
-                    DataReservoir.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.JointAtPredStart
+                    DataReservoir.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.StandardJoin
                 ElseIf btn Is TableJoinSpecifiedRadioButton Then
-                    DataReservoir.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyDateAndCumulative
+                    DataReservoir.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyPoints
                 End If
 
                 MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -371,12 +371,12 @@ Partial Friend Class EditReservoirForm
 
             ' A gas cumulative is converted as gas volume. A time index value is stored as
             ' entered. Anything else is converted as oil volume.
-            If DataReservoir.ProductionModel.Table.IndexVariable = TableIndexVariables.CumulativeGasProduction Then
-                cumValue = ConvertFromGuiStringToFieldUnits(ftCDbl(cumTextBox.Text), FUTURES.Core.PhysicalQuantityList.GasVolumeBcuM, 1000000000.0, 1000000.0)
-            ElseIf DataReservoir.ProductionModel.Table.IndexVariable = TableIndexVariables.Time Then
+            If DataReservoir.ProductionModel.Table.IndexVariable = TableIndexVariables.ftProdGas Then
+                cumValue = ConvertFromGuiStringToFieldUnits(ftCDbl(cumTextBox.Text), FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 1000000000.0, 1000000.0)
+            ElseIf DataReservoir.ProductionModel.Table.IndexVariable = TableIndexVariables.ftOADate Then
                 cumValue = ftCDbl(cumTextBox.Text)
             Else
-                cumValue = ConvertFromGuiStringToFieldUnits(ftCDbl(cumTextBox.Text), FUTURES.Core.PhysicalQuantityList.LiquidVolumeMCuM, 1000000.0, 1000000.0)
+                cumValue = ConvertFromGuiStringToFieldUnits(ftCDbl(cumTextBox.Text), FUTURES.Core.PhysicalQuantityList.ftLiquidCumulative, 1000000.0, 1000000.0)
             End If
 
             ' The sender decides whether the value belongs to the table side or the history side
@@ -403,10 +403,10 @@ Partial Friend Class EditReservoirForm
                 ' The date is stored only for a non-adjustable table model with a specified join.
                 ' In other cases the picked value is not stored, but completion events are still
                 ' raised.
-                If .ProductionModelType = ProductionModel.ProductionModelTypes.TableModel Then
+                If .ProductionModelType = ProductionModel.ProductionModelTypes.Table Then
                     If Not .TableIsAdjustable Then
                         With .TableFromProfile
-                            If .JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyDateAndCumulative Then
+                            If .JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyPoints Then
 
                                 ' The stored join date is one second after the picked value. For
                                 ' example, a pick of 00:00:00 is stored as 00:00:01. Code that
@@ -452,7 +452,7 @@ Partial Friend Class EditReservoirForm
 
             ' The entity name belongs to the table model only. For other model types the selection
             ' is not stored.
-            If DataReservoir.ProductionModel.ProductionModelType <> ProductionModel.ProductionModelTypes.TableModel Then Exit Sub
+            If DataReservoir.ProductionModel.ProductionModelType <> ProductionModel.ProductionModelTypes.Table Then Exit Sub
             DataReservoir.ProductionModel.TableFromProfile.EntityName = resEntityNameCombo.Text
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)

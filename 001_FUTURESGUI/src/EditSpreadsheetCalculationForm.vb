@@ -110,9 +110,9 @@ Friend Class EditSpreadsheetCalculationForm
 			DatesRangeBrowseButton.Enabled = False
 			UcDateIntervalStep1.Enabled = False
 			Select Case .DatesForWriteRead
-				Case SpreadsheetCalculation.DatesForWriteReadOptions.EveryFUTURESCalculationStep
+				Case SpreadsheetCalculation.DatesForWriteReadOptions.EveryReportStep
 					EveryReportStepOption.Checked = True
-				Case SpreadsheetCalculation.DatesForWriteReadOptions.DatesFromSpreadsheet
+				Case SpreadsheetCalculation.DatesForWriteReadOptions.FromExcelRange
 					DatesFromSpreadsheetOption.Checked = True
 					SpreadsheetDatesTextBox.Enabled = True
 					SpreadsheetDatesTextBox.Text = .DateRange
@@ -197,7 +197,7 @@ Friend Class EditSpreadsheetCalculationForm
 						input.InputType = CType([Enum].Parse(GetType(SpreadsheetInputOrExport.InputTypes), .Cells("TypeOfInput").EditedFormattedValue), SpreadsheetInputOrExport.InputTypes)
 						input.SourceEntityName = .Cells("Entity").EditedFormattedValue
 						' Value is used only for constants. Non-numeric text is stored as 0.
-						If input.InputType = SpreadsheetInputOrExport.InputTypes.ConstantToSpreadsheet Then
+						If input.InputType = SpreadsheetInputOrExport.InputTypes.Constant Then
 							If IsNumeric(.Cells("Value").EditedFormattedValue) Then
 								input.ValueForConstant = CDbl(.Cells("Value").EditedFormattedValue)
 							Else
@@ -267,7 +267,7 @@ Friend Class EditSpreadsheetCalculationForm
     Private Sub ExcelBrowseButton_Click(sender As Object, e As EventArgs) Handles ExcelBrowseButton.Click
 
 		Try
-            ShowOpenRunDialog(DbSpreadsheetTextBox, MyModelEntity.ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.SpreadsheetFolder, EvvezoBrowser.TypesToOpen.Spreadsheets, False)
+            ShowOpenRunDialog(DbSpreadsheetTextBox, MyModelEntity.ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.OpenTemplate, EvvezoBrowser.TypesToOpen.Spreadsheets, False)
             ' Runs the validation at once so the picked spreadsheet is applied. The handler
             ' ignores its arguments, so Nothing is passed.
             DbSpreadsheetTextBox_Validating(Nothing, Nothing)
@@ -363,11 +363,11 @@ Friend Class EditSpreadsheetCalculationForm
 			Dim radioButton As RadioButton = CType(sender, RadioButton)
 			If radioButton.Checked = False Then Exit Sub
 			If radioButton Is EveryReportStepOption Then
-				GuiSpreadsheetCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.EveryFUTURESCalculationStep
+				GuiSpreadsheetCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.EveryReportStep
 			ElseIf radioButton Is DatesFromSpreadsheetOption Then
-				GuiSpreadsheetCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.DatesFromSpreadsheet
+				GuiSpreadsheetCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.FromExcelRange
 			Else
-				GuiSpreadsheetCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.DatesSpecifiedByUser
+				GuiSpreadsheetCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.SpecifiedDates
 			End If
 			MyModelEntity.RaiseUserActionCompletionEvents(Me)
 		Catch ex As Exception

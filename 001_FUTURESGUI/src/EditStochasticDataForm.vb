@@ -37,17 +37,17 @@ Friend Class EditStochasticDataForm
 
             ' G12 keeps up to twelve significant digits, so a value that goes through the text box
             ' and back on OK keeps its precision.
-            EntityReservesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.EntityReservesCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-            LowerGroupReservesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.LowerGroupReservesCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-            TopGroupReservesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.TopGroupReservesCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
+            EntityReservesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.EntityReservesCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            LowerGroupReservesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.LowerGroupReservesCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            TopGroupReservesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.TopGroupReservesCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
 
-            EntityRatesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.EntityRatesCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-            LowerGroupRatesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.LowerGroupRatesCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-            TopGroupRatesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.TopGroupRatesCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
+            EntityRatesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.EntityRatesCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            LowerGroupRatesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.LowerGroupRatesCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            TopGroupRatesCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.TopGroupRatesCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
 
-            EntityTimeCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.EntityTimeCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-            LowerGroupTimeCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.LowerGroupTimeCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-            TopGroupTimeCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.TopGroupTimeCorrelation, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
+            EntityTimeCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.EntityTimeCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            LowerGroupTimeCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.LowerGroupTimeCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            TopGroupTimeCorrelationTextBox.Text = m_Run.ConvertFromFieldToGuiUnitsString(m_Run.TopGroupTimeCorrelation, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
 
             ' Rows match the Scenarios list by index only at load time. The Tag keeps the link to
             ' the object, so OK does not rely on the list order staying the same.
@@ -57,9 +57,9 @@ Friend Class EditStochasticDataForm
                 aScen = m_Run.Scenarios(i)
                 ScenariosDGV.Rows(i).Tag = aScen ' so that we can link back to Entity in the model when updating
                 ScenariosDGV.Item(0, i).Value = aScen.ScenarioName
-                ScenariosDGV.Item(1, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aScen.ReservesProbability, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-                ScenariosDGV.Item(2, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aScen.RatesProbability, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-                ScenariosDGV.Item(3, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aScen.DurationsProbability, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
+                ScenariosDGV.Item(1, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aScen.ReservesProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+                ScenariosDGV.Item(2, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aScen.RatesProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+                ScenariosDGV.Item(3, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aScen.DurationsProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
             Next
 
             ForecastsDGV.RowCount = m_Run.ForecastDefinitions.Count
@@ -68,9 +68,9 @@ Friend Class EditStochasticDataForm
                 aFcst = m_Run.ForecastDefinitions(i)
                 ForecastsDGV.Rows(i).Tag = aFcst ' so that we can link back to Entity in the model when updating
                 ForecastsDGV.Item(0, i).Value = aFcst.Name
-                ForecastsDGV.Item(1, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aFcst.ReservesSumProbability, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-                ForecastsDGV.Item(2, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aFcst.RatesSumProbability, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
-                ForecastsDGV.Item(3, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aFcst.DurationsSumProbability, PhysicalQuantityList.DimensionlessQuantity, 1, 1, "G12", 0)
+                ForecastsDGV.Item(1, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aFcst.ReservesSumProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+                ForecastsDGV.Item(2, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aFcst.RatesSumProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+                ForecastsDGV.Item(3, i).Value = m_Run.ConvertFromFieldToGuiUnitsString(aFcst.DurationsSumProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
             Next
 
             m_initialising = False
@@ -93,15 +93,15 @@ Friend Class EditStochasticDataForm
             Dim durnProb_2 As Double
             For i As Integer = 0 To ScenariosDGV.RowCount - 1
 
-                resProb = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(1, i).Value, PhysicalQuantityList.DimensionlessQuantity)
-                ratesProb = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(2, i).Value, PhysicalQuantityList.DimensionlessQuantity)
-                durnProb = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(3, i).Value, PhysicalQuantityList.DimensionlessQuantity)
+                resProb = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(1, i).Value, PhysicalQuantityList.ftOther)
+                ratesProb = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(2, i).Value, PhysicalQuantityList.ftOther)
+                durnProb = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(3, i).Value, PhysicalQuantityList.ftOther)
 
                 For j As Integer = i + 1 To ScenariosDGV.RowCount - 1
 
-                    resProb_2 = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(1, j).Value, PhysicalQuantityList.DimensionlessQuantity)
-                    ratesProb_2 = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(2, j).Value, PhysicalQuantityList.DimensionlessQuantity)
-                    durnProb_2 = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(3, j).Value, PhysicalQuantityList.DimensionlessQuantity)
+                    resProb_2 = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(1, j).Value, PhysicalQuantityList.ftOther)
+                    ratesProb_2 = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(2, j).Value, PhysicalQuantityList.ftOther)
+                    durnProb_2 = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(3, j).Value, PhysicalQuantityList.ftOther)
 
                     ' Each pair of rows is compared once, because j starts at i + 1, so 3 rows
                     ' give 3 comparisons. A match in any one of the three columns rejects the
@@ -117,17 +117,17 @@ Friend Class EditStochasticDataForm
 
             ' Set only after the duplicate check passes, so a rejected OK leaves the flag unset.
             IsClosingFromOkOrCancelButton = True
-            m_Run.EntityReservesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(EntityReservesCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
-            m_Run.LowerGroupReservesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(LowerGroupReservesCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
-            m_Run.TopGroupReservesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(TopGroupReservesCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
+            m_Run.EntityReservesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(EntityReservesCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
+            m_Run.LowerGroupReservesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(LowerGroupReservesCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
+            m_Run.TopGroupReservesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(TopGroupReservesCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
 
-            m_Run.EntityRatesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(EntityRatesCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
-            m_Run.LowerGroupRatesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(LowerGroupRatesCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
-            m_Run.TopGroupRatesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(TopGroupRatesCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
+            m_Run.EntityRatesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(EntityRatesCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
+            m_Run.LowerGroupRatesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(LowerGroupRatesCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
+            m_Run.TopGroupRatesCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(TopGroupRatesCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
 
-            m_Run.EntityTimeCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(EntityTimeCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
-            m_Run.LowerGroupTimeCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(LowerGroupTimeCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
-            m_Run.TopGroupTimeCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(TopGroupTimeCorrelationTextBox.Text, PhysicalQuantityList.DimensionlessQuantity)
+            m_Run.EntityTimeCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(EntityTimeCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
+            m_Run.LowerGroupTimeCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(LowerGroupTimeCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
+            m_Run.TopGroupTimeCorrelation = m_Run.ConvertFromGuiStringToFieldUnits(TopGroupTimeCorrelationTextBox.Text, PhysicalQuantityList.ftOther)
 
             Dim aScen As Scenario
             For i As Integer = 0 To ScenariosDGV.RowCount - 1
@@ -135,9 +135,9 @@ Friend Class EditStochasticDataForm
                 ' The Tag holds the Scenario stored during Load. Rows without one are skipped.
                 aScen = ScenariosDGV.Rows(i).Tag
                 If Not (aScen Is Nothing) Then
-                    aScen.ReservesProbability = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(1, i).Value, PhysicalQuantityList.DimensionlessQuantity)
-                    aScen.RatesProbability = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(2, i).Value, PhysicalQuantityList.DimensionlessQuantity)
-                    aScen.DurationsProbability = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(3, i).Value, PhysicalQuantityList.DimensionlessQuantity)
+                    aScen.ReservesProbability = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(1, i).Value, PhysicalQuantityList.ftOther)
+                    aScen.RatesProbability = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(2, i).Value, PhysicalQuantityList.ftOther)
+                    aScen.DurationsProbability = m_Run.ConvertFromGuiStringToFieldUnits(ScenariosDGV.Item(3, i).Value, PhysicalQuantityList.ftOther)
                     ' Called after all three probabilities of this scenario are assigned, so the
                     ' fit sees the new values rather than a mix of old and new.
                     aScen.AutoFitAllDeclineIfNecessary()
@@ -150,9 +150,9 @@ Friend Class EditStochasticDataForm
 
                 aFcst = ForecastsDGV.Rows(i).Tag
                 If Not (aFcst Is Nothing) Then
-                    aFcst.ReservesSumProbability = m_Run.ConvertFromGuiStringToFieldUnits(ForecastsDGV.Item(1, i).Value, PhysicalQuantityList.DimensionlessQuantity)
-                    aFcst.RatesSumProbability = m_Run.ConvertFromGuiStringToFieldUnits(ForecastsDGV.Item(2, i).Value, PhysicalQuantityList.DimensionlessQuantity)
-                    aFcst.DurationsSumProbability = m_Run.ConvertFromGuiStringToFieldUnits(ForecastsDGV.Item(3, i).Value, PhysicalQuantityList.DimensionlessQuantity)
+                    aFcst.ReservesSumProbability = m_Run.ConvertFromGuiStringToFieldUnits(ForecastsDGV.Item(1, i).Value, PhysicalQuantityList.ftOther)
+                    aFcst.RatesSumProbability = m_Run.ConvertFromGuiStringToFieldUnits(ForecastsDGV.Item(2, i).Value, PhysicalQuantityList.ftOther)
+                    aFcst.DurationsSumProbability = m_Run.ConvertFromGuiStringToFieldUnits(ForecastsDGV.Item(3, i).Value, PhysicalQuantityList.ftOther)
                 End If
 
             Next
@@ -344,7 +344,7 @@ Friend Class EditStochasticDataForm
                     newWeight = corrCount - prevCorrCount
                     prevCorrCount = corrCount
                     Dim logEntryStr As String = "Average correlation coefficient (of " & newWeight.ToString & ") for historical well reserves = " & resCorrelation.ToString("G4")
-                    Dim aLogEntry As New LogEntry With {.AboutEntity = aReservoir, .EntryType = LogEntryTypes.ComputationLog, .TextOfEntry = logEntryStr}
+                    Dim aLogEntry As New LogEntry With {.AboutEntity = aReservoir, .EntryType = LogEntryTypes.Information, .TextOfEntry = logEntryStr}
                     aLogEntry.WriteAndClear()
                     ' The raw sums are rolled up, so the run figure is weighted over every pair
                     ' rather than being an average of the reservoir averages.
@@ -414,7 +414,7 @@ Friend Class EditStochasticDataForm
                     newWeight = corrCount - prevCorrCount
                     prevCorrCount = corrCount
                     Dim logEntryStr As String = "Average correlation coefficient (of " & newWeight.ToString & ") for historical reservoir reserves = " & resCorrelation.ToString("G4")
-                    Dim aLogEntry As New LogEntry With {.AboutEntity = aField, .EntryType = LogEntryTypes.ComputationLog, .TextOfEntry = logEntryStr}
+                    Dim aLogEntry As New LogEntry With {.AboutEntity = aField, .EntryType = LogEntryTypes.Information, .TextOfEntry = logEntryStr}
                     aLogEntry.WriteAndClear()
                     reservoirsResSum = reservoirsResSum + resCorrSum
                     reservoirsResCorrWeightedSum = reservoirsResCorrWeightedSum + resCorrWeightedSum
@@ -472,7 +472,7 @@ Friend Class EditStochasticDataForm
                 Dim logEntryStr As String = "Average correlation coefficient (of " & newWeight.ToString() & ") for historical field reserves = " & weightedAverageFieldsReservesCorrelations.ToString("G4")
                 ' Logged against the run rather than an entity because the figure covers all
                 ' fields.
-                Dim aLogEntry As New LogEntry With {.AboutRun = m_Run, .EntryType = LogEntryTypes.ComputationLog, .TextOfEntry = logEntryStr}
+                Dim aLogEntry As New LogEntry With {.AboutRun = m_Run, .EntryType = LogEntryTypes.Information, .TextOfEntry = logEntryStr}
                 aLogEntry.WriteAndClear()
 
                 TopGroupReservesCorrelationTextBox.Text = weightedAverageFieldsReservesCorrelations.ToString("F2")
@@ -560,7 +560,7 @@ Friend Class EditStochasticDataForm
                     newWeight = corrCount - prevCorrCount
                     prevCorrCount = corrCount
                     Dim logEntryStr As String = "Average correlation coefficient (of " & newWeight.ToString & ") for historical well rates = " & rateCorrelation.ToString("G4")
-                    Dim aLogEntry As New LogEntry With {.AboutEntity = aReservoir, .EntryType = LogEntryTypes.ComputationLog, .TextOfEntry = logEntryStr}
+                    Dim aLogEntry As New LogEntry With {.AboutEntity = aReservoir, .EntryType = LogEntryTypes.Information, .TextOfEntry = logEntryStr}
                     aLogEntry.WriteAndClear()
                     wellsRateSum = wellsRateSum + resSum
                     wellsRateCorrWeightedSum = wellsRateCorrWeightedSum + resCorrWeightedSum
@@ -620,7 +620,7 @@ Friend Class EditStochasticDataForm
                     newWeight = corrCount - prevCorrCount
                     prevCorrCount = corrCount
                     Dim logEntryStr As String = "Average correlation coefficient (of " & newWeight.ToString & ") for historical reservoir rates = " & rateCorrelation.ToString("G4")
-                    Dim aLogEntry As New LogEntry With {.AboutEntity = aField, .EntryType = LogEntryTypes.ComputationLog, .TextOfEntry = logEntryStr}
+                    Dim aLogEntry As New LogEntry With {.AboutEntity = aField, .EntryType = LogEntryTypes.Information, .TextOfEntry = logEntryStr}
                     aLogEntry.WriteAndClear()
                     reservoirsRateSum = reservoirsRateSum + resCorrSum
                     reservoirsRateCorrWeightedSum = reservoirsRateCorrWeightedSum + resCorrWeightedSum
@@ -676,7 +676,7 @@ Friend Class EditStochasticDataForm
                 prevCorrCount = corrCount
 
                 Dim logEntryStr As String = "Average correlation coefficient (of " & newWeight.ToString() & ") for historical field rates = " & weightedAverageFieldsRateCorrelations.ToString("G4")
-                Dim aLogEntry As New LogEntry With {.AboutRun = m_Run, .EntryType = LogEntryTypes.ComputationLog, .TextOfEntry = logEntryStr}
+                Dim aLogEntry As New LogEntry With {.AboutRun = m_Run, .EntryType = LogEntryTypes.Information, .TextOfEntry = logEntryStr}
                 aLogEntry.WriteAndClear()
 
                 TopGroupRatesCorrelationTextBox.Text = weightedAverageFieldsRateCorrelations.ToString("F2")

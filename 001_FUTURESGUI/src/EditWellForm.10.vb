@@ -17,9 +17,9 @@ Partial Friend Class EditWellForm
             If sender Is Gpp_A_TextBox Then
                 ' Both GPP boxes share this handler, and the sender decides which coefficient is
                 ' written.
-                DataWellSegment.GPP_A = ConvertFromGuiStringToFieldUnits(Gpp_A_TextBox.Text, PhysicalQuantityList.GPP_A_WithNoTimeOrLiquidCorrection, 1.0, 1.0)
+                DataWellSegment.GPP_A = ConvertFromGuiStringToFieldUnits(Gpp_A_TextBox.Text, PhysicalQuantityList.ftGpp_A, 1.0, 1.0)
             Else
-                DataWellSegment.GPP_F = ConvertFromGuiStringToFieldUnits(Gpp_F_TextBox.Text, PhysicalQuantityList.GPP_F_WithNoTimeOrLiquidCorrection, 1.0, 1.0)
+                DataWellSegment.GPP_F = ConvertFromGuiStringToFieldUnits(Gpp_F_TextBox.Text, PhysicalQuantityList.ftGpp_F, 1.0, 1.0)
             End If
 
             ' Raised only after the model value is set. The catch block reports the error and
@@ -45,7 +45,7 @@ Partial Friend Class EditWellForm
             ' With a user-input start, the start cumulative comes from the user setting (plateau
             ' end or prediction start) and the start rate from the box. Otherwise both come from
             ' the decline model and the start box text is ignored.
-            If TempLdm.LiquidRateStartOption(TempLdm.m_DefaultOptionWhenSettingRatesToHonourPredStartOption) = ParameterSpecification.UserInput Then
+            If TempLdm.LiquidRateStartOption(TempLdm.m_DefaultOptionWhenSettingRatesToHonourPredStartOption) = ParameterSpecification.UserSpecified Then
                 If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                     LiquidStartCum = TempLdm.PrimaryDeclineModel.CumHydrocarbonAtPlateauEnd
                 Else
@@ -55,13 +55,13 @@ Partial Friend Class EditWellForm
                 ' Dividing by FactorToConvertFromOperatingDayRateToChartRate turns the displayed
                 ' chart rate back into an operating-day rate. For example, with a factor of 0.9, a
                 ' typed 900 becomes 1000.
-                LiquidStartRate = ConvertFromGuiStringToFieldUnits(Me.LiquidRateAtStartTextBox.Text, Core.PhysicalQuantityList.OilProductionRate) / DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate
+                LiquidStartRate = ConvertFromGuiStringToFieldUnits(Me.LiquidRateAtStartTextBox.Text, Core.PhysicalQuantityList.ftLiquidRate) / DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate
             Else
                 LiquidStartCum = TempLdm.CumOilAtPointThatLiquidStartHonours
                 LiquidStartRate = TempLdm.LiquidRateAtPointThatLiquidRateStartHonours
             End If
 
-            LiquidEndRate = ConvertFromGuiStringToFieldUnits(Me.LiquidRateAtEndTextBox.Text, Core.PhysicalQuantityList.OilProductionRate) / DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate
+            LiquidEndRate = ConvertFromGuiStringToFieldUnits(Me.LiquidRateAtEndTextBox.Text, Core.PhysicalQuantityList.ftLiquidRate) / DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate
 
             Dim LiquidTechnicalUr As Double
             ' The trend runs to the UR with the cutoff applied only when the cutoff option is
@@ -77,10 +77,10 @@ Partial Friend Class EditWellForm
             ' Only a user-input start with an edit to the end box shortens the trend's end time on
             ' negative rates. An edit to the start box, or a start taken from the model, reduces
             ' the first time step instead.
-            If TempLdm.LiquidRateStartOption(TempLdm.m_DefaultOptionWhenSettingRatesToHonourPredStartOption) = ParameterSpecification.UserInput And sender Is LiquidRateAtEndTextBox Then
-                UserActionOnNegativeValuesOption = DeclineModel.SubsidiaryTrendActionOnNegativeValues.ReduceEndTimeOfTrend
+            If TempLdm.LiquidRateStartOption(TempLdm.m_DefaultOptionWhenSettingRatesToHonourPredStartOption) = ParameterSpecification.UserSpecified And sender Is LiquidRateAtEndTextBox Then
+                UserActionOnNegativeValuesOption = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourSecondPoint
             Else
-                UserActionOnNegativeValuesOption = DeclineModel.SubsidiaryTrendActionOnNegativeValues.ReduceFirstTimeStepSizeOnHittingNegativeRates
+                UserActionOnNegativeValuesOption = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourFirstPoint
             End If
 
 
@@ -121,7 +121,7 @@ Partial Friend Class EditWellForm
 
         Try
             ' The pipeline is created from whatever the text box holds after the dialog returns.
-            FileUtilities.ShowOpenRunDialog(tubingNameTextBox, MyModelEntity.ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.Curbs, EvvezoBrowser.TypesToOpen.Pipelines, False)
+            FileUtilities.ShowOpenRunDialog(tubingNameTextBox, MyModelEntity.ParentModel.Database.Address, FUTUREDatabase.RecentFolderTypes.OpenPipeline, EvvezoBrowser.TypesToOpen.Pipelines, False)
             DataWellSegment.CreatePipelineFromLongName(tubingNameTextBox.Text)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -222,11 +222,11 @@ Partial Friend Class EditWellForm
             ' selection, falls back to UserInput, so renaming a combo item changes the mapping.
             Select Case DeclineFitComboBox.Text
                 Case "Autofit declines to historical data"
-                    DataWellSegment.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.FitToHistorical
+                    DataWellSegment.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.AutoFitHistoricalData
                 Case "Autofit declines to welltest data"
-                    DataWellSegment.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.FitToWelltest
+                    DataWellSegment.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.AutoFitWellTestData
                 Case Else
-                    DataWellSegment.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserInput
+                    DataWellSegment.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters
             End Select
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -259,7 +259,7 @@ Partial Friend Class EditWellForm
                     ' The back-pressure equation takes the GPP A and F coefficients. Every other
                     ' inflow equation takes the liquid PI.
                     Select Case DataWellSegment.InflowEquation
-                        Case WellProperties.InflowEquationTypes.BackPressureEqn
+                        Case WellProperties.InflowEquationTypes.GasPseudoPressure
                             DataWellSegment.GPP_A = TempCform.GPP_A
                             DataWellSegment.GPP_F = TempCform.GPP_F
                         Case Else
@@ -294,7 +294,7 @@ Partial Friend Class EditWellForm
             ' For non-main profiles, or when the model fixes the control to production-model
             ' rates, only a message is shown and the model is not written. The completion events
             ' are still raised.
-            If GUIWellSegment.ProfileType <> Well.ProfileTypes.Main_Profile Then
+            If GUIWellSegment.ProfileType <> Well.ProfileTypes.Simple Then
                 EvvezoTaskDialog.EvvezoMsgBox("The primary control on infill or incremental wells needs always to be 'Rates from Production Model'",
                                                 MsgBoxStyle.Information, "Evvezo FUTURES")
             Else
@@ -375,9 +375,9 @@ Partial Friend Class EditWellForm
             If TempRb.Checked = False Then Exit Sub
             ' Only the checked sender is reached here, so exactly one of these three assignments
             ' runs.
-            If TempRb Is PResFromReservoirOption Then DataWellSegment.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.ReservoirPressure
-            If TempRb Is PResFromBHPOption Then DataWellSegment.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.BottomHolePressure
-            If TempRb Is PResFromTHPOption Then DataWellSegment.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.TopPipelinePressure
+            If TempRb Is PResFromReservoirOption Then DataWellSegment.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromReservoir
+            If TempRb Is PResFromBHPOption Then DataWellSegment.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromWellTableBhp
+            If TempRb Is PResFromTHPOption Then DataWellSegment.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromWellTableThp
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
 
@@ -441,9 +441,9 @@ Partial Friend Class EditWellForm
             ' The option is read from the group's checked button, not from the sender. Within one
             ' radio group only one of these can be checked.
             With DataWellSegment
-                If MinTglrUserSpecifiedRadioButton.Checked Then .TGLRConstraintOption = ParameterSpecification.UserInput
-                If MinTglrFromHistoricalRadioButton.Checked Then .TGLRConstraintOption = ParameterSpecification.CalculateFromFormerTestsOrHistdata
-                If MinTglrFromWellTestRadioButton.Checked Then .TGLRConstraintOption = ParameterSpecification.CalculateFromWellTests
+                If MinTglrUserSpecifiedRadioButton.Checked Then .TGLRConstraintOption = ParameterSpecification.UserSpecified
+                If MinTglrFromHistoricalRadioButton.Checked Then .TGLRConstraintOption = ParameterSpecification.HonorLastPriorHistorical
+                If MinTglrFromWellTestRadioButton.Checked Then .TGLRConstraintOption = ParameterSpecification.HonorLastPriorWellTest
             End With
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -470,9 +470,9 @@ Partial Friend Class EditWellForm
             ' The option is read from the group's checked button, not from the sender. Within one
             ' radio group only one of these can be checked.
             With DataWellSegment
-                If DatumShiftUserSpecifiedRadioButton.Checked Then .PressureDatumShiftOption = ParameterSpecification.UserInput
-                If DatumShiftLastHistoricalRadioButton.Checked Then .PressureDatumShiftOption = ParameterSpecification.CalculateFromFormerTestsOrHistdata
-                If DatumShiftLastWellTestRadioButton.Checked Then .PressureDatumShiftOption = ParameterSpecification.CalculateFromWellTests
+                If DatumShiftUserSpecifiedRadioButton.Checked Then .PressureDatumShiftOption = ParameterSpecification.UserSpecified
+                If DatumShiftLastHistoricalRadioButton.Checked Then .PressureDatumShiftOption = ParameterSpecification.HonorLastPriorHistorical
+                If DatumShiftLastWellTestRadioButton.Checked Then .PressureDatumShiftOption = ParameterSpecification.HonorLastPriorWellTest
             End With
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -499,9 +499,9 @@ Partial Friend Class EditWellForm
             ' The option is read from the group's checked button, not from the sender. Within one
             ' radio group only one of these can be checked.
             With DataWellSegment
-                If ThpUserSpecifiedRadioButton.Checked Then .ThpLimitOption = ParameterSpecification.UserInput
-                If ThpLastHistoricalRadioButton.Checked Then .ThpLimitOption = ParameterSpecification.CalculateFromFormerTestsOrHistdata
-                If ThpLastWellTestRadioButton.Checked Then .ThpLimitOption = ParameterSpecification.CalculateFromWellTests
+                If ThpUserSpecifiedRadioButton.Checked Then .ThpLimitOption = ParameterSpecification.UserSpecified
+                If ThpLastHistoricalRadioButton.Checked Then .ThpLimitOption = ParameterSpecification.HonorLastPriorHistorical
+                If ThpLastWellTestRadioButton.Checked Then .ThpLimitOption = ParameterSpecification.HonorLastPriorWellTest
             End With
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)

@@ -31,7 +31,7 @@ Partial Class EditWellForm
                 ' bh for any other equation. Text that is not numeric does not raise an error.
                 ' Instead the model is told to use its default exponent.
                 If IsNumeric(b_cutTextBox.Text) Then
-                    If .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Power Then
+                    If .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftCcurve Then
                         .bc = ftCDbl(b_cutTextBox.Text)
                     Else
                         .bh = ftCDbl(b_cutTextBox.Text)
@@ -105,7 +105,7 @@ Partial Class EditWellForm
             ' Same rule as the cut exponent: the value goes into bc for Power and bh otherwise,
             ' and text that is not numeric selects the default exponent.
             If IsNumeric(b_rateTextBox.Text) Then
-                If DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.Equation = FUTURES.Core.DeclineModel.DeclineEquation.Power Then
+                If DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftCcurve Then
                     DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.bc = ftCDbl(b_rateTextBox.Text)
                 Else
                     DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.bh = ftCDbl(b_rateTextBox.Text)
@@ -132,7 +132,7 @@ Partial Class EditWellForm
         Try
             ' The gas exponent follows the same bc/bh split and default fallback as the oil boxes.
             If IsNumeric(b_GasRateTextBox.Text) Then
-                If DataWellSegment.ProductionModel.GasDeclineModel.Equation = FUTURES.Core.DeclineModel.DeclineEquation.Power Then
+                If DataWellSegment.ProductionModel.GasDeclineModel.Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftCcurve Then
                     DataWellSegment.ProductionModel.GasDeclineModel.bc = ftCDbl(b_GasRateTextBox.Text)
                 Else
                     DataWellSegment.ProductionModel.GasDeclineModel.bh = ftCDbl(b_GasRateTextBox.Text)
@@ -167,14 +167,14 @@ Partial Class EditWellForm
                     ' HCSurface quantity.
                     DataWellSegment.ProductionModel.GasDeclineModel.CumHydrocarbonAtPlateauStart =
                         ConvertFromGuiStringToFieldUnits(CStr(ftCDbl(cumGasAtRateStartTextBox.Text) * 1000000.0),
-                                                         FUTURES.Core.PhysicalQuantityList.HCSurface, 1000.0, 1.0)
+                                                         FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 1000.0, 1.0)
                 Else
                     DataWellSegment.ProductionModel.GasDeclineModel.UsePlateau = False
                 End If
             Else
                 DataWellSegment.ProductionModel.GasDeclineModel.CumHydrocarbonAtPlateauEnd =
                     ConvertFromGuiStringToFieldUnits(CStr(ftCDbl(plateauEnd_GasRateTextBox.Text) * 1000000.0),
-                                                     FUTURES.Core.PhysicalQuantityList.HCSurface, 1000.0, 1.0)
+                                                     FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 1000.0, 1.0)
             End If
             WriteGasRateURandPredictionStartToDeclineModel()
 
@@ -225,14 +225,14 @@ Partial Class EditWellForm
                     ' conversion as a LiqSurface quantity.
                     DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.CumHydrocarbonAtPlateauStart =
                         ConvertFromGuiStringToFieldUnits(CStr(ftCDbl(cumOilAtRateStartTextBox.Text) * 1000000.0),
-                                                         FUTURES.Core.PhysicalQuantityList.LiqSurface, 1.0, 1.0)
+                                                         FUTURES.Core.PhysicalQuantityList.ftLiquidCumulative, 1.0, 1.0)
                 Else
                     DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.UsePlateau = False
                 End If
             Else
                 DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.CumHydrocarbonAtPlateauEnd =
                     ConvertFromGuiStringToFieldUnits(CStr(ftCDbl(plateauEnd_RateTextBox.Text) * 1000000.0),
-                                                     FUTURES.Core.PhysicalQuantityList.LiqSurface, 1.0, 1.0)
+                                                     FUTURES.Core.PhysicalQuantityList.ftLiquidCumulative, 1.0, 1.0)
             End If
             WriteOilRateURandPredictionStartToDeclineModel()
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -259,14 +259,14 @@ Partial Class EditWellForm
                         ' model, applied to the cut model.
                         .CumHydrocarbonAtPlateauStart = _
                             ConvertFromGuiStringToFieldUnits(CStr(ftCDbl(cumOilAtCutStartTextBox.Text) * 1000000.0), _
-                                FUTURES.Core.PhysicalQuantityList.LiqSurface, 1.0, 1.0)
+                                FUTURES.Core.PhysicalQuantityList.ftLiquidCumulative, 1.0, 1.0)
                     Else
                         .UsePlateau = False
                     End If
                 Else
                     .CumHydrocarbonAtPlateauEnd = _
                         ConvertFromGuiStringToFieldUnits(CStr(ftCDbl(plateauEnd_CutTextBox.Text) * 1000000.0), _
-                                                         FUTURES.Core.PhysicalQuantityList.LiqSurface, 1.0, 1.0)
+                                                         FUTURES.Core.PhysicalQuantityList.ftLiquidCumulative, 1.0, 1.0)
                 End If
             End With
             WriteCutURandPredictionStartToDeclineModel()
@@ -325,7 +325,7 @@ Partial Class EditWellForm
     ''' to the cut option.
     ''' </summary>
     Private Function CutOffOption_RelevantForLiquidAndGorTrends() As RadioButton
-        If DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.Rate Then
+        If DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend Then
             CutOffOption_RelevantForLiquidAndGorTrends = CutOffOption_Rate
         Else
             CutOffOption_RelevantForLiquidAndGorTrends = CutOffOption_Cut
@@ -343,11 +343,11 @@ Partial Class EditWellForm
             ' the newly checked button.
             If RadioSender.Checked = False Then Exit Sub
             If eventSender Is cutDeclineWithLiquidTrendRadioButton Then
-                DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.Cut
+                DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend
             ElseIf eventSender Is rateDeclineWithLiquidTrendRadioButton Then
-                DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.Rate
+                DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
             Else
-                DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.TwoDeclines
+                DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidCalculationType = FUTURES.Core.DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines
             End If
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -400,8 +400,8 @@ Partial Class EditWellForm
 
     Private Sub UpdateIncrementGroupLabel()
         Select Case GUIWellSegment.ProfileType
-            Case FUTURES.Core.Well.ProfileTypes.Acceleration : IncrementGroupBox.Text = "Take acceleration from"
-            Case FUTURES.Core.Well.ProfileTypes.Incremental : IncrementGroupBox.Text = "Add incremental profile to"
+            Case FUTURES.Core.Well.ProfileTypes.Infill : IncrementGroupBox.Text = "Take acceleration from"
+            Case FUTURES.Core.Well.ProfileTypes.Increment : IncrementGroupBox.Text = "Add incremental profile to"
             ' Profile types other than acceleration and incremental leave the group box untitled.
             Case Else : IncrementGroupBox.Text = ""
         End Select
@@ -409,7 +409,7 @@ Partial Class EditWellForm
 
     Private Sub UpdateLabelsForNetworkType()
         ' Any network type other than Production is treated as injection.
-        If GUIWellSegment.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.Production Then 'production network
+        If GUIWellSegment.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.ftProduction Then 'production network
             PI_label.Text = "Productivity index"
             BhpLimitLabel.Text = "Minimum BHP"
             ThpConstraintGroupBox.Text = "Minimum THP"
@@ -433,7 +433,7 @@ Partial Class EditWellForm
             Frame5.Text = "Type of injection model"
             Label21.Text = "For well using its own injection table"
             ' Within injection, any type other than WaterInjection is labelled as gas.
-            If GUIWellSegment.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.WaterInjection Then
+            If GUIWellSegment.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.ftWaterInjection Then
                 ' On injection networks only the first two column headers are set. LiquidRate and
                 ' GOR keep whatever text they already had.
                 If UnitsLabel.IsMetric Then
@@ -457,17 +457,17 @@ Partial Class EditWellForm
         ' The join labels follow the table's index variable. Gas volumes by either measure share
         ' one label.
         Select Case DataWellSegment.ProductionModel.Table.IndexVariable
-            Case FUTURES.Core.TableIndexVariables.GasVc, _
-                 FUTURES.Core.TableIndexVariables.GasVh
+            Case FUTURES.Core.TableIndexVariables.ftProdGas, _
+                 FUTURES.Core.TableIndexVariables.ftInjectionGas
                 JoinCumLabel.Text = "Cumulative gas"
                 JoinTableCumUnitsLabel.Text = UnitsLabel.GasVolume
-            Case FUTURES.Core.TableIndexVariables.OilVc
+            Case FUTURES.Core.TableIndexVariables.ftOil
                 JoinCumLabel.Text = "Cumulative oil"
                 JoinTableCumUnitsLabel.Text = UnitsLabel.LiqVolume
-            Case FUTURES.Core.TableIndexVariables.WatVc
+            Case FUTURES.Core.TableIndexVariables.ftInjectionWater
                 JoinCumLabel.Text = "Cumulative water"
                 JoinTableCumUnitsLabel.Text = UnitsLabel.LiqVolume
-            Case FUTURES.Core.TableIndexVariables.OpDays
+            Case FUTURES.Core.TableIndexVariables.ftOperatingDays
                 JoinCumLabel.Text = "Cum. operating days"
                 JoinTableCumUnitsLabel.Text = "Days"
             ' An index variable not listed above throws, so a new one must be added here before

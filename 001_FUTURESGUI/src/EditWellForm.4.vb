@@ -54,28 +54,28 @@ Partial Friend Class EditWellForm
                         ' Gas models and gas injector networks use the gas PI quantity with an
                         ' extra 0.001 scaling factor. All other cases use the liquid PI
                         ' quantity.
-                        If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Gas Or
-                            .Well.ParentNetwork.NetworkType = NetworkTypeList.gas_injectors Then
-                            wf1_pi.Text = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.GasProductivityIndex, 0.001)
+                        If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Or
+                            .Well.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection Then
+                            wf1_pi.Text = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.ftGasProdIndex, 0.001)
                         Else
-                            wf1_pi.Text = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.LiquidProductivityIndex)
+                            wf1_pi.Text = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.ftLiquidProdIndex)
                         End If
                     Else : wf1_pi.Text = "" ' -- to indicate use default liquid PI
                     End If
-                Case WellProperties.InflowEquationTypes.GPP
+                Case WellProperties.InflowEquationTypes.GasPseudoPressure
                     GppRadioButton.Checked = True
                     GppFactorsGroupBox.Enabled = True
                     wf1_pi.Enabled = False
                     PI_label.Enabled = False
                     PIunitsLabel.Enabled = False
-                    Gpp_A_TextBox.Text = ConvertFromFieldToGuiUnitsString(.GPP_A, PhysicalQuantityList.ProductivityIndexNindex)
-                    Gpp_F_TextBox.Text = ConvertFromFieldToGuiUnitsString(.GPP_F, PhysicalQuantityList.GasLiftGasLiquidRatio)
+                    Gpp_A_TextBox.Text = ConvertFromFieldToGuiUnitsString(.GPP_A, PhysicalQuantityList.ftGpp_A)
+                    Gpp_F_TextBox.Text = ConvertFromFieldToGuiUnitsString(.GPP_F, PhysicalQuantityList.ftGpp_F)
             End Select
 
             OnstreamDatePicker.Value = .TerminationDate
 
             ' Cost is scaled by 1e-6 before display, e.g. 2,500,000 shows as 2.5.
-            CostTextBox.Text = ConvertFromFieldToGuiUnitsString(0.000001 * .Cost, PhysicalQuantityList.Dollars)
+            CostTextBox.Text = ConvertFromFieldToGuiUnitsString(0.000001 * .Cost, PhysicalQuantityList.ftOther)
 
             CashFlowComboBox.Text = GUIWellSegment.CashFlowName
             currencyComboBox.Text = GUIWellSegment.CurrencyUnit
@@ -85,7 +85,7 @@ Partial Friend Class EditWellForm
                Else ActivityGroupComboBox.Text = GUIWellSegment.ActivityGroup.Name
 
             ' Any linkage other than EndOfGroup is shown as linked to group start.
-            If myWellProperties.CompletionLinkage = ActivityProperties.LinkageToGroup.EndOfGroup Then
+            If myWellProperties.CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd Then
                 ActivityGroupLinkComboBox.Text = "Link to Group End"
             Else : ActivityGroupLinkComboBox.Text = "Link to Group Start"
             End If
@@ -114,9 +114,9 @@ Partial Friend Class EditWellForm
                 End If
             End With
 
-            ratesMultiplierTextbox.Text = ConvertFromFieldToGuiUnitsString(.RateMultiplier, PhysicalQuantityList.Dollars)
-            reservesMultiplierTextBox.Text = ConvertFromFieldToGuiUnitsString(.ReservesMultiplier, PhysicalQuantityList.Dollars)
-            ValueMultiplierTextBox.Text = ConvertFromFieldToGuiUnitsString(.ValueMultiplier, PhysicalQuantityList.Dollars)
+            ratesMultiplierTextbox.Text = ConvertFromFieldToGuiUnitsString(.RateMultiplier, PhysicalQuantityList.ftOther)
+            reservesMultiplierTextBox.Text = ConvertFromFieldToGuiUnitsString(.ReservesMultiplier, PhysicalQuantityList.ftOther)
+            ValueMultiplierTextBox.Text = ConvertFromFieldToGuiUnitsString(.ValueMultiplier, PhysicalQuantityList.ftOther)
 
             If UnitsLabel.IsMetric Then OilDensityGroupBox.Text = "Oil density at surface conditions (leave blank to use reservoir value, " &
               .ParentReservoirProperties.OilComposition.OilDensityAtSurface_Metric().ToString & " kg/m3)" _
@@ -128,27 +128,27 @@ Partial Friend Class EditWellForm
             If Double.IsNaN(.APIatZeroCumOil) Then
                 OriginalOilDensityTextBox.Text = ""
                 dDensity_dCumTextBox.Text = ""
-            Else : OriginalOilDensityTextBox.Text = ConvertFromFieldToGuiUnitsString(.APIatZeroCumOil, PhysicalQuantityList.Density)
+            Else : OriginalOilDensityTextBox.Text = ConvertFromFieldToGuiUnitsString(.APIatZeroCumOil, PhysicalQuantityList.ftOilDensity)
                 If Double.IsNaN(.delAPI_delCumOil) Then
                     dDensity_dCumTextBox.Text = ""
                 Else
                     ' Both factors of 1e6 express the slope per million units of cumulative in
                     ' either unit system.
-                    dDensity_dCumTextBox.Text = ConvertFromFieldToGuiUnitsString(.delAPI_delCumOil, PhysicalQuantityList.delDensity_delCuml, 1000000.0, 1000000.0)
+                    dDensity_dCumTextBox.Text = ConvertFromFieldToGuiUnitsString(.delAPI_delCumOil, PhysicalQuantityList.ftDelOilDensityDelOil, 1000000.0, 1000000.0)
                 End If
             End If
-            wf1_weight.Text = ConvertFromFieldToGuiUnitsString(.ShareOfReservoirProductionUserSpecified, PhysicalQuantityList.Dollars)
+            wf1_weight.Text = ConvertFromFieldToGuiUnitsString(.ShareOfReservoirProductionUserSpecified, PhysicalQuantityList.ftOther)
 
             ' The reservoir equilibrium FGLR shown in the caption is rounded to 4 decimal
             ' places in the user's units.
             Label35.Text = "Equilibrium free-gas:liquid ratio (leave blank for well to converge to reservoir equilibrium FGLR = " &
-                Math.Round(ConvertFromFieldToGuiUnitsDbl(.ParentReservoirProperties.MaterialBalance.EquilibriumFreeGasLiquidRatio, PhysicalQuantityList.GasOilRatio), 4)
+                Math.Round(ConvertFromFieldToGuiUnitsDbl(.ParentReservoirProperties.MaterialBalance.EquilibriumFreeGasLiquidRatio, PhysicalQuantityList.ftGOR), 4)
             ' The units suffix must match the units used for the value above.
             If UnitsLabel.IsMetric Then Label35.Text &= " ksm³/sm³)" Else Label35.Text &= " kscf/stb)"
 
             ' Only the frame that matches the chosen gas option is visible.
             Select Case .ProductionModel.GasOptionWithDecline
-                Case ProductionModel.GasOptionsWithDecline.FGLRa
+                Case ProductionModel.GasOptionsWithDecline.FglrTrend
                     optionFGLR.Checked = True
                     FGLRparametersFrame.Visible = True
                     gorTrendFrame.Visible = False
@@ -158,40 +158,40 @@ Partial Friend Class EditWellForm
                     FGLRparametersFrame.Visible = False
                     gorTrendFrame.Visible = True
                     gasRateDeclineFrame.Visible = False
-                Case ProductionModel.GasOptionsWithDecline.GasDecline
+                Case ProductionModel.GasOptionsWithDecline.DeclineModel
                     optionGasDecline.Checked = True
                     FGLRparametersFrame.Visible = False
                     gorTrendFrame.Visible = False
                     gasRateDeclineFrame.Visible = True
             End Select
 
-            wf1_uptime.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.UptimeFactor, PhysicalQuantityList.Dollars)
+            wf1_uptime.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.UptimeFactor, PhysicalQuantityList.ftOther)
 
         End With 'myWellProperties
 
         With DataWellSegment
-            _wf1_maxrates_1.Text = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.ProductionRate)
-            _wf1_maxrates_2.Text = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.ProductionRate)
-            _wf1_maxrates_3.Text = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.ProductionRate)
+            _wf1_maxrates_1.Text = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.ftLiquidRate)
+            _wf1_maxrates_2.Text = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.ftLiquidRate)
+            _wf1_maxrates_3.Text = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.ftLiquidRate)
             ' Gas rate limits use the gas rate quantity with an extra 0.001 scaling factor, as
             ' do the gas abandonment rate and the gas PI.
-            _wf1_maxrates_4.Text = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.GasProductionRate, 0.001)
-            _wf1_maxrates_5.Text = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.GasProductionRate, 0.001)
-            _wf1_maxrates_6.Text = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.GasProductionRate, 0.001)
-            MinTglrTextBox.Text = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.GasOilRatio)
+            _wf1_maxrates_4.Text = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            _wf1_maxrates_5.Text = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            _wf1_maxrates_6.Text = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            MinTglrTextBox.Text = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.ftGOR)
             Select Case .TGLRConstraintOption
-                Case ParameterSpecification.AutoFromHistoricalData : MinTglrFromHistoricalRadioButton.Checked = True : MinTglrTextBox.Enabled = False
-                Case ParameterSpecification.AutoFromWellTestData : MinTglrFromWellTestRadioButton.Checked = True : MinTglrTextBox.Enabled = False
+                Case ParameterSpecification.HonorLastPriorHistorical : MinTglrFromHistoricalRadioButton.Checked = True : MinTglrTextBox.Enabled = False
+                Case ParameterSpecification.HonorLastPriorWellTest : MinTglrFromWellTestRadioButton.Checked = True : MinTglrTextBox.Enabled = False
                 Case ParameterSpecification.UserSpecified : MinTglrUserSpecifiedRadioButton.Checked = True : MinTglrTextBox.Enabled = True
             End Select
             If .TGLRonlyBelowMaxLiftGas Then TGLRonlyBelowMaxRadioButton.Checked = True Else TGLRalwaysRadioButton.Checked = True
 
             ' The abandonment limits come from the well's top choke.
             Dim myTopChoke As Choke = .TopChoke
-            AbandonmentOilRateTextBox.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentOilRate, PhysicalQuantityList.ProductionRate)
-            AbandonmentGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentGasRate, PhysicalQuantityList.GasProductionRate, 0.001)
-            wf1_watercut.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentWaterCut, PhysicalQuantityList.Dollars)
-            wf1_gor.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentPGOR, PhysicalQuantityList.GasOilRatio)
+            AbandonmentOilRateTextBox.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentOilRate, PhysicalQuantityList.ftLiquidRate)
+            AbandonmentGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, 0.001)
+            wf1_watercut.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentWaterCut, PhysicalQuantityList.ftOther)
+            wf1_gor.Text = ConvertFromFieldToGuiUnitsString(myTopChoke.AbandonmentPGOR, PhysicalQuantityList.ftGOR)
 
             Dim myModel As Model = GUIWellSegment.ParentModel
             ' UDF weights take their physical quantities from the model, so their units follow
@@ -202,20 +202,20 @@ Partial Friend Class EditWellForm
             UdfPGasWeightTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.UdfProdGasWeight, myModel.UdfGasWeightPhysicalQuantity, myModel.UdfGasWeightFieldToMetricConversionMultiplier)
             UdfLiftGasWeightTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.UdfLiftGasWeight, myModel.UdfGasWeightPhysicalQuantity, myModel.UdfGasWeightFieldToMetricConversionMultiplier)
 
-            powerBaseLoadTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.Dollars)
-            powerForOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.EnergyPerLiquidVolume)
-            PowerForWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.EnergyPerLiquidVolume)
-            powerForTotalGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.EnergyPerVolume)
-            powerForLiftGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.EnergyPerVolume)
-            powerForInjWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.EnergyPerLiquidVolume)
-            powerForInjGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.EnergyPerVolume)
+            powerBaseLoadTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.ftOther)
+            powerForOilTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.ftInverseLiquid)
+            PowerForWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.ftInverseLiquid)
+            powerForTotalGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.ftInverseGas)
+            powerForLiftGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.ftInverseGas)
+            powerForInjWaterTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.ftInverseLiquid)
+            powerForInjGasTextBox.Text = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.ftInverseGas)
         End With
 
 
         Select Case GUIWellSegment.ProfileType
             Case Well.ProfileTypes.Simple : ProfileType_Simple_RadioButton.Checked = True
-            Case Well.ProfileTypes.IncrementIncrement : ProfileType_Infill_RadioButton.Checked = True
-            Case Well.ProfileTypes.IncrementBase : ProfileType_Increment_RadioButton.Checked = True
+            Case Well.ProfileTypes.Infill : ProfileType_Infill_RadioButton.Checked = True
+            Case Well.ProfileTypes.Increment : ProfileType_Increment_RadioButton.Checked = True
             ' Unknown profile types raise an error, so the form never opens with no profile
             ' option selected.
             Case Else : Throw New System.ApplicationException("Unexpected Profile Type. Please contact Evvezo - tel +44 20 7946 0000 or email support@vendor.example. ")
@@ -226,11 +226,11 @@ Partial Friend Class EditWellForm
         IncrementToSingleWellComboBox.Enabled = False : IncrementToSingleWellComboBox.Text = ""
         Select Case GUIWellSegment.IncrementRecipient
             Case Well.IncrementRecipients.Reservoir : IncrementToReservoirRadioButton.Checked = True
-            Case Well.IncrementRecipients.NodeNonFlowingIncluded : IncrementToNodeDirectWellsRadioButton.Checked = True
-            Case Well.IncrementRecipients.Node : IncrementToNodeAllWellsRadioButton.Checked = True
-            Case Well.IncrementRecipients.SameParentSameReservoir : IncrementToSameParentNodeAndSameReservoirRadioButton.Checked = True
-            Case Well.IncrementRecipients.LowerWellsWithSameReservoir : IncrementToLowerWellsWithSameReservoirRadioButton.Checked = True
-            Case Well.IncrementRecipients.SingleWell
+            Case Well.IncrementRecipients.NodeDirectDescendentWells : IncrementToNodeDirectWellsRadioButton.Checked = True
+            Case Well.IncrementRecipients.NodeAllLowerWells : IncrementToNodeAllWellsRadioButton.Checked = True
+            Case Well.IncrementRecipients.NodeDirectDescendentWellsWithSameReservoir : IncrementToSameParentNodeAndSameReservoirRadioButton.Checked = True
+            Case Well.IncrementRecipients.NodeAllLowerWellsWithSameReservoir : IncrementToLowerWellsWithSameReservoirRadioButton.Checked = True
+            Case Well.IncrementRecipients.IndividualWell
                 IncrementToSingleWellRadioButton.Checked = True
                 IncrementToSingleWellComboBox.Enabled = True
                 IncrementToSingleWellComboBox.Text = GUIWellSegment.NameOfSingleWellForIncAcc
@@ -250,8 +250,8 @@ Partial Friend Class EditWellForm
         End Select
 
         Select Case DataWellSegment.ProductionModel.DeclineFitOption
-            Case ProductionModel.DeclineFitOptions.AutofitToHistoricalData : DeclineFitComboBox.Text = "Autofit declines to historical data"
-            Case ProductionModel.DeclineFitOptions.AutofitToWellTestData : DeclineFitComboBox.Text = "Autofit declines to welltest data"
+            Case ProductionModel.DeclineFitOptions.AutoFitHistoricalData : DeclineFitComboBox.Text = "Autofit declines to historical data"
+            Case ProductionModel.DeclineFitOptions.AutoFitWellTestData : DeclineFitComboBox.Text = "Autofit declines to welltest data"
             ' Any fit option other than the two autofit choices is shown as manual.
             Case Else : DeclineFitComboBox.Text = "Manually fit declines"
         End Select
@@ -263,7 +263,7 @@ Partial Friend Class EditWellForm
         ' table with no data, shows them blank.
         tableRunNameBox.Text = "" : tableEntityNameCombo.Items.Clear() : tableEntityNameCombo.Text = ""
         ' The table controls are filled only for historical volume models.
-        If DataWellSegment.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.HistoricalVolumes Then
+        If DataWellSegment.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table Then
             honourTableShutInPeriodsCheckBox.Checked = DataWellSegment.ProductionModel.TableFromProfile.HonourShutInPeriods
             With DataWellSegment.ProductionModel
                 If .TableIsAdjustable Then
@@ -278,17 +278,17 @@ Partial Friend Class EditWellForm
                         Dim xValue As Double = .AdjTable.AdjPt_XValues(Pt)
                         ' X values are scaled by 1e-6 after unit conversion and kept to 6
                         ' significant figures, e.g. 2,500,000 becomes 2.5.
-                        row.Cells(Xvals.Index).Value = ConversionUtilities.sig_fig_convert(0.000001 * ConvertFromFieldToGuiUnitsDbl(xValue, PhysicalQuantityList.Mmstb), 6)
+                        row.Cells(Xvals.Index).Value = ConversionUtilities.sig_fig_convert(0.000001 * ConvertFromFieldToGuiUnitsDbl(xValue, PhysicalQuantityList.ftLiquidCumulative), 6)
                         row.Cells(DateColumn.Index).Value = .AdjTable.ForecastDateFromTableIndexVariable(xValue).ToFUTUREStoredDateFormat
 
                         Dim mainFluidRateValue As Double = .AdjTable.AdjPt_RefFluidRate(Pt)
-                        If .NetworkType = NetworkTypeList.gas_injectors Then
-                            row.Cells(MainFluidRate.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(mainFluidRateValue, PhysicalQuantityList.GasProductionRate), 6)
+                        If .NetworkType = NetworkTypeList.ftGasInjection Then
+                            row.Cells(MainFluidRate.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(mainFluidRateValue, PhysicalQuantityList.ftGasRate), 6)
                         Else
-                            row.Cells(MainFluidRate.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(mainFluidRateValue, PhysicalQuantityList.ProductionRate), 6)
+                            row.Cells(MainFluidRate.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(mainFluidRateValue, PhysicalQuantityList.ftLiquidRate), 6)
                         End If
 
-                        If .NetworkType = NetworkTypeList.OilAndGasProducers Then
+                        If .NetworkType = NetworkTypeList.ftProduction Then
                             ' Water cut is shown as one minus oil cut, e.g. oil cut 0.2 shows
                             ' 0.8.
                             Dim wcValue As Double = 1 - .AdjTable.AdjPt_OilCut(Pt)
@@ -298,10 +298,10 @@ Partial Friend Class EditWellForm
                             ' 0.2 = 2500, so here the reference rate is treated as the oil
                             ' rate.
                             Dim liquidRateValue As Double = mainFluidRateValue / .AdjTable.AdjPt_OilCut(Pt)
-                            row.Cells(LiquidRate.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(liquidRateValue, PhysicalQuantityList.ProductionRate), 6)
+                            row.Cells(LiquidRate.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(liquidRateValue, PhysicalQuantityList.ftLiquidRate), 6)
 
                             Dim gorValue As Double = .AdjTable.AdjPt_PGOR(Pt)
-                            row.Cells(GOR.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(gorValue, PhysicalQuantityList.GasOilRatio), 6)
+                            row.Cells(GOR.Index).Value = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(gorValue, PhysicalQuantityList.ftGOR), 6)
                         End If
                     Next
                 Else
@@ -320,34 +320,34 @@ Partial Friend Class EditWellForm
                 ' The table index variable sets the units of both join cumulatives. Gas and
                 ' injection gas use Bcf, operating days are unscaled, and injection water and
                 ' cumulative oil use MMstb.
-                If .Table.IndexVariable = TableIndexVariables.GasResRainFall Then
+                If .Table.IndexVariable = TableIndexVariables.ftProdGas Then
                     TableLookupByGasOption.Checked = True
-                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Bcf, 0.000000001, 0.000001)
-                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Bcf, 0.000000001, 0.000001)
-                ElseIf .Table.IndexVariable = TableIndexVariables.InjectionGas Then
+                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                ElseIf .Table.IndexVariable = TableIndexVariables.ftInjectionGas Then
                     TableLookupByInjectionGas.Checked = True
-                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Bcf, 0.000000001, 0.000001)
-                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Bcf, 0.000000001, 0.000001)
-                ElseIf .Table.IndexVariable = TableIndexVariables.OpDays Then
+                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                ElseIf .Table.IndexVariable = TableIndexVariables.ftOperatingDays Then
                     TableLookupByOpDaysOption.Checked = True
-                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Dollars, 1, 1)
-                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Dollars, 1, 1)
-                ElseIf .Table.IndexVariable = TableIndexVariables.InjectionWater Then
+                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftOther, 1, 1)
+                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftOther, 1, 1)
+                ElseIf .Table.IndexVariable = TableIndexVariables.ftInjectionWater Then
                     TableLookupByInjectionWater.Checked = True
-                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.MmStb, 0.000001, 0.000001)
-                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.MmStb, 0.000001, 0.000001)
+                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
                 Else 'index variable is cumulative oil
                     TableLookupByOilOption.Checked = True
-                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.MmStb, 0.000001, 0.000001)
-                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.MmStb, 0.000001, 0.000001)
+                    JoinTableCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                    JoinHistoryCumText.Text = ConvertFromFieldToGuiUnitsString(.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
                 End If
 
                 JoinTableDateTimePicker.Value = .TableFromProfile.JoinTableDate
                 JoinHistoryDateTimePicker.Value = .TableFromProfile.JoinHistDate
 
                 Select Case .TableFromProfile.JoinOption
-                    Case TableFromDbProfile.TableJoinOptions.JoinAsHistory : TableJoinStandardRadioButton.Checked = True
-                    Case TableFromDbProfile.TableJoinOptions.JoinAsUserSpecified : TableJoinSpecifiedRadioButton.Checked = True
+                    Case TableFromDbProfile.TableJoinOptions.StandardJoin : TableJoinStandardRadioButton.Checked = True
+                    Case TableFromDbProfile.TableJoinOptions.SpecifyPoints : TableJoinSpecifiedRadioButton.Checked = True
                     ' Unknown join options raise an error rather than leaving both join
                     ' buttons unselected.
                     Case Else : Throw New System.ApplicationException("Unexpected Table join option. Please contact Evvezo")
@@ -363,9 +363,9 @@ Partial Friend Class EditWellForm
         End If
 
         Select Case DataWellSegment.LocalReservoirPressureOption
-            Case WellProperties.LocalReservoirPressureOptions.FromParentReservoir : PResFromReservoirOption.Checked = True
-            Case WellProperties.LocalReservoirPressureOptions.FromBHP : PResFromBHPOption.Checked = True
-            Case WellProperties.LocalReservoirPressureOptions.FromTHP : PResFromTHPOption.Checked = True
+            Case WellProperties.LocalReservoirPressureOptions.FromReservoir : PResFromReservoirOption.Checked = True
+            Case WellProperties.LocalReservoirPressureOptions.FromWellTableBhp : PResFromBHPOption.Checked = True
+            Case WellProperties.LocalReservoirPressureOptions.FromWellTableThp : PResFromTHPOption.Checked = True
             ' Any option not listed falls back to the parent reservoir.
             Case Else : PResFromReservoirOption.Checked = True
         End Select
@@ -379,24 +379,24 @@ Partial Friend Class EditWellForm
             tubingNameTextBox.Text = ""
             UnstableFlowUptimeLossTextBox.Text = ""
         Else : tubingNameTextBox.Text = DataWellSegment.TopPipeline.DatabaseLongName
-            UnstableFlowUptimeLossTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.UnstableFlowUptimeLoss, PhysicalQuantityList.Dollars)
+            UnstableFlowUptimeLossTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.UnstableFlowUptimeLoss, PhysicalQuantityList.ftOther)
         End If
         AllowVfpExtrapolationCheckBox.Checked = DataWellSegment.IsAllowedToExtrapolatePipelineTable
         ControllablePressureDropCheckBox.Checked = DataWellSegment.TopChoke.ControllablePressureDrop
 
-        ReservoirToWellShiftTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.ReservoirWellDatumShift, PhysicalQuantityList.Pressure)
-        WellToTubingShiftTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.NodeToPipelineDatumShift, PhysicalQuantityList.Pressure)
+        ReservoirToWellShiftTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.ReservoirWellDatumShift, PhysicalQuantityList.ftPressure)
+        WellToTubingShiftTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.NodeToPipelineDatumShift, PhysicalQuantityList.ftPressure)
         Select Case DataWellSegment.PressureDatumShiftOption
-            Case ParameterSpecification.AutoFromHistoricalData : DatumShiftLastHistoricalRadioButton.Checked = True
-            Case ParameterSpecification.AutoFromWellTestData : DatumShiftLastWellTestRadioButton.Checked = True
+            Case ParameterSpecification.HonorLastPriorHistorical : DatumShiftLastHistoricalRadioButton.Checked = True
+            Case ParameterSpecification.HonorLastPriorWellTest : DatumShiftLastWellTestRadioButton.Checked = True
             Case ParameterSpecification.UserSpecified : DatumShiftUserSpecifiedRadioButton.Checked = True
         End Select
 
-        BhpLimitTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.ManifoldPressureLimit, PhysicalQuantityList.Pressure)
-        ThpLimitTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.ThpLimit, PhysicalQuantityList.Pressure)
+        BhpLimitTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.ManifoldPressureLimit, PhysicalQuantityList.ftPressure)
+        ThpLimitTextBox.Text = ConvertFromFieldToGuiUnitsString(DataWellSegment.ThpLimit, PhysicalQuantityList.ftPressure)
         Select Case DataWellSegment.ThpLimitOption
-            Case ParameterSpecification.AutoFromHistoricalData : ThpLastHistoricalRadioButton.Checked = True
-            Case ParameterSpecification.AutoFromWellTestData : ThpLastWellTestRadioButton.Checked = True
+            Case ParameterSpecification.HonorLastPriorHistorical : ThpLastHistoricalRadioButton.Checked = True
+            Case ParameterSpecification.HonorLastPriorWellTest : ThpLastWellTestRadioButton.Checked = True
             ' Any option other than the two automatic ones is shown as user specified.
             Case Else : ThpUserSpecifiedRadioButton.Checked = True
         End Select
@@ -418,18 +418,18 @@ Partial Friend Class EditWellForm
             Else : readCumsFromHistCheck.CheckState = CheckState.Unchecked : readCumsFromHistCheck.Text = "Read from historical data"
             End If
 
-            If .ParentNetwork.NetworkType = NetworkTypeList.OilAndGasProducers Then
+            If .ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 ' Cumulatives are divided by 1e6 before conversion and shown to 10 significant
                 ' figures, e.g. 12,345,678 stb shows as 12.345678.
-                oilCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl((.CumOilAtPredStart / 1000000.0), PhysicalQuantityList.MmStb), 10)
-                gasCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumTotalGasAtPredStart, PhysicalQuantityList.Bcf, 0.000000001, 0.000001), 10)
-                waterCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumWaterAtPredStart / 1000000.0, PhysicalQuantityList.MmStb), 10)
+                oilCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl((.CumOilAtPredStart / 1000000.0), PhysicalQuantityList.ftLiquidCumulative), 10)
+                gasCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumTotalGasAtPredStart, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001), 10)
+                waterCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumWaterAtPredStart / 1000000.0, PhysicalQuantityList.ftLiquidCumulative), 10)
             Else
                 ' Non-producer networks have no oil cumulative, so zero is shown and the gas
                 ' and water boxes take the injection cumulatives.
                 oilCumAtStartTextBox.Text = "0"
-                gasCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumGasInjAtPredStart, PhysicalQuantityList.Bcf, 0.000000001, 0.000001), 10)
-                waterCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumWaterInjAtPredStart / 1000000.0, PhysicalQuantityList.MmStb), 10)
+                gasCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumGasInjAtPredStart, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001), 10)
+                waterCumAtStartTextBox.Text = sig_fig_convert(ConvertFromFieldToGuiUnitsDbl(.CumWaterInjAtPredStart / 1000000.0, PhysicalQuantityList.ftLiquidCumulative), 10)
             End If
         End With
 
@@ -438,8 +438,8 @@ Partial Friend Class EditWellForm
         FillBoxesEtcFromFormDeclineModel()
 
         'Display the PI units 
-        If DataWellSegment.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Gas _
-          Or GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.gas_injectors Then
+        If DataWellSegment.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly _
+          Or GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection Then
             ' Gas models and gas injector networks show gas PI units; all others show liquid
             ' PI units.
             PIunitsLabel.Text = UnitsLabel.GasProductivityIndex

@@ -4,7 +4,7 @@ Partial Friend Class EditWellForm
 	Inherits EditRunEntityForm
 
 	Private Sub SetUserSpecifiedOrAutoLabels()
-		Dim labelText As String = If(DataWellSegment.ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecified, "User specified", "Auto")
+		Dim labelText As String = If(DataWellSegment.ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters, "User specified", "Auto")
 		For Each rb As RadioButton In radioButtonsForUserSpecifiedOrAuto
 			rb.Text = labelText
 		Next
@@ -68,7 +68,7 @@ Partial Friend Class EditWellForm
 
 		' Only controls placed directly on the first four tab pages are switched. Disabling a
 		' container also disables its children. Item(i) throws if there are fewer than four pages.
-		If DataWellSegment.Status = Core.NodeStates.Yet_to_be_reviewed Then
+		If DataWellSegment.Status = Core.NodeStates.Disabled Then
 			For i As Integer = 0 To 3
 				For Each uiControl As Control In SSTab1.TabPages.Item(i).Controls
 					If uiControl Is wf1_activecheck Or
@@ -131,7 +131,7 @@ Partial Friend Class EditWellForm
 				End If
 			End If
 		End If
-		If GUIWellSegment.ProfileType = Core.Well.ProfileTypes.NoProfile Then
+		If GUIWellSegment.ProfileType = Core.Well.ProfileTypes.Simple Then
 			IncrementGroupBox.Enabled = False
 		Else
 			IncrementGroupBox.Enabled = True
@@ -198,12 +198,12 @@ Partial Friend Class EditWellForm
 					TableLookupByOpDaysOption.Enabled = True
 				Else
 					Select Case GUIWellSegment.ParentNetwork.NetworkType
-						Case Core.NetworkTypeList.Production
+						Case Core.NetworkTypeList.ftProduction
 							TableLookupByOilOption.Enabled = True
 							TableLookupByGasOption.Enabled = True
-						Case Core.NetworkTypeList.GasInjection
+						Case Core.NetworkTypeList.ftGasInjection
 							TableLookupByInjectionGas.Enabled = True
-						Case Core.NetworkTypeList.WaterInjection
+						Case Core.NetworkTypeList.ftWaterInjection
 							TableLookupByInjectionWater.Enabled = True
 						' Only production, gas-injection and water-injection networks are
 						' supported; any other type throws.
@@ -217,7 +217,7 @@ Partial Friend Class EditWellForm
 			AdjustableTablePanel.Visible = False
 		End If
 
-		If DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.OilWaterDeclineCurve Then
+		If DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.Decline Then
 			Enable = True
 		Else
 			Enable = False
@@ -226,7 +226,7 @@ Partial Friend Class EditWellForm
 			uiControl.Enabled = Enable
 		Next uiControl
 
-		If DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasDeclineCurve Then
+		If DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasOnly Then
 			Enable = True
 		Else
 			Enable = False
@@ -235,8 +235,8 @@ Partial Friend Class EditWellForm
 			uiControl.Enabled = Enable
 		Next uiControl
 
-		If DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.OilWaterDeclineCurve Or
-			DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasDeclineCurve Then
+		If DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.Decline Or
+			DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasOnly Then
 
 			Enable = True
 		Else
@@ -270,43 +270,43 @@ Partial Friend Class EditWellForm
 			ThpLastWellTestRadioButton.Enabled = Enable
 		End With
 
-		If DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.PredictionStartOption = ParameterSpecification.UserInput Then
+		If DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel.PredictionStartOption = ParameterSpecification.UserSpecified Then
 			OilRateAtDeclineStartTextBox.Enabled = True
 		Else
 			OilRateAtDeclineStartTextBox.Enabled = False
 		End If
-		If DataWellSegment.ProductionModel.OilWaterDeclineModel.CutModel.PredictionStartOption = ParameterSpecification.UserInput Then
+		If DataWellSegment.ProductionModel.OilWaterDeclineModel.CutModel.PredictionStartOption = ParameterSpecification.UserSpecified Then
 			WcAtStartTextBox.Enabled = True
 		Else
 			WcAtStartTextBox.Enabled = False
 		End If
 		' None is passed so the raw stored option is compared, not one adjusted to honour the
 		' start option.
-		If DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidRateStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.None) = ParameterSpecification.UserInput Then
+		If DataWellSegment.ProductionModel.OilWaterDeclineModel.LiquidRateStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
 			LiquidRateAtStartTextBox.Enabled = True
 		Else
 			LiquidRateAtStartTextBox.Enabled = False
 		End If
-		If DataWellSegment.ProductionModel.GasDeclineModel.PredictionStartOption = ParameterSpecification.UserInput Then
+		If DataWellSegment.ProductionModel.GasDeclineModel.PredictionStartOption = ParameterSpecification.UserSpecified Then
 			GasRateAtDeclineStartTextBox.Enabled = True
 		Else
 			GasRateAtDeclineStartTextBox.Enabled = False
 		End If
-		If DataWellSegment.ProductionModel.GasDeclineModel.CgrWgrStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.None) = ParameterSpecification.UserInput Then
+		If DataWellSegment.ProductionModel.GasDeclineModel.CgrWgrStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
 			CgrAtStartTextBox.Enabled = True
 			WgrAtStartTextBox.Enabled = True
 		Else
 			CgrAtStartTextBox.Enabled = False
 			WgrAtStartTextBox.Enabled = False
 		End If
-		If DataWellSegment.ProductionModel.OilWaterDeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.None) = ParameterSpecification.UserInput Then
+		If DataWellSegment.ProductionModel.OilWaterDeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
 			gorAtStartTextBox.Enabled = True
 		Else
 			gorAtStartTextBox.Enabled = False
 		End If
 		' This must stay after the per-option start-value blocks above. For any fit other than
 		' user specified, it overrides whatever they enabled.
-		If DataWellSegment.ProductionModel.DeclineFitOption <> Core.ProductionModel.DeclineFitOptions.UserSpecified Then
+		If DataWellSegment.ProductionModel.DeclineFitOption <> Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
 			For Each uiControl As Control In declineControlsDisabledForAutoFit
 				uiControl.Enabled = False
 			Next uiControl
@@ -323,7 +323,7 @@ Partial Friend Class EditWellForm
 			uiControl.Enabled = Enable
 		Next
 
-		If GUIWellSegment.ParentNetwork.NetworkType = Core.NetworkTypeList.Production Then
+		If GUIWellSegment.ParentNetwork.NetworkType = Core.NetworkTypeList.ftProduction Then
 			Enable = True
 		Else
 			Enable = False
@@ -347,7 +347,7 @@ Partial Friend Class EditWellForm
 			dDensity_dCumUnitsLabel.Enabled = True
 		End If
 
-		If GUIWellSegment.ParentNetwork.NetworkType <> Core.NetworkTypeList.GasInjection Then
+		If GUIWellSegment.ParentNetwork.NetworkType <> Core.NetworkTypeList.ftGasInjection Then
 			Enable = True
 		Else
 			Enable = False
@@ -355,7 +355,7 @@ Partial Friend Class EditWellForm
 		For Each uiControl As Control In notGasInjNetworkControls
 			uiControl.Enabled = Enable
 		Next uiControl
-		If GUIWellSegment.ParentNetwork.NetworkType <> Core.NetworkTypeList.WaterInjection Then
+		If GUIWellSegment.ParentNetwork.NetworkType <> Core.NetworkTypeList.ftWaterInjection Then
 			Enable = True
 		Else
 			Enable = False
@@ -366,7 +366,7 @@ Partial Friend Class EditWellForm
 
 		' Join fields apply only when the table is joined by date. The history-side fields also
 		' need history at run start.
-		If DataWellSegment.ProductionModel.TableFromProfile.JoinOption = Core.TableFromDbProfile.TableJoinOptions.JoinDate Then
+		If DataWellSegment.ProductionModel.TableFromProfile.JoinOption = Core.TableFromDbProfile.TableJoinOptions.SpecifyPoints Then
 			JoinCumLabel.Enabled = True
 			JoinDateLabel.Enabled = True
 			PointInTableLabel.Enabled = True
@@ -411,7 +411,7 @@ Partial Friend Class EditWellForm
 			FprDataCheckBox.Enabled = True
 
 			ThpConstraintGroupBox.Enabled = True
-			ThpLimitTextBox.Enabled = (DataWellSegment.ThpLimitOption = ParameterSpecification.UserInput)
+			ThpLimitTextBox.Enabled = (DataWellSegment.ThpLimitOption = ParameterSpecification.UserSpecified)
 
 			VFPInputGroupBox.Enabled = True
 			' The VLP chart needs a top pipeline id; an empty or blank id leaves the button
@@ -425,7 +425,7 @@ Partial Friend Class EditWellForm
 			VFPInputGroupBox.Enabled = False
 			ControllablePressureDropCheckBox.Enabled = False
 		End If
-		If DataWellSegment.PressureDatumShiftOption = ParameterSpecification.UserInput Then
+		If DataWellSegment.PressureDatumShiftOption = ParameterSpecification.UserSpecified Then
 			tempbool = True
 		Else
 			tempbool = False
@@ -435,22 +435,22 @@ Partial Friend Class EditWellForm
 		' only the tubing shift is editable. With no local pressure the whole group is disabled.
 		' Any other value throws.
 		Select Case DataWellSegment.LocalReservoirPressureOption
-			Case Core.WellProperties.LocalReservoirPressureOptions.ReservoirToWellAndWellToTubing
+			Case Core.WellProperties.LocalReservoirPressureOptions.FromReservoir
 				DatumShiftsGroupBox.Enabled = True
 				ReservoirToWellShiftTextBox.Enabled = tempbool
 				WellToTubingShiftTextBox.Enabled = tempbool
-			Case Core.WellProperties.LocalReservoirPressureOptions.WellToTubing
+			Case Core.WellProperties.LocalReservoirPressureOptions.FromWellTableBhp
 				DatumShiftsGroupBox.Enabled = True
 				ReservoirToWellShiftTextBox.Enabled = False
 				WellToTubingShiftTextBox.Enabled = tempbool
-			Case Core.WellProperties.LocalReservoirPressureOptions.NoLocalReservoirPressure
+			Case Core.WellProperties.LocalReservoirPressureOptions.FromWellTableThp
 				DatumShiftsGroupBox.Enabled = False
 			Case Else
 				Throw New NotImplementedException("Unexpected local reservoir pressure option. Please contact Contoso Support - tel 555 0100 or email support@contoso.example. ")
 		End Select
 
 		' Exactly one of the inflow factor groups is visible at a time.
-		If DataWellSegment.InflowEquation = Core.WellProperties.InflowEquationTypes.GeneralisedPseudoPressure Then
+		If DataWellSegment.InflowEquation = Core.WellProperties.InflowEquationTypes.GasPseudoPressure Then
 			GppFactorsGroupBox.Visible = True
 			LinearInflowGroupBox.Visible = False
 		Else

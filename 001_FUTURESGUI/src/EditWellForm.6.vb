@@ -53,7 +53,7 @@ Partial Class EditWellForm
 
         ' G3 gives three significant figures. The same text is reused in the UR label and in the
         ' cut-off option caption, after scaling by FactorToConvertFromPeakRatesToChartRates.
-        Dim cutOffFigure As String = (DataWellSegment.FactorToConvertFromPeakRatesToChartRates * ConvertFromFieldToGuiUnitsDbl(DeclineModel.CutOff, PhysicalQuantityList.cu_Rate_InclOilAndLiquid, 1, 1)).ToString("G3")
+        Dim cutOffFigure As String = (DataWellSegment.FactorToConvertFromPeakRatesToChartRates * ConvertFromFieldToGuiUnitsDbl(DeclineModel.CutOff, PhysicalQuantityList.ftLiquidRate, 1, 1)).ToString("G3")
 
 
         Dim str As String
@@ -61,7 +61,7 @@ Partial Class EditWellForm
         ' UR. Otherwise the two roles swap.
         If ParentModel.UserInputsDeclineRateNotUR Then
 
-            urOrDeclineRateTextBox.Text = ConvertFromFieldToGuiUnitsString(nomDecline, PhysicalQuantityList.d_Operator_AnnualnominalDecline_, 1, 1)
+            urOrDeclineRateTextBox.Text = ConvertFromFieldToGuiUnitsString(nomDecline, PhysicalQuantityList.ftOther, 1, 1)
 
             If declineAtPlateauNotPredStart Then
                 OilUrOrDeclineRateLabel.Text = "Oil-rate " & "nominal Decline Rate (d) at plateau end (fraction per year)"
@@ -71,7 +71,7 @@ Partial Class EditWellForm
 
             ' UR is divided by 1,000,000 so the figure matches the MM suffix. E.g. 2,450,000 stb
             ' shows as "UR = 2.45 MM stb".
-            str = "UR = " & ConvertFromFieldToGuiUnitsDbl(UR / 1000000, PhysicalQuantityList.r_Rate_Recovery_Ratio_Oil_or_Water, 1, 1).ToString("G3")
+            str = "UR = " & ConvertFromFieldToGuiUnitsDbl(UR / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1).ToString("G3")
             If UnitsLabel.IsMetric Then
                 str += " MM sm³"
             Else
@@ -79,12 +79,12 @@ Partial Class EditWellForm
             End If
         Else
 
-            urOrDeclineRateTextBox.Text = ConvertFromFieldToGuiUnitsString(UR, PhysicalQuantityList.r_Rate_Recovery_Ratio_Oil_or_Water, 0.000001, 0.000001)
+            urOrDeclineRateTextBox.Text = ConvertFromFieldToGuiUnitsString(UR, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
             If NoCutOffsOption_Rate.Checked Then
                 ' A harmonic decline's cumulative grows without limit as rate falls towards zero,
                 ' so its technical UR is quoted to a rate of 1 rather than 0. 0.159 sm³ is the
                 ' metric equivalent of 1 stb.
-                If DeclineModel.Equation <> Core.DeclineModel.DeclineEquation.TheHarmonic Then
+                If DeclineModel.Equation <> Core.DeclineModel.DeclineEquation.ftHarmonic Then
                     OilUrOrDeclineRateLabel.Text = "Oil ultimate recovery (UR) to 0"
                 Else
                     If UnitsLabel.IsMetric Then
@@ -104,12 +104,12 @@ Partial Class EditWellForm
                 OilUrOrDeclineRateLabel.Text += " (MM stb)"
             End If
 
-            str = "Nominal Decline, d = " & ConvertFromFieldToGuiUnitsDbl(nomDecline, PhysicalQuantityList.d_Operator_AnnualnominalDecline_, 1, 1).ToString("G3") & " per year"
+            str = "Nominal Decline, d = " & ConvertFromFieldToGuiUnitsDbl(nomDecline, PhysicalQuantityList.ftOther, 1, 1).ToString("G3") & " per year"
         End If
 
         'Now write the calculated values of others into the tables of values
         Dim reservesWithUnits As String = "", volUOM As String
-        reservesWithUnits = "Reserves = " & ConvertFromFieldToGuiUnitsDbl(reserves / 1000000, PhysicalQuantityList.r_Rate_Recovery_Ratio_Oil_or_Water, 1, 1).ToString("G3")
+        reservesWithUnits = "Reserves = " & ConvertFromFieldToGuiUnitsDbl(reserves / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1).ToString("G3")
         If UnitsLabel.IsMetric Then
             volUOM = " MM sm³"
         Else
@@ -157,12 +157,12 @@ Partial Class EditWellForm
 
         nomDecline = DeclineModel.d_Nominal_PerOperatingYear
 
-        Dim cutOffFigure As String = (DataWellSegment.FactorToConvertFromPeakRatesToChartRates * ConvertFromFieldToGuiUnitsDbl(DeclineModel.CutOff, PhysicalQuantityList.cu_Rate_GasPoint001Sm3PerD_, 0.001, 1)).ToString("G4")
+        Dim cutOffFigure As String = (DataWellSegment.FactorToConvertFromPeakRatesToChartRates * ConvertFromFieldToGuiUnitsDbl(DeclineModel.CutOff, PhysicalQuantityList.ftGasRate, 0.001, 1)).ToString("G4")
 
         Dim str As String
         If ParentModel.UserInputsDeclineRateNotUR Then
 
-            urOrDeclineGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(nomDecline, PhysicalQuantityList.d_Operator_AnnualnominalDecline_, 1, 1)
+            urOrDeclineGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(nomDecline, PhysicalQuantityList.ftOther, 1, 1)
 
             If declineAtPlateauNotPredStart Then
                 gasUrOrDeclineLabel.Text = "Gas-rate nominal Decline Rate (d) at plateau end (fraction per year)"
@@ -173,7 +173,7 @@ Partial Class EditWellForm
 
             ' The scale factors here must stay in step with the B suffix added below and with
             ' those used for reserves.
-            str = "UR = " & ConvertFromFieldToGuiUnitsDbl(UR * 0.000001, PhysicalQuantityList.r_Rate_Recovery_Ratio_Gas_or_Oil_equiv, 0.001, 1).ToString("G3")
+            str = "UR = " & ConvertFromFieldToGuiUnitsDbl(UR * 0.000001, PhysicalQuantityList.ftGasCumulative, 0.001, 1).ToString("G3")
             If UnitsLabel.IsMetric Then
                 str += " B sm³"
             Else
@@ -181,9 +181,9 @@ Partial Class EditWellForm
             End If
         Else
 
-            urOrDeclineGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(UR, PhysicalQuantityList.r_Rate_Recovery_Ratio_Gas_or_Oil_equiv, 0.000000001, 0.000001)
+            urOrDeclineGasRateTextBox.Text = ConvertFromFieldToGuiUnitsString(UR, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
             If NoCutOffsOption_GasRate.Checked Then
-                If DeclineModel.Equation <> Core.DeclineModel.DeclineEquation.TheHarmonic Then
+                If DeclineModel.Equation <> Core.DeclineModel.DeclineEquation.ftHarmonic Then
                     gasUrOrDeclineLabel.Text = "Gas ultimate recovery (UR) to 0"
                 Else
                     If UnitsLabel.IsMetric Then
@@ -205,14 +205,14 @@ Partial Class EditWellForm
                 gasUrOrDeclineLabel.Text += " (B scf)"
             End If
 
-            str = "Nominal Decline, d = " & ConvertFromFieldToGuiUnitsDbl(nomDecline, PhysicalQuantityList.d_Operator_AnnualnominalDecline_, 1, 1).ToString("G3") & " per year"
+            str = "Nominal Decline, d = " & ConvertFromFieldToGuiUnitsDbl(nomDecline, PhysicalQuantityList.ftOther, 1, 1).ToString("G3") & " per year"
         End If
 
         'Now write the calculated values of others into the tables of values
         Dim reservesWithUnits As String = "", volUOM As String
         ' Reserves use the same scaling as UR above, so both lines of the label are in the same
         ' units.
-        reservesWithUnits = "Reserves = " & ConvertFromFieldToGuiUnitsDbl(reserves / 1000000, PhysicalQuantityList.r_Rate_Recovery_Ratio_Gas_or_Oil_equiv, 0.001, 1).ToString("G3")
+        reservesWithUnits = "Reserves = " & ConvertFromFieldToGuiUnitsDbl(reserves / 1000000, PhysicalQuantityList.ftGasCumulative, 0.001, 1).ToString("G3")
         If UnitsLabel.IsMetric Then
             volUOM = " B sm³"
         Else
@@ -382,7 +382,7 @@ Partial Class EditWellForm
                 For Each otherWell In reservoirItem.WellSegments
                     ' The well itself and wells with a Fixed profile type are left out of the
                     ' increment list.
-                    If Not otherWell Is MyModelEntity And otherWell.ProfileType <> Core.Well.ProfileTypes.Fixed Then
+                    If Not otherWell Is MyModelEntity And otherWell.ProfileType <> Core.Well.ProfileTypes.Simple Then
                         .Add(otherWell.Name)   'only add wells, not grouped etc
                     End If
                 Next
@@ -405,10 +405,10 @@ Partial Class EditWellForm
             If m_ReadingFormDataFromEntity Then Exit Sub
 
             Dim DeclineModel As DeclineModel_OilWater = DataWellSegment.ProductionModel.OilWaterDeclineModel
-            If eventSender Is optionHyperbolicRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.TheHyperbolic
-            If eventSender Is optionCcurveRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.TheCcurve
-            If eventSender Is optionExponentialRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.TheExponential
-            If eventSender Is optionHarmonicRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.TheHarmonic
+            If eventSender Is optionHyperbolicRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.ftHyperbolic
+            If eventSender Is optionCcurveRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.ftCcurve
+            If eventSender Is optionExponentialRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.ftExponential
+            If eventSender Is optionHarmonicRate Then DeclineModel.RateModel.Equation = Core.DeclineModel.DeclineEquation.ftHarmonic
             ' This is called after the equation is set, so it sees the newly chosen curve type.
             WriteOilRateURandPredictionStartToDeclineModel()
             DeclineModel = Nothing
@@ -430,10 +430,10 @@ Partial Class EditWellForm
             If m_ReadingFormDataFromEntity Then Exit Sub
 
             Dim DeclineModel As DeclineModel_Cut = DataWellSegment.ProductionModel.OilWaterDeclineModel.CutModel
-            If eventSender Is optionHyperbolicCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.TheHyperbolic
-            If eventSender Is optionCcurveCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.TheCcurve
-            If eventSender Is optionExponentialCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.TheExponential
-            If eventSender Is optionHarmonicCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.TheHarmonic
+            If eventSender Is optionHyperbolicCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.ftHyperbolic
+            If eventSender Is optionCcurveCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.ftCcurve
+            If eventSender Is optionExponentialCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.ftExponential
+            If eventSender Is optionHarmonicCut Then DeclineModel.Equation = Core.DeclineModel.DeclineEquation.ftHarmonic
             DeclineModel = Nothing
 
             ' The write comes after the equation change here too.
@@ -459,13 +459,13 @@ Partial Class EditWellForm
             ' The option is taken from whichever of the three buttons is checked, not from the
             ' sender.
             If optionFGLR.Checked Then
-                WellProperties.ProductionModel.GasOptionWithDecline = Core.ProductionModel.GasOptionsWithDecline.FGLR
+                WellProperties.ProductionModel.GasOptionWithDecline = Core.ProductionModel.GasOptionsWithDecline.FglrTrend
             End If
             If optionGasDecline.Checked Then
-                WellProperties.ProductionModel.GasOptionWithDecline = Core.ProductionModel.GasOptionsWithDecline.GasDecline
+                WellProperties.ProductionModel.GasOptionWithDecline = Core.ProductionModel.GasOptionsWithDecline.DeclineModel
             End If
             If optionGorTrend.Checked Then
-                WellProperties.ProductionModel.GasOptionWithDecline = Core.ProductionModel.GasOptionsWithDecline.GOR
+                WellProperties.ProductionModel.GasOptionWithDecline = Core.ProductionModel.GasOptionsWithDecline.GorTrend
             End If
 
             WellProperties = Nothing
@@ -496,7 +496,7 @@ Partial Class EditWellForm
             If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
 
             If m_ReadingFormDataFromEntity Then Exit Sub
-            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.TheHyperbolic
+            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.ftHyperbolic
 
             WriteGasRateURandPredictionStartToDeclineModel()
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -511,7 +511,7 @@ Partial Class EditWellForm
         If Not CType(eventSender, RadioButton).Checked Then Exit Sub
         Try
             If m_ReadingFormDataFromEntity Then Exit Sub
-            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.TheHarmonic
+            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.ftHarmonic
 
             WriteGasRateURandPredictionStartToDeclineModel()
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -525,7 +525,7 @@ Partial Class EditWellForm
         If Not CType(eventSender, RadioButton).Checked Then Exit Sub
         Try
             If m_ReadingFormDataFromEntity Then Exit Sub
-            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.TheExponential
+            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.ftExponential
 
             WriteGasRateURandPredictionStartToDeclineModel()
 
@@ -540,7 +540,7 @@ Partial Class EditWellForm
         If Not CType(eventSender, RadioButton).Checked Then Exit Sub
         Try
             If m_ReadingFormDataFromEntity Then Exit Sub
-            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.TheCcurve
+            DataWellSegment.ProductionModel.GasDeclineModel.Equation = DeclineModel.DeclineEquation.ftCcurve
 
             WriteGasRateURandPredictionStartToDeclineModel()
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -559,10 +559,10 @@ Partial Class EditWellForm
 
             Dim DeclineModel As DeclineModel_OilWater = DataWellSegment.ProductionModel.OilWaterDeclineModel
             ' All three options are stored under the MatchGor entry of GorStartOption.
-            If gorAtStartUserSpecifiedOption.Checked Then DeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MatchGor) = ParameterSpecification.User
+            If gorAtStartUserSpecifiedOption.Checked Then DeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified
 
-            If gorAtStartLastHistoricalOption.Checked Then DeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MatchGor) = ParameterSpecification.LastHistorical
-            If gorAtStartLastWellTestOption.Checked Then DeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MatchGor) = ParameterSpecification.LastTest
+            If gorAtStartLastHistoricalOption.Checked Then DeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.HonorLastPriorHistorical
+            If gorAtStartLastWellTestOption.Checked Then DeclineModel.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.HonorLastPriorWellTest
 
             DeclineModel = Nothing
 
@@ -598,8 +598,8 @@ Partial Class EditWellForm
     Private Sub PromptIfNecessaryForSwitchToDeclineModel()
         Dim result As MsgBoxResult
         ' Wells already on either decline type are never prompted.
-        If Not (DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.BlackoilDecline Or
-                DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.WetGasDecline) Then
+        If Not (DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.Decline Or
+                DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasOnly) Then
             ' The user is asked at most once per form. The flag is set before the dialog, so
             ' answering No also stops further prompts.
             If Not needToSetDeclineModelWarningGiven Then
@@ -610,7 +610,7 @@ Partial Class EditWellForm
                 If result = MsgBoxResult.Yes Then
                     ' Yes always sets black-oil decline, never wet-gas decline. The type can be
                     ' changed back under Basic Well Data.
-                    DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.BlackoilDecline
+                    DataWellSegment.ProductionModel.ProductionModelType = Core.ProductionModel.ProductionModelTypes.Decline
                     ' Completion events are raised only when the type was actually changed.
                     MyModelEntity.RaiseUserActionCompletionEvents(Me)
                 End If

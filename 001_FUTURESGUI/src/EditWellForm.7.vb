@@ -50,8 +50,8 @@ Partial Friend Class EditWellForm
                 ' Only one button in the group is checked, so exactly one of these assignments
                 ' takes effect.
                 If GasRateStartUserSpecified.Checked Then .PredictionStartOption = ParameterSpecification.UserSpecified
-                If GasRateStartHonorLastHistorical.Checked Then .PredictionStartOption = ParameterSpecification.LastHistorical
-                If GasRateStartHonorLastWellTest.Checked Then .PredictionStartOption = ParameterSpecification.LastWellTest
+                If GasRateStartHonorLastHistorical.Checked Then .PredictionStartOption = ParameterSpecification.HonorLastPriorHistorical
+                If GasRateStartHonorLastWellTest.Checked Then .PredictionStartOption = ParameterSpecification.HonorLastPriorWellTest
             End With
 
             ' This runs after the new start option has been stored on the gas decline model.
@@ -77,16 +77,16 @@ Partial Friend Class EditWellForm
                     ' All three branches write the same UsePresentRates_ChangePredStart entry.
                     ' Unlike the gas, oil and cut handlers, no Write...ToDeclineModel call follows
                     ' here.
-                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) _
                         = ParameterSpecification.UserSpecified
                 End If
                 If CgrWgrStartOptionHistoricalsRadioButton.Checked Then
-                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
-                        = ParameterSpecification.LastHistorical
+                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) _
+                        = ParameterSpecification.HonorLastPriorHistorical
                 End If
                 If CgrWgrStartOptionWellTestRadioButton.Checked Then
-                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
-                        = ParameterSpecification.LastWellTest
+                    .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) _
+                        = ParameterSpecification.HonorLastPriorWellTest
                 End If
             End With
 
@@ -110,16 +110,16 @@ Partial Friend Class EditWellForm
                 If LiquidRateAtStartUserSpecifiedRadioButton.Checked Then
                     ' All three branches write the same UsePresentRates_ChangePredStart entry, and
                     ' no Write...ToDeclineModel call follows.
-                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
+                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) _
                         = ParameterSpecification.UserSpecified
                 End If
                 If LiquidRateAtStartLastHistoricalRadioButton.Checked Then
-                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
-                        = ParameterSpecification.LastHistorical
+                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) _
+                        = ParameterSpecification.HonorLastPriorHistorical
                 End If
                 If LiquidRateAtStartLastWelltestRadioButton.Checked Then
-                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UsePresentRates_ChangePredStart) _
-                        = ParameterSpecification.LastWellTest
+                    .LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) _
+                        = ParameterSpecification.HonorLastPriorWellTest
                 End If
             End With
 
@@ -140,8 +140,8 @@ Partial Friend Class EditWellForm
 
             With DataWellSegment.ProductionModel.OilWaterDeclineModel
                 If OilRateStartUserSpecified.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.UserSpecified
-                If OilRateStartHonorLastHistorical.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.LastHistorical
-                If OilRateStartHonorLastWellTest.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.LastWellTest
+                If OilRateStartHonorLastHistorical.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.HonorLastPriorHistorical
+                If OilRateStartHonorLastWellTest.Checked Then .RateModel.PredictionStartOption = ParameterSpecification.HonorLastPriorWellTest
             End With
 
             ' This runs after the rate model's start option has been stored.
@@ -164,8 +164,8 @@ Partial Friend Class EditWellForm
 
             With DataWellSegment.ProductionModel.OilWaterDeclineModel.CutModel
                 If WcStartUserSpecified.Checked Then .PredictionStartOption = ParameterSpecification.UserSpecified
-                If WcStartHonorLastHistorical.Checked Then .PredictionStartOption = ParameterSpecification.LastHistorical
-                If WcStartHonorLastWellTest.Checked Then .PredictionStartOption = ParameterSpecification.LastWellTest
+                If WcStartHonorLastHistorical.Checked Then .PredictionStartOption = ParameterSpecification.HonorLastPriorHistorical
+                If WcStartHonorLastWellTest.Checked Then .PredictionStartOption = ParameterSpecification.HonorLastPriorWellTest
             End With
 
             ' This runs after the cut model's start option has been stored.
@@ -193,7 +193,7 @@ Partial Friend Class EditWellForm
                     ' The converted value is multiplied by 1,000,000 before storing. For example,
                     ' a converted 2.5 is stored as 2,500,000. Water does the same, while gas
                     ' passes its scaling as factor arguments to the conversion.
-                    GUIWellSegment.CumOilAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(oilCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_HydrocarbonProductionPlusInjection, 1, 1))
+                    GUIWellSegment.CumOilAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(oilCumAtStartTextBox.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1))
                 Else
                     ' Non-numeric text, including a blank box, sets the cum to zero rather than
                     ' keeping the previous value.
@@ -206,13 +206,13 @@ Partial Friend Class EditWellForm
                     ' A production network stores the gas cum as produced gas and zeroes the
                     ' injection cum. Every other network type does the reverse, so only one of the
                     ' two is ever nonzero after an edit.
-                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.production Then
-                        GUIWellSegment.CumProdGasAtPredStart = ftCDbl(ConvertFromGuiStringToFieldUnits(gasCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_Volume, 1000000000, 1000000))
+                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
+                        GUIWellSegment.CumProdGasAtPredStart = ftCDbl(ConvertFromGuiStringToFieldUnits(gasCumAtStartTextBox.Text, PhysicalQuantityList.ftGasCumulative, 1000000000, 1000000))
                         'Required to ensure that the GasInj cums are set to zero when the GUI data are converted to the model
                         GUIWellSegment.CumGasInjAtPredStart = 0
                     Else
                         GUIWellSegment.CumProdGasAtPredStart = 0
-                        GUIWellSegment.CumGasInjAtPredStart = ftCDbl(ConvertFromGuiStringToFieldUnits(gasCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_Volume, 1000000000, 1000000))
+                        GUIWellSegment.CumGasInjAtPredStart = ftCDbl(ConvertFromGuiStringToFieldUnits(gasCumAtStartTextBox.Text, PhysicalQuantityList.ftGasCumulative, 1000000000, 1000000))
                     End If
                 Else
                     ' Non-numeric or blank gas text zeroes both the production and injection cums,
@@ -226,13 +226,13 @@ Partial Friend Class EditWellForm
                 If IsNumeric(waterCumAtStartTextBox.Text) Then
                     ' The same box feeds the production or the injection water cum, depending on
                     ' the network type.
-                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.production Then
-                        GUIWellSegment.CumWaterAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(waterCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_HydrocarbonProductionPlusInjection, 1, 1))
+                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
+                        GUIWellSegment.CumWaterAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(waterCumAtStartTextBox.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1))
                     Else
-                        GUIWellSegment.CumWaterInjAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(waterCumAtStartTextBox.Text, PhysicalQuantityList.fundamental_HydrocarbonProductionPlusInjection, 1, 1))
+                        GUIWellSegment.CumWaterInjAtPredStart = 1000000.0 * ftCDbl(ConvertFromGuiStringToFieldUnits(waterCumAtStartTextBox.Text, PhysicalQuantityList.ftLiquidCumulative, 1, 1))
                     End If
                 Else
-                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.production Then
+                    If GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         GUIWellSegment.CumWaterAtPredStart = 0
                     Else
                         GUIWellSegment.CumulativeWaterInj(0) = 0
@@ -269,36 +269,36 @@ Partial Friend Class EditWellForm
                 ' and follows a designer rename. Every handled box has a Case here.
                 Select Case theText.Name
                     Case _wf1_maxrates_1.Name
-                        .OilConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_LiquidRate, 1, 1)
+                        .OilConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftLiquidRate, 1, 1)
                     Case _wf1_maxrates_2.Name
-                        .WaterConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_LiquidRate, 1, 1)
+                        .WaterConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftLiquidRate, 1, 1)
                     Case _wf1_maxrates_3.Name
-                        .LiquidConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_LiquidRate, 1, 1)
+                        .LiquidConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftLiquidRate, 1, 1)
                     Case _wf1_maxrates_4.Name
                         ' Gas-rate limits pass factor 1000 to the conversion, while liquid-rate
                         ' limits pass 1.
-                        .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_GasRate, 1000, 1)
+                        .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case _wf1_maxrates_5.Name
-                        .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_GasRate, 1000, 1)
+                        .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case _wf1_maxrates_6.Name
-                        .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fundamental_GasRate, 1000, 1)
+                        .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftGasRate, 1000, 1)
                     Case powerBaseLoadTextBox.Name
                         ' The base-load power uses the rotating-equipment power quantity. The
                         ' per-fluid values use specific power: rotating equipment for liquids and
                         ' compression for gases.
-                        .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_PowerForRotatingEquipment, 1, 1)
+                        .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftOther, 1, 1)
                     Case powerForOilTextBox.Name
-                        .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForRotatingEquipment, 1, 1)
+                        .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case PowerForWaterTextBox.Name
-                        .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForRotatingEquipment, 1, 1)
+                        .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case powerForTotalGasTextBox.Name
-                        .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForCompression, 1, 1)
+                        .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftInverseGas, 1, 1)
                     Case powerForLiftGasTextBox.Name
-                        .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForCompression, 1, 1)
+                        .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftInverseGas, 1, 1)
                     Case powerForInjWaterTextBox.Name
-                        .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForRotatingEquipment, 1, 1)
+                        .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     Case powerForInjGasTextBox.Name
-                        .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.fb_SpecificPowerForCompression, 1, 1)
+                        .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(result, PhysicalQuantityList.ftInverseGas, 1, 1)
                 End Select
             End With
 
@@ -420,11 +420,11 @@ Partial Friend Class EditWellForm
                     ' undefined or the model is a decline model. Any other case uses
                     ' injection-well PI units with factor 1. Or evaluates both sides, so
                     ' .Well.ParentNetwork and .ProductionModel must both be set.
-                    If .Well.ParentNetwork.NetworkType = NetworkTypeList.undefined _
+                    If .Well.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection _
                         Or .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Then
-                        .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.fundamental_ProdWellPIOil, 1000, 1)
+                        .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.ftGasProdIndex, 1000, 1)
                     Else
-                        .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.fundamental_InjectionWellPI, 1, 1)
+                        .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.ftLiquidProdIndex, 1, 1)
                     End If
                 Else
                     .InitialLiquidPI = 1.0E+20

@@ -31,7 +31,7 @@ Partial Friend Class EditWellForm
 
     Private Sub wf1_gor_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles wf1_gor.Validating
         Try
-            DataWellSegment.TopChoke.AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(wf1_gor.Text, PhysicalQuantityList.ProducingGOR)
+            DataWellSegment.TopChoke.AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(wf1_gor.Text, PhysicalQuantityList.ftGOR)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex)
@@ -40,7 +40,7 @@ Partial Friend Class EditWellForm
     End Sub
     Private Sub GasLiftTargetTGLRbox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MinTglrTextBox.Validating
         Try
-            DataWellSegment.TGLRConstraint = ConvertFromGuiStringToFieldUnits(MinTglrTextBox.Text, PhysicalQuantityList.ProducingGOR)
+            DataWellSegment.TGLRConstraint = ConvertFromGuiStringToFieldUnits(MinTglrTextBox.Text, PhysicalQuantityList.ftGOR)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex)
@@ -97,9 +97,9 @@ Partial Friend Class EditWellForm
                 ' set. Only the checked button acts, so a switch is written once.
                 Dim tab As TableFromDbProfile = DataWellSegment.ProductionModel.TableFromProfile
                 If rb Is TableJoinStandardRadioButton Then
-                    DataWellSegment.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.Standard
+                    DataWellSegment.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.StandardJoin
                 ElseIf rb Is TableJoinSpecifiedRadioButton Then
-                    DataWellSegment.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifiedCumulative
+                    DataWellSegment.ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyPoints
                 End If
                 MyModelEntity.RaiseUserActionCompletionEvents(Me)
             End If
@@ -116,12 +116,12 @@ Partial Friend Class EditWellForm
             ' The conversion depends on the table's index variable. Injected gas or water volumes
             ' and produced cumulatives use different quantities. A date index is stored as the
             ' typed number with no conversion.
-            If (DataWellSegment.ProductionModel.Table.IndexVariable = TableIndexVariables.GasInj_Sm3) Or (DataWellSegment.ProductionModel.Table.IndexVariable = TableIndexVariables.WInjVol_bbl) Then
-                JoinCumeForTable = ConvertFromGuiStringToFieldUnits(ftCDbl(tb.Text), PhysicalQuantityList.CumGasAndWaterInj, 1000000000.0#, 1000000.0#)
-            ElseIf (DataWellSegment.ProductionModel.Table.IndexVariable = TableIndexVariables.Date_) Then
+            If (DataWellSegment.ProductionModel.Table.IndexVariable = TableIndexVariables.ftInjectionGas) Or (DataWellSegment.ProductionModel.Table.IndexVariable = TableIndexVariables.ftInjectionWater) Then
+                JoinCumeForTable = ConvertFromGuiStringToFieldUnits(ftCDbl(tb.Text), PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
+            ElseIf (DataWellSegment.ProductionModel.Table.IndexVariable = TableIndexVariables.ftOADate) Then
                 JoinCumeForTable = ftCDbl(tb.Text)
             Else
-                JoinCumeForTable = ConvertFromGuiStringToFieldUnits(ftCDbl(tb.Text), PhysicalQuantityList.CumulativeProduced, 1000000.0#, 1000000.0#)
+                JoinCumeForTable = ConvertFromGuiStringToFieldUnits(ftCDbl(tb.Text), PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
             End If
             ' Both text boxes share this handler, and the sender decides which join cumulative is
             ' written.
@@ -279,14 +279,14 @@ Partial Friend Class EditWellForm
         Dim AdjLiquidRate As Double, AdjWcut As Double, AdjOilRate As Double, CriticalOilRate As Double, GORConversion As Double, CriticalGasRate As Double
         ' Each factor is the field-unit value of one GUI unit. Multiplying a cell value by it
         ' converts that cell. For example, a cell of 2.5 becomes 2.5 × CriticalOilRate.
-        CriticalOilRate = ConvertFromGuiStringToFieldUnits(1.0#, PhysicalQuantityList.ProductionRate)
-        GORConversion = ConvertFromGuiStringToFieldUnits(1.0#, PhysicalQuantityList.ProducingGOR)
-        CriticalGasRate = ConvertFromGuiStringToFieldUnits(1.0#, PhysicalQuantityList.GasProductionRate)
+        CriticalOilRate = ConvertFromGuiStringToFieldUnits(1.0#, PhysicalQuantityList.ftLiquidRate)
+        GORConversion = ConvertFromGuiStringToFieldUnits(1.0#, PhysicalQuantityList.ftGOR)
+        CriticalGasRate = ConvertFromGuiStringToFieldUnits(1.0#, PhysicalQuantityList.ftGasRate)
         For i = 0 To NumRows
             dgvR = dgvAdjTable.Rows(i)
             ' A network type not listed here leaves every array entry for this row at zero.
             Select Case GUIWellSegment.ParentNetwork.NetworkType
-                Case NetworkTypeList.GaslIftNetwork
+                Case NetworkTypeList.ftGasInjection
                     ' The X column is entered in millions of GUI units. For example, 3.2 becomes
                     ' 3,200,000 × CriticalGasRate.
                     AdjCumArr(i) = (1000000.0#) * CriticalGasRate * CDbl(dgvR.Cells(Xvals.Index).Value)
@@ -294,11 +294,11 @@ Partial Friend Class EditWellForm
                     ' The reciprocal of the converted rate is stored. For example, a converted
                     ' rate of 500 gives 0.002.
                     AdjOilProdIndexArr(i) = (1 / (CriticalGasRate * CDbl(dgvR.Cells(MainFluidRate.Index).Value)))
-                Case NetworkTypeList.WaterInjectionNetwork
+                Case NetworkTypeList.ftWaterInjection
                     AdjCumArr(i) = (1000000.0#) * CriticalOilRate * CDbl(dgvR.Cells(Xvals.Index).Value)
                     AdjWCutArr(i) = 1
                     AdjOilProdIndexArr(i) = (1 / (CriticalOilRate * CDbl(dgvR.Cells(MainFluidRate.Index).Value)))
-                Case NetworkTypeList.ProductionNetwork
+                Case NetworkTypeList.ftProduction
                     AdjCumArr(i) = (1000000.0#) * CriticalOilRate * CDbl(dgvR.Cells(Xvals.Index).Value)
                     AdjGORArr(i) = 1
                     AdjGORinArr(i) = GORConversion * CDbl(dgvR.Cells(GOR.Index).Value)
@@ -365,13 +365,13 @@ Partial Friend Class EditWellForm
 
         'adjust InitialCumulative to constrain it to the correct value
         Select Case GUIWellSegment.ParentNetwork.NetworkType
-            Case NetworkTypeList.GaslIftNetwork
+            Case NetworkTypeList.ftGasInjection
                 ' Only the first point is lowered, and only when it is above the cumulative at
                 ' prediction start. Later points are left as entered.
                 If AdjCumArr(0) > GUIWellSegment.CumGasInjAtPredStart Then AdjCumArr(0) = GUIWellSegment.CumGasInjAtPredStart
-            Case NetworkTypeList.WaterInjectionNetwork
+            Case NetworkTypeList.ftWaterInjection
                 If AdjCumArr(0) > GUIWellSegment.CumWaterInjAtPredStart Then AdjCumArr(0) = GUIWellSegment.CumWaterInjAtPredStart
-            Case NetworkTypeList.ProductionNetwork
+            Case NetworkTypeList.ftProduction
                 If AdjCumArr(0) > GUIWellSegment.CumOilAtPredStart Then AdjCumArr(0) = GUIWellSegment.CumOilAtPredStart
         End Select
 
@@ -424,7 +424,7 @@ Partial Friend Class EditWellForm
         Try
             ' Non-numeric text, including empty, stores NaN instead of raising an error.
             If IsNumeric(OriginalOilDensityTextBox.Text) Then
-                DataWellSegment.APIatZeroCumOil = ConvertFromGuiStringToFieldUnits(OriginalOilDensityTextBox.Text, PhysicalQuantityList.Density)
+                DataWellSegment.APIatZeroCumOil = ConvertFromGuiStringToFieldUnits(OriginalOilDensityTextBox.Text, PhysicalQuantityList.ftOilDensity)
             Else
                 DataWellSegment.APIatZeroCumOil = Double.NaN
             End If
@@ -440,7 +440,7 @@ Partial Friend Class EditWellForm
             If IsNumeric(dDensity_dCumTextBox.Text) Then
                 ' The converted value is scaled by one millionth. For example, a converted value
                 ' of 5 is stored as 0.000005.
-                DataWellSegment.delAPI_delCumOil = 0.000001 * ConvertFromGuiStringToFieldUnits(dDensity_dCumTextBox.Text, PhysicalQuantityList.DensityChangeWithCumulativeProduction)
+                DataWellSegment.delAPI_delCumOil = 0.000001 * ConvertFromGuiStringToFieldUnits(dDensity_dCumTextBox.Text, PhysicalQuantityList.ftDelOilDensityDelOil)
             Else
                 DataWellSegment.delAPI_delCumOil = Double.NaN
             End If
@@ -486,9 +486,9 @@ Partial Friend Class EditWellForm
             ' Only this exact text links to the group start. Any other text, including empty,
             ' links to the group end.
             If ActivityGroupLinkComboBox.Text = "Link to Group Start" Then
-                DataWellSegment.CompletionLinkage = ActivityProperties.LinkageToGroup.LinkedToGroupStart
+                DataWellSegment.CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupStart
             Else
-                DataWellSegment.CompletionLinkage = ActivityProperties.LinkageToGroup.LinkedToGroupEnd
+                DataWellSegment.CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd
             End If
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception

@@ -27,11 +27,11 @@ Partial Friend Class EditWellForm
             If CType(sender, RadioButton).Checked = False Then Return
 
             If IncrementToReservoirRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.Reservoir
-            If IncrementToNodeAllWellsRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.NodeAllWells
-            If IncrementToNodeDirectWellsRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.NodeDirectWells
-            If IncrementToLowerWellsWithSameReservoirRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.LowerWellsSameReservoir
-            If IncrementToSameParentNodeAndSameReservoirRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.SameNodeSameReservoir
-            If IncrementToSingleWellRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.SingleWell
+            If IncrementToNodeAllWellsRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.NodeAllLowerWells
+            If IncrementToNodeDirectWellsRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.NodeDirectDescendentWells
+            If IncrementToLowerWellsWithSameReservoirRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.NodeAllLowerWellsWithSameReservoir
+            If IncrementToSameParentNodeAndSameReservoirRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.NodeDirectDescendentWellsWithSameReservoir
+            If IncrementToSingleWellRadioButton.Checked Then GUIWellSegment.IncrementRecipient = Well.IncrementRecipients.IndividualWell
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -43,7 +43,7 @@ Partial Friend Class EditWellForm
     Private Sub ThpLimitTextBox_Validating(sender As Object, e As CancelEventArgs) Handles ThpLimitTextBox.Validating
         Try
             If IsNumeric(ThpLimitTextBox.Text) Then
-                DataWellSegment.ThpLimit = ConvertFromGuiStringToFieldUnits(ThpLimitTextBox.Text, PhysicalQuantityList.LiquidPressure, 1, 1)
+                DataWellSegment.ThpLimit = ConvertFromGuiStringToFieldUnits(ThpLimitTextBox.Text, PhysicalQuantityList.ftPressure, 1, 1)
             Else
                 DataWellSegment.ThpLimit = Double.NaN
             End If
@@ -58,7 +58,7 @@ Partial Friend Class EditWellForm
     Private Sub BhpLimitTextBox_Validating(sender As Object, e As CancelEventArgs) Handles BhpLimitTextBox.Validating
         Try
             If IsNumeric(BhpLimitTextBox.Text) Then
-                DataWellSegment.ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(BhpLimitTextBox.Text, PhysicalQuantityList.LiquidPressure, 1, 1)
+                DataWellSegment.ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(BhpLimitTextBox.Text, PhysicalQuantityList.ftPressure, 1, 1)
             Else
                 DataWellSegment.ManifoldPressureLimit = Double.NaN
             End If
@@ -75,7 +75,7 @@ Partial Friend Class EditWellForm
     Private Sub PressureDatumShiftTextBox_Validating(sender As Object, e As CancelEventArgs) Handles ReservoirToWellShiftTextBox.Validating
         Try
             If IsNumeric(ReservoirToWellShiftTextBox.Text) Then
-                DataWellSegment.ReservoirWellDatumShift = ConvertFromGuiStringToFieldUnits(ReservoirToWellShiftTextBox.Text, PhysicalQuantityList.LiquidPressure, 1, 1)
+                DataWellSegment.ReservoirWellDatumShift = ConvertFromGuiStringToFieldUnits(ReservoirToWellShiftTextBox.Text, PhysicalQuantityList.ftPressure, 1, 1)
             Else
                 DataWellSegment.ReservoirWellDatumShift = 0.0#
             End If
@@ -90,7 +90,7 @@ Partial Friend Class EditWellForm
     Private Sub WellToTubingShiftTextBox_Validating(sender As Object, e As CancelEventArgs) Handles WellToTubingShiftTextBox.Validating
         Try
             If IsNumeric(WellToTubingShiftTextBox.Text) Then
-                DataWellSegment.NodeToPipelineDatumShift = ConvertFromGuiStringToFieldUnits(WellToTubingShiftTextBox.Text, PhysicalQuantityList.LiquidPressure, 1, 1)
+                DataWellSegment.NodeToPipelineDatumShift = ConvertFromGuiStringToFieldUnits(WellToTubingShiftTextBox.Text, PhysicalQuantityList.ftPressure, 1, 1)
             Else
                 DataWellSegment.NodeToPipelineDatumShift = 0.0#
             End If
@@ -132,11 +132,11 @@ Partial Friend Class EditWellForm
             If m_Initialising Or m_ReadingFormDataFromEntity Then Return
             If CType(sender, RadioButton).Checked = False Then Return
 
-            If sender Is TableLookupByGasOption Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumGasP) _
-            Else If sender Is TableLookupByOpDaysOption Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.OperationalDays) _
-            Else If sender Is TableLookupByInjectionGas Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.GasInjection) _
-            Else If sender Is TableLookupByInjectionWater Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.WaterInjection) _
-            Else DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumOil)
+            If sender Is TableLookupByGasOption Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftProdGas) _
+            Else If sender Is TableLookupByOpDaysOption Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOperatingDays) _
+            Else If sender Is TableLookupByInjectionGas Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftInjectionGas) _
+            Else If sender Is TableLookupByInjectionWater Then DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftInjectionWater) _
+            Else DataWellSegment.ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOil)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -148,7 +148,7 @@ Partial Friend Class EditWellForm
 
     Private Sub AbandonmentOilRateTextBox_Validating(sender As Object, e As CancelEventArgs) Handles AbandonmentOilRateTextBox.Validating
         Try
-            DataWellSegment.TopChoke.AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(AbandonmentOilRateTextBox.Text, PhysicalQuantityList.OilRate, 1, 1)
+            DataWellSegment.TopChoke.AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(AbandonmentOilRateTextBox.Text, PhysicalQuantityList.ftLiquidRate, 1, 1)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -158,7 +158,7 @@ Partial Friend Class EditWellForm
     End Sub
     Private Sub AbandonmentGasRateTextBox_Validating(sender As Object, e As CancelEventArgs) Handles AbandonmentGasRateTextBox.Validating
         Try
-            DataWellSegment.TopChoke.AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(AbandonmentGasRateTextBox.Text, PhysicalQuantityList.GasVolumetricFlowRate, 1000, 1)
+            DataWellSegment.TopChoke.AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(AbandonmentGasRateTextBox.Text, PhysicalQuantityList.ftGasRate, 1000, 1)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -172,10 +172,10 @@ Partial Friend Class EditWellForm
             If m_Initialising Or m_ReadingFormDataFromEntity Then Return
             If CType(sender, RadioButton).Checked = False Then Return
 
-            If sender Is ProfileType_Simple_RadioButton Then GUIWellSegment.ProfileType = Well.ProfileTypes.SimpleDecline _
+            If sender Is ProfileType_Simple_RadioButton Then GUIWellSegment.ProfileType = Well.ProfileTypes.Simple _
             Else If GUIWellSegment.HistoricalProductionExistsAtRunStart Then Throw New ApplicationException("This well has historical production or injection, so it cannot have an incremental or infill profile") _
-            Else If sender Is ProfileType_Infill_RadioButton Then GUIWellSegment.ProfileType = Well.ProfileTypes.InfillProfile _
-            Else GUIWellSegment.ProfileType = Well.ProfileTypes.IncrementProfile
+            Else If sender Is ProfileType_Infill_RadioButton Then GUIWellSegment.ProfileType = Well.ProfileTypes.Infill _
+            Else GUIWellSegment.ProfileType = Well.ProfileTypes.Increment
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -186,7 +186,7 @@ Partial Friend Class EditWellForm
     Private Sub CalculateThpCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles CalculateThpCheckBox.CheckedChanged
         Try
             If m_Initialising Or m_ReadingFormDataFromEntity Then Return
-            If CalculateThpCheckBox.Checked Then DataWellSegment.PressureCalcType = NodeProperties.PressureCalcTypes.FindRateForSpecifiedThp Else DataWellSegment.PressureCalcType = NodeProperties.PressureCalcTypes.RateBasedOnChokeLimitSpecified
+            If CalculateThpCheckBox.Checked Then DataWellSegment.PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable Else DataWellSegment.PressureCalcType = NodeProperties.PressureCalcTypes.None
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
@@ -202,20 +202,20 @@ Partial Friend Class EditWellForm
             Dim cumOilAtStart, GorAtStart, URAfterDecline, gorAtend As Double
 
             Dim decline As DeclineModel_OilWater = DataWellSegment.ProductionModel.OilWaterDeclineModel
-            If decline.GorStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.S) = ParameterSpecification.UserSpecified Then
+            If decline.GorStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
                 If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                     cumOilAtStart = decline.PrimaryDeclineModel.CumHydrocarbonAtPlateauEnd
 
                 Else
                     cumOilAtStart = GUIWellSegment.CumOilAtPredStart
                 End If
-                GorAtStart = ConvertFromGuiStringToFieldUnits(gorAtStartTextBox.Text, PhysicalQuantityList.GOR, 1, 1)
+                GorAtStart = ConvertFromGuiStringToFieldUnits(gorAtStartTextBox.Text, PhysicalQuantityList.ftGOR, 1, 1)
             Else
                 cumOilAtStart = decline.CumOilAtPointThatGorStartHonours
                 GorAtStart = decline.GorAtPointThatPredictionStartHonours
             End If
 
-            gorAtend = ConvertFromGuiStringToFieldUnits(gorAtEndTextBox.Text, PhysicalQuantityList.GOR, 1, 1)
+            gorAtend = ConvertFromGuiStringToFieldUnits(gorAtEndTextBox.Text, PhysicalQuantityList.ftGOR, 1, 1)
 
             If CutOffOption_RelevantForLiquidAndGorTrends.Checked = True Then
                 URAfterDecline = decline.PrimaryDeclineModel.URwithCutOff(decline.PrimaryDeclineModel.CutOff)
@@ -225,7 +225,7 @@ Partial Friend Class EditWellForm
             Dim subsidaryTrendAction As DeclineModel.SubsidiaryTrendActionOnNegativeValues
             ' If gor at start is calculated (by end of plateau) then will not have a negative value. If gor end calc then gor value will be -ve at former plateau end if decline after 
             '    if decline after pred start
-            If decline.GorStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.S) = ParameterSpecification.UserSpecified And sender Is gorAtEndTextBox Then subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.RemoveToCreateZeroOutput Else subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.RemoveToCreateAbsoluteBottomOutput
+            If decline.GorStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified And sender Is gorAtEndTextBox Then subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourSecondPoint Else subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourFirstPoint
             decline.SetGorTrendFromTwoPoints(cumOilAtStart, GorAtStart, URAfterDecline, gorAtend, subsidaryTrendAction)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -240,19 +240,19 @@ Partial Friend Class EditWellForm
             Dim cumGasAtStart, CgrAtStart, URAfterDecline, cgrAtend As Double
 
             Dim decline As DeclineModel_Gas = DataWellSegment.ProductionModel.GasDeclineModel
-            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.S) = ParameterSpecification.UserSpecified Then
+            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
                 If FUTUREApplication.Instance.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                     cumGasAtStart = decline.CumHydrocarbonAtPlateauEnd
                 Else
                     cumGasAtStart = GUIWellSegment.CumTotalGasAtPredStart - GUIWellSegment.CumLiftGasAtPredStart
                 End If
-                CgrAtStart = ConvertFromGuiStringToFieldUnits(CgrAtStartTextBox.Text, PhysicalQuantityList.CGR, 0.001, 0.001)
+                CgrAtStart = ConvertFromGuiStringToFieldUnits(CgrAtStartTextBox.Text, PhysicalQuantityList.ftCGR, 0.001, 0.001)
             Else
                 cumGasAtStart = decline.CumProdGasAtPointThatCgrWgrStartHonours
                 CgrAtStart = decline.CgrAtPointThatPredictionStartHonours
             End If
 
-            cgrAtend = ConvertFromGuiStringToFieldUnits(CgrAtEndTextBox.Text, PhysicalQuantityList.CGR, 0.001, 0.001)
+            cgrAtend = ConvertFromGuiStringToFieldUnits(CgrAtEndTextBox.Text, PhysicalQuantityList.ftCGR, 0.001, 0.001)
 
             If NoCutOffsOption_GasRate.Checked = True Then
                 URAfterDecline = decline.TechnicalUR
@@ -262,7 +262,7 @@ Partial Friend Class EditWellForm
             Dim subsidaryTrendAction As DeclineModel.SubsidiaryTrendActionOnNegativeValues
             ' If gor at start is calculated (by end of plateau) then will not have a negative value. If gor end calc then gor value will be -ve at former plateau end if decline after 
             '    if decline after pred start
-            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.S) = ParameterSpecification.UserSpecified And sender Is CgrAtEndTextBox Then subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.RemoveToCreateZeroOutput Else subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.RemoveToCreateAbsoluteBottomOutput
+            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified And sender Is CgrAtEndTextBox Then subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourSecondPoint Else subsidaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourFirstPoint
             decline.SetCgrTrendFromTwoPoints(cumGasAtStart, CgrAtStart, URAfterDecline, cgrAtend, subsidaryTrendAction)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -279,19 +279,19 @@ Partial Friend Class EditWellForm
             Dim cumGasAtStart, WgrAtStart, URAfterDecline, wgrAtend As Double
 
             Dim decline As DeclineModel_Gas = DataWellSegment.ProductionModel.GasDeclineModel
-            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.S) = ParameterSpecification.UserSpecified Then
+            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
                 If FUTUREApplication.Instance.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                     cumGasAtStart = decline.CumHydrocarbonAtPlateauEnd
                 Else
                     cumGasAtStart = GUIWellSegment.CumTotalGasAtPredStart
                 End If
-                WgrAtStart = ConvertFromGuiStringToFieldUnits(WgrAtStartTextBox.Text, PhysicalQuantityList.CGR, 0.001, 0.001)
+                WgrAtStart = ConvertFromGuiStringToFieldUnits(WgrAtStartTextBox.Text, PhysicalQuantityList.ftCGR, 0.001, 0.001)
             Else
                 cumGasAtStart = decline.CumProdGasAtPointThatCgrWgrStartHonours
                 WgrAtStart = decline.WgrAtPointThatPredictionStartHonours
             End If
 
-            wgrAtend = ConvertFromGuiStringToFieldUnits(WgrAtEndTextBox.Text, PhysicalQuantityList.CGR, 0.001, 0.001)
+            wgrAtend = ConvertFromGuiStringToFieldUnits(WgrAtEndTextBox.Text, PhysicalQuantityList.ftCGR, 0.001, 0.001)
 
             If NoCutOffsOption_GasRate.Checked = True Then
                 URAfterDecline = decline.TechnicalUR
@@ -301,7 +301,7 @@ Partial Friend Class EditWellForm
             Dim subsidiaryTrendAction As DeclineModel.SubsidiaryTrendActionOnNegativeValues
             ' If gor at start is calculated (by end of plateau) then will not have a negative value. If gor end calc then gor value will be -ve at former plateau end if decline after 
             '    if decline after pred start
-            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.S) = ParameterSpecification.UserSpecified And sender Is WgrAtEndTextBox Then subsidiaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.RemoveToCreateZeroOutput Else subsidiaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.RemoveToCreateAbsoluteBottomOutput
+            If decline.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified And sender Is WgrAtEndTextBox Then subsidiaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourSecondPoint Else subsidiaryTrendAction = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourFirstPoint
             decline.SetWgrTrendFromTwoPoints(cumGasAtStart, WgrAtStart, URAfterDecline, wgrAtend, subsidiaryTrendAction)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
@@ -348,11 +348,11 @@ Partial Friend Class EditWellForm
             ' Could disable these due to some status change. However,  messing with this repeatedly means can set join date to be later than maxEndDate, so check
             Dim dateTimePicker As DateTimePicker = DirectCast(sender, DateTimePicker)
             With DataWellSegment.ProductionModel
-                If (.ProductionModelType = ProductionModel.ProductionModelTypes.OilOrGasTable) AndAlso Not .TableIsAdjustable Then
+                If (.ProductionModelType = ProductionModel.ProductionModelTypes.Table) AndAlso Not .TableIsAdjustable Then
                     With .TableFromProfile
 
                         ' must add 1 sec so that only data with dates > join date are read from table - have used price and tarif ~than date>joinDate in lookups
-                        If .JoinOption = TableFromDbProfile.TableJoinOptions.JoinToTable Then
+                        If .JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyPoints Then
 
                             Dim newDate = dateTimePicker.Value.AddSeconds(1)
                             If sender Is JoinTableDateTimePicker Then .JoinTableDate = newDate Else .JoinHistDate = newDate
@@ -396,8 +396,8 @@ Partial Friend Class EditWellForm
             If m_Initialising Or m_ReadingFormDataFromEntity Then Return
             If CType(sender, RadioButton).Checked = False Then Return
 
-            If sender Is LinearInflowRadioButton Then DataWellSegment.InflowEquation = WellProperties.InflowEquationTypes.FittedToProductivityIndex _
-            Else DataWellSegment.InflowEquation = WellProperties.InflowEquationTypes.GeneralisedPseudoPressure
+            If sender Is LinearInflowRadioButton Then DataWellSegment.InflowEquation = WellProperties.InflowEquationTypes.Linear _
+            Else DataWellSegment.InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception

@@ -38,7 +38,7 @@ Partial Class EditWellForm
     ''' </summary>
     Private ReadOnly Property IsEditingProduction As Boolean
         Get
-            Return (GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.Production)
+            Return (GUIWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftProduction)
         End Get
     End Property
     Private ReadOnly Property IsEditingInjection As Boolean

@@ -77,7 +77,7 @@ Friend Class EnterPinForm
                 With m_DatabaseForId
                     ' Only SQL Server or Oracle databases can hold a licence. Clearing the cache
                     ' makes the ID label show "Database not found".
-                    If Not (.DatabaseType = DatabaseType.SQL_SERVER Or .DatabaseType = DatabaseType.Oracle) Then
+                    If Not (.DatabaseType = DatabaseType.ftMicrosoftSQLServer Or .DatabaseType = DatabaseType.ftOracle) Then
                         EvvezoTaskDialog.ShowWarningMessage(Me, "Cannot use a file-based (.ftrs or .ftrx) database for licence authorisation", "", "", "")
                         m_DatabaseForId = Nothing
                         Exit Sub
@@ -85,7 +85,7 @@ Friend Class EnterPinForm
 
                     ' The stored code is shown only if it decodes to a real level for this
                     ' database. Otherwise the box is cleared.
-                    If FUTUREApplication.Instance.GetLicenceLevelFromPIN(CDbl(m_DatabaseForId.LicenseCode), m_DatabaseForId) <> LicenceLevels.Not_licensed Then
+                    If FUTUREApplication.Instance.GetLicenceLevelFromPIN(CDbl(m_DatabaseForId.LicenseCode), m_DatabaseForId) <> LicenceLevels.None Then
                         CodeTextBox.Text = CStr(m_DatabaseForId.LicenseCode)
                     Else
                         CodeTextBox.Text = ""
@@ -148,7 +148,7 @@ Friend Class EnterPinForm
             End If
 
             ' now work out whether the licence number is legit
-            Dim Licence As LicenceLevels = LicenceLevels.Not_licensed
+            Dim Licence As LicenceLevels = LicenceLevels.None
 
             If CommunityLicenceRadioButton.Checked Then
                 Licence = LicenceLevels.Community
@@ -157,14 +157,14 @@ Friend Class EnterPinForm
                     ' If the database option is chosen with no usable database, the key is
                     ' rejected. It is not checked against the machine instead.
                     If DatabaseRadioButton.Checked AndAlso Me.DatabaseForId Is Nothing Then
-                        Licence = LicenceLevels.Not_licensed
+                        Licence = LicenceLevels.None
                     Else
                         Licence = FUTUREApplication.Instance.GetLicenceLevelFromPIN(CInt(CodeTextBox.Text), Me.DatabaseForId)
                     End If
                 End If
             End If
 
-            If Licence <> LicenceLevels.Not_licensed Then
+            If Licence <> LicenceLevels.None Then
                 SecurityOK = True
 
                 ' The level decoded from the key wins over the tier button. The user is told when

@@ -33,7 +33,7 @@ Partial Public Class EntityMapGUI
             AddOrRefreshEntitiesWithGUI(.MapLabels)
             AddOrRefreshEntitiesWithGUI(.MapContainerLabels)
 
-            If EntityRepresented.DiagramMapType = DiagramMapTypes.ReservoirDispatch Then
+            If EntityRepresented.DiagramMapType = DiagramMapTypes.Reservoirs Then
                 AddOrRefreshEntitiesWithGUI(m_parentModel.Reservoirs, True)
                 AddOrRefreshEntitiesWithGUI(m_parentModel.InterTankFlows)
             Else
@@ -334,7 +334,7 @@ Partial Public Class EntityMapGUI
             ' stays closed when the drag ends.
             If m_IsPanning Then e.Cancel = True
 
-            If m_EntityWithMap.DiagramMapType = DiagramMapTypes.ReservoirDispatch Then
+            If m_EntityWithMap.DiagramMapType = DiagramMapTypes.Reservoirs Then
                 EditMapEntityToolStripMenuItem.Visible = False
             Else
                 EditMapEntityToolStripMenuItem.Visible = True
@@ -342,7 +342,7 @@ Partial Public Class EntityMapGUI
             End If
 
             Select Case EntityRepresented.DiagramMapType
-                Case DiagramMapTypes.ReservoirDispatch
+                Case DiagramMapTypes.Reservoirs
                     PasteToolStripMenuItem.Visible = True
                     ToolStripSeparator2.Visible = True
 
@@ -358,7 +358,7 @@ Partial Public Class EntityMapGUI
                     AddNewInterTankFlowToolStripMenuItem.Visible = True
 
 
-                Case DiagramMapTypes.HydrologicalNetwork, DiagramMapTypes.PiezoNetwork, DiagramMapTypes.RiverInfluenceRegionNetwork
+                Case DiagramMapTypes.ProductionNetwork, DiagramMapTypes.GasInjectionNetwork, DiagramMapTypes.WaterInjectionNetwork
                     PasteToolStripMenuItem.Visible = False
                     ToolStripSeparator2.Visible = False
                     AddNewReservoirToolStripMenuItem.Visible = False

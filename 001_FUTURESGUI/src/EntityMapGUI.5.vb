@@ -37,7 +37,7 @@ Partial Public Class EntityMapGUI
         If myNetwork IsNot Nothing Then
             ' In a downstream network the parent direction is downstream, so the two labels are
             ' swapped. The ancestors item still lists parents.
-            If myNetwork.NetworkType = NetworkTypeList.Downstream Then
+            If myNetwork.NetworkType = NetworkTypeList.ftProduction Then
                 AncestorsToolStripMenuItem.Text = "Downstream Nodes"
                 DescendantsToolStripMenuItem.Text = "Upstream Nodes"
             Else

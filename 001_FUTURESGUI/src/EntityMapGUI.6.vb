@@ -89,7 +89,7 @@ Partial Public Class EntityMapGUI
             ' Basic maps and network maps show different sets of pop-up items, and the
             ' network-only menu entries are shown only for networks. Any error here is
             ' ignored, which leaves the items as they were.
-            If EntityRepresented.DiagramMapType = DiagramMapTypes.Basic Then
+            If EntityRepresented.DiagramMapType = DiagramMapTypes.Reservoirs Then
                 frmMainV2.Instance.SetPopUpItemsVisibility(True, False, True, True, True, False, True, True, False, False, True)
 
                 UpdateVisibilityForMenuItemsSpecificForNetworks(isVisible:=False)
@@ -354,7 +354,7 @@ Partial Public Class EntityMapGUI
             Dim xRequiredTypeOfCategorisation As Type
             ' Basic maps offer categorisations that apply to Reservoir, and all other maps
             ' offer those that apply to Node. The match is on the exact type.
-            If EntityRepresented.DiagramMapType = DiagramMapTypes.Basic Then
+            If EntityRepresented.DiagramMapType = DiagramMapTypes.Reservoirs Then
                 xRequiredTypeOfCategorisation = GetType(Reservoir)
             Else
                 xRequiredTypeOfCategorisation = GetType(Node)

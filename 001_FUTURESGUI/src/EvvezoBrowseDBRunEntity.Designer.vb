@@ -103,9 +103,9 @@ Partial Class EvvezoBrowseDBRunEntity
         ' DatabaseBrowseControl
         ' 
         DatabaseBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        DatabaseBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.All
+        DatabaseBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         DatabaseBrowseControl.Dock = DockStyle.Fill
-        DatabaseBrowseControl.FileBrowserMode = Core.ftrBrowserMode.FolderBrowsing
+        DatabaseBrowseControl.FileBrowserMode = Core.ftrBrowserMode.Open
         DatabaseBrowseControl.FileDialogTitle = "Open"
         DatabaseBrowseControl.Location = New Point(99, 3)
         DatabaseBrowseControl.Name = "DatabaseBrowseControl"
@@ -115,9 +115,9 @@ Partial Class EvvezoBrowseDBRunEntity
         ' DBItemBrowseControl
         ' 
         DBItemBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        DBItemBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.All
+        DBItemBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         DBItemBrowseControl.Dock = DockStyle.Fill
-        DBItemBrowseControl.FileBrowserMode = Core.ftrBrowserMode.FolderBrowsing
+        DBItemBrowseControl.FileBrowserMode = Core.ftrBrowserMode.Open
         DBItemBrowseControl.FileDialogTitle = "Open"
         DBItemBrowseControl.Location = New Point(99, 33)
         DBItemBrowseControl.Name = "DBItemBrowseControl"

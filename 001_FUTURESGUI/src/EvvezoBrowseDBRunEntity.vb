@@ -6,7 +6,7 @@ Public Class EvvezoBrowseDBRunEntity
 
     Public Sub Initialize(Optional ByVal defaultModel As Run = Nothing,
                           Optional ByVal allowMultipleEntities As Boolean = False,
-                          Optional ByVal recentFolderType As FUTUREDatabase.RecentFolderTypes = FUTUREDatabase.RecentFolderTypes.All,
+                          Optional ByVal recentFolderType As FUTUREDatabase.RecentFolderTypes = FUTUREDatabase.RecentFolderTypes.OpenRun,
                           Optional ByVal dbItemFilter As EvvezoBrowser.TypesToOpen = EvvezoBrowser.TypesToOpen.Models,
                           Optional ByVal listType As EvvezoListTable.ListTypes = EvvezoListTable.ListTypes.EntitiesWithProfiles)
 
@@ -15,9 +15,9 @@ Public Class EvvezoBrowseDBRunEntity
         ' caller's list type.
         m_listType = listType
         'intiailzie the database and the model browse cntrols
-        DatabaseBrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.FolderBrowsing, "")
+        DatabaseBrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.Open, "")
 
-        DBItemBrowseControl.Initialize(FUTURES.Core.ftrBrowserMode.FolderBrowsing, "", recentFolderType, dbItemFilter, False)
+        DBItemBrowseControl.Initialize(FUTURES.Core.ftrBrowserMode.Open, "", recentFolderType, dbItemFilter, False)
         ' With no default model, or one not opened from a database run, the null-conditional
         ' yields Nothing and both fields stay empty.
         If Not (defaultModel?.DatabaseRunOpenedFrom(False) Is Nothing) Then

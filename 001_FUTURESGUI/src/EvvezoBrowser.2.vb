@@ -53,13 +53,13 @@ Partial Public Class EvvezoBrowser
         If DBitem.GetType Is GetType(FUTURES.Core.DatabaseRun) Then
 
             Select Case CType(DBitem, FUTURES.Core.DatabaseRun).RunType
-                Case FUTURES.Core.DatabaseRun.RunTypes.FULL
+                Case FUTURES.Core.DatabaseRun.RunTypes.Model
                     ReturnImageIndex = 1
-                Case FUTURES.Core.DatabaseRun.RunTypes.PSEUDO
+                Case FUTURES.Core.DatabaseRun.RunTypes.Scenario
                     ReturnImageIndex = 10
-                Case FUTURES.Core.DatabaseRun.RunTypes.TEMPORARY
+                Case FUTURES.Core.DatabaseRun.RunTypes.Forecast
                     ReturnImageIndex = 11
-                Case FUTURES.Core.DatabaseRun.RunTypes.SENSITIVITY
+                Case FUTURES.Core.DatabaseRun.RunTypes.Spectre
                     ReturnImageIndex = 2
                 Case FUTURES.Core.DatabaseRun.RunTypes.SPECTRE
                     ReturnImageIndex = 7

@@ -193,7 +193,7 @@ Partial Public Class EvvezoBrowser
                     End If
                 ' Transports and dimension groups are listed under the Spectres filter; they get
                 ' image 7, and only Spectre runs get image 2.
-                Case DatabaseRun.RunTypes.Spectre, DatabaseRun.RunTypes.Transports, DatabaseRun.RunTypes.DimensionGroup
+                Case DatabaseRun.RunTypes.Spectre, DatabaseRun.RunTypes.HistoricalSpectre, DatabaseRun.RunTypes.WellTestSpectre
                     If (Me.TypesToOpen = TypesToOpen.Spectres) Or (Me.TypesToOpen = TypesToOpen.All) Then
                         IsFound = False
                         If Run.RunType = DatabaseRun.RunTypes.Spectre Then

@@ -259,9 +259,9 @@ Partial Public Class EvvezoBrowser
 
             ' Cut and Copy share this handler. The sender selects the status.
             If sender Is CopyRunSpectreToolStripMenuItem Then
-                SendSelectedDBItemsToClipboard(DatabaseItem.CutCopyStates.Copied, ContextMenuTargetItems())
+                SendSelectedDBItemsToClipboard(DatabaseItem.CutCopyStates.ftCopy, ContextMenuTargetItems())
             Else
-                SendSelectedDBItemsToClipboard(DatabaseItem.CutCopyStates.Cut, ContextMenuTargetItems())
+                SendSelectedDBItemsToClipboard(DatabaseItem.CutCopyStates.ftCut, ContextMenuTargetItems())
             End If
 
         Catch ex As Exception
@@ -349,7 +349,7 @@ Partial Public Class EvvezoBrowser
 
                 Dim IsItOkToIncludeRunsWithSpectresOrCases As Boolean = True
                 For Each iDBItem As DatabaseItem In FUTUREApplication.Instance.ExplorerItemsCopied
-                    If TypeOf iDBItem Is DatabaseRun AndAlso CType(iDBItem, DatabaseRun).RunType = DatabaseRun.RunTypes.Run Then
+                    If TypeOf iDBItem Is DatabaseRun AndAlso CType(iDBItem, DatabaseRun).RunType = DatabaseRun.RunTypes.Model Then
                         IsItOkToIncludeRunsWithSpectresOrCases = False
                         Exit For
                     End If
@@ -359,10 +359,10 @@ Partial Public Class EvvezoBrowser
                 ' case overload (see the loop above). A Run is pasted without spectres only when
                 ' ShouldSpectresBeIncluded is False; otherwise it also takes the plain Paste.
                 For Each iDBItem As DatabaseItem In FUTUREApplication.Instance.ExplorerItemsCopied
-                    If IsItOkToIncludeRunsWithSpectresOrCases And TypeOf iDBItem Is DatabaseRun AndAlso CType(iDBItem, DatabaseRun).RunType = DatabaseRun.RunTypes.Case Then
+                    If IsItOkToIncludeRunsWithSpectresOrCases And TypeOf iDBItem Is DatabaseRun AndAlso CType(iDBItem, DatabaseRun).RunType = DatabaseRun.RunTypes.Forecast Then
                         'Do not include case within cases or spectres
                         CType(iDBItem, DatabaseRun).Paste(folder, True, True)
-                    ElseIf TypeOf iDBItem Is DatabaseRun AndAlso CType(iDBItem, DatabaseRun).RunType = DatabaseRun.RunTypes.Run AndAlso ShouldSpectresBeIncluded = False Then
+                    ElseIf TypeOf iDBItem Is DatabaseRun AndAlso CType(iDBItem, DatabaseRun).RunType = DatabaseRun.RunTypes.Model AndAlso ShouldSpectresBeIncluded = False Then
                         'Only include runs if we want to, and if we do, only include the case
                         CType(iDBItem, DatabaseRun).Paste(folder, False, ShouldSpectresBeIncluded)
                     Else
@@ -374,7 +374,7 @@ Partial Public Class EvvezoBrowser
         ' A cut is pasted once. Clearing the clipboard makes a second paste exit at the empty
         ' check. When the items came from another database, that browser is told to refresh as
         ' well.
-        If PasteAction = DatabaseItem.CutCopyStates.Cut Then
+        If PasteAction = DatabaseItem.CutCopyStates.ftCut Then
             FUTUREApplication.Instance.ExplorerItemsCopied.Clear()
             'reload source db browser
             If OriginalDB IsNot Database Then OriginalDB.RaiseGuiNeedsUpdatingEvent(Me)
@@ -384,7 +384,7 @@ Partial Public Class EvvezoBrowser
 
         'Display a warning if user attempted to paste Cases or Spectres into their database, and those Cases already existed.
         'They should have been ignored automatically without annoying the user with a 'are you sure' warning.
-        FUTUREApplication.Instance.CheckAndReportErrorsIfAny("Unable to copy some items, since they already exist in the destination database.", FTR_MessageIcon.Warning)
+        FUTUREApplication.Instance.CheckAndReportErrorsIfAny("Unable to copy some items, since they already exist in the destination database.", FTR_MessageIcon.Exclamation)
         FUTUREApplication.Instance.IDsOfItemsAlreadyProcessedInThisPaste.Clear()
     End Sub
 

@@ -48,6 +48,7 @@ Partial Public Class EvvezoBrowser
         ftUser
         ftUserGroup
         ftAsset
+        ftNotDefined
     End Enum
 
     ''' <summary>
@@ -220,7 +221,7 @@ Partial Public Class EvvezoBrowser
             For Each DbItm In ContextMenuTargetItems()
                 If TypeOf DbItm Is DatabaseRun Then
                     m_Run = DirectCast(DbItm, DatabaseRun)
-                    If m_Run.RunType = DatabaseRun.RunTypes.ftSpectre Or m_Run.RunType = DatabaseRun.RunTypes.ftScenario Then
+                    If m_Run.RunType = DatabaseRun.RunTypes.Spectre Or m_Run.RunType = DatabaseRun.RunTypes.Scenario Then
                         ' The timestamp suffix keeps each merged copy's name apart from its source
                         ' run.
                         Dim newSpectreName As String = m_Run.LongName & "_TimeStepsMerged_" & DateAndTime.Now.ToFUTUREStoredDateAndTimeFormat()

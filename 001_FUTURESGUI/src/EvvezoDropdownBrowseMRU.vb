@@ -17,7 +17,7 @@ Public Class EvvezoDropdownBrowseMRU
     Private m_BrowserMode As ftrBrowserMode = ftrBrowserMode.Open
 
     ' Properties for configuring BrowseDB
-    Private m_DBRecentFolderType As FUTUREDatabase.RecentFolderTypes = FUTUREDatabase.RecentFolderTypes.Open
+    Private m_DBRecentFolderType As FUTUREDatabase.RecentFolderTypes = FUTUREDatabase.RecentFolderTypes.OpenRun
     Private m_DBItemTypeFilter As EvvezoBrowser.TypesToOpen = EvvezoBrowser.TypesToOpen.All
     Private m_ShowDBBackupFolders As Boolean
 
@@ -45,7 +45,7 @@ Public Class EvvezoDropdownBrowseMRU
     End Sub
 
     ' Allow setting properties needed for browsing DB files at run time
-    Public Sub Initialize(browseDialogMode As ftrBrowserMode, Optional dialogTitle As String = "", Optional DB_RecentFolderType As FUTUREDatabase.RecentFolderTypes = FUTUREDatabase.RecentFolderTypes.Open, Optional DB_ItemTypeFilter As EvvezoBrowser.TypesToOpen = EvvezoBrowser.TypesToOpen.All, Optional DB_ShowBackupFolder As Boolean = False)
+    Public Sub Initialize(browseDialogMode As ftrBrowserMode, Optional dialogTitle As String = "", Optional DB_RecentFolderType As FUTUREDatabase.RecentFolderTypes = FUTUREDatabase.RecentFolderTypes.OpenRun, Optional DB_ItemTypeFilter As EvvezoBrowser.TypesToOpen = EvvezoBrowser.TypesToOpen.All, Optional DB_ShowBackupFolder As Boolean = False)
         ' Unlike the other overload, this leaves the MRU and database untouched, so SetDatabase or
         ' SetMRUListID must still be called for database browsing.
         FileBrowserMode = browseDialogMode
@@ -164,7 +164,7 @@ Public Class EvvezoDropdownBrowseMRU
 
     ' **** BEGIN.
 
-    <System.ComponentModel.DefaultValue(FUTUREDatabase.RecentFolderTypes.Open)>
+    <System.ComponentModel.DefaultValue(FUTUREDatabase.RecentFolderTypes.OpenRun)>
     Public Property DBRecentFolderType As FUTUREDatabase.RecentFolderTypes
         Get
             Return m_DBRecentFolderType

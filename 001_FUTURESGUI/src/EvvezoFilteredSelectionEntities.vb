@@ -149,9 +149,9 @@ Public Class EvvezoFilteredSelectionEntities
                 ' them from the parent run. Any other run type gets no reference run, so its
                 ' entries stay untyped.
                 Select Case dbRun.RunType
-                    Case DatabaseRun.RunTypes.Nominal
+                    Case DatabaseRun.RunTypes.Model
                         referenceDBRun = dbRun
-                    Case DatabaseRun.RunTypes.Sensitivity, DatabaseRun.RunTypes.AdHoc
+                    Case DatabaseRun.RunTypes.Scenario, DatabaseRun.RunTypes.Forecast
                         referenceDBRun = dbRun.ParentRun
                     Case Else
                         referenceDBRun = Nothing

@@ -28,7 +28,7 @@ Public Class EvvezoForecastProfilesSelection
             Select Case m_DBRun.RunType
                 Case DatabaseRun.RunTypes.Scenario
                     Return m_DBRun.ScenarioName
-                Case DatabaseRun.RunTypes.Case
+                Case DatabaseRun.RunTypes.Forecast
                     Return m_DBRun.CaseName
                 Case Else
                     Return m_DBRun.Name

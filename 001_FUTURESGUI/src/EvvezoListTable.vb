@@ -68,9 +68,9 @@ Public Class EvvezoListTable
         ' parent run, and other run types leave the Type column empty.
         If referenceDBRun Is Nothing AndAlso dbRun IsNot Nothing Then
             Select Case dbRun.RunType
-                Case FUTURES.Core.DatabaseRun.RunTypes.ReferenceRun
+                Case FUTURES.Core.DatabaseRun.RunTypes.Model
                     referenceDBRun = dbRun
-                Case FUTURES.Core.DatabaseRun.RunTypes.OptionRun, FUTURES.Core.DatabaseRun.RunTypes.RiskRun
+                Case FUTURES.Core.DatabaseRun.RunTypes.Scenario, FUTURES.Core.DatabaseRun.RunTypes.Forecast
                     referenceDBRun = dbRun.ParentRun
                 Case Else
                     referenceDBRun = Nothing

@@ -429,11 +429,11 @@ Public Class Explorer
     ''' differ only in the state passed.
     ''' </summary>
     Friend Overrides Sub CutSelectedItems()
-        ExplorerEvvezoBrowser.SendSelectedDBItemsToClipboard(Core.DatabaseItem.CutCopyStates.ftCutCopyStateCut, Nothing)
+        ExplorerEvvezoBrowser.SendSelectedDBItemsToClipboard(Core.DatabaseItem.CutCopyStates.ftCut, Nothing)
     End Sub
 
     Friend Overrides Sub CopySelectedItems()
-        ExplorerEvvezoBrowser.SendSelectedDBItemsToClipboard(Core.DatabaseItem.CutCopyStates.ftCutCopyStateCopy, Nothing)
+        ExplorerEvvezoBrowser.SendSelectedDBItemsToClipboard(Core.DatabaseItem.CutCopyStates.ftCopy, Nothing)
     End Sub
 
     Friend Overrides Sub PasteFromClipboard()

@@ -23,7 +23,7 @@ Partial Public Class ExportForGALMELIAForm
 
         InitializeDataGridView()
 
-        GALMELIADatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.ForOpen, "")
+        GALMELIADatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
 
     End Sub
 
@@ -289,7 +289,7 @@ Partial Public Class ExportForGALMELIAForm
         xJob.JobCommands.Add(xCommand)
 
         'set up our command
-        xCommand.CommandTask = JobTask.WriteChosenModelsToGALMELIA
+        xCommand.CommandTask = JobTask.WriteToGALMELIA
 
         ' Parameters are positional: model long name, version, database address, then two empty
         ' slots.
@@ -384,7 +384,7 @@ Partial Public Class ExportForGALMELIAForm
                 If m_GALMELIAModel.VerifyThatCorrectNumberOfRecordsAreInDatabase() Then
                     EvvezoTaskDialog.ShowInformationMessage(Me, "Completed writing to GALMELIA database.", "", "", "")
                     ' Logged errors are reported only after the record count matched.
-                    FUTUREApplication.Instance.CheckAndReportErrorsIfAny("Errors encountered writing to GALMELIA database. ", FTR_MessageIcon.ErrorMessage)
+                    FUTUREApplication.Instance.CheckAndReportErrorsIfAny("Errors encountered writing to GALMELIA database. ", FTR_MessageIcon.Critical)
                 Else
                     EvvezoTaskDialog.ShowErrorMessage(Me, "Completed writing to GALMELIA database, but the number of records in the database does not match the number submitted. Please check the log for details.", "", "", "")
                 End If

@@ -287,20 +287,20 @@ Friend Class ExportForPHDWin
             phdwinExport.TableName = connectionString
 
             'Assign fields and set default values in PHDWin export table
-            phdwinExport.AddField("RunNameForFUTURE", futureRunName, FutureDataType.Text)
-            phdwinExport.AddField("RunNameForPHDWin", phdwinRunName, FutureDataType.Text)
+            phdwinExport.AddField("RunNameForFUTURE", futureRunName, FutureDataType.ftString)
+            phdwinExport.AddField("RunNameForPHDWin", phdwinRunName, FutureDataType.ftString)
             ' These are placeholders. EntityName is overwritten once per well, and the date and
             ' volumes once per month, before each submit.
-            phdwinExport.AddField("EntityName", "Dummy6984783", FutureDataType.Text)
-            phdwinExport.AddField("DateAtStartOfMonth", Date.MinValue, FutureDataType.DateTime)
-            phdwinExport.AddField("Oil", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("TotalGas", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("ProducedGas", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("InjectionGas", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("InjectionWater", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("ProducedWater", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("LiftGas", 0.0, FutureDataType.Double)
-            phdwinExport.AddField("OperatingDays", 0.0, FutureDataType.Double)
+            phdwinExport.AddField("EntityName", "Dummy6984783", FutureDataType.ftString)
+            phdwinExport.AddField("DateAtStartOfMonth", Date.MinValue, FutureDataType.ftDate)
+            phdwinExport.AddField("Oil", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("TotalGas", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("ProducedGas", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("InjectionGas", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("InjectionWater", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("ProducedWater", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("LiftGas", 0.0, FutureDataType.ftdouble)
+            phdwinExport.AddField("OperatingDays", 0.0, FutureDataType.ftdouble)
         End If
 
         ' Each pass handles one well from the GUIWells record set.
@@ -501,7 +501,7 @@ Friend Class ExportForPHDWin
         On Error Resume Next
         ' Shows models from the database currently named in dbBox and puts the chosen run's name
         ' into futureRunBox.
-        FileUtilities.ShowOpenRunDialog(futureRunBox, dbBox.Text, Core.FUTUREDatabase.RecentFolderTypes.LastPHDWinRun, EvvezoBrowser.TypesToOpen.Models, False)
+        FileUtilities.ShowOpenRunDialog(futureRunBox, dbBox.Text, Core.FUTUREDatabase.RecentFolderTypes.ExportForPHDWin, EvvezoBrowser.TypesToOpen.Models, False)
     End Sub
     ' ------
 

@@ -584,9 +584,9 @@ Friend Class ExportForVOLTS
     Private Sub runBrowse_Click(sender As Object, e As EventArgs) Handles runBrowse.Click, runBrowse2.Click
         On Error Resume Next
         If sender Is runBrowse Then
-            FileUtilities.ShowOpenRunDialog(futureRunBox, dbBox.Text, FUTUREDatabase.RecentFolderTypes.Runs, EvvezoBrowser.TypesToOpen.Forecasts, False)
+            FileUtilities.ShowOpenRunDialog(futureRunBox, dbBox.Text, FUTUREDatabase.RecentFolderTypes.ExportForVOLTS, EvvezoBrowser.TypesToOpen.Forecasts, False)
         Else
-            FileUtilities.ShowOpenRunDialog(futureRunBox2, dbBox.Text, FUTUREDatabase.RecentFolderTypes.Runs, EvvezoBrowser.TypesToOpen.Forecasts, False)
+            FileUtilities.ShowOpenRunDialog(futureRunBox2, dbBox.Text, FUTUREDatabase.RecentFolderTypes.ExportForVOLTS, EvvezoBrowser.TypesToOpen.Forecasts, False)
         End If
     End Sub
 End Class

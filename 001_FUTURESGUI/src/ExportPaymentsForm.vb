@@ -364,7 +364,7 @@ Public Class ExportPaymentsForm
             Dim rt As TextBox = RunNameTextBox
             Dim db As TextBox = DatabaseTextBox
 
-            If FileUtilities.ShowOpenRunDialog(rt, db.Text, FUTUREDatabase.RecentFolderTypes.Models, EvvezoBrowser.TypesToOpen.Models, False) = System.Windows.Forms.DialogResult.OK Then
+            If FileUtilities.ShowOpenRunDialog(rt, db.Text, FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Models, False) = System.Windows.Forms.DialogResult.OK Then
                 RunTextBox_Validated(rt, New System.EventArgs)
             End If
         Catch ex As Exception

@@ -20,8 +20,8 @@ Friend Class FPRSelectionForm
 
             FormTools.ConstrainSizeToVisibleScreenArea(Me)
             Dim CurrentRun As Run = frmMainV2.Instance.GetActiveModel(True)
-            MainEvvezoBrowseDBRunEntity.Initialize(CurrentRun, True, FUTUREDatabase.RecentFolderTypes.Project, EvvezoBrowser.TypesToOpen.Models, EvvezoListTable.ListTypes.EntitiesWithFlowPressure)
-            ReferenceEvvezoBrowseDBRunEntity.Initialize(Nothing, False, FUTUREDatabase.RecentFolderTypes.Project, EvvezoBrowser.TypesToOpen.Models, EvvezoListTable.ListTypes.EntitiesWithFlowPressure)
+            MainEvvezoBrowseDBRunEntity.Initialize(CurrentRun, True, FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Models, EvvezoListTable.ListTypes.EntitiesWithFlowPressure)
+            ReferenceEvvezoBrowseDBRunEntity.Initialize(Nothing, False, FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Models, EvvezoListTable.ListTypes.EntitiesWithFlowPressure)
             MainEvvezoBrowseDBRunEntity.SelectRunLabel.Text = "Select Run:"
 
             ' Only the exact string "Metric" selects metric. Any other value, or no active run,
@@ -52,13 +52,13 @@ Friend Class FPRSelectionForm
             Dim DbRun As DatabaseRun = MainEvvezoBrowseDBRunEntity.GetDBRun
             ' Err.Raise throws, so a rejected selection skips straight to the Catch. The dialog
             ' stays open and the Finally still restores the cursor.
-            If DbRun Is Nothing OrElse Not (DbRun.RunType = DatabaseRun.RunTypes.ModelRun Or DbRun.RunType = DatabaseRun.RunTypes.Forecast) Then
+            If DbRun Is Nothing OrElse Not (DbRun.RunType = DatabaseRun.RunTypes.Model Or DbRun.RunType = DatabaseRun.RunTypes.Forecast) Then
                 Err.Raise(7000, OKbutton, "Selection for displaying flow-pressure data is not a valid Model or Forecast.")
             End If
             Dim RefDbRun As DatabaseRun
             If UseReferenceCheckBox.Checked Then
                 RefDbRun = ReferenceEvvezoBrowseDBRunEntity.GetDBRun
-                If RefDbRun Is Nothing OrElse Not (RefDbRun.RunType = DatabaseRun.RunTypes.ModelRun Or RefDbRun.RunType = DatabaseRun.RunTypes.Forecast) Then
+                If RefDbRun Is Nothing OrElse Not (RefDbRun.RunType = DatabaseRun.RunTypes.Model Or RefDbRun.RunType = DatabaseRun.RunTypes.Forecast) Then
                     Err.Raise(7000, OKbutton, "Selected reference for displaying flow-pressure data is not a valid Model or Forecast.")
                 End If
             End If

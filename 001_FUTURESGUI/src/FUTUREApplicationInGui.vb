@@ -407,16 +407,16 @@ Public Class FUTUREApplicationInGui
                 If Not CheckIfOkToContinueWithIncompleteData(dbRunToOpen) Then
                     Exit Sub
                 End If
-                OpenOverrides = OpenOverrides Or DBRunOpenOverrides.OverrideIncompleteWriteCheck
+                OpenOverrides = OpenOverrides Or DBRunOpenOverrides.ContinueWithIncompleteData
             End If
 
             ' A missing read permission throws, so the caller must handle this. All other refusals
             ' in this method simply exit without opening anything.
             If Not .ReadPermission Then
                 Throw New FUTUREException($"You do not have read permission for the Model '{dbRunToOpen.Name}'.")
-            ElseIf (.RunType = DatabaseRun.RunTypes.FUTURISK) And (dbRunToOpen.DBformat > FUTureDatabase.DBformat) Then
+            ElseIf (.RunType = DatabaseRun.RunTypes.Model) And (dbRunToOpen.DBformat > FUTureDatabase.DBformat) Then
                 'Model may be not be readable correctly by this version of Future, but the user may have an update or may still want to try
-                OpenOverrides = OpenOverrides And Not DBRunOpenOverrides.OverrideDBVersionCheck
+                OpenOverrides = OpenOverrides And Not DBRunOpenOverrides.OpenNewerFormatModel
 
                 Dim msg As String
                 If FUTureApplication.Instance.AllowOpeningOfPossiblyDamagedModels Then
@@ -425,7 +425,7 @@ Public Class FUTUREApplicationInGui
                     Dim rslt As MsgBoxResult = EvvezoTaskDialog.EvvezoMsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Evvezo FUTURES")
 
                     If rslt = MsgBoxResult.Yes Then
-                        OpenOverrides = OpenOverrides Or DBRunOpenOverrides.OverrideDBVersionCheck
+                        OpenOverrides = OpenOverrides Or DBRunOpenOverrides.OpenNewerFormatModel
                     End If
                 Else
                     msg = "The Model '" & dbRunToOpen.LongName & "' was saved by a more recent version of FUTURES that uses updated data formats to save Model settings. This version of FUTURES (" & FUTureApplication.Instance.VersionString & ") would fail to read some settings. Please update your version of  "
@@ -435,7 +435,7 @@ Public Class FUTUREApplicationInGui
 
                 ' The Model opens only if the user explicitly answered Yes above. The non-override
                 ' message path always leaves the flag clear and so always exits here.
-                If OpenOverrides.HasFlag(DBRunOpenOverrides.OverrideDBVersionCheck) = False Then
+                If OpenOverrides.HasFlag(DBRunOpenOverrides.OpenNewerFormatModel) = False Then
                     'Too risky to open model, cancel
                     Exit Sub
                 End If
@@ -495,12 +495,12 @@ Public Class FUTUREApplicationInGui
             frmMainV2.Instance.CloseDefaultSkeletonRun()
 
             Select Case .RunType
-                Case DatabaseRun.RunTypes.FUTURISK
+                Case DatabaseRun.RunTypes.Model
                     Dim aNewModel As Core.Model = FUTureApplication.OpenModel(dbRunToOpen, isReadOnlyNow, frmMainV2.Instance.ProgressReporter, OpenOverrides, fname)
                     frmMainV2.Instance.AddModelGUI(aNewModel)
                     ' Remembers the Model's parent folder so that the next Models browse starts
                     ' there.
-                    dbRunToOpen.Database.RecentFolderID(FUTureDatabase.RecentFolderTypes.Models) = dbRunToOpen.ParentFolderID()
+                    dbRunToOpen.Database.RecentFolderID(FUTureDatabase.RecentFolderTypes.OpenRun) = dbRunToOpen.ParentFolderID()
 
                     frmMainV2.Instance.AddDBRunToMRU(dbRunToOpen)
 
@@ -524,7 +524,7 @@ Public Class FUTUREApplicationInGui
         Dim fname As DBItemFileEntry
         Dim dlgAnswer As DialogResult
         Dim ReadyForClosure As Boolean
-        Using dlg As frmSaveAsExplorer = New frmSaveAsExplorer(dbRunToRestore.Database.Address, FUTureDatabase.RecentFolderTypes.Models)
+        Using dlg As frmSaveAsExplorer = New frmSaveAsExplorer(dbRunToRestore.Database.Address, FUTureDatabase.RecentFolderTypes.SaveRun)
             With dlg
                 .Text = "Specify Location to Restore File"
                 With .NameTextBox

@@ -197,9 +197,9 @@ Public Class ForecastsForm
         xRow.Cells(6).Value = xForecast.IgnorePowerAndGhg
         xRow.Cells(7).Value = xForecast.AllowIndividualScenarios
         ' Probabilities are shown in GUI units, formatted with "G12".
-        xRow.Cells(8).Value = m_Model.ConvertFromFieldToGuiUnitsString(xForecast.ReservesSumProbability, PhysicalQuantityList.Probability, 1, 1, "G12", 0)
-        xRow.Cells(9).Value = m_Model.ConvertFromFieldToGuiUnitsString(xForecast.RatesSumProbability, PhysicalQuantityList.Probability, 1, 1, "G12", 0)
-        xRow.Cells(10).Value = m_Model.ConvertFromFieldToGuiUnitsString(xForecast.DurationsSumProbability, PhysicalQuantityList.Probability, 1, 1, "G12", 0)
+        xRow.Cells(8).Value = m_Model.ConvertFromFieldToGuiUnitsString(xForecast.ReservesSumProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+        xRow.Cells(9).Value = m_Model.ConvertFromFieldToGuiUnitsString(xForecast.RatesSumProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+        xRow.Cells(10).Value = m_Model.ConvertFromFieldToGuiUnitsString(xForecast.DurationsSumProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
 
         Dim DimensionToAdd As Object
         ' The loop stops at ColumnCount - 2 so that it skips Description, which is always the last
@@ -610,9 +610,9 @@ Public Class ForecastsForm
 
                 ForecastDef.IncrementalProfilesOutput = CBool(dgvRow.Cells(3).Value)
                 ForecastDef.Enabled = CBool(dgvRow.Cells(1).Value)
-                ForecastDef.ReservesSumProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(dgvRow.Cells(8).Value), PhysicalQuantityList.Probability, 1, 1)
-                ForecastDef.RatesSumProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(dgvRow.Cells(9).Value), PhysicalQuantityList.Probability, 1, 1)
-                ForecastDef.DurationsSumProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(dgvRow.Cells(10).Value), PhysicalQuantityList.Probability, 1, 1)
+                ForecastDef.ReservesSumProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(dgvRow.Cells(8).Value), PhysicalQuantityList.ftOther, 1, 1)
+                ForecastDef.RatesSumProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(dgvRow.Cells(9).Value), PhysicalQuantityList.ftOther, 1, 1)
+                ForecastDef.DurationsSumProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(dgvRow.Cells(10).Value), PhysicalQuantityList.ftOther, 1, 1)
 
                 'We need to know which column (just one) the 
                 'forecast is set in so we can match it with the

@@ -33,7 +33,7 @@ Public Class ImportItemToDatabaseForm
                 m_recentDBSaveToFolderType = FUTUREDatabase.RecentFolderTypes.SaveImage
                 Me.FileBrowseControl.Initialize("ImageFiles", ftrBrowserMode.Open, "")
                 Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
-                Me.DBItemBrowseControl.Initialize(ftrBrowserMode.Save, "", FUTUREDatabase.RecentFolderTypes.SaveImage, EvvezoBrowser.TypesToOpen.Images, False)
+                Me.DBItemBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SaveImage, EvvezoBrowser.TypesToOpen.Images, False)
             Case ImportFileType.AutoImportFile
                 Me.Text = "Import AutoImport File to Database"
                 Me.TargetDatabaseLabel.Text = "Database Location:"
@@ -42,7 +42,7 @@ Public Class ImportItemToDatabaseForm
                 m_recentDBSaveToFolderType = FUTUREDatabase.RecentFolderTypes.SaveAutoimport
                 Me.FileBrowseControl.Initialize("XMLFiles", ftrBrowserMode.Open, "")
                 Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
-                Me.DBItemBrowseControl.Initialize(ftrBrowserMode.Save, "", FUTUREDatabase.RecentFolderTypes.SaveAutoimport, EvvezoBrowser.TypesToOpen.AutoImports, False)
+                Me.DBItemBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SaveAutoimport, EvvezoBrowser.TypesToOpen.AutoImports, False)
         End Select
     End Sub
 

@@ -90,7 +90,7 @@ Partial Class ImportSpreadsheetForCalculationsForm
         ' 
         DBItemBrowseControl.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         DBItemBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        DBItemBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.None
+        DBItemBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         DBItemBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         DBItemBrowseControl.FileDialogTitle = "Open"
         DBItemBrowseControl.Location = New Point(125, 62)
@@ -112,7 +112,7 @@ Partial Class ImportSpreadsheetForCalculationsForm
         ' 
         DatabaseBrowseControl.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         DatabaseBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.None
+        DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         DatabaseBrowseControl.FileDialogTitle = "Open"
         DatabaseBrowseControl.Location = New Point(125, 21)
@@ -152,7 +152,7 @@ Partial Class ImportSpreadsheetForCalculationsForm
         ' 
         ExcelFileBrowseControl.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         ExcelFileBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        ExcelFileBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.None
+        ExcelFileBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         ExcelFileBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         ExcelFileBrowseControl.FileDialogTitle = "Open"
         ExcelFileBrowseControl.Location = New Point(137, 9)

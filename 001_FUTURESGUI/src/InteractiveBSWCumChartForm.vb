@@ -87,7 +87,7 @@ Friend Class InteractiveBSWCumChartForm
         ChartShortName = FluidString & "-cut, WOR, GOR vs cum. oil"
 
         'Set up History curve
-        If NetworkType = NetworkTypeList.Well Then
+        If NetworkType = NetworkTypeList.ftProduction Then
             Dim PGOR() As Double
             Dim TotalNumberOfHistoryAndTestPointsForAllSeries As Integer = 0
             ' Without history, the test data and forecast lines are still set up.
@@ -335,7 +335,7 @@ Friend Class InteractiveBSWCumChartForm
     ''' </summary>
     Public Overrides Sub UpdateCurveSetUp_DerivedClassSpecific()
         Dim ColorForModelData As Color
-        If NetworkType = NetworkTypeList.Well Then
+        If NetworkType = NetworkTypeList.ftProduction Then
             If frmMainV2.Instance.MyFutureUserSettings.UseOilCutInsteadOfWaterCutInDeclineChart Then
                 ColorForModelData = FUTUREApplicationInGui.ChartColorForOil
             Else
@@ -379,10 +379,10 @@ Friend Class InteractiveBSWCumChartForm
                                 If .NumberOfAdjustablePoints > 0 Then AdjLine.AdjPointDeterminingXmax = AdjPor
                             End With
                         End If
-                    Case ProductionModel.ProductionModelTypes.OilWaterDecline
+                    Case ProductionModel.ProductionModelTypes.Decline
                         ' With BasedOnVolumes the line has no adjustable points and spans the
                         ' model's cumulative-oil bounds.
-                        If prodModel.OilWaterDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.BasedOnVolumes Then
+                        If prodModel.OilWaterDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend Then
                             AdjLine.ClearAllAdjustablePoints()
                             AdjLine.Xminimum = prodModel.ModelCumOilLowerBound
                             AdjLine.Xmaximum = prodModel.ModelCumOilUpperBound
@@ -440,7 +440,7 @@ Friend Class InteractiveBSWCumChartForm
                             End If
                             ' Point 3 is only made transparent, never removed, so indices 0 to 3
                             ' keep their meaning in both branches above.
-                            If CutDecline.Equation = DeclineModel.DeclineEquation.Exponential Or CutDecline.Equation = DeclineModel.DeclineEquation.Harmonic Or MyModelEntity.ParentModel.DisableInteractiveDecline_b Then
+                            If CutDecline.Equation = DeclineModel.DeclineEquation.ftExponential Or CutDecline.Equation = DeclineModel.DeclineEquation.ftHarmonic Or MyModelEntity.ParentModel.DisableInteractiveDecline_b Then
                                 AdjLine.AdjustablePointsSeries(3).Color = Color.Transparent
                             Else
                                 AdjLine.AdjustablePointsSeries(3).Color = FUTUREApplicationInGui.ShadeColor(ColorForModelData, 0.75)
@@ -456,7 +456,7 @@ Friend Class InteractiveBSWCumChartForm
                             End If
                             ' Points are shown in every case but can only be dragged when the fit
                             ' option is UserAdjustable.
-                            If prodModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserAdjustable Then
+                            If prodModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                 AdjLine.AdjustablePointsEnabled = True
                             Else
                                 AdjLine.AdjustablePointsEnabled = False
@@ -503,9 +503,9 @@ Friend Class InteractiveBSWCumChartForm
                                 If .NumberOfAdjustablePoints > 0 Then WORadjLine.AdjPointDeterminingXmax = AdjPor
                             End With
                         End If
-                    Case ProductionModel.ProductionModelTypes.OilWaterDecline
+                    Case ProductionModel.ProductionModelTypes.Decline
                         'Below we deal with the upper range plateau rate
-                        If prodModel.OilWaterDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.BasedOnVolumes Then
+                        If prodModel.OilWaterDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend Then
                             WORadjLine.ClearAllAdjustablePoints()
                             WORadjLine.Xminimum = prodModel.ModelCumOilLowerBound
                             WORadjLine.Xmaximum = prodModel.ModelCumOilUpperBound
@@ -547,7 +547,7 @@ Friend Class InteractiveBSWCumChartForm
                                 If WORadjLine.AdjustablePoints.Item(2).CurrentFunctionX > CutDecline.URwithCutOff(CutDecline.CutOff) Then WORadjLine.AdjustablePoints.Item(2).CurrentFunctionX = CutDecline.ParentOilWaterDeclineModel.MaxCumOilForAdjPointSetup
 
                             End If
-                            If CutDecline.Equation = DeclineModel.DeclineEquation.Exponential Or CutDecline.Equation = DeclineModel.DeclineEquation.Harmonic Or MyModelEntity.ParentModel.DisableInteractiveDecline_b Then
+                            If CutDecline.Equation = DeclineModel.DeclineEquation.ftExponential Or CutDecline.Equation = DeclineModel.DeclineEquation.ftHarmonic Or MyModelEntity.ParentModel.DisableInteractiveDecline_b Then
                                 WORadjLine.AdjustablePointsSeries(3).Color = Color.Transparent
                             Else
                                 WORadjLine.AdjustablePointsSeries(3).Color = Color.LightPink
@@ -558,7 +558,7 @@ Friend Class InteractiveBSWCumChartForm
                             Else
                                 WORadjLine.AdjustablePointsSeries(1).Color = Color.Purple
                             End If
-                            If prodModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserAdjustable Then
+                            If prodModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                 WORadjLine.AdjustablePointsEnabled = True
                             Else
                                 WORadjLine.AdjustablePointsEnabled = False
@@ -603,8 +603,8 @@ Friend Class InteractiveBSWCumChartForm
                                     GORadjLine.Xmaximum = .ModelCumOilUpperBound
                                 End If
                             End If
-                        Case ProductionModel.ProductionModelTypes.OilWaterDecline
-                            If .GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.ConstantGor Then
+                        Case ProductionModel.ProductionModelTypes.Decline
+                            If .GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.GorTrend Then
                                 GORadjLine.ClearAllAdjustablePoints()
                                 Dim OWDecline As DeclineModel_OilWater = AssociatedprodSource.ProductionModel.OilWaterDeclineModel
                                 GORadjLine.Xminimum = OWDecline.PrimaryDeclineModel.CumHydrocarbonAtPlateauStart
@@ -618,7 +618,7 @@ Friend Class InteractiveBSWCumChartForm
                                 AdjPor.EnsureVisible()
                                 AdjPor = New AdjustablePoint(GORadjLine, SubToSetXandY, OWDecline.MaxCumOilForAdjPointSetup)
                                 AdjPor.EnsureVisible()
-                                If AssociatedprodSource.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserAdjustable Then
+                                If AssociatedprodSource.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                     GORadjLine.AdjustablePointsEnabled = True
                                 Else
                                     GORadjLine.AdjustablePointsEnabled = False

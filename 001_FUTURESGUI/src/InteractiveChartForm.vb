@@ -409,10 +409,10 @@ Partial Friend MustInherit Class InteractiveChartForm
         For Each Adj In AdjustableLines
             If Adj.ParentEntity.ParentScenario.IsActiveScenario Then
                 Adj.FastLine.LinePen.Width = 2
-                If Adj.ParentEntity.ModelEntity.ApprovalStatus = Core.NodeStates.Calculated Then
+                If Adj.ParentEntity.ModelEntity.ApprovalStatus = Core.EntityInModel.ApprovalStates.Working Then
                     Adj.Active = True
                     If TypeOf Adj.ParentEntity Is Core.WellProperties Then
-                        If CType(Adj.ParentEntity, Core.WellProperties).Status = Core.NodeStates.Blank Then
+                        If CType(Adj.ParentEntity, Core.WellProperties).Status = Core.NodeStates.Disabled Then
                             Adj.Active = False
                         End If
                     End If

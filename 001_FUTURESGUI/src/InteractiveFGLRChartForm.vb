@@ -181,8 +181,8 @@ Friend Class InteractiveFGLRChartForm
         For Each FgRestrictedCurve In AdjustableLines
             Dim FgDp As FUTURES.Core.IProductionSource = FgRestrictedCurve.ParentEntity
 
-            If FgDp.ProductionModel.ProductionModelType = FUTURES.Core.ProductionModel.ProductionModelTypes.DeclineAndRestrict And
-                            FgDp.ProductionModel.GasOptionWithDecline = FUTURES.Core.ProductionModel.GasOptionsWithDecline.RestrictYieldAtCurrentFGLR Then
+            If FgDp.ProductionModel.ProductionModelType = FUTURES.Core.ProductionModel.ProductionModelTypes.Decline And
+                            FgDp.ProductionModel.GasOptionWithDecline = FUTURES.Core.ProductionModel.GasOptionsWithDecline.FglrTrend Then
 
                 With FgRestrictedCurve
                     .AdjustablePointsEnabled = True
@@ -227,7 +227,7 @@ Friend Class InteractiveFGLRChartForm
                 With FgDp.ProductionModel
                     ' A prescribed profile is plotted only over the cumulative-liquid range its
                     ' table covers. Other types keep the default range.
-                    If .ProductionModelType = FUTURES.Core.ProductionModel.ProductionModelTypes.PrescribedProductionProfile And .Table.NoDataAvailable = False Then
+                    If .ProductionModelType = FUTURES.Core.ProductionModel.ProductionModelTypes.Table And .Table.NoDataAvailable = False Then
                         FgRestrictedCurve.Xminimum = .Table.CumLiquidLowerBound
                         FgRestrictedCurve.Xmaximum = .Table.CumLiquidUpperBound
                     End If

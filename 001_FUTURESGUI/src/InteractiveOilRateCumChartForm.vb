@@ -73,28 +73,28 @@ Friend Class InteractiveOilRateCumChartForm
             ' Any Units value other than exactly "Field" gets metric captions.
             If MyModelEntity.ParentModel.Units = "Field" Then
                 If MyModelEntity.ParentModel.UseProdPerCalDayInDeclineChart Then
-                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.Water_Injection,
+                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                              "Water Injection Rate (stb per calender day)",
                                              "Gas Injection Rate (stb per calender day)")
                 Else
-                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.Water_Injection,
+                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                              "Water Injection Rate (stb per operating day)",
                                              "Gas Injection Rate (stb per operating day)")
                 End If
-                .Bottom.Title.Caption = If(NetworkType = NetworkTypeList.Water_Injection,
+                .Bottom.Title.Caption = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                            "Cumulative Water Injection (stb)",
                                            "Cumulative Gas Injection (stb)")
             Else
                 If MyModelEntity.ParentModel.UseProdPerCalDayInDeclineChart Then
-                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.Water_Injection,
+                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                              "Water Injection Rate (sm3 per calender day)",
                                              "Gas Injection Rate (sm3 per calender day)")
                 Else
-                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.Water_Injection,
+                    .Left.Title.Caption = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                              "Water Injection Rate (sm3 per operating day)",
                                              "Gas Injection Rate (sm3 per operating day)")
                 End If
-                .Bottom.Title.Caption = If(NetworkType = NetworkTypeList.Water_Injection,
+                .Bottom.Title.Caption = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                            "Cumulative Water Injection (sm3)",
                                            "Cumulative Gas Injection (sm3)")
             End If
@@ -109,9 +109,9 @@ Friend Class InteractiveOilRateCumChartForm
 
             '==== HIST / FC - INJECTION ====
             PH = New Steema.TeeChart.Styles.Points(Chart1.Chart)
-            PH.Title = If(NetworkType = NetworkTypeList.Water_Injection, "WaterInjection_History", "GasInjection_History")
+            PH.Title = If(NetworkType = NetworkTypeList.ftWaterInjection, "WaterInjection_History", "GasInjection_History")
 
-            Dim injColor As Color = If(NetworkType = NetworkTypeList.Water_Injection,
+            Dim injColor As Color = If(NetworkType = NetworkTypeList.ftWaterInjection,
                                        frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection,
                                        ChartColorForInjectionGas)
             PH.Color = injColor
@@ -126,7 +126,7 @@ Friend Class InteractiveOilRateCumChartForm
                 .Pen.Width = 2
             End With
 
-            Dim prof = If(NetworkType = NetworkTypeList.Water_Injection,
+            Dim prof = If(NetworkType = NetworkTypeList.ftWaterInjection,
                           MyModelEntityWithForecastProfile.HistoricalProductionProfile.InjectionWater,
                           MyModelEntityWithForecastProfile.HistoricalProductionProfile.InjectionGas)
 
@@ -148,16 +148,16 @@ Friend Class InteractiveOilRateCumChartForm
         '==== HIST / FC - INJECTION - WELL TEST ====
         If TypeOf MyModelEntity Is Well And MyModelEntity.ParentModel.ShowWellTestsInDeclineCharts AndAlso Not DirectCast(MyModelEntity, Well).AsWellSegment.WellTestProfile.NoDataFound Then
             PH = New Steema.TeeChart.Styles.Points(Chart1.Chart)
-            PH.Title = If(NetworkType = NetworkTypeList.Water_Injection, "WaterInjection_Test", "GasInjection_Test")
-            PH.Color = If(NetworkType = NetworkTypeList.Water_Injection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
+            PH.Title = If(NetworkType = NetworkTypeList.ftWaterInjection, "WaterInjection_Test", "GasInjection_Test")
+            PH.Color = If(NetworkType = NetworkTypeList.ftWaterInjection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
             With PH.Pointer
                 .Style = Steema.TeeChart.Styles.PointerStyles.Circle
                 .HorizSize = 2
                 .VertSize = 2
-                .Pen.Color = If(NetworkType = NetworkTypeList.Water_Injection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
+                .Pen.Color = If(NetworkType = NetworkTypeList.ftWaterInjection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
             End With
 
-            Dim wt = If(NetworkType = NetworkTypeList.Water_Injection,
+            Dim wt = If(NetworkType = NetworkTypeList.ftWaterInjection,
                         DirectCast(MyModelEntity, Well).AsWellSegment.WellTestProfile.InjectionWater,
                         DirectCast(MyModelEntity, Well).AsWellSegment.WellTestProfile.InjectionGas)
 
@@ -189,7 +189,7 @@ Friend Class InteractiveOilRateCumChartForm
             Dim PS As IProductionSource = DirectCast(E, IProductionSource)
             If PS.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table Then
                 If Not PS.ProductionModel.Table.NotProperlySpecified Then
-                    If NetworkType = NetworkTypeList.Water_Injection Then
+                    If NetworkType = NetworkTypeList.ftWaterInjection Then
                         L = PS.ProductionModel.Table.CumInjWaterLowerBound
                         U = PS.ProductionModel.Table.CumInjWaterUpperBound
                     Else
@@ -203,7 +203,7 @@ Friend Class InteractiveOilRateCumChartForm
                 ' at L give U = 100,000 + 3,650 × 500 = 1,925,000.
                 Dim forecastSpan As TimeSpan = MyModelEntity.ParentModel.TimeSteps.Specifications.Last.EndDate - MyModelEntity.ParentModel.StartDate ' should be the same for all wells in model
 
-                If NetworkType = NetworkTypeList.Water_Injection Then
+                If NetworkType = NetworkTypeList.ftWaterInjection Then
                     L = PS.CumWaterInjAtPredStart
                     ' The rate is taken at L, the cumulative at prediction start.
                     U = L + forecastSpan.TotalDays * PS.ProductionModel.ChartInjectionWaterRateFromCumulative(L)
@@ -216,7 +216,7 @@ Friend Class InteractiveOilRateCumChartForm
 
             Dim fn As AdjustableTeeChartLine.XtoYfunction
             Dim Adj As AdjustableLineForInteractiveChart
-            If NetworkType = NetworkTypeList.Water_Injection Then
+            If NetworkType = NetworkTypeList.ftWaterInjection Then
                 fn = New AdjustableTeeChartLine.XtoYfunction(AddressOf PS.ProductionModel.ChartInjectionWaterRateFromCumulative)
                 ' AddressOf binds the ProductionModel instance held at this moment. If PS later
                 ' gets a different ProductionModel, this line keeps calling the old one until
@@ -230,7 +230,7 @@ Friend Class InteractiveOilRateCumChartForm
             End If
 
             If UseMetricUnits Then
-                If NetworkType = NetworkTypeList.Water_Injection Then
+                If NetworkType = NetworkTypeList.ftWaterInjection Then
                     Adj.FunctionXtoPlotMultiplier = 0.158987
                     Adj.FunctionYtoPlotMultiplier = 0.158987
                 Else
@@ -241,9 +241,9 @@ Friend Class InteractiveOilRateCumChartForm
                 End If
             End If
 
-            Adj.Title = If(NetworkType = NetworkTypeList.Water_Injection, "WaterInjection_", "GasInjection_") & E.ParentScenario.ScenarioName
-            Adj.FastLine.Color = If(NetworkType = NetworkTypeList.Water_Injection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
-            DirectCast(Adj.AdjustablePointsSeries, Steema.TeeChart.Styles.Points).Pointer.Brush.Color = If(NetworkType = NetworkTypeList.Water_Injection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
+            Adj.Title = If(NetworkType = NetworkTypeList.ftWaterInjection, "WaterInjection_", "GasInjection_") & E.ParentScenario.ScenarioName
+            Adj.FastLine.Color = If(NetworkType = NetworkTypeList.ftWaterInjection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
+            DirectCast(Adj.AdjustablePointsSeries, Steema.TeeChart.Styles.Points).Pointer.Brush.Color = If(NetworkType = NetworkTypeList.ftWaterInjection, frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection, ChartColorForInjectionGas)
             MainPhaseAdjustableLines.Add(Adj)
         Next
 
@@ -257,7 +257,7 @@ Friend Class InteractiveOilRateCumChartForm
         MainPhaseAdjustableLines.Clear()
         LiquidAdjustableLines.Clear()
 
-        If NetworkType <> NetworkTypeList.None Then
+        If NetworkType <> NetworkTypeList.ftProduction Then
             ' The injection setup fills only MainPhaseAdjustableLines, so in this mode the liquid
             ' loop in the update has nothing to do.
             SetUpCurvesAndAxes_Injection()
@@ -496,8 +496,8 @@ Friend Class InteractiveOilRateCumChartForm
                     A.AdjustablePointsEnabled = .TableIsAdjustable
 
                     If Not .Table.NoDataAvailable Then
-                        If NetworkType = NetworkTypeList.None Then
-                            If .Table.IndexVariable = FUTURES.Core.TableIndexVariables.Liquid_rate_per_prod_day Then
+                        If NetworkType = NetworkTypeList.ftProduction Then
+                            If .Table.IndexVariable = FUTURES.Core.TableIndexVariables.ftOil Then
                                 A.Xminimum = .ModelCumOilLowerBound
                             Else
                                 ' Unless the table is indexed by liquid rate per production day,
@@ -505,10 +505,10 @@ Friend Class InteractiveOilRateCumChartForm
                                 A.Xminimum = .ModelCumOilUpperBound ' assume higher rates achieved later
                             End If
                             A.Xmaximum = .ModelCumOilUpperBound
-                        ElseIf NetworkType = NetworkTypeList.Water_Injection Then
+                        ElseIf NetworkType = NetworkTypeList.ftWaterInjection Then
                             A.Xminimum = .Table.CumInjWaterLowerBound
                             A.Xmaximum = .Table.CumInjWaterUpperBound
-                        ElseIf NetworkType = NetworkTypeList.Gas_Injection Then
+                        ElseIf NetworkType = NetworkTypeList.ftGasInjection Then
                             A.Xminimum = .Table.CumInjGasLowerBound
                             A.Xmaximum = .Table.CumInjGasUpperBound
                         End If
@@ -518,7 +518,7 @@ Friend Class InteractiveOilRateCumChartForm
                         With .AdjTable
                             Dim PT As AdjustablePoint
                             Dim XS As AdjustablePoint.SubroutineToSetFunctionXandY
-                            If NetworkType = NetworkTypeList.None Then
+                            If NetworkType = NetworkTypeList.ftProduction Then
                                 XS = AddressOf .MoveOilPointsOnRateCumChart
                             Else
                                 XS = AddressOf .MoveInjectionPointsOnRateCumChart
@@ -544,7 +544,7 @@ Friend Class InteractiveOilRateCumChartForm
 
                 ElseIf .ProductionModelType = ProductionModel.ProductionModelTypes.Decline Then
 
-                    If .DeclineFitOption = ProductionModel.DeclineFitOptions.FitLiquidRatesAndCuts Then
+                    If .DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         A.AdjustablePointsEnabled = True
                     Else
                         A.AdjustablePointsEnabled = False
@@ -553,7 +553,7 @@ Friend Class InteractiveOilRateCumChartForm
                     Dim D As DeclineModel
                     ' ConstantCut uses the cut model and always disables dragging, which overrides
                     ' the fit-option choice just made.
-                    If PS.ProductionModel.OilWaterDeclineModel.LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.ConstantCut Then
+                    If PS.ProductionModel.OilWaterDeclineModel.LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                         D = PS.ProductionModel.OilWaterDeclineModel.RateModel
                     Else
                         D = PS.ProductionModel.OilWaterDeclineModel.CutModel
@@ -627,8 +627,8 @@ Friend Class InteractiveOilRateCumChartForm
                             ' Or does not short-circuit, so all three conditions are always
                             ' evaluated. Point 3 is made transparent rather than removed, so the
                             ' point indices stay stable.
-                            If .Equation = DeclineModel.DeclineEquation.PLTrend_fixedFinalDecline Or
-                                .Equation = DeclineModel.DeclineEquation.SimpleExponential Or
+                            If .Equation = DeclineModel.DeclineEquation.ftHarmonic Or
+                                .Equation = DeclineModel.DeclineEquation.ftExponential Or
                                 MyModelEntity.ParentModel.DisableInteractiveDecline_b Then
 
                                 DirectCast(A.AdjustablePointsSeries, Steema.TeeChart.Styles.Points).Item(3).Color = Drawing.Color.Transparent
@@ -718,7 +718,7 @@ Friend Class InteractiveOilRateCumChartForm
                         ' Liquid corner points exist only for Decline models whose liquid is not
                         ' computed from separate oil and cut curves. Other types get a fixed X
                         ' range and no points.
-                        If .ProductionModelType = ProductionModel.ProductionModelTypes.Decline And .OilWaterDeclineModel.LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.DeclineCurvesForOilAndCut Then
+                        If .ProductionModelType = ProductionModel.ProductionModelTypes.Decline And .OilWaterDeclineModel.LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines Then
                             With .OilWaterDeclineModel.PrimaryDeclineModel
                                 Dim XS As AdjustablePoint.SubroutineToSetFunctionXandY = AddressOf .ParentOilWaterDeclineModel.MoveLiquidPointsOnRateCumChart
                                 Dim CornerPoint As AdjustablePoint
@@ -738,7 +738,7 @@ Friend Class InteractiveOilRateCumChartForm
                             ' Liquid decline points can only be dragged horizontally.
                             A.DragPoint.Style = Steema.TeeChart.Tools.DragPointStyles.X
 
-                            If .DeclineFitOption = ProductionModel.DeclineFitOptions.FitLiquidRatesAndCuts Then
+                            If .DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                 A.AdjustablePointsEnabled = True
                             Else
                                 A.AdjustablePointsEnabled = False

@@ -250,7 +250,7 @@ Friend Class InteractivePZChartForm
         ' Each editable scenario entity must implement IProductionSource, or the CType below
         ' throws. The "ProdGas_", "OGR_" and "WGR_" title prefixes must stay as they are, because
         ' UpdateCurveSetUp_DerivedClassSpecific finds the lines through them.
-        If NetworkType = Core.NetworkTypeList.Core Then
+        If NetworkType = Core.NetworkTypeList.ftProduction Then
             For Each ThisEntity As FUTURES.Core.EntityInScenario In MyModelEntity.GetEditableScenarioEntities
                 With CType(ThisEntity, Core.IProductionSource)
                     Dim LowerBound As Double = .ProductionModel.ModelCumProdGasLowerBound
@@ -321,11 +321,11 @@ Friend Class InteractivePZChartForm
     ''' </summary>
     Public Overrides Sub UpdateCurveSetUp_DerivedClassSpecific()
 
-        If NetworkType = Core.NetworkTypeList.Core Then
+        If NetworkType = Core.NetworkTypeList.ftProduction Then
             For Each NewLine As AdjustableLineForInteractiveChart In GasRateAdjustableLines
                 Dim AssocWell As Core.IProductionSource = CType(NewLine.ParentEntity, Core.IProductionSource)
                 If CType(AssocWell, Core.IProductionSource).ProductionModel.UsingGasDecline = True Then
-                    If CType(AssocWell, Core.IProductionSource).ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserDefinedValues Then
+                    If CType(AssocWell, Core.IProductionSource).ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         NewLine.AdjustablePointsEnabled = True
                     Else
                         NewLine.AdjustablePointsEnabled = False
@@ -381,7 +381,7 @@ Friend Class InteractivePZChartForm
                         End If
                         ' Exponential and manual forecasts, or a model-wide setting, hide point 3
                         ' by making it transparent. The point itself still exists.
-                        If .Equation = Core.DeclineModel.DeclineEquation.Arp_Exp_Forecast Or .Equation = Core.DeclineModel.DeclineEquation.Manual_Value_Forecast Or MyModelEntity.ParentModel.DisableInteractiveDecline_b = True Then
+                        If .Equation = Core.DeclineModel.DeclineEquation.ftExponential Or .Equation = Core.DeclineModel.DeclineEquation.ftHarmonic Or MyModelEntity.ParentModel.DisableInteractiveDecline_b = True Then
                             NewLine.AdjustablePointsSeries(3).Color = Color.Transparent
                         Else
                             NewLine.AdjustablePointsSeries(3).Color = ChartColorForProductionGas
@@ -404,7 +404,7 @@ Friend Class InteractivePZChartForm
                     With CType(AssocWell, Core.IProductionSource).ProductionModel
                         If .ProductionModelType = Core.ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                             ' Tables indexed by injected gas use the injected-gas range for x.
-                            If .Table.IndexVariable = Core.TableIndexVariables.CumInjGas Then
+                            If .Table.IndexVariable = Core.TableIndexVariables.ftInjectionGas Then
                                 NewLine.Xminimum = .Table.CumInjGasLowerBound
                                 NewLine.Xmaximum = .Table.CumInjGasUpperBound
                             Else
@@ -423,7 +423,7 @@ Friend Class InteractivePZChartForm
                 With AssocWell.ProductionModel
                     ' Points are added only for ArpCopas_Gas models. For other models the line is
                     ' drawn with no points.
-                    If .ProductionModelType = Core.ProductionModel.ProductionModelTypes.ArpCopas_Gas Then
+                    If .ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasOnly Then
                         With .GasDeclineModel
                             Dim PtFn As AdjustablePoint.SubroutineToSetFunctionXandY
                             PtFn = AddressOf .MoveCgrPointsOnGasRateCumChart
@@ -439,7 +439,7 @@ Friend Class InteractivePZChartForm
                         End With
                         ' Ratio points can only be dragged along the cumulative axis.
                         NewLine.DragPoint.Style = Steema.TeeChart.Tools.DragPointStyles.X
-                        If .DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserDefinedValues Then
+                        If .DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                             NewLine.AdjustablePointsEnabled = True
                         Else
                             NewLine.AdjustablePointsEnabled = False
@@ -454,7 +454,7 @@ Friend Class InteractivePZChartForm
                 Dim AssocWell As Core.IProductionSource = CType(NewLine.ParentEntity, Core.IProductionSource)
                 NewLine.ClearAllAdjustablePoints()
                 With AssocWell.ProductionModel
-                    If .ProductionModelType = Core.ProductionModel.ProductionModelTypes.ArpCopas_Gas Then
+                    If .ProductionModelType = Core.ProductionModel.ProductionModelTypes.GasOnly Then
                         With .GasDeclineModel
                             Dim PtFn As AdjustablePoint.SubroutineToSetFunctionXandY
                             PtFn = AddressOf .MoveWgrPointsOnGasRateCumChart
@@ -468,7 +468,7 @@ Friend Class InteractivePZChartForm
                             NewLine.AdjPointDeterminingXmax = NewPt
                         End With
                         NewLine.DragPoint.Style = Steema.TeeChart.Tools.DragPointStyles.X
-                        If .DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserDefinedValues Then
+                        If .DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                             NewLine.AdjustablePointsEnabled = True
                         Else
                             NewLine.AdjustablePointsEnabled = False

@@ -40,7 +40,7 @@ Friend Class InteractiveRateTimeChartForm
 
         ' Any network that is not a producer network takes the injection layout.
         ' UpdateCurveSetUp_DerivedClassSpecific makes the same test, so the two must stay in step.
-        If NetworkType <> NetworkTypeList.ProducerNetwork Then
+        If NetworkType <> NetworkTypeList.ftProduction Then
             SetUpCurvesAndAxes_Injection()
             Exit Sub
         End If
@@ -116,7 +116,7 @@ Friend Class InteractiveRateTimeChartForm
 
                 Dim w As DatabaseProductionProfile.RateAndCumulativeArray
                 ' A well in an injection network shows injected water in place of produced water.
-                If TypeOf MyModelEntity Is Well AndAlso CType(MyModelEntity, Well).AsWellSegment.ParentNetwork.NetworkType = NetworkTypeList.InjectionNetwork Then
+                If TypeOf MyModelEntity Is Well AndAlso CType(MyModelEntity, Well).AsWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftWaterInjection Then
                     w = .InjectionWater
                 Else
                     w = .Water
@@ -279,7 +279,7 @@ Friend Class InteractiveRateTimeChartForm
                 Dim vals() As Double
                 With MyModelEntity.AsWellSegment.WellTestProfile
                     Dim w As DatabaseProductionProfile.RateAndCumulativeArray
-                    If TypeOf MyModelEntity Is Well AndAlso CType(MyModelEntity, Well).AsWellSegment.ParentNetwork.NetworkType = NetworkTypeList.InjectionNetwork Then
+                    If TypeOf MyModelEntity Is Well AndAlso CType(MyModelEntity, Well).AsWellSegment.ParentNetwork.NetworkType = NetworkTypeList.ftWaterInjection Then
                         w = .InjectionWater
                     Else
                         w = .Water
@@ -487,7 +487,7 @@ Friend Class InteractiveRateTimeChartForm
         Dim GraphTitle As String
         Dim MyColor As Color
         ' Injection networks plot water; every other non-producer network plots gas.
-        If NetworkType = NetworkTypeList.InjectionNetwork Then
+        If NetworkType = NetworkTypeList.ftWaterInjection Then
             GraphTitle = "Water"
             MyColor = frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection
         Else
@@ -527,7 +527,7 @@ Friend Class InteractiveRateTimeChartForm
                 .Pen.Width = 2
             End With
             Dim w As DatabaseProductionProfile.RateAndCumulativeArray
-            If NetworkType = NetworkTypeList.InjectionNetwork Then
+            If NetworkType = NetworkTypeList.ftWaterInjection Then
                 w = MyModelEntityWithForecastProfile.HistoricalProductionProfile.InjectionWater
             Else
                 w = MyModelEntityWithForecastProfile.HistoricalProductionProfile.InjectionGas
@@ -564,7 +564,7 @@ Friend Class InteractiveRateTimeChartForm
                     .Pen.Color = MyColor
                 End With
                 Dim w As DatabaseProductionProfile.RateAndCumulativeArray
-                If NetworkType = NetworkTypeList.InjectionNetwork Then
+                If NetworkType = NetworkTypeList.ftWaterInjection Then
                     w = MyModelEntity.AsWellSegment.WellTestProfile.InjectionWater
                 Else
                     w = MyModelEntity.AsWellSegment.WellTestProfile.InjectionGas
@@ -599,7 +599,7 @@ Friend Class InteractiveRateTimeChartForm
             minx = ds.ToOADate
             maxX = CType(MyScenEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
             Dim NewCurve As AdjustableLineForInteractiveChart
-            If NetworkType = NetworkTypeList.InjectionNetwork Then
+            If NetworkType = NetworkTypeList.ftWaterInjection Then
                 NewCurve = New AdjustableLineForInteractiveChart(Me, MyScenEntity, AddressOf SourceEntity.ProductionModel.ChartInjectionWaterRateFromOADate, minx, maxX)
             Else
                 NewCurve = New AdjustableLineForInteractiveChart(Me, MyScenEntity, AddressOf SourceEntity.ProductionModel.ChartInjectionGasRateFromOADate, minx, maxX)
@@ -667,7 +667,7 @@ Friend Class InteractiveRateTimeChartForm
             MyCurve.AdjustablePointsEnabled = False
             MyCurve.ClearAllAdjustablePoints()
             With SourceEntity.ProductionModel
-                If .ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry And Not .Table.NoDataAvailable Then
+                If .ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                     If Not .TableIsAdjustable Then
                         ' A non-adjustable table curve starts at the earlier of its first table
                         ' date and the model start date, e.g. a table from 2030 in a model
@@ -708,7 +708,7 @@ Friend Class InteractiveRateTimeChartForm
         Dim SourceModel As ProductionModel
         Dim ds As Date ' start date for decline
         Dim MyColor As Color
-        If NetworkType = NetworkTypeList.InjectionNetwork Then
+        If NetworkType = NetworkTypeList.ftWaterInjection Then
             MyColor = frmMainV2.Instance.MyFutureUserSettings.ColorForWaterInjection
         Else
             MyColor = FUTUREApplicationInGui.ChartColorForProductionGas
@@ -726,7 +726,7 @@ Friend Class InteractiveRateTimeChartForm
             MyCurve.ClearAllAdjustablePoints()
             SourceModel = SourceEntity.ProductionModel
             With SourceModel
-                If .ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry And Not .Table.NoDataAvailable Then
+                If .ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                     If Not .TableIsAdjustable Then
                         MyCurve.Xminimum = Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                     Else
@@ -760,7 +760,7 @@ Friend Class InteractiveRateTimeChartForm
     ''' </summary>
     Public Overrides Sub UpdateCurveSetUp_DerivedClassSpecific()
 
-        If NetworkType <> NetworkTypeList.ProducerNetwork Then
+        If NetworkType <> NetworkTypeList.ftProduction Then
             UpdateCurveSetUp_DerivedClassSpecific_Injection()
             Exit Sub
         End If
@@ -782,7 +782,7 @@ Friend Class InteractiveRateTimeChartForm
             Select Case SourceModel.ProductionModelType
                 ' Decline-curve models, including gas wells, all use GasDeclineModel for the
                 ' main-phase curve.
-                Case ProductionModel.ProductionModelTypes.DeclineCurveAnalysis
+                Case ProductionModel.ProductionModelTypes.Decline
 
                     MyCurve.ClearAllAdjustablePoints()
                     ' This includes Gas Wells, It also includes the gas well EURs for water wells
@@ -813,17 +813,17 @@ Friend Class InteractiveRateTimeChartForm
 
                     ' Points can be dragged only when the decline is not fit to history. A fitted
                     ' curve is shown but cannot be edited.
-                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.NotFitToHistory Then
+                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         MyCurve.AdjustablePointsEnabled = True
                     Else
                         MyCurve.AdjustablePointsEnabled = False
                     End If
                     ' Dragging changes rates only; point dates stay fixed.
                     MyCurve.DragPoint.Style = DragPointStyles.Y
-                Case ProductionModel.ProductionModelTypes.TableEntry
+                Case ProductionModel.ProductionModelTypes.Table
                     MyCurve.ClearAllAdjustablePoints()
                     With SourceEntity.ProductionModel
-                        If .ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry And Not .Table.NoDataAvailable Then
+                        If .ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                             If Not .TableIsAdjustable Then
                                 MyCurve.Xminimum = Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                             Else
@@ -847,7 +847,7 @@ Friend Class InteractiveRateTimeChartForm
                         End If
                     End With
 
-                Case ProductionModel.ProductionModelTypes.OilWaterDecline
+                Case ProductionModel.ProductionModelTypes.Decline
                     With SourceEntity.ProductionModel.OilWaterDeclineModel
                         ' Points are built only on the first pass. Later passes move the same
                         ' points in place rather than clearing them, so the curve must then
@@ -862,7 +862,7 @@ Friend Class InteractiveRateTimeChartForm
                             Dim ThisLiquidCalcIsBasedOnPrimaryDeclineRateAndOtherChildTypes As Boolean
                             ' When liquid comes from oil rate and the oil-water ratio, plateau
                             ' dates are taken from CutModel. All other liquid types use RateModel.
-                            If MyDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.BasedOnOilRateAndOilWaterRatio Then
+                            If MyDeclineModel.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                                 ThisLiquidCalcIsBasedOnPrimaryDeclineRateAndOtherChildTypes = True
                             Else
                                 ThisLiquidCalcIsBasedOnPrimaryDeclineRateAndOtherChildTypes = False
@@ -884,7 +884,7 @@ Friend Class InteractiveRateTimeChartForm
                             Dim MyDate As Date = MyCurve.ParentEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
                             MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
                             MyPoint.EnsureVisible()
-                        ElseIf .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.BasedOnWaterRate Then
+                        ElseIf .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines Then
 
                             With .RateModel
                                 .MoveToPointOnCurves_CumHC(.CumHydrocarbonAtPlateauStart)
@@ -914,7 +914,7 @@ Friend Class InteractiveRateTimeChartForm
 
                         End If
 
-                        If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.NotFitToHistory Then
+                        If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                             MyCurve.AdjustablePointsEnabled = True
                         Else
                             MyCurve.AdjustablePointsEnabled = False
@@ -946,7 +946,7 @@ Friend Class InteractiveRateTimeChartForm
             SourceEntity = CType(MyScenarioEntity, IProductionSource)
             ' Gas curves are revised for decline-curve models in every scenario. For other model
             ' types they are revised only in the active scenario.
-            If SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.DeclineCurveAnalysis Or MyScenarioEntity.ParentScenario.IsActiveScenario Then
+            If SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Or MyScenarioEntity.ParentScenario.IsActiveScenario Then
                 If FUTUREApplication.Instance.SwapDeclineCurvesWithScenarioChange Then
                     MyCurve.FastLine.Visible = True
                     ' The curve is shown again and dropped from the hidden list, whatever its
@@ -1007,12 +1007,12 @@ Friend Class InteractiveRateTimeChartForm
                             MyCurve.AdjustablePoints(2).EnsureVisible()
                         End With
                     End If
-                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.NotFitToHistory Then
+                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         MyCurve.AdjustablePointsEnabled = True
                     Else
                         MyCurve.AdjustablePointsEnabled = False
                     End If
-                ElseIf SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry And SourceEntity.ProductionModel.TableIsAdjustable Then
+                ElseIf SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table And SourceEntity.ProductionModel.TableIsAdjustable Then
                     MyCurve.AdjustablePointsEnabled = True
                     MyCurve.ClearAllAdjustablePoints()
                     With SourceEntity.ProductionModel
@@ -1032,7 +1032,7 @@ Friend Class InteractiveRateTimeChartForm
 
                         End With
                     End With
-                ElseIf SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.OilWaterDecline And SourceEntity.ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.PredictGasUsingOilWaterRatio Then
+                ElseIf SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline And SourceEntity.ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.GorTrend Then
                     MyCurve.ClearAllAdjustablePoints()
                     MyCurve.Xminimum = ds.ToOADate
                     MyCurve.Xmaximum = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
@@ -1043,7 +1043,7 @@ Friend Class InteractiveRateTimeChartForm
                         ' A separate plateau-start point is added only when the primary decline
                         ' has a plateau and liquid is not based on water rate. Otherwise the
                         ' plateau-end point is the first point and sets Xmin.
-                        If .PrimaryDeclineModel.UsePlateau And .LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.BasedOnWaterRate Then
+                        If .PrimaryDeclineModel.UsePlateau And .LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines Then
                             ThisPlateauIsMatchedToAGasPlateau = True
                         Else
                             ThisPlateauIsMatchedToAGasPlateau = False
@@ -1069,7 +1069,7 @@ Friend Class InteractiveRateTimeChartForm
                         MyPoint.EnsureVisible()
                     End With
 
-                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.NotFitToHistory Then
+                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         MyCurve.AdjustablePointsEnabled = True
                     Else
                         MyCurve.AdjustablePointsEnabled = False
@@ -1082,9 +1082,9 @@ Friend Class InteractiveRateTimeChartForm
                     ' ThisMinX stays 0 unless the model is a table with data, or an oil-water
                     ' decline with gas decline input.
                     Dim ThisMinX As Double
-                    If TempProdModel.ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry And Not TempProdModel.Table.NoDataAvailable Then
+                    If TempProdModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not TempProdModel.Table.NoDataAvailable Then
                         ThisMinX = TempProdModel.Table.OADateLowerBound
-                    ElseIf TempProdModel.ProductionModelType = ProductionModel.ProductionModelTypes.OilWaterDecline And TempProdModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.HistoryWithGasDeclineInput Then
+                    ElseIf TempProdModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline And TempProdModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.DeclineModel Then
                         ' This code is typically only entered when baselines are being saved with declines, upon which the curve is displayed with non-editable qualities. Gas Cumulative is be converted to time first (see below), and then the minx is set to the decline start date
                         If (TypeOf SourceEntity Is WellProperties) AndAlso CType(SourceEntity, WellProperties).Well.ReadCumsAtPredStartFromHistFlag Then
                             Dim HistProdProfile As DatabaseProductionProfile = CType(SourceEntity, WellProperties).Well.HistoricalProductionProfile
@@ -1163,7 +1163,7 @@ Friend Class InteractiveRateTimeChartForm
                 End If
 
 
-                If (SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.OilWaterDecline) Then
+                If (SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline) Then
 
                     ' Oil-water water and liquid curves each get a single point, built once. Water
                     ' uses the CutModel plateau start; liquid uses the primary decline plateau
@@ -1199,9 +1199,9 @@ Friend Class InteractiveRateTimeChartForm
                                 MyCurve.AdjPointDeterminingXmin = MyPoint
                                 MyCurve.DragPoint.Style = DragPointStyles.Y
                                 Select Case .LiquidCalculationType
-                                    Case DeclineModel_OilWater.LiquidCalculationTypes.BasedOnWaterRate
-                                    Case DeclineModel_OilWater.LiquidCalculationTypes.BasedOnRateDeclineAndOilWaterRatio
-                                    Case DeclineModel_OilWater.LiquidCalculationTypes.BasedOnOilRateAndOilWaterRatio
+                                    Case DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines
+                                    Case DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
+                                    Case DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend
                                 End Select
                             End With
                         End If
@@ -1213,7 +1213,7 @@ Friend Class InteractiveRateTimeChartForm
                         ' moves to the rate model's plateau start, never before ds. Otherwise
                         ' dragging is off and the curve starts at the fully defined range, never
                         ' before ds.
-                        If .LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.BasedOnOilRateAndOilWaterRatio Then
+                        If .LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                             MyCurve.AdjustablePointsEnabled = True
                             With .RateModel
                                 .MoveToPointOnCurves_CumHC(.CumHydrocarbonAtPlateauStart)
@@ -1234,7 +1234,7 @@ Friend Class InteractiveRateTimeChartForm
                         End If
                     End With
 
-                ElseIf (SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.DeclineCurveAnalysis) And WaterAdjustableLines.Contains(MyCurve) Then
+                ElseIf (SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline) And WaterAdjustableLines.Contains(MyCurve) Then
                     MyCurve.ClearAllAdjustablePoints()
                     ' The water curve domain runs from ds to the end of the last time step.
                     MyCurve.Xminimum = ds.ToOADate
@@ -1257,13 +1257,13 @@ Friend Class InteractiveRateTimeChartForm
                     MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
                     MyPoint.EnsureVisible()
 
-                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.NotFitToHistory Then
+                    If SourceEntity.ProductionModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         MyCurve.AdjustablePointsEnabled = True
                     Else
                         MyCurve.AdjustablePointsEnabled = False
                     End If
                     MyCurve.DragPoint.Style = DragPointStyles.Y
-                ElseIf (SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry) And SourceEntity.ProductionModel.TableIsAdjustable Then
+                ElseIf (SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table) And SourceEntity.ProductionModel.TableIsAdjustable Then
 
                     If WaterAdjustableLines.Contains(MyCurve) Then
                         MyCurve.ClearAllAdjustablePoints()
@@ -1324,7 +1324,7 @@ Friend Class InteractiveRateTimeChartForm
                     ' Xminimum here.
                     MyCurve.AdjustablePointsEnabled = False
                     With SourceEntity.ProductionModel
-                        If .ProductionModelType = ProductionModel.ProductionModelTypes.TableEntry And Not .Table.NoDataAvailable Then
+                        If .ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                             If .TableIsAdjustable Then
                                 MyCurve.Xminimum = .Table.OADateLowerBound
                             Else

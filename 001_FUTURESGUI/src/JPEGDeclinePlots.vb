@@ -221,7 +221,7 @@ Err_Renamed:
                         Reservoir = m_Run.ReservoirFoundFromName(WellListJPEG.Items(nameCount), False)
                         If Reservoir IsNot Nothing Then
                             For Each Segment In Reservoir.WellSegments
-                                If Segment.ParentNetwork.NetworkType = Core.NetworkTypeList.WellNetwork Then
+                                If Segment.ParentNetwork.NetworkType = Core.NetworkTypeList.ftProduction Then
                                     AllNominatedWellNamesCollection.Add(Segment.Name)
                                 End If
                             Next Segment
@@ -247,7 +247,7 @@ Err_Renamed:
                         If ReportingGroup IsNot Nothing Then
                             ReportingGroup.Initialise()
                             For Each Segment In ReportingGroup.GetFullWellMembership().Keys
-                                If Segment.ParentNetwork.NetworkType = Core.NetworkTypeList.WellNetwork Then
+                                If Segment.ParentNetwork.NetworkType = Core.NetworkTypeList.ftProduction Then
                                     AllNominatedWellNamesCollection.Add(Segment.Name)
                                 End If
                             Next
@@ -322,7 +322,7 @@ Err_Renamed:
 
 
             For Each Network In m_Run.Networks
-                If Network.NetworkType = Core.NetworkTypeList.WellNetwork Then
+                If Network.NetworkType = Core.NetworkTypeList.ftProduction Then
                     For Each CurrentNode In Network.Nodes
                         If CurrentNode.NodeTypeIsBase = True Then
                             WellNodes.Add(CurrentNode)
@@ -370,7 +370,7 @@ Err_Renamed:
 
             For Each Network In m_Run.Networks
 
-                If Network.NetworkType = Core.NetworkTypeList.WellNetwork Then
+                If Network.NetworkType = Core.NetworkTypeList.ftProduction Then
                     For Each NodeInNetwork In Network.Nodes
 
                         ' The node option lists only non-base nodes, which are the nodes that

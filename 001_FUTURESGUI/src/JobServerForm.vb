@@ -26,7 +26,7 @@ Public Class JobServerForm
 
         ' The browse control is initialised before ReadPropertiesFromJobServer, which may assign
         ' its Text.
-        DatabaseBrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.OpenOrCreate_SingleItem, "")
+        DatabaseBrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.SaveAs, "")
 
         'Enable DoubleBuffering for Datagrid to avoid flicker on updates
         JobsEvvezoDataGridView.DoubleBuffered(True)

@@ -12,7 +12,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
     Private m_SelectedEntityType As Type
     Private m_IsMetric As Boolean
     Private m_SelectedScenario As Scenario
-    Private m_scenarioOption As ScenarioOptions = ScenarioOptions.SingleScenario ' Helps track what option was selected: (all, Single or InData)
+    Private m_scenarioOption As ScenarioOptions = ScenarioOptions.ApplyToSingleScenario ' Helps track what option was selected: (all, Single or InData)
     Private ReadOnly m_DestinationModel As Model
     Private ReadOnly m_UnitLabel As New UnitsLabel(False)
     Private ReadOnly m_EntityTypes As New BindingList(Of Type)
@@ -168,13 +168,13 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             ' Another option has to be set to True instead.
             If Value Then
                 ' Set the option
-                m_scenarioOption = ScenarioOptions.SingleScenario
+                m_scenarioOption = ScenarioOptions.ApplyToSingleScenario
                 RemoveScenarioNamesFromPropertiesList()
                 NotifyPropertyChanged()
             End If
         End Set
         Get
-            If m_scenarioOption = ScenarioOptions.SingleScenario Then
+            If m_scenarioOption = ScenarioOptions.ApplyToSingleScenario Then
                 Return True
             Else
                 Return False
@@ -186,13 +186,13 @@ Public Class LoadEntityPropsFromExcelPresentationModel
         Set(value As Boolean)
             If Value Then
                 ' Set the option
-                m_scenarioOption = ScenarioOptions.AllScenarios
+                m_scenarioOption = ScenarioOptions.ApplyToAllScenarios
                 RemoveScenarioNamesFromPropertiesList()
                 NotifyPropertyChanged()
             End If
         End Set
         Get
-            If m_scenarioOption = ScenarioOptions.AllScenarios Then
+            If m_scenarioOption = ScenarioOptions.ApplyToAllScenarios Then
                 Return True
             Else
                 Return False
@@ -204,13 +204,13 @@ Public Class LoadEntityPropsFromExcelPresentationModel
         Set(value As Boolean)
             If Value Then
                 ' Set the option
-                m_scenarioOption = ScenarioOptions.ScenariosInData
+                m_scenarioOption = ScenarioOptions.ApplyToScenariosInData
                 AddScenarioNamesToPropertiesList()
                 NotifyPropertyChanged()
             End If
         End Set
         Get
-            If m_scenarioOption = ScenarioOptions.ScenariosInData Then
+            If m_scenarioOption = ScenarioOptions.ApplyToScenariosInData Then
                 Return True
             Else
                 Return False
@@ -422,7 +422,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                 ' edit form. Work sequences and activity groups keep these columns because they
                 ' select rows by name (450, 534).
                 dataTableForImport.Columns.Remove(EntityNamePropInfo.PropertyName)
-                If ScenarioOption = ScenarioOptions.ScenariosInData Then
+                If ScenarioOption = ScenarioOptions.ApplyToScenariosInData Then
                     dataTableForImport.Columns.Remove(ScenarioNamePropInfo.PropertyName)
                 End If
 
@@ -542,7 +542,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                     If [Enum].TryParse(Core.Utilities.RemoveDBNullsFromString(aRow.Item("StartDateLinkage"), ""), True, newSDL) Then
                         scenarioActivity.StartLinkage = newSDL
                     Else
-                        scenarioActivity.StartLinkage = ActivityProperties.LinkageToGroup.StartOfGroup ' linkage to start
+                        scenarioActivity.StartLinkage = ActivityProperties.LinkageToGroup.ToGroupStart ' linkage to start
                     End If
                 ElseIf columnName = "StartDateLag" Then
                     scenarioActivity.StartLag = Core.Utilities.RemoveDBNulls(aRow.Item("StartDateLag"), 0.0)
@@ -551,7 +551,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                     If [Enum].TryParse(Core.Utilities.RemoveDBNullsFromString(aRow.Item("EndDateLinkage"), ""), True, newEDL) Then
                         scenarioActivity.CompletionLinkage = newEDL
                     Else
-                        scenarioActivity.CompletionLinkage = ActivityProperties.LinkageToGroup.EndOfGroup ' linkage to end
+                        scenarioActivity.CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd ' linkage to end
                     End If
                 ElseIf columnName = "EndDateLag" Then
                     scenarioActivity.CompletionLag = Core.Utilities.RemoveDBNulls(aRow.Item("EndDateLag"), 0.0)
@@ -722,7 +722,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
     Public Function PasteData(ShowOnGUI As Boolean) As Boolean
         Try
             ' First replicate rows to paste 
-            If ScenarioOption = ScenarioOptions.AllScenarios Then
+            If ScenarioOption = ScenarioOptions.ApplyToAllScenarios Then
                 ' entitiesInScenario holds every row once per editable scenario, added scenario by
                 ' scenario (814). The rows are repeated the same way so that row n lines up with
                 ' entity n. For example, 3 rows and 2 scenarios give 6 rows.
@@ -876,11 +876,11 @@ Public Class LoadEntityPropsFromExcelPresentationModel
         Dim AllEntitiesList As List(Of EntityInModel)
 
         Select Case ScenarioOption
-            Case ScenarioOptions.SingleScenario
+            Case ScenarioOptions.ApplyToSingleScenario
                 Dim resultTuple = GetEntitiesInScenario(entityNameList, SelectedScenario, groupEdit)
                 EntitiesInScenarioList = resultTuple.Item1
                 AllEntitiesList = resultTuple.Item2
-            Case ScenarioOptions.AllScenarios
+            Case ScenarioOptions.ApplyToAllScenarios
                 EntitiesInScenarioList = New List(Of EntityInScenario)
                 AllEntitiesList = New List(Of EntityInModel)
                 For Each destScenario In m_DestinationModel.GetEditableScenarios
@@ -888,7 +888,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                     EntitiesInScenarioList.AddRange(resultTuple.Item1)
                     AllEntitiesList.AddRange(resultTuple.Item2)
                 Next
-            Case ScenarioOptions.ScenariosInData
+            Case ScenarioOptions.ApplyToScenariosInData
                 Dim scenarioNameList As List(Of String) = sourceDataTable.GetColumnDataAsList(Of String)(ScenarioNamePropInfo.PropertyName)
                 ' Both lists hold one entry per data row, so index i refers to the same row in
                 ' each.
@@ -1335,11 +1335,11 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             End If
 
             Select Case ScenarioOption
-                Case ScenarioOptions.ScenariosInData
+                Case ScenarioOptions.ApplyToScenariosInData
                     IsAppliedToScenariosInData = True
-                Case ScenarioOptions.AllScenarios
+                Case ScenarioOptions.ApplyToAllScenarios
                     IsAppliedToAllScenarios = True
-                Case ScenarioOptions.SingleScenario
+                Case ScenarioOptions.ApplyToSingleScenario
                     IsAppliedToSingleScenario = True
                     Dim tempScenario As Scenario = m_DestinationModel.ScenarioFoundFromName(.SelectedScenarioName)
                     If tempScenario Is Nothing Then

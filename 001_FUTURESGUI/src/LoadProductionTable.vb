@@ -153,7 +153,7 @@ Partial Friend Class LoadProductionTable
     Private Sub RunBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunBrowseButton.Click
         Try
             Utilities.SetMicePointers(Cursors.WaitCursor)
-            With New frmSaveAsExplorer(DatabaseTextBox.Text, FUTUREDatabase.RecentFolderTypes.SpectreFolders)
+            With New frmSaveAsExplorer(DatabaseTextBox.Text, FUTUREDatabase.RecentFolderTypes.SaveSpectre)
                 .TypeComboBox.Enabled = False
                 .NameTextBox.Text = DatabaseItem.ShortNameFromLongNameString(RunNameTextBox.Text)
                 If .ShowDialog(frmMainV2.Instance) = DialogResult.OK Then
@@ -339,7 +339,7 @@ Partial Friend Class LoadProductionTable
             SetNegativeRatesAllowed(TriState.UseDefault)
 
             'Read profiles into m_DBProfiles
-            If DataSourceType = DataSourceTypes.FutureDatabaseSpectre Then
+            If DataSourceType = DataSourceTypes.Simulation Then
                 ReadDataIntoDBProfiles()
             Else
                 Dim dtFromSource As DataTable = ReadDataIntoDataTable()
@@ -463,14 +463,14 @@ Partial Friend Class LoadProductionTable
     Protected Sub GetFormParametersAndReadDataTableIntoProfiles(dtFromSource As DataTable)
         Dim pdt As ProductionDataTypes
         If optionTimePeriod.Checked Then
-            pdt = ProductionDataTypes.Incremental
+            pdt = ProductionDataTypes.ProductionInTimePeriod
             ' Only time-period data sets this value. Otherwise it keeps whatever it already holds;
             ' the constructor starts it at NoneAdded.
-            Me.dbCumulativesToAdd = DBCumulativeTypes.AllCumulatives
+            Me.dbCumulativesToAdd = DBCumulativeTypes.All
         ElseIf (optionCumulatives.Checked Or GasCumVsRateRadioButton.Checked Or OilCumVsRateRadioButton.Checked) Then
-            pdt = ProductionDataTypes.Cumulatives
+            pdt = ProductionDataTypes.Cumulative
         ElseIf optionRate.Checked Then
-            pdt = ProductionDataTypes.Rate
+            pdt = ProductionDataTypes.RatePerCalendarDay
         Else
             Throw New FUTUREException("Unexpected option for type of production data. Please contact Evvezo - tel 555-0100 or email future@vendor.example. ")
         End If
@@ -572,7 +572,7 @@ Partial Friend Class LoadProductionTable
 
         ' Add any initialization after the InitializeComponent() call.
         m_DBProfiles = New List(Of DatabaseProductionProfile)
-        m_dbCumulativesToAdd = DBCumulativeTypes.NoneAdded
+        m_dbCumulativesToAdd = DBCumulativeTypes.None
         m_Initialising = False
     End Sub
 

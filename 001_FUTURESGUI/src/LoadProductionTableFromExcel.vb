@@ -86,7 +86,7 @@ Friend Class LoadProductionTableFromExcel
             ' name the user typed is never overwritten.
             Dim DB As FUTUREDatabase = FUTUREApplication.Instance.FutureDatabaseFromAddress(DatabaseTextBox.Text)
             Dim CaseFolder As DatabaseFolder = Nothing
-            If Not DB Is Nothing Then CaseFolder = DB.DatabaseFolderFromId(DB.RecentFolderID(FUTUREDatabase.RecentFolderTypes.LoadPriceForecastTable))
+            If Not DB Is Nothing Then CaseFolder = DB.DatabaseFolderFromId(DB.RecentFolderID(FUTUREDatabase.RecentFolderTypes.SaveSpectre))
             If Not CaseFolder Is Nothing Then
                 ' The run name is prefixed with the long name of the recent folder; e.g. folder
                 ' "Field1" and file "C:\data\WellsA.xlsx" give "Field1\WellsA". With no database
@@ -190,7 +190,7 @@ Friend Class LoadProductionTableFromExcel
 
         ' Add any initialization after the InitializeComponent() call.
         If Not DesignMode Then
-            SetDataSourceType(DataSourceTypes.LoadExcelTables)
+            SetDataSourceType(DataSourceTypes.ExcelFile)
             AddHandler ExcelFileTextBox.KeyDown, AddressOf RevertToPreviousEntry
             dgvColumnHeaders.ClearSelection()
         End If

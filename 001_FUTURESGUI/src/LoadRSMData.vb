@@ -101,7 +101,7 @@ Friend Class LoadRSMData
                     If Len(RunNameTextBox.Text) = 0 AndAlso Len(DatabaseTextBox.Text) > 0 Then
                         Dim database As FUTUREDatabase = FUTUREApplication.Instance.FutureDatabaseFromAddress(DatabaseTextBox.Text)
                         Dim rsmFolder As DatabaseFolder = Nothing
-                        If database IsNot Nothing Then rsmFolder = database.DatabaseFolderFromId(database.RecentFolderID(FUTUREDatabase.RecentFolderTypes.RSM))
+                        If database IsNot Nothing Then rsmFolder = database.DatabaseFolderFromId(database.RecentFolderID(FUTUREDatabase.RecentFolderTypes.SaveSpectre))
                         If rsmFolder IsNot Nothing Then
                             ' For example, folder "Cases" and file BASE.RSM give "Cases\BASE".
                             RunNameTextBox.Text = rsmFolder.LongName & "\" & IO.Path.GetFileNameWithoutExtension(RSMTextBox.Text)
@@ -931,7 +931,7 @@ Friend Class LoadRSMData
         InitializeComponent()
         FormTools.ApplyOSFont(Me)
 
-        SetDataSourceType(FUTURES.Core.DataSourceTypes.VisFITFile)
+        SetDataSourceType(FUTURES.Core.DataSourceTypes.Simulation)
         AddHandler RSMTextBox.KeyDown, AddressOf RevertToPreviousEntry
         m_RSMformatType = RSMformatTypes.Unknown
 

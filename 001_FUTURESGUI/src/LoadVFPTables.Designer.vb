@@ -121,8 +121,8 @@ Partial Class LoadVFPTables
         Me.DatabaseBrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DatabaseBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Input
-        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenFile
+        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.SavePipeline
+        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DatabaseBrowseControl.FileDialogTitle = "Open"
         Me.DatabaseBrowseControl.Location = New System.Drawing.Point(188, 79)
         Me.DatabaseBrowseControl.Name = "DatabaseBrowseControl"
@@ -132,8 +132,8 @@ Partial Class LoadVFPTables
         'PipelineBrowseControl
         '
         Me.PipelineBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.PipelineBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Input
-        Me.PipelineBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenFile
+        Me.PipelineBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.SavePipeline
+        Me.PipelineBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.PipelineBrowseControl.FileDialogTitle = "Open"
         Me.PipelineBrowseControl.Location = New System.Drawing.Point(188, 148)
         Me.PipelineBrowseControl.Name = "PipelineBrowseControl"

@@ -29,8 +29,8 @@ Friend Class LoadVFPTables
         FormTools.ApplyOSFont(Me)
         frmMainV2.Instance.SetHelpTopicID(Me, Utilities.HelpTopicIDs.LoadVFPTabletoDatabase)
 
-        DatabaseBrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.OpenFile, "")
-        PipelineBrowseControl.Initialize(FUTURES.Core.ftrBrowserMode.SaveFile, "", FUTUREDatabase.RecentFolderTypes.Pipelines,
+        DatabaseBrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.Open, "")
+        PipelineBrowseControl.Initialize(FUTURES.Core.ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SavePipeline,
             EvvezoBrowser.TypesToOpen.Pipelines, False)
     End Sub
 
@@ -230,11 +230,11 @@ Friend Class LoadVFPTables
                     ' Lines before the first VFPPROD or VFPINJ keyword are skipped. The keyword is
                     ' removed so only its table data enters the buffer.
                     If tempstr.StartsWith("VFPPROD") Then
-                        VFPTableType = FUTURES.Core.DatabasePipeline.VFPTableTypes.Production
+                        VFPTableType = FUTURES.Core.DatabasePipeline.VFPTableTypes.Prod
                         tempstr = tempstr.Replace("VFPPROD", "")
                         textFilecontents.Append(" " & tempstr)
                     ElseIf tempstr.StartsWith("VFPINJ") Then
-                        VFPTableType = FUTURES.Core.DatabasePipeline.VFPTableTypes.Injection
+                        VFPTableType = FUTURES.Core.DatabasePipeline.VFPTableTypes.Inj
                         tempstr = tempstr.Replace("VFPINJ", "")
                         textFilecontents.Append(" " & tempstr)
                     End If
@@ -721,7 +721,7 @@ Friend Class LoadVFPTables
                 Dim path As String
                 If (db IsNot Nothing) Then
                     Dim recentFolder As DatabaseFolder
-                    recentFolder = db.DatabaseFolderFromId(db.RecentFolderID(FUTUREDatabase.RecentFolderTypes.Pipelines))
+                    recentFolder = db.DatabaseFolderFromId(db.RecentFolderID(FUTUREDatabase.RecentFolderTypes.SavePipeline))
                     If (recentFolder IsNot Nothing) Then
                         path = $"{recentFolder.LongName}\"
                     End If

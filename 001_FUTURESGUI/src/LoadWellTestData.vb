@@ -13,10 +13,10 @@ Friend Class LoadWellTestData
         FormTools.ApplyOSFont(Me)
         ' The WellTest spectre may be created if it is missing, while the historical source must
         ' already exist.
-        OFMDatabaseBrowseControl.Initialize("OFMFiles", ftrBrowserMode.OpenExisting, "Specify source database address")
-        FuturesDBBrowseControl.Initialize("Databases", ftrBrowserMode.OpenExisting, "Specify FUTURES database address")
-        WelltestSpectreBrowseControl.Initialize(ftrBrowserMode.OpenSpecifiedOrCreate, "", FUTUREDatabase.RecentFolderTypes.WellTestSpectres, EvvezoBrowser.TypesToOpen.Spectres, False)
-        HistoricalSpectreBrowseControl.Initialize(ftrBrowserMode.OpenExisting, "", FUTUREDatabase.RecentFolderTypes.WellTestSpectres, EvvezoBrowser.TypesToOpen.Spectres, False)
+        OFMDatabaseBrowseControl.Initialize("OFMFiles", ftrBrowserMode.Open, "Specify source database address")
+        FuturesDBBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "Specify FUTURES database address")
+        WelltestSpectreBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SaveSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
+        HistoricalSpectreBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.LoadHistoricalSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
     End Sub
 
     Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
@@ -140,7 +140,7 @@ Friend Class LoadWellTestData
                 Dim production As DatabaseProductionProfile = LoadWellTestFunctionality.GetHistoricalProductionProfile(nameOfWell, histModel, historicalSource)
                 ' The well's tests are still loaded, with theCumulByDate left as Nothing.
                 If production Is Nothing OrElse production.NoDataFound Then
-                    LogEntry.WriteToLog(nameOfWell & " - WARNING during Load Well Test data. This well has test data, but no loaded historical data.", False, Nothing, LogEntryTypes.Warning)
+                    LogEntry.WriteToLog(nameOfWell & " - WARNING during Load Well Test data. This well has test data, but no loaded historical data.", False, Nothing, LogEntryTypes.Calculation_Warning)
                     countWellsNoProd += 1
                     ' Only the last such name is kept. It is shown only when exactly one well
                     ' lacks history.

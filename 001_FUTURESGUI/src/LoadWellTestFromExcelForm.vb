@@ -33,10 +33,10 @@ Public Class LoadWellTestFromExcelForm
         Me.CancelButton.DialogResult = DialogResult.Cancel
         OK_Button.DialogResult = DialogResult.OK
 
-        ExcelBrowseControl.Initialize("ExcelImportFiles", ftrBrowserMode.OpenExisting, "")
-        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.OpenExisting, "")
-        WelltestBrowseControl.Initialize(ftrBrowserMode.OpenExistingOrNew, "", FUTUREDatabase.RecentFolderTypes.Runs, EvvezoBrowser.TypesToOpen.Spectres, False)
-        HistoricalSpectreBrowseControl.Initialize(ftrBrowserMode.OpenExisting, "", FUTUREDatabase.RecentFolderTypes.ForecastSourceModels, EvvezoBrowser.TypesToOpen.Spectres, False)
+        ExcelBrowseControl.Initialize("ExcelImportFiles", ftrBrowserMode.Open, "")
+        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
+        WelltestBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SaveSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
+        HistoricalSpectreBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.LoadHistoricalSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
 
     End Sub
 
@@ -337,7 +337,7 @@ Public Class LoadWellTestFromExcelForm
             ' A well without history is still loaded, with a Nothing cumulative profile. It is
             ' logged and counted, and the last such name is kept for the single-well message.
             If _PotentialHistoricalProductionProfile Is Nothing OrElse _PotentialHistoricalProductionProfile.NoDataFound Then
-                LogEntry.WriteToLog(_currentWellName & " - WARNING during Load Well Test data. This well/reservoir has test or pressure data, but no loaded historical data.", False, Nothing, LogEntryTypes.Warning)
+                LogEntry.WriteToLog(_currentWellName & " - WARNING during Load Well Test data. This well/reservoir has test or pressure data, but no loaded historical data.", False, Nothing, LogEntryTypes.Calculation_Warning)
 
                 _numMissingProductionProfiles += 1
                 _singleMissingWellName = _currentWellName

@@ -120,28 +120,28 @@ Friend NotInheritable Class LoadWellTestFunctionality
         ' DatePoint, the cumulatives, rates, pressures and choke are overwritten per record by
         ' PopulateInsertStringForWellTest.
         Dim xInsertString As New SqlInsertion(databaseToWriteTo) With {.TableName = "CumulativesandPressures"}
-        xInsertString.AddField("Run", runID, FutureDataType.Text)
-        xInsertString.AddField("Name", "Dummy", FutureDataType.Text)
-        xInsertString.AddField("DatePoint", Now, FutureDataType.Date)
-        xInsertString.AddField("Oil", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("Gas", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("Water", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("InjectionGas", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("InjectionWater", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("LiftGas", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("OperatingDays", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("OilPerCalendarDay", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("GasPerCalendarDay", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("WaterPerCalendarDay", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("LiftGasPerCalendarDay", 0.0, FutureDataType.[Double])
+        xInsertString.AddField("Run", runID, FutureDataType.ftString)
+        xInsertString.AddField("Name", "Dummy", FutureDataType.ftString)
+        xInsertString.AddField("DatePoint", Now, FutureDataType.ftDate)
+        xInsertString.AddField("Oil", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("Gas", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("Water", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("InjectionGas", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("InjectionWater", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("LiftGas", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("OperatingDays", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("OilPerCalendarDay", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("GasPerCalendarDay", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("WaterPerCalendarDay", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("LiftGasPerCalendarDay", 0.0, FutureDataType.[ftdouble])
         ' UptimeFraction is written as 1.0 in every record, because the populate step never
         ' sets index 14.
-        xInsertString.AddField("UptimeFraction", 1.0, FutureDataType.[Double])
-        xInsertString.AddField("ReservoirOrInPressure", 1.0, FutureDataType.[Double])
-        xInsertString.AddField("OutPressure", 1.0, FutureDataType.[Double])
-        xInsertString.AddField("Choke_64thInch", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("ProducedGas", 0.0, FutureDataType.[Double])
-        xInsertString.AddField("ProducedGasPerCalendarDay", 0.0, FutureDataType.[Double])
+        xInsertString.AddField("UptimeFraction", 1.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("ReservoirOrInPressure", 1.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("OutPressure", 1.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("Choke_64thInch", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("ProducedGas", 0.0, FutureDataType.[ftdouble])
+        xInsertString.AddField("ProducedGasPerCalendarDay", 0.0, FutureDataType.[ftdouble])
         Return xInsertString
     End Function
 

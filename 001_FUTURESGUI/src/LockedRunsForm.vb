@@ -56,7 +56,7 @@ Friend Class LockedRunsForm
             Dim aString As String
             While rec.EOF = False
                 r = m_DB.GetDatabaseRunFromRecordSet(rec)
-                If r.RunType = DatabaseRun.RunTypes.ModelRun Then
+                If r.RunType = DatabaseRun.RunTypes.Model Then
                     aString = r.LongName
                     Dim lvi As ListViewItem = RunListView.Items.Add(aString, aString)
                     ' The run is kept in Tag so ok_Click can remove its lock, so every listed item

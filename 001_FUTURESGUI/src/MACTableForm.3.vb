@@ -313,7 +313,7 @@ Partial Friend Class MACTableForm
 
             ' Strike-Out or Italics the entire row if Collectively-Dummy or Collectively-Off
             If DisplayWellsStrikeOutCheckBox.Checked _
-                    AndAlso currentWell.CollectiveStatus = CollectiveNodeStates.Off Then
+                    AndAlso currentWell.CollectiveStatus = CollectiveNodeStates.AllDisabled Then
 
                 .DefaultCellStyle.Font = StrikeOutFont
 
@@ -508,7 +508,7 @@ Partial Friend Class MACTableForm
 
             ' Strike-Out or Italics the entire row if Collectively-Dummy
             If DisplayNodesStrikeOutCheckBox.Checked _
-                    AndAlso currentNode.CollectiveStatus = CollectiveNodeStates.Off Then
+                    AndAlso currentNode.CollectiveStatus = CollectiveNodeStates.AllDisabled Then
 
                 .DefaultCellStyle.Font = StrikeOutFont
 

@@ -47,21 +47,21 @@ Partial Friend Class MACTableForm
       W = CType(RowToRefresh.Tag, Well)
       ' Injection wells reuse the oil and gas columns for injected water and injected gas, which
       ' is why those headers read "Oil/InjWater" and "Gas/InjGas".
-      blnProd = (W.ParentNetwork.NetworkType = NetworkTypeList.Production)
+      blnProd = (W.ParentNetwork.NetworkType = NetworkTypeList.ftProduction)
       With RowToRefresh
         'Cums
         If blnProd Then
-          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumOilAtPredStart * CUM_CONV, PhysicalQuantityList.Volume)
+          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumOilAtPredStart * CUM_CONV, PhysicalQuantityList.ftLiquidCumulative)
         Else
-          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumWaterInjAtPredStart * CUM_CONV, PhysicalQuantityList.Volume)
+          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumWaterInjAtPredStart * CUM_CONV, PhysicalQuantityList.ftLiquidCumulative)
         End If
         ' The cell is written only when its value differs, so an unchanged row raises no
         ' value-changed event and no repaint. A cell that is still Nothing is always written.
         If .Cells(m_CumOilClm.Index).Value Is Nothing OrElse CDbl(.Cells(m_CumOilClm.Index).Value) <> dblNewValue Then .Cells(m_CumOilClm.Index).Value = dblNewValue
         If blnProd Then
-          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumProdGasAtPredStart, PhysicalQuantityList.Gas_Volume_LARGE)
+          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumProdGasAtPredStart, PhysicalQuantityList.ftGasCumulative)
         Else
-          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumGasInjAtPredStart, PhysicalQuantityList.Gas_Volume_LARGE)
+          dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(W.CumGasInjAtPredStart, PhysicalQuantityList.ftGasCumulative)
         End If
         If .Cells(m_CumGasClm.Index).Value Is Nothing OrElse CDbl(.Cells(m_CumGasClm.Index).Value) <> dblNewValue Then .Cells(m_CumGasClm.Index).Value = dblNewValue
         'Last historical 
@@ -75,17 +75,17 @@ Partial Friend Class MACTableForm
         Else
           If blnProd Then
             ' Only the first entry of the profile, index 0, is shown.
-            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.Oil.RatePerProductionDay(0), PhysicalQuantityList.Oil_rate)
+            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.Oil.RatePerProductionDay(0), PhysicalQuantityList.ftLiquidRate)
           Else
             ' Injected water is converted with the liquid rate quantity, so it shows in the same
             ' units as oil.
-            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.InjectionWater.RatePerProductionDay(0), PhysicalQuantityList.Oil_rate)
+            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.InjectionWater.RatePerProductionDay(0), PhysicalQuantityList.ftLiquidRate)
           End If
           If .Cells(m_HistOilRateClm.Index).Value Is Nothing OrElse CDbl(.Cells(m_HistOilRateClm.Index).Value) <> dblNewValue Then .Cells(m_HistOilRateClm.Index).Value = dblNewValue
           If blnProd Then
-            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.ProdGas.RatePerProductionDay(0), PhysicalQuantityList.GasRate, FIELD_TO_THOUSAND_SM3_PER_D)
+            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.ProdGas.RatePerProductionDay(0), PhysicalQuantityList.ftGasRate, FIELD_TO_THOUSAND_SM3_PER_D)
           Else
-            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.InjectionGas.RatePerProductionDay(0), PhysicalQuantityList.GasRate, FIELD_TO_THOUSAND_SM3_PER_D)
+            dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(LastHist.InjectionGas.RatePerProductionDay(0), PhysicalQuantityList.ftGasRate, FIELD_TO_THOUSAND_SM3_PER_D)
           End If
           If .Cells(m_HistGasRateClm.Index).Value Is Nothing OrElse CDbl(.Cells(m_HistGasRateClm.Index).Value) <> dblNewValue Then .Cells(m_HistGasRateClm.Index).Value = dblNewValue
           .Cells(m_DateOfLastHistClm.Index).Value = LastHist.Dates(0)
@@ -112,9 +112,9 @@ Partial Friend Class MACTableForm
           'Oil Remaining
           Try
             If blnProd Then
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.OilTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.Volume, FIELD_TO_GUI_CUMVOL_CONV, FIELD_TO_GUI_CUMVOL_CONV_OFFSET)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.OilTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.ftLiquidCumulative, FIELD_TO_GUI_CUMVOL_CONV, FIELD_TO_GUI_CUMVOL_CONV_OFFSET)
             Else
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.InjectionWaterTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.Volume, FIELD_TO_GUI_CUMVOL_CONV, FIELD_TO_GUI_CUMVOL_CONV_OFFSET)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.InjectionWaterTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.ftLiquidCumulative, FIELD_TO_GUI_CUMVOL_CONV, FIELD_TO_GUI_CUMVOL_CONV_OFFSET)
             End If
           Catch ex As Exception
             dblNewValue = Double.NaN
@@ -147,9 +147,9 @@ Partial Friend Class MACTableForm
           'Gas Remaining
           Try
             If blnProd Then
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.ProducedGasTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.Gas_Volume_LARGE, FIELD_TO_THOUSAND_SM3, 1)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.ProducedGasTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.ftGasCumulative, FIELD_TO_THOUSAND_SM3, 1)
             Else
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.InjectionGasTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.Gas_Volume_LARGE, FIELD_TO_THOUSAND_SM3, 1)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.InjectionGasTechnicalReservesAtPredictionStart(True) * CUM_CONV, PhysicalQuantityList.ftGasCumulative, FIELD_TO_THOUSAND_SM3, 1)
             End If
           Catch ex As Exception
             dblNewValue = Double.NaN
@@ -179,9 +179,9 @@ Partial Friend Class MACTableForm
           'Starting oil rate
           Try
             If blnProd Then
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialOilRateAtPredictionStart, PhysicalQuantityList.Oil_rate)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialOilRateAtPredictionStart, PhysicalQuantityList.ftLiquidRate)
             Else
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialInjectionWaterRateAtPredictionStart, PhysicalQuantityList.Oil_rate)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialInjectionWaterRateAtPredictionStart, PhysicalQuantityList.ftLiquidRate)
             End If
           Catch ex As Exception
             dblNewValue = Double.NaN
@@ -211,9 +211,9 @@ Partial Friend Class MACTableForm
           'Starting gas rate
           Try
             If blnProd Then
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialGasRateAtPredictionStart, PhysicalQuantityList.GasRate, FIELD_TO_THOUSAND_SM3_PER_D)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialGasRateAtPredictionStart, PhysicalQuantityList.ftGasRate, FIELD_TO_THOUSAND_SM3_PER_D)
             Else
-              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialInjectionGasRateAtPredictionStart, PhysicalQuantityList.GasRate, FIELD_TO_THOUSAND_SM3_PER_D)
+              dblNewValue = ParentModel.ConvertFromFieldToGuiUnitsDbl(PropertiesForUnits.PotentialInjectionGasRateAtPredictionStart, PhysicalQuantityList.ftGasRate, FIELD_TO_THOUSAND_SM3_PER_D)
             End If
           Catch ex As Exception
             dblNewValue = Double.NaN

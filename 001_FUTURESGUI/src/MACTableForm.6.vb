@@ -103,7 +103,7 @@ Partial Friend Class MACTableForm
                 ' The value is divided by 1,000,000 before unit conversion. For example,
                 ' 25,000,000 becomes 25 and is shown as 25.00. STOOIP keeps the converted value
                 ' for the percentages below.
-                STOOIP = ParentModel.ConvertFromFieldToGuiUnitsDbl(STOOIP / 1000000.0, PhysicalQuantityList.Volume, 1, 1)
+                STOOIP = ParentModel.ConvertFromFieldToGuiUnitsDbl(STOOIP / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                 ' Each cell is written only when its text differs, so cells whose value is
                 ' unchanged are left alone.
                 If CStr(dgvWellSummary(i, 0).Value) <> FormatNumber(STOOIP, 2) Then
@@ -118,7 +118,7 @@ Partial Friend Class MACTableForm
             End If 'Exlcudes the excess oil.
 
             'Cumulative oil
-            CumOilAtPredStart = ParentModel.ConvertFromFieldToGuiUnitsDbl(CumOilAtPredStart / 1000000.0, PhysicalQuantityList.Volume, 1, 1)
+            CumOilAtPredStart = ParentModel.ConvertFromFieldToGuiUnitsDbl(CumOilAtPredStart / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
             If CStr(dgvWellSummary(i, 2).Value) <> FormatNumber(CumOilAtPredStart, 2) Then
                 dgvWellSummary(i, 2).Value = FormatNumber(CumOilAtPredStart, 2)
             End If
@@ -140,7 +140,7 @@ Partial Friend Class MACTableForm
 
             'Cumulative oil UR_Limit
             If Not Double.IsNaN(OilUR_ExcludingExcessReserves) Then
-                OilUR_ExcludingExcessReserves = ParentModel.ConvertFromFieldToGuiUnitsDbl(OilUR_ExcludingExcessReserves / 1000000.0, PhysicalQuantityList.Volume, 1, 1)
+                OilUR_ExcludingExcessReserves = ParentModel.ConvertFromFieldToGuiUnitsDbl(OilUR_ExcludingExcessReserves / 1000000.0, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
             End If
             If CStr(dgvWellSummary(i, 4).Value) <> FormatNumber(OilUR_ExcludingExcessReserves, 2) Then
                 dgvWellSummary(i, 4).Value = FormatNumber(OilUR_ExcludingExcessReserves, 2)
@@ -200,8 +200,8 @@ Partial Friend Class MACTableForm
                     dgvWellSummary(i + m_NumberOfRunScenarios, 1).Value = ""
                 End If
             Else
-                STOOIP = ParentModel.ConvertFromFieldToGuiUnitsDbl(STOOIP / 1000000.0, PhysicalQuantityList.Gas, 0.001, 1)
-                SGIIP = ParentModel.ConvertFromFieldToGuiUnitsDbl(SGIIP / 1000000.0, PhysicalQuantityList.Gas, 0.001, 1)
+                STOOIP = ParentModel.ConvertFromFieldToGuiUnitsDbl(STOOIP / 1000000.0, PhysicalQuantityList.ftGasCumulative, 0.001, 1)
+                SGIIP = ParentModel.ConvertFromFieldToGuiUnitsDbl(SGIIP / 1000000.0, PhysicalQuantityList.ftGasCumulative, 0.001, 1)
                 If CStr(dgvWellSummary(i + m_NumberOfRunScenarios, 0).Value) <> (FormatNumber(STOOIP, 2)) Then
                     dgvWellSummary(i + m_NumberOfRunScenarios, 0).Value = FormatNumber(STOOIP, 2)
                 End If
@@ -211,7 +211,7 @@ Partial Friend Class MACTableForm
             End If
 
             'Cumulative gas
-            CumOilAtPredStart = ParentModel.ConvertFromFieldToGuiUnitsDbl(CumOilAtPredStart, PhysicalQuantityList.Gas, 1.0E-09, 0.000001)
+            CumOilAtPredStart = ParentModel.ConvertFromFieldToGuiUnitsDbl(CumOilAtPredStart, PhysicalQuantityList.ftGasCumulative, 1.0E-09, 0.000001)
             If CStr(dgvWellSummary(i + m_NumberOfRunScenarios, 2).Value) <> FormatNumber(CumOilAtPredStart, 2) Then
                 dgvWellSummary(i + m_NumberOfRunScenarios, 2).Value = FormatNumber(CumOilAtPredStart, 2)
             End If
@@ -231,7 +231,7 @@ Partial Friend Class MACTableForm
 
             'Cumulative gas UR_Limit
             If Not Double.IsNaN(OilUR_ExcludingExcessReserves) Then
-                OilUR_ExcludingExcessReserves = ParentModel.ConvertFromFieldToGuiUnitsDbl(OilUR_ExcludingExcessReserves / 1000000.0, PhysicalQuantityList.Gas, 0.001, 1)
+                OilUR_ExcludingExcessReserves = ParentModel.ConvertFromFieldToGuiUnitsDbl(OilUR_ExcludingExcessReserves / 1000000.0, PhysicalQuantityList.ftGasCumulative, 0.001, 1)
             End If
             If CStr(dgvWellSummary(i + m_NumberOfRunScenarios, 4).Value) <> FormatNumber(OilUR_ExcludingExcessReserves, 2) Then
                 dgvWellSummary(i + m_NumberOfRunScenarios, 4).Value = FormatNumber(OilUR_ExcludingExcessReserves, 2)

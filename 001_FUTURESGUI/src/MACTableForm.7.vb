@@ -114,14 +114,14 @@ Partial Friend Class MACTableForm
             If selectedApprovalsAreTheSame And activeEntity IsNot Nothing Then
                 Select Case activeEntity.ApprovalStatus
 
-                    Case EntityInModel.ApprovalStates.as_InProgress
+                    Case EntityInModel.ApprovalStates.Working
                         SetToWorkingToolStripMenuItem.Enabled = False
                         SetToSubmittedToolStripMenuItem.Enabled = True
 
-                    Case EntityInModel.ApprovalStates.as_Submitted
+                    Case EntityInModel.ApprovalStates.Submitted
                         SetToApprovedToolStripMenuItem.Enabled = ParentModel.CurrentUser.Approver
 
-                    Case EntityInModel.ApprovalStates.as_Approved
+                    Case EntityInModel.ApprovalStates.Approved
                         SetToEndorsedToolStripMenuItem.Enabled = ParentModel.CurrentUser.Endorser
 
 
@@ -295,7 +295,7 @@ Partial Friend Class MACTableForm
                 If nodeForPainting.CollectiveStatus = CollectiveNodeStates.cns_Error Then
                     DrawTopRightRedTriangle(e)
 
-                ElseIf nodeForPainting.ConstraintsEffect = Node.ConstraintsEffects.ce_Infeasible Then
+                ElseIf nodeForPainting.ConstraintsEffect = Node.ConstraintsEffects.ActualBottleneck Then
                     DrawTopRightRedSquare(e)
                 End If
                 e.Handled = True
@@ -309,7 +309,7 @@ Partial Friend Class MACTableForm
                 If Not WellInSc Is Nothing Then
                     ' The comparison relies on the numeric order of ApprovalStates. Statuses at or
                     ' below as_Approved get the triangle.
-                    If WellInSc.Status <= EntityInModel.ApprovalStates.as_Approved Then
+                    If WellInSc.Status <= EntityInModel.ApprovalStates.Approved Then
                         e.Paint(e.ClipBounds, e.PaintParts)
                         DrawTopRightRedTriangle(e)
                         e.Handled = True
@@ -341,7 +341,7 @@ Partial Friend Class MACTableForm
                     If nodeForPainting.CollectiveStatus = CollectiveNodeStates.cns_Error Then
                         DrawTopRightRedTriangle(e)
 
-                    ElseIf nodeForPainting.ConstraintsEffect = Node.ConstraintsEffects.ce_Infeasible Then
+                    ElseIf nodeForPainting.ConstraintsEffect = Node.ConstraintsEffects.ActualBottleneck Then
                         DrawTopRightRedSquare(e)
                     End If
                     e.Handled = True
@@ -354,7 +354,7 @@ Partial Friend Class MACTableForm
                 Dim nodeInSc As NodeProperties
                 nodeInSc = GetNodeInScenario(e.ColumnIndex, e.RowIndex)
                 If Not nodeInSc Is Nothing Then
-                    If nodeInSc.Status <= EntityInModel.ApprovalStates.as_Approved Then
+                    If nodeInSc.Status <= EntityInModel.ApprovalStates.Approved Then
                         e.Paint(e.ClipBounds, e.PaintParts)
                         DrawTopRightRedTriangle(e)
                         e.Handled = True

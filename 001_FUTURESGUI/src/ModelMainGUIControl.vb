@@ -241,13 +241,13 @@ Public Class ModelMainGUIControl
                 tab.Text = entityChanged.Name
                 ' The tab image follows the diagram type; any other type gets no image.
                 Select Case entityChanged.DiagramMapType
-                    Case Core.DiagramMapTypes.ReservoirGeneration
+                    Case Core.DiagramMapTypes.Reservoirs
                         tab.Image = frmMainV2.Instance.GetFuturesImage("reservoirs")
-                    Case Core.DiagramMapTypes.NetworkGeneration
+                    Case Core.DiagramMapTypes.ProductionNetwork
                         tab.Image = frmMainV2.Instance.GetFuturesImage("networkproduction")
-                    Case Core.DiagramMapTypes.WaterInjection
+                    Case Core.DiagramMapTypes.WaterInjectionNetwork
                         tab.Image = frmMainV2.Instance.GetFuturesImage("networkwaterinjection")
-                    Case Core.DiagramMapTypes.GasInjection
+                    Case Core.DiagramMapTypes.GasInjectionNetwork
                         tab.Image = frmMainV2.Instance.GetFuturesImage("networkgasinjection")
                     Case Else
                         tab.Image = Nothing
@@ -562,7 +562,7 @@ Public Class ModelMainGUIControl
         Dim listToDelete As List(Of Core.EntityInModel) = Me.GetSelectedEntities
 
         If listToDelete Is Nothing OrElse listToDelete.Count = 0 Then
-            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Default
+            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftNothing
             Exit Sub
         End If
 
@@ -570,7 +570,7 @@ Public Class ModelMainGUIControl
             For Each nextEntity In listToDelete
                 nextEntity.AddToClipboard()
             Next
-            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Cut
+            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCut
             ' Cut puts only the session marker on the Windows clipboard; the entities themselves
             ' stay in the internal clipboard. Copy also places the view's own data there.
             My.Computer.Clipboard.SetData(frmMainV2.FUTUREDataFormat.Name, New frmMainV2.SerializableSessionID)
@@ -589,7 +589,7 @@ Public Class ModelMainGUIControl
 
         Dim listToCopy As List(Of Core.EntityInModel) = GetSelectedEntities
         If listToCopy Is Nothing OrElse listToCopy.Count = 0 Then
-            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Default
+            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftNothing
             Exit Sub
         End If
 
@@ -597,7 +597,7 @@ Public Class ModelMainGUIControl
             nextEntity.AddToClipboard()
         Next
 
-        Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Copy
+        Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCopy
         CopySelectionAsTextToWindowsClipboard()
     End Sub
 
@@ -655,7 +655,7 @@ Public Class ModelMainGUIControl
     Friend Overrides Sub PasteUnaccompanied()
         ' Pasting without sub-entities is offered only for copied entities. A clipboard filled by
         ' Cut is refused with a message.
-        If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Copy Then
+        If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCopy Then
             Paste_INTERNAL(False)
         Else
             EvvezoTaskDialog.ShowInformationMessage(frmMainV2.Instance, "The entity in the clipboard was cut, not copied. Please use Paste instead.", "", "Paste Unaccompanied Failed", "")
@@ -772,14 +772,14 @@ Public Class ModelMainGUIControl
             ' earlier paste are never applied here.
             Core.FUTUREApplication.Instance.PlannedChangesMissingNewParentOrStepAfterPaste.Clear()
 
-            If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Cut Then
+            If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCut Then
                 For Each nextEntityInClipboard As Core.EntityInModel In listOfEntitiesFromClipboard
                     If nextEntityInClipboard.ApprovedMeOrDependentOrLowerEntity IsNot Nothing Then
                         ' Accepting switches the status to Copy for the whole remaining paste. It
                         ' stays Copy afterwards, so the originals are kept.
                         If EvvezoTaskDialog.ShowYesNoPrompt(frmMainV2.Instance, "You cannot 'Cut' because a selected entity is submitted or approved. Do you want to proceed with a 'Copy' instead?", True, "Do you want to 'Copy' instead?", "Cut Operation Cannot Proceed") Then
                             ' Okay, we will 'Copy' for the user instead of Cut. 
-                            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Copy
+                            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCopy
                         Else
                             ' Leaving here skips everything after the Try block, including the
                             ' completion event and the resets of the clipboard state. A failed
@@ -813,7 +813,7 @@ Public Class ModelMainGUIControl
                             'Special case, we just cut a field, check to see if the user wants to delete the original
                             'Inform if there are wells on the field... forecasting will lose wells with the removal 
                             'The choice of new root reservoir is to be guided by the user when wells remain
-                            If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Cut Then
+                            If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCut Then
                                 ' The paste itself does not remove a cut Field. The original is
                                 ' deleted here: at once when it has no reservoirs, otherwise only
                                 ' after the user confirms.
@@ -891,11 +891,11 @@ Public Class ModelMainGUIControl
 
         ' After a cut the status returns to Default, so the same entities are not pasted as a cut
         ' a second time. The source model is notified as well when it differs from this one.
-        If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Cut Then
-            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.Default
+        If Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftCut Then
+            Core.FUTUREApplication.Instance.CutCopyStatus = Core.CutCopyStates.ftNothing
             If sourceModel IsNot ModelRepresented Then sourceModel.RaiseUserActionCompletedEvent(Me)
         End If
-        Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.Default
+        Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.Unspecified
         Core.FUTUREApplication.Instance.NodesMissingStepParentAfterPaste.Clear()
         Core.FUTUREApplication.Instance.PlannedChangesMissingNewParentOrStepAfterPaste.Clear()
         sourceModel.UseScenarioMappingForGUICopy = False
@@ -910,14 +910,14 @@ Public Class ModelMainGUIControl
         ' Copy of entity with same name already exists in Model. 
         If entityPasted.ParentModel Is ModelRepresented Then
             ' We are copying an element in the same model. The new element is going to be a Copy. 
-            Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.Copy
+            Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.CreateCopy
         ElseIf EvvezoTaskDialog.ShowYesNoPrompt(frmMainV2.Instance,
                                             String.Format("'{0}' already exists. Would you like to overwrite the existing {1}? Selecting 'No' will create a copy. ", entityPasted.Name, entityPasted.GetType) &
                                             "The same action (copy or overwrite) will also be applied to any similar duplicates encountered in this Paste operation",
                                             True, "Paste - Overwrite existing items?", "Paste") Then
             Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.Overwrite
         Else
-            Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.Copy
+            Core.FUTUREApplication.Instance.OverwriteOrCreateCopyStatus = Core.OverwriteOrCreateCopyStates.CreateCopy
         End If
     End Sub
 

@@ -69,13 +69,13 @@ Friend Class ModelSettingsForm
         udfTypeComboBox.Text = xRun.UdfType.ToString
 
         Select Case xRun.LinearSolver
-            Case Core.LinearSolvers.Evvezo
+            Case Core.LinearSolvers.EvvezoSimplex
                 EvvezoSimplexRadioButton.Checked = True
             Case Core.LinearSolvers.HiGHSSimplex
                 HighsSimplexRadioButton.Checked = True
             Case Core.LinearSolvers.HiGHSInteriorPoint
                 HighsInteriorPointRadioButton.Checked = True
-            Case Core.LinearSolvers.PriorityList
+            Case Core.LinearSolvers.ProrityListEmulator
                 PriorityListEmulatorRadioButton.Checked = True
 
             ' Any new LinearSolvers member needs its own radio button, both here and in the OK
@@ -84,7 +84,7 @@ Friend Class ModelSettingsForm
                 Throw New NotImplementedException("Unknown linear solver type " + xRun.LinearSolver.ToString())
         End Select
 
-        GasToOilEquivalentTextBox.Text = xRun.ConvertFromFieldToGuiUnitsString(xRun.KscfGasPerBoe, Core.PhysicalQuantityList.GAS_PER_BOE_RATIO, 1, 1, "G12", 0)
+        GasToOilEquivalentTextBox.Text = xRun.ConvertFromFieldToGuiUnitsString(xRun.KscfGasPerBoe, Core.PhysicalQuantityList.ftGOR, 1, 1, "G12", 0)
         GasToOilEquivalentLabel.Text = xRun.Units_Label.GasToLiqRatio
 
         ' DisplayMember and ValueMember are set before DataSource so the binding uses them.
@@ -200,13 +200,13 @@ Friend Class ModelSettingsForm
             m_Run.UdfType = System.Enum.Parse(GetType(Core.UdfTypes), udfTypeComboBox.Text)
 
             If EvvezoSimplexRadioButton.Checked Then
-                m_Run.LinearSolver = Core.LinearSolvers.Evvezo
+                m_Run.LinearSolver = Core.LinearSolvers.EvvezoSimplex
             ElseIf HighsSimplexRadioButton.Checked Then
                 m_Run.LinearSolver = Core.LinearSolvers.HiGHSSimplex
             ElseIf HighsInteriorPointRadioButton.Checked Then
                 m_Run.LinearSolver = Core.LinearSolvers.HiGHSInteriorPoint
             ElseIf PriorityListEmulatorRadioButton.Checked Then
-                m_Run.LinearSolver = Core.LinearSolvers.PriorityList
+                m_Run.LinearSolver = Core.LinearSolvers.ProrityListEmulator
             Else
                 Throw New NotImplementedException("Unexpected option for solver. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
             End If
@@ -214,7 +214,7 @@ Friend Class ModelSettingsForm
             ' This conversion must run before the unit switch below. The text box was filled in
             ' the model's current units, so it has to be read back in those same units. Moving the
             ' unit change above this line would misread the value.
-            m_Run.KscfGasPerBoe = m_Run.ConvertFromGuiStringToFieldUnits(GasToOilEquivalentTextBox.Text, Core.PhysicalQuantityList.GAS_PER_BOE_RATIO, 1, 1)
+            m_Run.KscfGasPerBoe = m_Run.ConvertFromGuiStringToFieldUnits(GasToOilEquivalentTextBox.Text, Core.PhysicalQuantityList.ftGOR, 1, 1)
             ' Any text other than "Field" selects metric. The combo box offers only "Metric" and
             ' "Field".
             If start_units.Text = "Field" Then
@@ -245,7 +245,7 @@ Friend Class ModelSettingsForm
             ' One handler serves both Browse buttons, and the sender decides which text box
             ' receives the chosen run.
             If sender Is WellTestSpectreBrowseButton Then textBoxToUse = WellTestSpectreNameTextBox Else textBoxToUse = HistSpectreNameTextBox
-            FileUtilities.ShowOpenRunDialog(textBoxToUse, m_Run.Database.Address, Core.FUTUREDatabase.RecentFolderTypes.Prod, EvvezoBrowser.TypesToOpen.Spectres, False)
+            FileUtilities.ShowOpenRunDialog(textBoxToUse, m_Run.Database.Address, Core.FUTUREDatabase.RecentFolderTypes.OpenSpectre, EvvezoBrowser.TypesToOpen.Spectres, False)
 
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)

@@ -203,7 +203,7 @@ End Function
 
 Protected Overrides Function GetDynamicFillColor() As Color
 'In scenarios where the node does not exist, the color will be clear
-If NodeRepresented.EntityInActiveScenario.Status = NodeStates.NonExistent Then
+If NodeRepresented.EntityInActiveScenario.Status = NodeStates.Disabled Then
   Return Color.Transparent
 Else
   Return MyBase.GetDynamicFillColor
@@ -355,7 +355,7 @@ End If
 ' In gathering networks the arrowhead sits at the destination, so it points toward the parent.
 ' In all other network types a base triangle is drawn instead, which reverses the arrow
 ' direction.
-If NodeRepresented.ParentNetwork.NetworkType = NetworkTypeList.Gathering Then
+If NodeRepresented.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
   'The connector should point to its target net at least when network is productions
   If linkToModify.HeadShape IsNot ArrowHeads.Triangle Then linkToModify.HeadShape = ArrowHeads.Triangle
   If linkToModify.BaseShape IsNot Nothing Then linkToModify.BaseShape = Nothing
@@ -427,7 +427,7 @@ Const fromSource As String = "from "
 Dim preNewNodeDesignation, preSelfDesignation As String
 ' In gathering networks, connector text reads "to <parent>" at the source end and "from <this
 ' node>" at the target end. Other network types swap the two words.
-If node.ParentNetwork.NetworkType = NetworkTypeList.Gathering Then
+If node.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
   preNewNodeDesignation = towardsTarget
   preSelfDesignation = fromSource
 Else
@@ -480,12 +480,12 @@ Dim constraintsLabelColor As Color
 Select Case NodeRepresented.ConstraintsEffect
   ' NoSolutionYet is treated like NoEffect, and any value not listed here also leaves the
   ' label hidden, because the flag defaults to False.
-  Case Node.ConstraintsEffects.NoEffect, Node.ConstraintsEffects.NoSolutionYet
+  Case Node.ConstraintsEffects.None, Node.ConstraintsEffects.Unknown
     constraintsEffectLabelIsVisible = False
-  Case Node.ConstraintsEffects.SomeWellsConstrained
+  Case Node.ConstraintsEffects.PotentialBottleneck
     constraintsEffectLabelIsVisible = True
     constraintsLabelColor = Color.Orange
-  Case Node.ConstraintsEffects.CalculationError
+  Case Node.ConstraintsEffects.ActualBottleneck
     constraintsEffectLabelIsVisible = True
     constraintsLabelColor = Color.Red
 End Select
@@ -590,7 +590,7 @@ If connectorInScenario.IsPowerSupply Then prodColor = FUTUREApplicationInGui.Cha
 
 Dim injColor As Color
 If connectorInScenario.IsInjectionSupply Then
-  If connectorInScenario.Connector.EndNode.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.Injection_Gas Then
+  If connectorInScenario.Connector.EndNode.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.ftGasInjection Then
     injColor = FUTUREApplicationInGui.ChartColorForInjectionGas
   Else
     injColor = FUTUREApplicationInGui.ChartColorForInjectionWater

@@ -78,7 +78,7 @@ Partial Class OpenPreviousVersionForm
         ' 
         DBItemBrowseControl.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         DBItemBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        DBItemBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.Databases
+        DBItemBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         DBItemBrowseControl.FileBrowserMode = Core.ftrBrowserMode.Open
         DBItemBrowseControl.FileDialogTitle = "Open"
         DBItemBrowseControl.Location = New Point(67, 45)
@@ -91,7 +91,7 @@ Partial Class OpenPreviousVersionForm
         ' 
         DatabaseBrowseControl.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         DatabaseBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        DatabaseBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.Databases
+        DatabaseBrowseControl.DBRecentFolderType = Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         DatabaseBrowseControl.FileBrowserMode = Core.ftrBrowserMode.Open
         DatabaseBrowseControl.FileDialogTitle = "Open"
         DatabaseBrowseControl.Location = New Point(67, 19)

@@ -13,7 +13,7 @@ Public Class OpenPreviousVersionForm
 
         DatabaseBrowseControl.Initialize("Databases", Core.ftrBrowserMode.Open, "")
         ' The Models filter here replaces the All filter set in the designer.
-        DBItemBrowseControl.Initialize(Core.ftrBrowserMode.Open, "", Core.FUTUREDatabase.RecentFolderTypes.Databases, EvvezoBrowser.TypesToOpen.Models, True)
+        DBItemBrowseControl.Initialize(Core.ftrBrowserMode.Open, "", Core.FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Models, True)
 
         ' Without a run, only the active database is preset and the model is left empty.
         If currentDBRun IsNot Nothing Then

@@ -109,7 +109,7 @@ Friend MustInherit Class PrimaryEntityBasePictogram
   Private Sub CreateCaptionShapeNode()
     m_CaptionNode = New ShapeNode
     Me.Parent.Nodes.Add(m_CaptionNode)
-    m_CaptionPlacement = TextPositions.TopLeft   'need something other than current to force update
+    m_CaptionPlacement = TextPositions.Inside   'need something other than current to force update
 
     With m_CaptionNode
       .Tag = "Caption"
@@ -485,9 +485,9 @@ Friend MustInherit Class PrimaryEntityBasePictogram
     ' The default line colour follows the map type of the parent diagram, with production colour
     ' for all other types.
     Select Case EntityRepresented.parentEntity.DiagramMapType
-      Case DiagramMapTypes.Injection_Supply_Gas
+      Case DiagramMapTypes.GasInjectionNetwork
         Return FUTUREApplicationInGui.ChartColorForInjectionGas
-      Case DiagramMapTypes.Injection_Supply_Water
+      Case DiagramMapTypes.WaterInjectionNetwork
         Return FUTUREApplicationInGui.ChartColorForInjectionWater
       Case Else
         Return DiagramUtilities.DefaultProductionLineColor
@@ -576,18 +576,18 @@ Friend MustInherit Class PrimaryEntityBasePictogram
     m_CaptionNode.Resize(RectMine.Width, RectMine.Height)
 
     Select Case m_CaptionPlacement
-      Case TextPositions.TopLeft
+      Case TextPositions.Inside
         newPos.X = RectMine.X
         newPos.Y = RectMine.Y
         halign = 0
 
-      Case TextPositions.BottomCenter
+      Case TextPositions.Bottom
         m_CaptionNode.ResizeToFitText(FitSize.KeepHeight)
         newPos.X = RectMine.X
         newPos.Y = RectMine.Bottom + offset
         halign = 2
 
-      Case TextPositions.TopCenter
+      Case TextPositions.Top
         m_CaptionNode.ResizeToFitText(FitSize.KeepHeight)
         newPos.X = RectMine.X
         ' The caption sits above the shape with a 15 gap, e.g. top 100 and caption height 20
@@ -595,13 +595,13 @@ Friend MustInherit Class PrimaryEntityBasePictogram
         newPos.Y = RectMine.Top - offset - m_CaptionNode.Bounds.Height
         halign = 0
 
-      Case TextPositions.CenterRight
+      Case TextPositions.Right
         m_CaptionNode.ResizeToFitText(FitSize.KeepHeight)
         newPos.X = RectMine.Right + offset
         newPos.Y = RectMine.Y
         halign = 1
 
-      Case TextPositions.CenterLeft
+      Case TextPositions.Left
         m_CaptionNode.ResizeToFitText(FitSize.KeepHeight)
         ' The caption ends 15 left of the shape, e.g. left 50 and caption width 40 give X = 50 -
         ' 15 - 40 = -5.

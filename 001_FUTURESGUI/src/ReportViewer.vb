@@ -353,15 +353,15 @@ Public Class ReportViewer
                     End If
                     ' The converted volume is scaled by 1e-6. For example, a converted cumulative
                     ' of 2,500,000 is shown as 2.5.
-                    dr.Item(dcliqCumExtract) = 0.000001 * ConvertUnit(CumOil1, PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, m_unitsLabel.Units)
-                    dr.Item(dcliqUR) = 0.000001 * ConvertUnit(CumOil2, PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, m_unitsLabel.Units)
+                    dr.Item(dcliqCumExtract) = 0.000001 * ConvertUnit(CumOil1, PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, m_unitsLabel.Units)
+                    dr.Item(dcliqUR) = 0.000001 * ConvertUnit(CumOil2, PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, m_unitsLabel.Units)
                     ' Reserves are taken from the cells already converted and scaled, so they
                     ' share the unit of the UR and cumulative columns. For example, UR 15.0 minus
                     ' cum 12.0 gives 3.0.
                     dr.Item(dcliqReserve) = CDbl(dr.Item(dcliqUR)) - CDbl(dr.Item(dcliqCumExtract))
 
-                    dr.Item(dcliqPeakRate) = ConvertUnit(MaxOilRate, PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, UnitsSystem.FieldUnits, m_unitsLabel.Units)
-                    dr.Item(dcliqMINRate) = ConvertUnit(MinOilRate, PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, UnitsSystem.FieldUnits, m_unitsLabel.Units)
+                    dr.Item(dcliqPeakRate) = ConvertUnit(MaxOilRate, PhysicalQuantityList.ftLiquidRate, UnitsSystem.ftField, m_unitsLabel.Units)
+                    dr.Item(dcliqMINRate) = ConvertUnit(MinOilRate, PhysicalQuantityList.ftLiquidRate, UnitsSystem.ftField, m_unitsLabel.Units)
 
 
                 End If
@@ -395,12 +395,12 @@ Public Class ReportViewer
                         Factor = 1.0
                     End If
 
-                    dr.Item(dcgasCumExtract) = 0.000001 * Factor * ConvertUnit(CumGas1, PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, m_unitsLabel.Units)
-                    dr.Item(dcgasUR) = 0.000001 * Factor * ConvertUnit(CumGas2, PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, m_unitsLabel.Units)
+                    dr.Item(dcgasCumExtract) = 0.000001 * Factor * ConvertUnit(CumGas1, PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, m_unitsLabel.Units)
+                    dr.Item(dcgasUR) = 0.000001 * Factor * ConvertUnit(CumGas2, PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, m_unitsLabel.Units)
                     dr.Item(dcgasReserve) = CDbl(dr.Item(dcgasUR)) - CDbl(dr.Item(dcgasCumExtract))
 
-                    dr.Item(dcgasPeakRate) = Factor * ConvertUnit(MaxgasRate, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, UnitsSystem.FieldUnits, m_unitsLabel.Units)
-                    dr.Item(dcgasMINRate) = Factor * ConvertUnit(MingasRate, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, UnitsSystem.FieldUnits, m_unitsLabel.Units)
+                    dr.Item(dcgasPeakRate) = Factor * ConvertUnit(MaxgasRate, PhysicalQuantityList.ftGasRate, UnitsSystem.ftField, m_unitsLabel.Units)
+                    dr.Item(dcgasMINRate) = Factor * ConvertUnit(MingasRate, PhysicalQuantityList.ftGasRate, UnitsSystem.ftField, m_unitsLabel.Units)
 
                 End If
             End If
@@ -543,10 +543,10 @@ Public Class ReportViewer
         ' Metric gas rates get an extra factor of 0.001 after conversion. Liquid rates get only
         ' the conversion.
         If m_unitsLabel.IsMetric = True Then
-            UnitsSystem = Core.UnitsSystem.SI
+            UnitsSystem = Core.UnitsSystem.ftMetric
             GasRateConversionFactor = 0.001
         Else
-            UnitsSystem = Core.UnitsSystem.FieldUnits
+            UnitsSystem = Core.UnitsSystem.ftField
             GasRateConversionFactor = 1.0
         End If
 
@@ -574,15 +574,15 @@ Public Class ReportViewer
 
                         dr.Item(colIncluded) = Act.IsIncludedInForecast
 
-                        dr.Item(colOilRate) = ConvertUnit(impact.Oil, PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colTotalGasRate) = GasRateConversionFactor * ConvertUnit(impact.TotalGas, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colWaterRate) = ConvertUnit(impact.Water, PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colProdGasRate) = GasRateConversionFactor * ConvertUnit(impact.ProducedGas, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colLiftGasRate) = GasRateConversionFactor * ConvertUnit(impact.LiftGas, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colCondensate) = ConvertUnit(impact.Condensate, PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colSolutionGasRate) = GasRateConversionFactor * ConvertUnit(impact.SolutionGas, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colInjectionGasRate) = GasRateConversionFactor * ConvertUnit(impact.InjectionGas, PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                        dr.Item(colInjectionWaterRate) = ConvertUnit(impact.InjectionWater, PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
+                        dr.Item(colOilRate) = ConvertUnit(impact.Oil, PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colTotalGasRate) = GasRateConversionFactor * ConvertUnit(impact.TotalGas, PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colWaterRate) = ConvertUnit(impact.Water, PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colProdGasRate) = GasRateConversionFactor * ConvertUnit(impact.ProducedGas, PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colLiftGasRate) = GasRateConversionFactor * ConvertUnit(impact.LiftGas, PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colCondensate) = ConvertUnit(impact.Condensate, PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colSolutionGasRate) = GasRateConversionFactor * ConvertUnit(impact.SolutionGas, PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colInjectionGasRate) = GasRateConversionFactor * ConvertUnit(impact.InjectionGas, PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                        dr.Item(colInjectionWaterRate) = ConvertUnit(impact.InjectionWater, PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
                         rpt.Rows.Add(dr)
                     End If
                 Next
@@ -623,15 +623,15 @@ Public Class ReportViewer
                 dr.Item(colEndDate) = RowRecord.Item("EndDate")
                 dr.Item(colIncluded) = RowRecord.Item("IncludedInForecast")
                 ' Every rate column must be non-null. CDbl of DBNull throws InvalidCastException.
-                dr.Item(colOilRate) = ConvertUnit(CDbl(RowRecord.Item("OilPerCalendarDay")), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colTotalGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("TotalGasPerCalendarDay")), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colWaterRate) = ConvertUnit(CDbl(RowRecord.Item("WaterPerCalendarDay")), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colProdGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("ProducedGasPerCalendarDay")), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colLiftGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("LiftGasPerCalendarDay")), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colCondensate) = ConvertUnit(CDbl(RowRecord.Item("CondensatePerCalendarDay")), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colSolutionGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("SolutionGasPerCalendarDay")), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colInjectionGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("InjectionGasPerCalendarDay")), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
-                dr.Item(colInjectionWaterRate) = ConvertUnit(CDbl(RowRecord.Item("InjectionWaterPerCalendarDay")), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, Core.UnitsSystem.FieldUnits, UnitsSystem)
+                dr.Item(colOilRate) = ConvertUnit(CDbl(RowRecord.Item("OilPerCalendarDay")), PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colTotalGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("TotalGasPerCalendarDay")), PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colWaterRate) = ConvertUnit(CDbl(RowRecord.Item("WaterPerCalendarDay")), PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colProdGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("ProducedGasPerCalendarDay")), PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colLiftGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("LiftGasPerCalendarDay")), PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colCondensate) = ConvertUnit(CDbl(RowRecord.Item("CondensatePerCalendarDay")), PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colSolutionGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("SolutionGasPerCalendarDay")), PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colInjectionGasRate) = GasRateConversionFactor * ConvertUnit(CDbl(RowRecord.Item("InjectionGasPerCalendarDay")), PhysicalQuantityList.ftGasRate, Core.UnitsSystem.ftField, UnitsSystem)
+                dr.Item(colInjectionWaterRate) = ConvertUnit(CDbl(RowRecord.Item("InjectionWaterPerCalendarDay")), PhysicalQuantityList.ftLiquidRate, Core.UnitsSystem.ftField, UnitsSystem)
                 rpt.Rows.Add(dr)
             Next
         End If
@@ -838,15 +838,15 @@ Public Class ReportViewer
             If colValue > 0 Then dr.Item(UnitLabRF) = CDbl(dr.Item(UnitLabUR)) / colValue Else dr.Item(UnitLabRF) = 0.0
             If m_unitsLabel.IsMetric = True Then
                 If DisplayFluid = DisplayFluids.Oil Then
-                    dr.Item(UserSelectedGasUnits) = ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabUR) = ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabCum) = ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabPkRate) = ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    dr.Item(UserSelectedGasUnits) = ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabUR) = ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabCum) = ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabPkRate) = ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.ftLiquidRate, UnitsSystem.ftField, UnitsSystem.ftMetric)
                 Else
-                    dr.Item(UserSelectedGasUnits) = 0.001 * ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabUR) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabCum) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabPkRate) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    dr.Item(UserSelectedGasUnits) = 0.001 * ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabUR) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabCum) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabPkRate) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.ftGasRate, UnitsSystem.ftField, UnitsSystem.ftMetric)
                 End If
             End If
 
@@ -1060,19 +1060,19 @@ Public Class ReportViewer
 
             If m_unitsLabel.IsMetric = True Then
                 If DisplayFluid = DisplayFluids.Oil Then
-                    dr.Item(UserSelectedGasUnits) = ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabUR) = ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabCum) = ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabPkRate) = ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    dr.Item(UserSelectedGasUnits) = ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabUR) = ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabCum) = ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabPkRate) = ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.ftLiquidRate, UnitsSystem.ftField, UnitsSystem.ftMetric)
                     ' Converted with the same quantity and factor as UR, so the reserves column
                     ' matches the other volume columns.
-                    colSolutionGas = ConvertUnit(colSolutionGas, PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    colSolutionGas = ConvertUnit(colSolutionGas, PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
                 Else
-                    dr.Item(UserSelectedGasUnits) = 0.001 * ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabUR) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabCum) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabPkRate) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    colSolutionGas = 0.001 * ConvertUnit(colSolutionGas, PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    dr.Item(UserSelectedGasUnits) = 0.001 * ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabUR) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabUR)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabCum) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabPkRate) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.ftGasRate, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    colSolutionGas = 0.001 * ConvertUnit(colSolutionGas, PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
                 End If
             End If
             dr.Item(UnitLabRes) = colSolutionGas
@@ -1197,13 +1197,13 @@ Public Class ReportViewer
 
             If m_unitsLabel.IsMetric = True Then
                 If DisplayFluid = DisplayFluids.Oil Then
-                    dr.Item(UserSelectedGasUnits) = ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabCum) = ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.Oil_Volume_Production, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabPkRate) = ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.LiquidVol_Oil_Gas_Cal_Rate, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    dr.Item(UserSelectedGasUnits) = ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabCum) = ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabPkRate) = ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.ftLiquidRate, UnitsSystem.ftField, UnitsSystem.ftMetric)
                 Else
-                    dr.Item(UserSelectedGasUnits) = 0.001 * ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabCum) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.GasVol_GasPlant_Mass_Prod, UnitsSystem.FieldUnits, UnitsSystem.SI)
-                    dr.Item(UnitLabPkRate) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.GasVol_GasPlant_Cal_Rate, UnitsSystem.FieldUnits, UnitsSystem.SI)
+                    dr.Item(UserSelectedGasUnits) = 0.001 * ConvertUnit(CDbl(dr.Item(UserSelectedGasUnits)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabCum) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabCum)), PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric)
+                    dr.Item(UnitLabPkRate) = 0.001 * ConvertUnit(CDbl(dr.Item(UnitLabPkRate)), PhysicalQuantityList.ftGasRate, UnitsSystem.ftField, UnitsSystem.ftMetric)
                 End If
             End If
             ' Taken after conversion, so reserves carry the displayed unit.

@@ -34,11 +34,11 @@ Partial Public Class ResampleDataAndResultsForm
         UcDateIntervalStep1.dgvTimeStepCollection.Columns(4).Visible = False
         UcDateIntervalStep1.dgvTimeStepCollection(0, 0).ReadOnly = False
 
-        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Directory)
-        ModelBrowseControl.Initialize(ftrBrowserMode.File, , FUTUREDatabase.RecentFolderTypes.Models)
-        WellInfoSrcBrowse.Initialize(ftrBrowserMode.File, , FUTUREDatabase.RecentFolderTypes.WellInfo, EvvezoBrowser.TypesToOpen.Models)
-        DateDBBrowseControl.Initialize("Databases", ftrBrowserMode.Directory)
-        DateModelBrowseControl.Initialize(ftrBrowserMode.File, , FUTUREDatabase.RecentFolderTypes.Models)
+        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open)
+        ModelBrowseControl.Initialize(ftrBrowserMode.Open, , FUTUREDatabase.RecentFolderTypes.OpenRun)
+        WellInfoSrcBrowse.Initialize(ftrBrowserMode.Open, , FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Models)
+        DateDBBrowseControl.Initialize("Databases", ftrBrowserMode.Open)
+        DateModelBrowseControl.Initialize(ftrBrowserMode.Open, , FUTUREDatabase.RecentFolderTypes.OpenRun)
 
         Dim m As Model = frmMainV2.Instance.GetActiveModel()
         ' Prefills the sources and the date range from the active model when it was opened from a

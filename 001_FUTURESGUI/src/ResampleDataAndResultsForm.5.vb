@@ -406,7 +406,7 @@ Partial Public Class ResampleDataAndResultsForm
                 m_UdfConvFactor = m_liquidConvFactor
                 udf_c = liquid_s
                 breaths_c = volume_c
-            Case UdfTypes.General
+            Case UdfTypes.Other
                 m_UdfConvFactor = 1
                 udf_c = "units/day"
                 breaths_c = "units"

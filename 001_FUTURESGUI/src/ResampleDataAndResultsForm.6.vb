@@ -129,7 +129,7 @@ Partial Public Class ResampleDataAndResultsForm
                 If dbRun.IsSpectre Then
                     Dim fieldName = WellInfoSrcBrowse.Text
                     m_ModelForWellInfo = TryCast(WellInfoSrcBrowse.DBItem, DatabaseRun)
-                ElseIf dbRun.RunType = DatabaseRun.RunTypes.ReservoirOptimizationRun Then
+                ElseIf dbRun.RunType = DatabaseRun.RunTypes.Forecast Then
                     m_ModelForWellInfo = dbRun.ParentRun
                 Else
                     m_ModelForWellInfo = dbRun
@@ -369,7 +369,7 @@ Partial Public Class ResampleDataAndResultsForm
                 If Not DbRun Is Nothing Then
                     Return DbRun.UdfType
                 End If
-                Return UdfTypes.GasLiquid
+                Return UdfTypes.Other
             End Get
         End Property
 

@@ -282,7 +282,7 @@ Partial Class ReservesReportSelectionForm
         Me.DB1BrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DB1BrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.DB1BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Database
+        Me.DB1BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         Me.DB1BrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DB1BrowseControl.FileDialogTitle = "Open"
         Me.DB1BrowseControl.Location = New System.Drawing.Point(165, 15)
@@ -295,7 +295,7 @@ Partial Class ReservesReportSelectionForm
         Me.Model1BrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Model1BrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.Model1BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Database
+        Me.Model1BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         Me.Model1BrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.Model1BrowseControl.FileDialogTitle = "Open"
         Me.Model1BrowseControl.Location = New System.Drawing.Point(165, 50)
@@ -308,7 +308,7 @@ Partial Class ReservesReportSelectionForm
         Me.DB2BrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DB2BrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.DB2BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Database
+        Me.DB2BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         Me.DB2BrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DB2BrowseControl.FileDialogTitle = "Open"
         Me.DB2BrowseControl.Location = New System.Drawing.Point(165, 549)
@@ -321,7 +321,7 @@ Partial Class ReservesReportSelectionForm
         Me.Model2BrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Model2BrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.Model2BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.Database
+        Me.Model2BrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
         Me.Model2BrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.Model2BrowseControl.FileDialogTitle = "Open"
         Me.Model2BrowseControl.Location = New System.Drawing.Point(165, 578)

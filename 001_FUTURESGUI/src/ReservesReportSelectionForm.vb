@@ -11,8 +11,8 @@ Partial Friend Class ReservesReportSelectionForm
 
         DB1BrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.Open, "")
         DB2BrowseControl.Initialize("Databases", FUTURES.Core.ftrBrowserMode.Open, "")
-        Model1BrowseControl.Initialize(Core.ftrBrowserMode.Open, "", Core.FUTUREDatabase.RecentFolderTypes.FluidBase, EvvezoBrowser.TypesToOpen.All, False)
-        Model2BrowseControl.Initialize(Core.ftrBrowserMode.Open, "", Core.FUTUREDatabase.RecentFolderTypes.FluidBase, EvvezoBrowser.TypesToOpen.All, False)
+        Model1BrowseControl.Initialize(Core.ftrBrowserMode.Open, "", Core.FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
+        Model2BrowseControl.Initialize(Core.ftrBrowserMode.Open, "", Core.FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
 
     End Sub
 

@@ -60,9 +60,9 @@ Public Class ScenariosForm
             xRow.Cells(1).Value = .IsEditable
             xRow.Cells(5).Value = .Description
             ' "G12" gives up to 12 significant digits, e.g. 1/3 shows as 0.333333333333.
-            xRow.Cells(2).Value = m_Model.ConvertFromFieldToGuiUnitsString(.ReservesProbability, PhysicalQuantityList.constantCumProbability, 1, 1, "G12", 0)
-            xRow.Cells(3).Value = m_Model.ConvertFromFieldToGuiUnitsString(.RatesProbability, PhysicalQuantityList.constantCumProbability, 1, 1, "G12", 0)
-            xRow.Cells(4).Value = m_Model.ConvertFromFieldToGuiUnitsString(.DurationsProbability, PhysicalQuantityList.constantCumProbability, 1, 1, "G12", 0)
+            xRow.Cells(2).Value = m_Model.ConvertFromFieldToGuiUnitsString(.ReservesProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            xRow.Cells(3).Value = m_Model.ConvertFromFieldToGuiUnitsString(.RatesProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
+            xRow.Cells(4).Value = m_Model.ConvertFromFieldToGuiUnitsString(.DurationsProbability, PhysicalQuantityList.ftOther, 1, 1, "G12", 0)
         End With
     End Sub
 
@@ -272,11 +272,11 @@ Public Class ScenariosForm
                     .ScenarioName = newName
                     .IsEditable = CBool(xRow.Cells(columnIndices.Editable).Value)
                     .ReservesProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(columnIndices.ReservesProbability).Value),
-                            PhysicalQuantityList.constantCumProbability)
+                            PhysicalQuantityList.ftOther)
                     .RatesProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(columnIndices.RatesProbability).Value),
-                            PhysicalQuantityList.constantCumProbability)
+                            PhysicalQuantityList.ftOther)
                     .DurationsProbability = m_Model.ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(columnIndices.DurationsProbability).Value),
-                            PhysicalQuantityList.constantCumProbability)
+                            PhysicalQuantityList.ftOther)
                     .Description = CStr(xRow.Cells(columnIndices.Description).Value)
                     .AutoFitAllDeclineIfNecessary()
                 End With

@@ -264,8 +264,8 @@ Partial Class SearchRunForm
         Me.DatabaseBrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DatabaseBrowseControl.DBItemFilter = EvvezoBrowser.TypesToOpen.All
-        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.None
-        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenFile
+        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
+        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DatabaseBrowseControl.FileDialogTitle = "Open"
         Me.DatabaseBrowseControl.Location = New System.Drawing.Point(164, 35)
         Me.DatabaseBrowseControl.Name = "DatabaseBrowseControl"

@@ -20,7 +20,7 @@ Public Class SearchRunForm
         FormTools.ApplyOSFont(Me)
         'Connect a click event to the copy button to copy data grid information to the clipboard
         AddHandler CopyToolStripMenuItem.Click, AddressOf dgvSearchResults.CopyToolStripMenuItem_Click
-        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.OpenFile, "")
+        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
     End Sub
 
     Public Function GetDBAddresses(searchPath As String) As List(Of String)

@@ -38,7 +38,7 @@ Public Class SerializableProxyForLoadEntityPropertiesPM
             ScenarioOptionString = .ScenarioOption.ToString()
             ' Only an existing scenario has a name to keep; for other options SelectedScenarioName
             ' stays Nothing.
-            If .ScenarioOption = ScenarioOptions.ExistingScenario Then
+            If .ScenarioOption = ScenarioOptions.ApplyToSingleScenario Then
                 SelectedScenarioName = .SelectedScenario.ScenarioName
             End If
             SourceExcelFile = .SourceExcelFilePath

@@ -225,7 +225,7 @@ Public Class SpectreViewer
                 Return
             End If
 
-            Dim newFolderStructure As New frmSaveAsExplorer(Me.SpectreDataBase.Address, FUTUREDatabase.RecentFolderTypes.Spectre)
+            Dim newFolderStructure As New frmSaveAsExplorer(Me.SpectreDataBase.Address, FUTUREDatabase.RecentFolderTypes.SaveSpectre)
             newFolderStructure.TypeComboBox.Enabled = False
             newFolderStructure.NameTextBox.Text = Me.SpectreToView.Name & "_MergedTimeSteps"
             Dim newSpectrePath As String

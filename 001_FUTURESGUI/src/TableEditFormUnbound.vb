@@ -340,7 +340,7 @@ Public Class TableEditFormUnbound
                 Dim xEntity As EntityInModel = EntityInScenario.ModelEntity
                 ' Rows marked for deletion are hidden, so Visible also excludes them. Deleted
                 ' entities, or ones whose ApprovalStatus is not Unchanged, are left alone.
-                If xRow.Visible And xEntity IsNot Nothing AndAlso (Not xEntity.IsDeleted And xEntity.ApprovalStatus = ApprovalStates.Unchanged) Then
+                If xRow.Visible And xEntity IsNot Nothing AndAlso (Not xEntity.IsDeleted And xEntity.ApprovalStatus = ApprovalStates.Working) Then
                     ' The HashSet notifies each entity once, although it has one row per scenario.
                     ModelEntitiesToNotifyOfChange.Add(xEntity)
                     WriteRowDataToEntity(xRow)

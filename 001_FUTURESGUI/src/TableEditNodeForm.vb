@@ -220,14 +220,14 @@ Public Class TableEditNodeForm
 
             'Activity
             xRow.Cells("Well-count").Value = .TotalWellCount
-            xRow.Cells("Max. Active Well Count").Value = ConvertFromFieldToGuiUnitsString(.MaxWellCount, PhysicalQuantityList.Activity)
+            xRow.Cells("Max. Active Well Count").Value = ConvertFromFieldToGuiUnitsString(.MaxWellCount, PhysicalQuantityList.ftOther)
             xRow.Cells("Uptime Factor").Value = .UptimeFactor
             Select Case .UptimeOption
-                Case NodeProperties.UptimeOptions.FixedFactorOfParentUptime
+                Case NodeProperties.UptimeOptions.ProductOfUptimeFactorAndParentalUptime
                     xRow.Cells("Uptime Option").Value = "Parent Uptime x Factor"
-                Case NodeProperties.UptimeOptions.FixedTime
+                Case NodeProperties.UptimeOptions.UptimeFactorOnly
                     xRow.Cells("Uptime Option").Value = "Uptime = Factor"
-                Case NodeProperties.UptimeOptions.FixedFactorOfMaxChildUptime
+                Case NodeProperties.UptimeOptions.MaximumChildUptime
                     xRow.Cells("Uptime Option").Value = "Max Child Uptime x Factor"
                 Case Else
                     ' Any uptime option without a text here throws. A new UptimeOptions member
@@ -237,49 +237,49 @@ Public Class TableEditNodeForm
             End Select
             xRow.Cells("Two-Parent Uptime Option").Value = .TwoParentUptimeOption.ToString
             xRow.Cells("Pressure Calculation").Value = .PressureCalcType.ToString
-            xRow.Cells("Maximum Pressure Convergence Error").Value = ConvertFromFieldToGuiUnitsString(.MaxPressureResidual, PhysicalQuantityList.PressureDifference)
+            xRow.Cells("Maximum Pressure Convergence Error").Value = ConvertFromFieldToGuiUnitsString(.MaxPressureResidual, PhysicalQuantityList.ftPressure)
             ' Without a top pipeline, the cell is not set. On write, CreatePipelineFromLongName
             ' gets whatever text the cell holds.
             If .TopPipeline IsNot Nothing Then
                 xRow.Cells("Pipeline Name").Value = .TopPipeline.DatabaseLongName
             End If
             xRow.Cells("Extrapolate VFP Table").Value = .IsAllowedToExtrapolatePipelineTable
-            xRow.Cells("Pressure Constraint at Manifold").Value = ConvertFromFieldToGuiUnitsString(.ManifoldPressureLimit, PhysicalQuantityList.PressureDifference)
+            xRow.Cells("Pressure Constraint at Manifold").Value = ConvertFromFieldToGuiUnitsString(.ManifoldPressureLimit, PhysicalQuantityList.ftPressure)
             ' A constraint type outside these three cases leaves the cell blank. Saving the row
             ' then throws in WriteRowDataToEntity.
             Select Case .ManifoldPressureConstraintType
-                Case Constraint.ConstraintTypes.Min
+                Case Constraint.ConstraintTypes.MoreThanOrEquals
                     xRow.Cells("Manifold Pressure Constraint Type").Value = "Minimum"
                 Case Constraint.ConstraintTypes.Equals
                     xRow.Cells("Manifold Pressure Constraint Type").Value = "Equals"
-                Case Constraint.ConstraintTypes.Max
+                Case Constraint.ConstraintTypes.LessThanOrEquals
                     xRow.Cells("Manifold Pressure Constraint Type").Value = "Maximum"
             End Select
-            xRow.Cells("Pressure Constraint at Line-end").Value = ConvertFromFieldToGuiUnitsString(.ThpLimit, PhysicalQuantityList.PressureDifference)
+            xRow.Cells("Pressure Constraint at Line-end").Value = ConvertFromFieldToGuiUnitsString(.ThpLimit, PhysicalQuantityList.ftPressure)
             Select Case .ThpLimitType
-                Case Constraint.ConstraintTypes.Min
+                Case Constraint.ConstraintTypes.MoreThanOrEquals
                     xRow.Cells("Line-end Pressure Constraint Type").Value = "Minimum"
                 Case Constraint.ConstraintTypes.Equals
                     xRow.Cells("Line-end Pressure Constraint Type").Value = "Equals"
-                Case Constraint.ConstraintTypes.Max
+                Case Constraint.ConstraintTypes.LessThanOrEquals
                     xRow.Cells("Line-end Pressure Constraint Type").Value = "Maximum"
             End Select
             xRow.Cells("Controllable Pressure Drop").Value = .TopChoke.ControllablePressureDrop
             xRow.Cells("Report Flow-Pressure Relation").Value = .Node.ReportFlowPressureRelationFlag
             ' The Dbl converter puts a number into the cell while most columns get a string. The
             ' write parses both forms through CStr.
-            xRow.Cells("Bhp Constant").Value = ConvertFromFieldToGuiUnitsDbl(.BhpConstant_Fixed, PhysicalQuantityList.PressureDifference)
-            xRow.Cells("dBhp/dThp").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dThp_Fixed, PhysicalQuantityList.Activity)
-            xRow.Cells("dBhp/dOil").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dOil_Fixed, PhysicalQuantityList.PressurePerLiquidRate)
-            xRow.Cells("dBhp/dWater").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dWater_Fixed, PhysicalQuantityList.PressurePerLiquidRate)
-            xRow.Cells("dBhp/dGas").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dGas_Fixed, PhysicalQuantityList.PressurePerGasRate)
+            xRow.Cells("Bhp Constant").Value = ConvertFromFieldToGuiUnitsDbl(.BhpConstant_Fixed, PhysicalQuantityList.ftPressure)
+            xRow.Cells("dBhp/dThp").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dThp_Fixed, PhysicalQuantityList.ftOther)
+            xRow.Cells("dBhp/dOil").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dOil_Fixed, PhysicalQuantityList.ftPressurePerLiquidRate)
+            xRow.Cells("dBhp/dWater").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dWater_Fixed, PhysicalQuantityList.ftPressurePerLiquidRate)
+            xRow.Cells("dBhp/dGas").Value = ConvertFromFieldToGuiUnitsDbl(.dBhp_dGas_Fixed, PhysicalQuantityList.ftPressurePerGasRate)
             xRow.Cells("Scale rate constraints to pressure").Value = .TopChoke.IsProportionalToPressure
-            xRow.Cells("Scaling Reference Pressure").Value = ConvertFromFieldToGuiUnitsDbl(.TopChoke.ReferencePressure, PhysicalQuantityList.PressureDifference)
-            xRow.Cells("Scaling Fraction at Zero Pressure").Value = ConvertFromFieldToGuiUnitsDbl(.TopChoke.FractionAtZeroPressure, PhysicalQuantityList.Activity)
+            xRow.Cells("Scaling Reference Pressure").Value = ConvertFromFieldToGuiUnitsDbl(.TopChoke.ReferencePressure, PhysicalQuantityList.ftPressure)
+            xRow.Cells("Scaling Fraction at Zero Pressure").Value = ConvertFromFieldToGuiUnitsDbl(.TopChoke.FractionAtZeroPressure, PhysicalQuantityList.ftOther)
 
 
-            xRow.Cells("X-coordinate").Value = ConvertFromFieldToGuiUnitsString(.Node.XCoordinate, PhysicalQuantityList.Activity)
-            xRow.Cells("Y-coordinate").Value = ConvertFromFieldToGuiUnitsString(.Node.YCoordinate, PhysicalQuantityList.Activity)
+            xRow.Cells("X-coordinate").Value = ConvertFromFieldToGuiUnitsString(.Node.XCoordinate, PhysicalQuantityList.ftOther)
+            xRow.Cells("Y-coordinate").Value = ConvertFromFieldToGuiUnitsString(.Node.YCoordinate, PhysicalQuantityList.ftOther)
             'Diagram coordinates
             xRow.Cells("Diagram Left").Value = .Node.PictureBoxLeft
             xRow.Cells("Diagram Top").Value = .Node.PictureBoxTop
@@ -323,11 +323,11 @@ Public Class TableEditNodeForm
                 End If
             End With
             Select Case .TopChoke.ConstraintType
-                Case Constraint.ConstraintTypes.Min
+                Case Constraint.ConstraintTypes.MoreThanOrEquals
                     xRow.Cells("Type of Rate Constraint").Value = "Minimum"
                 Case Constraint.ConstraintTypes.Equals
                     xRow.Cells("Type of Rate Constraint").Value = "Equals"
-                Case Constraint.ConstraintTypes.Max
+                Case Constraint.ConstraintTypes.LessThanOrEquals
                     xRow.Cells("Type of Rate Constraint").Value = "Maximum"
             End Select
             ' The single calendar-day flag is shown as one of the two texts in the "Applies to
@@ -337,68 +337,68 @@ Public Class TableEditNodeForm
             Else
                 xRow.Cells("Applies to Operating or Calendar Day").Value = "Rate per Operating Day"
             End If
-            xRow.Cells("Oil Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.LiqVolRate)
-            xRow.Cells("Water Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.LiqVolRate)
-            xRow.Cells("Liquid Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.LiqVolRate)
+            xRow.Cells("Oil Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.ftLiquidRate)
+            xRow.Cells("Water Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.ftLiquidRate)
+            xRow.Cells("Liquid Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.ftLiquidRate)
             ' Gas-rate columns carry the extra factor 0.001 here, and WriteRowDataToEntity uses
             ' 1000 for the same column. The two factors must stay reciprocal so that reading and
             ' saving a row returns the stored value.
-            xRow.Cells("Total Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.GasVolRate, 0.001)
-            xRow.Cells("Lift Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.GasVolRate, 0.001)
-            xRow.Cells("Lift Gas Used Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.LiftGasUsedConstraint, PhysicalQuantityList.GasVolRate, 0.001)
-            xRow.Cells("Minimum TGLR").Value = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.GVFperLVF)
-            xRow.Cells("Produced Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.GasVolRate, 0.001)
+            xRow.Cells("Total Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            xRow.Cells("Lift Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            xRow.Cells("Lift Gas Used Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.LiftGasUsedConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            xRow.Cells("Minimum TGLR").Value = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.ftGOR)
+            xRow.Cells("Produced Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
             ' The model's UDF multiplier is used here, and its reciprocal on write. For example, a
             ' multiplier of 2 here is paired with 0.5 when saving.
             xRow.Cells(UdfRateConstraintColumnName).Value = ConvertFromFieldToGuiUnitsString(.UdfConstraint, ParentModel.UdfRatePhysicalQuantity, ParentModel.UdfRateFieldToMetricConversionMultiplier)
-            xRow.Cells("Water-cut Constraint").Value = ConvertFromFieldToGuiUnitsString(.WaterCutConstraint, PhysicalQuantityList.Activity)
-            xRow.Cells("TGOR Constraint").Value = ConvertFromFieldToGuiUnitsString(.TGORConstraint, PhysicalQuantityList.GVFperLVF)
-            xRow.Cells("PGOR Constraint").Value = ConvertFromFieldToGuiUnitsString(.PGORConstraint, PhysicalQuantityList.GVFperLVF)
-            xRow.Cells("Injection Water Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.InjectionWaterConstraint, PhysicalQuantityList.LiqVolRate)
-            xRow.Cells("Injection Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.InjectionGasConstraint, PhysicalQuantityList.GasVolRate, 0.001)
-            xRow.Cells("Power Supplied Constraint").Value = ConvertFromFieldToGuiUnitsString(.PowerSuppliedConstraint, PhysicalQuantityList.Activity)
-            xRow.Cells("Greenhouse Gases Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.GhgConstraint, PhysicalQuantityList.Activity)
-            xRow.Cells("CO2 Fraction Constraint").Value = ConvertFromFieldToGuiUnitsString(.CO2FractionConstraint, PhysicalQuantityList.Activity)
-            xRow.Cells("H2S Fraction Constraint").Value = ConvertFromFieldToGuiUnitsString(.H2SFractionConstraint, PhysicalQuantityList.Activity)
+            xRow.Cells("Water-cut Constraint").Value = ConvertFromFieldToGuiUnitsString(.WaterCutConstraint, PhysicalQuantityList.ftOther)
+            xRow.Cells("TGOR Constraint").Value = ConvertFromFieldToGuiUnitsString(.TGORConstraint, PhysicalQuantityList.ftGOR)
+            xRow.Cells("PGOR Constraint").Value = ConvertFromFieldToGuiUnitsString(.PGORConstraint, PhysicalQuantityList.ftGOR)
+            xRow.Cells("Injection Water Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.InjectionWaterConstraint, PhysicalQuantityList.ftLiquidRate)
+            xRow.Cells("Injection Gas Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.InjectionGasConstraint, PhysicalQuantityList.ftGasRate, 0.001)
+            xRow.Cells("Power Supplied Constraint").Value = ConvertFromFieldToGuiUnitsString(.PowerSuppliedConstraint, PhysicalQuantityList.ftOther)
+            xRow.Cells("Greenhouse Gases Rate Constraint").Value = ConvertFromFieldToGuiUnitsString(.GhgConstraint, PhysicalQuantityList.ftOther)
+            xRow.Cells("CO2 Fraction Constraint").Value = ConvertFromFieldToGuiUnitsString(.CO2FractionConstraint, PhysicalQuantityList.ftOther)
+            xRow.Cells("H2S Fraction Constraint").Value = ConvertFromFieldToGuiUnitsString(.H2SFractionConstraint, PhysicalQuantityList.ftOther)
 
             'Abandonment
             With .TopChoke
-                xRow.Cells("Abandonment Oil Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.LiqVolRate)
-                xRow.Cells("Abandonment Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.GasVolRate, 0.001)
-                xRow.Cells("Abandonment Water-cut").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentWaterCut, PhysicalQuantityList.Activity)
-                xRow.Cells("Abandonment PGOR").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.GVFperLVF)
+                xRow.Cells("Abandonment Oil Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.ftLiquidRate)
+                xRow.Cells("Abandonment Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, 0.001)
+                xRow.Cells("Abandonment Water-cut").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentWaterCut, PhysicalQuantityList.ftOther)
+                xRow.Cells("Abandonment PGOR").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.ftGOR)
 
                 'Split
                 If .FractionToStepParent = Choke.FractionToStepParentOptions.Fixed Then
                     xRow.Cells("Step-Parent Calculation").Value = "Fixed Fractions"
-                    xRow.Cells("OilToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(1.0# - .OilCarryThroughFactor, PhysicalQuantityList.Activity)
-                    xRow.Cells("WaterToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(1.0# - .WaterCarryThroughFactor, PhysicalQuantityList.Activity)
-                    xRow.Cells("GasToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(1.0# - .GasCarryThroughFactor, PhysicalQuantityList.Activity)
-                    xRow.Cells(UdfFractionToStepParentColumnName).Value = ConvertFromFieldToGuiUnitsString(1.0# - .UdfCarryThroughFactor, PhysicalQuantityList.Activity)
+                    xRow.Cells("OilToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(1.0# - .OilCarryThroughFactor, PhysicalQuantityList.ftOther)
+                    xRow.Cells("WaterToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(1.0# - .WaterCarryThroughFactor, PhysicalQuantityList.ftOther)
+                    xRow.Cells("GasToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(1.0# - .GasCarryThroughFactor, PhysicalQuantityList.ftOther)
+                    xRow.Cells(UdfFractionToStepParentColumnName).Value = ConvertFromFieldToGuiUnitsString(1.0# - .UdfCarryThroughFactor, PhysicalQuantityList.ftOther)
                 Else
                     ' Any option other than Fixed or Variable is shown as "Single Variable
                     ' Fraction".
-                    If .FractionToStepParent = Choke.FractionToStepParentOptions.Variable Then xRow.Cells("Step-Parent Calculation").Value = "Variable Fractions" Else xRow.Cells("Step-Parent Calculation").Value = "Single Variable Fraction"
+                    If .FractionToStepParent = Choke.FractionToStepParentOptions.VariableFractions Then xRow.Cells("Step-Parent Calculation").Value = "Variable Fractions" Else xRow.Cells("Step-Parent Calculation").Value = "Single Variable Fraction"
                     ' Inside With .TopChoke, a leading dot refers to the choke, so NodeProperties
                     ' members are reached through ThisNodeProps.
-                    xRow.Cells("OilToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(ThisNodeProps.ValueOfOilToStepParent, PhysicalQuantityList.per_LiqVol)
-                    xRow.Cells("WaterToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(ThisNodeProps.ValueOfWaterToStepParent, PhysicalQuantityList.per_LiqVol)
-                    xRow.Cells("GasToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(ThisNodeProps.ValueOfGasToStepParent, PhysicalQuantityList.perGasVol)
+                    xRow.Cells("OilToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(ThisNodeProps.ValueOfOilToStepParent, PhysicalQuantityList.ftInverseLiquid)
+                    xRow.Cells("WaterToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(ThisNodeProps.ValueOfWaterToStepParent, PhysicalQuantityList.ftInverseLiquid)
+                    xRow.Cells("GasToStepParent Fraction/Value").Value = ConvertFromFieldToGuiUnitsString(ThisNodeProps.ValueOfGasToStepParent, PhysicalQuantityList.ftInverseGas)
                     ' The UDF column is blank in the variable modes. The write reads it only in
                     ' fixed mode.
                     xRow.Cells(UdfFractionToStepParentColumnName).Value = ""
                 End If
             End With
             'Power, Fuel, Flare
-            xRow.Cells("Power used base load").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.Activity)
-            xRow.Cells("Power used for Oil").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.per_LiqVol)
-            xRow.Cells("Power used for Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.per_LiqVol)
-            xRow.Cells("Power used for Total Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.perGasVol)
-            xRow.Cells("Power used for Lift Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.perGasVol)
-            xRow.Cells("Power used for Injection Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.per_LiqVol)
-            xRow.Cells("Power used for Injection Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.perGasVol)
-            xRow.Cells("Flare base rate").Value = ConvertFromFieldToGuiUnitsString(.FlareRateConstant, PhysicalQuantityList.GasVolRate, 0.001)
-            xRow.Cells("Flare per unit total gas").Value = ConvertFromFieldToGuiUnitsString(.FlareFraction, PhysicalQuantityList.Activity)
+            xRow.Cells("Power used base load").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.ftOther)
+            xRow.Cells("Power used for Oil").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.ftInverseLiquid)
+            xRow.Cells("Power used for Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.ftInverseLiquid)
+            xRow.Cells("Power used for Total Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.ftInverseGas)
+            xRow.Cells("Power used for Lift Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.ftInverseGas)
+            xRow.Cells("Power used for Injection Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.ftInverseLiquid)
+            xRow.Cells("Power used for Injection Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.ftInverseGas)
+            xRow.Cells("Flare base rate").Value = ConvertFromFieldToGuiUnitsString(.FlareRateConstant, PhysicalQuantityList.ftGasRate, 0.001)
+            xRow.Cells("Flare per unit total gas").Value = ConvertFromFieldToGuiUnitsString(.FlareFraction, PhysicalQuantityList.ftOther)
 
             xRow.Cells("KeyNode").Value = .Node.KeyNode
             xRow.Cells("Sales Point").Value = .Node.IsSalesPoint
@@ -407,12 +407,12 @@ Public Class TableEditNodeForm
             ' Objective values are shown only for sales points. For other nodes these cells keep
             ' their current value, and the write skips them likewise.
             If .Node.IsSalesPoint Then
-                xRow.Cells("Oil Value").Value = ConvertFromFieldToGuiUnitsString(.OilValue, PhysicalQuantityList.per_LiqVol)
-                xRow.Cells("Water Production Value").Value = ConvertFromFieldToGuiUnitsString(.WaterValue, PhysicalQuantityList.per_LiqVol)
-                xRow.Cells("Gas Production Value").Value = ConvertFromFieldToGuiUnitsString(.GasValue, PhysicalQuantityList.perGasVol)
+                xRow.Cells("Oil Value").Value = ConvertFromFieldToGuiUnitsString(.OilValue, PhysicalQuantityList.ftInverseLiquid)
+                xRow.Cells("Water Production Value").Value = ConvertFromFieldToGuiUnitsString(.WaterValue, PhysicalQuantityList.ftInverseLiquid)
+                xRow.Cells("Gas Production Value").Value = ConvertFromFieldToGuiUnitsString(.GasValue, PhysicalQuantityList.ftInverseGas)
                 xRow.Cells(UdfObjectiveValueColumnName).Value = ConvertFromFieldToGuiUnitsString(.UdfValue, .ParentModel.UdfInverseRatePhysicalQuantity)
-                xRow.Cells("Power Cost").Value = ConvertFromFieldToGuiUnitsString(.PowerCost, PhysicalQuantityList.Activity)
-                xRow.Cells("Greenhose Gas Cost").Value = ConvertFromFieldToGuiUnitsString(.GhgCost, PhysicalQuantityList.Activity)
+                xRow.Cells("Power Cost").Value = ConvertFromFieldToGuiUnitsString(.PowerCost, PhysicalQuantityList.ftOther)
+                xRow.Cells("Greenhose Gas Cost").Value = ConvertFromFieldToGuiUnitsString(.GhgCost, PhysicalQuantityList.ftOther)
             End If
 
 
@@ -420,14 +420,14 @@ Public Class TableEditNodeForm
             xRow.Cells("Gas to Gas").Value = .GasToGasTransFactor
             ' Both extra factors are 1000 here and 0.001 on write. They must stay reciprocal
             ' pairs.
-            xRow.Cells("Gas to Oil").Value = ConvertFromFieldToGuiUnitsString(.GasToOilTransFactor, PhysicalQuantityList.per_GasVol, 1000.0#, 1000.0#)
-            xRow.Cells("Gas to Water").Value = ConvertFromFieldToGuiUnitsString(.GasToWaterTransFactor, PhysicalQuantityList.per_GasVol, 1000.0#, 1000.0#)
+            xRow.Cells("Gas to Oil").Value = ConvertFromFieldToGuiUnitsString(.GasToOilTransFactor, PhysicalQuantityList.ftCGR, 1000.0#, 1000.0#)
+            xRow.Cells("Gas to Water").Value = ConvertFromFieldToGuiUnitsString(.GasToWaterTransFactor, PhysicalQuantityList.ftCGR, 1000.0#, 1000.0#)
             xRow.Cells(TransFactorColumnName("Gas", "Udf")).Value = ConvertFromFieldToGuiUnitsString(.GasToUdfTransFactor, ParentModel.UdfGasWeightPhysicalQuantity, ParentModel.UdfGasWeightFieldToMetricConversionMultiplier)
-            xRow.Cells("Oil to Gas").Value = ConvertFromFieldToGuiUnitsString(.OilToGasTransFactor, PhysicalQuantityList.GVFperLVF)
+            xRow.Cells("Oil to Gas").Value = ConvertFromFieldToGuiUnitsString(.OilToGasTransFactor, PhysicalQuantityList.ftGOR)
             xRow.Cells("Oil to Oil").Value = .OilToOilTransFactor
             xRow.Cells("Oil to Water").Value = .OilToWaterTransFactor
             xRow.Cells(TransFactorColumnName("Oil", "Udf")).Value = ConvertFromFieldToGuiUnitsString(.OilToUdfTransFactor, ParentModel.UdfLiquidWeightPhysicalQuantity)
-            xRow.Cells("Water to Gas").Value = ConvertFromFieldToGuiUnitsString(.WaterToGasTransFactor, PhysicalQuantityList.GVFperLVF)
+            xRow.Cells("Water to Gas").Value = ConvertFromFieldToGuiUnitsString(.WaterToGasTransFactor, PhysicalQuantityList.ftGOR)
             xRow.Cells("Water to Oil").Value = .WaterToOilTransFactor
             xRow.Cells("Water to Water").Value = .WaterToWaterTransFactor
             xRow.Cells(TransFactorColumnName("Water", "Udf")).Value = ConvertFromFieldToGuiUnitsString(.WaterToUdfTransFactor, ParentModel.UdfLiquidWeightPhysicalQuantity)
@@ -444,13 +444,13 @@ Public Class TableEditNodeForm
 
             'Power
             xRow.Cells("Generates power").Value = .IsPowerGenerator
-            xRow.Cells("Fuel gas base rate").Value = ConvertFromFieldToGuiUnitsString(.FuelGasRateConstant, PhysicalQuantityList.GasVolRate, 0.001)
-            xRow.Cells("Fuel oil base rate").Value = ConvertFromFieldToGuiUnitsString(.FuelOilRateConstant, PhysicalQuantityList.LiqVolRate)
+            xRow.Cells("Fuel gas base rate").Value = ConvertFromFieldToGuiUnitsString(.FuelGasRateConstant, PhysicalQuantityList.ftGasRate, 0.001)
+            xRow.Cells("Fuel oil base rate").Value = ConvertFromFieldToGuiUnitsString(.FuelOilRateConstant, PhysicalQuantityList.ftLiquidRate)
             ' Fuel per unit power is shown only for generators. The write stores it only when
             ' "Generates power" is ticked, so these blanks are never written back.
             If .IsPowerGenerator Then
-                xRow.Cells("Fuel gas per unit power").Value = ConvertFromFieldToGuiUnitsString(.FuelGas_Per_kW, PhysicalQuantityList.GasVolRate, 0.001)
-                xRow.Cells("Fuel oil per unit power").Value = ConvertFromFieldToGuiUnitsString(.FuelOil_Per_kW, PhysicalQuantityList.LiqVolRate)
+                xRow.Cells("Fuel gas per unit power").Value = ConvertFromFieldToGuiUnitsString(.FuelGas_Per_kW, PhysicalQuantityList.ftGasRate, 0.001)
+                xRow.Cells("Fuel oil per unit power").Value = ConvertFromFieldToGuiUnitsString(.FuelOil_Per_kW, PhysicalQuantityList.ftLiquidRate)
             Else
                 xRow.Cells("Fuel gas per unit power").Value = ""
                 xRow.Cells("Fuel oil per unit power").Value = ""
@@ -460,8 +460,8 @@ Public Class TableEditNodeForm
             'GHG
             xRow.Cells("Source of Greenhouse Gases (GHG)").Value = .IsGhgSource
             xRow.Cells("Calculate from composition").Value = .CalculateGhgFromCompositionFlag
-            xRow.Cells("GHG from Gas").Value = ConvertFromFieldToGuiUnitsString(.CO2_Per_Kscf, PhysicalQuantityList.perGasVol)
-            xRow.Cells("GHG from Oil").Value = ConvertFromFieldToGuiUnitsString(.CO2_Per_Stb, PhysicalQuantityList.per_LiqVol)
+            xRow.Cells("GHG from Gas").Value = ConvertFromFieldToGuiUnitsString(.CO2_Per_Kscf, PhysicalQuantityList.ftInverseGas)
+            xRow.Cells("GHG from Oil").Value = ConvertFromFieldToGuiUnitsString(.CO2_Per_Stb, PhysicalQuantityList.ftInverseLiquid)
 
             ' Only Disabled shows as unchecked. Active and InheritedFromParent both show as
             ' enabled.
@@ -663,7 +663,7 @@ Public Class TableEditNodeForm
                     Dim ThisNodeProps As NodeProperties = CType(DGVEditTable.Rows(e.RowIndex).Tag, NodeProperties)
                     ' Only NonApproved nodes are restyled. Submitted, Approved and Endorsed rows
                     ' keep the style set when the row was read.
-                    If CType(ThisNodeProps.Node, EntityInModel).ApprovalStatus = EntityInModel.ApprovalStates.NonApproved Then
+                    If CType(ThisNodeProps.Node, EntityInModel).ApprovalStatus = EntityInModel.ApprovalStates.Working Then
                         If CBool(DGVEditTable.Item(e.ColumnIndex, e.RowIndex).Value) Then
                             ' Setting DefaultCellStyle to Nothing returns the row to the grid's
                             ' default look.
@@ -726,19 +726,19 @@ Public Class TableEditNodeForm
             ' Active, and Active otherwise.
             If CType(xRow.Cells("Enabled").Value, Boolean) Then
                 If Not .Node.IsHeadNode Then
-                    If .ParentNodeProperties.Status > NodeStates.Active Then
-                        .Status = NodeStates.InheritedFromParent
+                    If .ParentNodeProperties.Status > NodeStates.AncestorDisabled Then
+                        .Status = NodeStates.Enabled
                     Else
-                        .Status = NodeStates.Active
+                        .Status = NodeStates.AncestorDisabled
                     End If
                 Else
-                    .Status = NodeStates.InheritedFromParent
+                    .Status = NodeStates.Enabled
                 End If
             Else
                 .Status = NodeStates.Disabled
             End If
             'Activity
-            .MaxWellCount = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max. Active Well Count").Value), PhysicalQuantityList.Activity)
+            .MaxWellCount = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max. Active Well Count").Value), PhysicalQuantityList.ftOther)
             .Node.KeyNode = CBool(xRow.Cells("KeyNode").Value)
             ' IsSalesPoint is set here, before the objective values further down, which are
             ' written only when it is True.
@@ -751,54 +751,54 @@ Public Class TableEditNodeForm
             .UptimeFactor = FUTURES.Core.Utilities.TextToNumericVar(CStr(xRow.Cells("Uptime Factor").Value))
             ' Text matching none of these cases leaves UptimeOption unchanged.
             Select Case CStr(xRow.Cells("Uptime Option").Value)
-                Case "Uptime = Factor" : .UptimeOption = NodeProperties.UptimeOptions.FixedTime
-                Case "Parent Uptime x Factor" : .UptimeOption = NodeProperties.UptimeOptions.FixedFactorOfParentUptime
-                Case "Max Child Uptime x Factor" : .UptimeOption = NodeProperties.UptimeOptions.FixedFactorOfMaxChildUptime
+                Case "Uptime = Factor" : .UptimeOption = NodeProperties.UptimeOptions.UptimeFactorOnly
+                Case "Parent Uptime x Factor" : .UptimeOption = NodeProperties.UptimeOptions.ProductOfUptimeFactorAndParentalUptime
+                Case "Max Child Uptime x Factor" : .UptimeOption = NodeProperties.UptimeOptions.MaximumChildUptime
             End Select
             ' Enum.Parse throws if the cell text is not a member name. SetupComboBoxes fills these
             ' lists from the same enums.
             .TwoParentUptimeOption = [Enum].Parse(Of NodeProperties.TwoParentUptimeOptions)(CStr(xRow.Cells("Two-Parent Uptime Option").Value))
             .PressureCalcType = [Enum].Parse(Of NodeProperties.PressureCalcTypes)(CStr(xRow.Cells("Pressure Calculation").Value))
-            .MaxPressureResidual = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Maximum Pressure Convergence Error").Value), PhysicalQuantityList.PressureDifference)
+            .MaxPressureResidual = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Maximum Pressure Convergence Error").Value), PhysicalQuantityList.ftPressure)
             ' Rebuilds the pipeline from the long name shown by the read through
             ' TopPipeline.DatabaseLongName.
             .CreatePipelineFromLongName(CStr(xRow.Cells("Pipeline Name").Value))
             .IsAllowedToExtrapolatePipelineTable = CBool(xRow.Cells("Extrapolate VFP Table").Value)
-            .ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pressure Constraint at Manifold").Value), PhysicalQuantityList.PressureDifference)
+            .ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pressure Constraint at Manifold").Value), PhysicalQuantityList.ftPressure)
             ' Any text other than the three types throws ApplicationException, including a blank
             ' left by an unmatched type on read.
             Select Case CStr(xRow.Cells("Manifold Pressure Constraint Type").Value)
                 Case "Minimum"
-                    .ManifoldPressureConstraintType = Constraint.ConstraintTypes.Min
+                    .ManifoldPressureConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
                 Case "Equals"
                     .ManifoldPressureConstraintType = Constraint.ConstraintTypes.Equals
                 Case "Maximum"
-                    .ManifoldPressureConstraintType = Constraint.ConstraintTypes.Max
+                    .ManifoldPressureConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
                 Case Else
                     Throw New ApplicationException($"Unexpected pressure constraint type - '{CStr(xRow.Cells("Manifold Pressure Constraint Type").Value)}'")
             End Select
 
-            .ThpLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pressure Constraint at Line-end").Value), PhysicalQuantityList.PressureDifference)
+            .ThpLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pressure Constraint at Line-end").Value), PhysicalQuantityList.ftPressure)
             Select Case CStr(xRow.Cells("Line-end Pressure Constraint Type").Value)
                 Case "Minimum"
-                    .ThpLimitType = Constraint.ConstraintTypes.Min
+                    .ThpLimitType = Constraint.ConstraintTypes.MoreThanOrEquals
                 Case "Equals"
                     .ThpLimitType = Constraint.ConstraintTypes.Equals
                 Case "Maximum"
-                    .ThpLimitType = Constraint.ConstraintTypes.Max
+                    .ThpLimitType = Constraint.ConstraintTypes.LessThanOrEquals
                 Case Else
                     Throw New ApplicationException($"Unexpected pressure constraint type - '{CStr(xRow.Cells("Line-end Pressure Constraint Type").Value)}'")
             End Select
             .Node.ReportFlowPressureRelationFlag = CBool(xRow.Cells("Report Flow-Pressure Relation").Value)
             .TopChoke.ControllablePressureDrop = CBool(xRow.Cells("Controllable Pressure Drop").Value)
-            .BhpConstant_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Bhp Constant").Value), PhysicalQuantityList.PressureDifference)
-            .dBhp_dThp_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dThp").Value), PhysicalQuantityList.Activity)
-            .dBhp_dOil_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dOil").Value), PhysicalQuantityList.PressurePerLiquidRate)
-            .dBhp_dWater_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dWater").Value), PhysicalQuantityList.PressurePerLiquidRate)
-            .dBhp_dGas_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dGas").Value), PhysicalQuantityList.PressurePerGasRate)
+            .BhpConstant_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Bhp Constant").Value), PhysicalQuantityList.ftPressure)
+            .dBhp_dThp_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dThp").Value), PhysicalQuantityList.ftOther)
+            .dBhp_dOil_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dOil").Value), PhysicalQuantityList.ftPressurePerLiquidRate)
+            .dBhp_dWater_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dWater").Value), PhysicalQuantityList.ftPressurePerLiquidRate)
+            .dBhp_dGas_Fixed = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dBhp/dGas").Value), PhysicalQuantityList.ftPressurePerGasRate)
             .TopChoke.IsProportionalToPressure = CBool(xRow.Cells("Scale rate constraints to pressure").Value)
-            .TopChoke.ReferencePressure = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Scaling Reference Pressure").Value), PhysicalQuantityList.PressureDifference)
-            .TopChoke.FractionAtZeroPressure = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Scaling Fraction at Zero Pressure").Value), PhysicalQuantityList.Activity)
+            .TopChoke.ReferencePressure = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Scaling Reference Pressure").Value), PhysicalQuantityList.ftPressure)
+            .TopChoke.FractionAtZeroPressure = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Scaling Fraction at Zero Pressure").Value), PhysicalQuantityList.ftOther)
 
             .Node.XCoordinate = FUTURES.Core.Utilities.TextToNumericVar(CStr(xRow.Cells("X-coordinate").Value))
             .Node.YCoordinate = FUTURES.Core.Utilities.TextToNumericVar(CStr(xRow.Cells("Y-coordinate").Value))
@@ -821,11 +821,11 @@ Public Class TableEditNodeForm
             ' The same three texts as the pressure constraints. Anything else throws.
             Select Case CStr(xRow.Cells("Type of Rate Constraint").Value)
                 Case "Minimum"
-                    .TopChoke.ConstraintType = Constraint.ConstraintTypes.Min
+                    .TopChoke.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
                 Case "Equals"
                     .TopChoke.ConstraintType = Constraint.ConstraintTypes.Equals
                 Case "Maximum"
-                    .TopChoke.ConstraintType = Constraint.ConstraintTypes.Max
+                    .TopChoke.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
                 Case Else
                     Throw New ApplicationException($"Unexpected rate constraint type - '{CStr(xRow.Cells("Type of Rate Constraint").Value)}'")
             End Select
@@ -834,46 +834,46 @@ Public Class TableEditNodeForm
             Else
                 .IsCalendarDayConstraint = False
             End If
-            .OilConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil Rate Constraint").Value), PhysicalQuantityList.LiqVolRate)
-            .WaterConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water Rate Constraint").Value), PhysicalQuantityList.LiqVolRate)
-            .LiquidConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Liquid Rate Constraint").Value), PhysicalQuantityList.LiqVolRate)
+            .OilConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil Rate Constraint").Value), PhysicalQuantityList.ftLiquidRate)
+            .WaterConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water Rate Constraint").Value), PhysicalQuantityList.ftLiquidRate)
+            .LiquidConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Liquid Rate Constraint").Value), PhysicalQuantityList.ftLiquidRate)
             ' Gas rates use 1000 here, the reciprocal of the 0.001 used when reading the same
             ' column.
-            .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Total Gas Rate Constraint").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-            .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Lift Gas Rate Constraint").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-            .LiftGasUsedConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Lift Gas Used Rate Constraint").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-            .TGLRConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Minimum TGLR").Value), PhysicalQuantityList.GVFperLVF)
-            .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Produced Gas Rate Constraint").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
+            .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Total Gas Rate Constraint").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+            .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Lift Gas Rate Constraint").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+            .LiftGasUsedConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Lift Gas Used Rate Constraint").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+            .TGLRConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Minimum TGLR").Value), PhysicalQuantityList.ftGOR)
+            .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Produced Gas Rate Constraint").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
             ' The reciprocal of the UDF multiplier used by the read, so that a round trip returns
             ' the stored value.
             .UdfConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(UdfRateConstraintColumnName).Value), ParentModel.UdfRatePhysicalQuantity, 1.0# / ParentModel.UdfRateFieldToMetricConversionMultiplier)
-            .WaterCutConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water-cut Constraint").Value), PhysicalQuantityList.Activity)
-            .TGORConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("TGOR Constraint").Value), PhysicalQuantityList.GVFperLVF)
-            .PGORConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("PGOR Constraint").Value), PhysicalQuantityList.GVFperLVF)
-            .InjectionWaterConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Injection Water Rate Constraint").Value), PhysicalQuantityList.LiqVolRate)
-            .InjectionGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Injection Gas Rate Constraint").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-            .PowerSuppliedConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power Supplied Constraint").Value), PhysicalQuantityList.Activity)
-            .GhgConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Greenhouse Gases Rate Constraint").Value), PhysicalQuantityList.Activity)
-            .CO2FractionConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("CO2 Fraction Constraint").Value), PhysicalQuantityList.Activity)
-            .H2SFractionConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("H2S Fraction Constraint").Value), PhysicalQuantityList.Activity)
+            .WaterCutConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water-cut Constraint").Value), PhysicalQuantityList.ftOther)
+            .TGORConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("TGOR Constraint").Value), PhysicalQuantityList.ftGOR)
+            .PGORConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("PGOR Constraint").Value), PhysicalQuantityList.ftGOR)
+            .InjectionWaterConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Injection Water Rate Constraint").Value), PhysicalQuantityList.ftLiquidRate)
+            .InjectionGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Injection Gas Rate Constraint").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+            .PowerSuppliedConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power Supplied Constraint").Value), PhysicalQuantityList.ftOther)
+            .GhgConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Greenhouse Gases Rate Constraint").Value), PhysicalQuantityList.ftOther)
+            .CO2FractionConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("CO2 Fraction Constraint").Value), PhysicalQuantityList.ftOther)
+            .H2SFractionConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("H2S Fraction Constraint").Value), PhysicalQuantityList.ftOther)
 
-            .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used base load").Value), PhysicalQuantityList.Activity)
-            .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Oil").Value), PhysicalQuantityList.per_LiqVol)
-            .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Water").Value), PhysicalQuantityList.per_LiqVol)
-            .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Total Gas").Value), PhysicalQuantityList.perGasVol)
-            .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Lift Gas").Value), PhysicalQuantityList.perGasVol)
-            .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Water").Value), PhysicalQuantityList.per_LiqVol)
-            .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Gas").Value), PhysicalQuantityList.perGasVol)
-            .FlareRateConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Flare base rate").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-            .FlareFraction = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Flare per unit total gas").Value), PhysicalQuantityList.Activity)
+            .PowerUsedConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used base load").Value), PhysicalQuantityList.ftOther)
+            .PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Oil").Value), PhysicalQuantityList.ftInverseLiquid)
+            .PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Water").Value), PhysicalQuantityList.ftInverseLiquid)
+            .PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Total Gas").Value), PhysicalQuantityList.ftInverseGas)
+            .PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Lift Gas").Value), PhysicalQuantityList.ftInverseGas)
+            .PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Water").Value), PhysicalQuantityList.ftInverseLiquid)
+            .PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Gas").Value), PhysicalQuantityList.ftInverseGas)
+            .FlareRateConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Flare base rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+            .FlareFraction = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Flare per unit total gas").Value), PhysicalQuantityList.ftOther)
 
             ' Inside this With, the leading dot refers to TopChoke, so NodeProperties members are
             ' reached through ThisProps.
             With .TopChoke
-                .AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Oil Rate").Value), PhysicalQuantityList.LiqVolRate)
-                .AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Gas Rate").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-                .AbandonmentWaterCut = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Water-cut").Value), PhysicalQuantityList.Activity)
-                .AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment PGOR").Value), PhysicalQuantityList.GVFperLVF)
+                .AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Oil Rate").Value), PhysicalQuantityList.ftLiquidRate)
+                .AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Gas Rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+                .AbandonmentWaterCut = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Water-cut").Value), PhysicalQuantityList.ftOther)
+                .AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment PGOR").Value), PhysicalQuantityList.ftGOR)
 
                 If CStr(xRow.Cells("Step-Parent Calculation").Value) = "Fixed Fractions" Then
                     .FractionToStepParent = Choke.FractionToStepParentOptions.Fixed
@@ -885,55 +885,55 @@ Public Class TableEditNodeForm
                     .GasCarryThroughFactor = 1.0# - FUTURES.Core.Utilities.ftCDbl(xRow.Cells("GasToStepParent Fraction/Value").Value)
                     .UdfCarryThroughFactor = 1.0# - FUTURES.Core.Utilities.ftCDbl(xRow.Cells(UdfFractionToStepParentColumnName).Value)
                 Else
-                    If CStr(xRow.Cells("Step-Parent Calculation").Value) = "Variable Fractions" Then .FractionToStepParent = Choke.FractionToStepParentOptions.Variable Else .FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariable
+                    If CStr(xRow.Cells("Step-Parent Calculation").Value) = "Variable Fractions" Then .FractionToStepParent = Choke.FractionToStepParentOptions.VariableFractions Else .FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction
                     ' In the variable modes, the cells hold values per volume rather than
                     ' fractions, and the UDF carry-through factor keeps its previous value.
-                    ThisProps.ValueOfOilToStepParent = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("OilToStepParent Fraction/Value").Value), PhysicalQuantityList.per_LiqVol)
-                    ThisProps.ValueOfWaterToStepParent = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("WaterToStepParent Fraction/Value").Value), PhysicalQuantityList.per_LiqVol)
-                    ThisProps.ValueOfGasToStepParent = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("GasToStepParent Fraction/Value").Value), PhysicalQuantityList.perGasVol)
+                    ThisProps.ValueOfOilToStepParent = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("OilToStepParent Fraction/Value").Value), PhysicalQuantityList.ftInverseLiquid)
+                    ThisProps.ValueOfWaterToStepParent = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("WaterToStepParent Fraction/Value").Value), PhysicalQuantityList.ftInverseLiquid)
+                    ThisProps.ValueOfGasToStepParent = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("GasToStepParent Fraction/Value").Value), PhysicalQuantityList.ftInverseGas)
                 End If
             End With
             ' Objective values are saved only for sales points. Other nodes keep their stored
             ' values.
             If .Node.IsSalesPoint Then
-                .OilValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil Value").Value), PhysicalQuantityList.per_LiqVol)
-                .GasValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas Production Value").Value), PhysicalQuantityList.perGasVol)
-                .WaterValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water Production Value").Value), PhysicalQuantityList.per_LiqVol)
+                .OilValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil Value").Value), PhysicalQuantityList.ftInverseLiquid)
+                .GasValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas Production Value").Value), PhysicalQuantityList.ftInverseGas)
+                .WaterValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water Production Value").Value), PhysicalQuantityList.ftInverseLiquid)
                 .UdfValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(UdfObjectiveValueColumnName).Value), ParentModel.UdfInverseRatePhysicalQuantity)
-                .PowerCost = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power Cost").Value), PhysicalQuantityList.Activity)
-                .GhgCost = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Greenhose Gas Cost").Value), PhysicalQuantityList.Activity)
+                .PowerCost = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power Cost").Value), PhysicalQuantityList.ftOther)
+                .GhgCost = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Greenhose Gas Cost").Value), PhysicalQuantityList.ftOther)
             End If
 
             .IsLiftGasSupply = CBool(xRow.Cells("Supplies lift-gas from production").Value)
             If CStr(xRow.Cells("Lift-gas supply method").Value) = "Lift-gas compressor" Then .IsLiftGasCompressor = True Else .IsLiftGasCompressor = False
 
-            .FuelGasRateConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel gas base rate").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-            .FuelOilRateConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel oil base rate").Value), PhysicalQuantityList.LiqVolRate)
+            .FuelGasRateConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel gas base rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+            .FuelOilRateConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel oil base rate").Value), PhysicalQuantityList.ftLiquidRate)
             ' IsPowerGenerator must be set before the check below, which decides whether fuel per
             ' unit power is saved.
             .IsPowerGenerator = CBool(xRow.Cells("Generates power").Value)
             If .IsPowerGenerator Then
-                .FuelGas_Per_kW = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel gas per unit power").Value), PhysicalQuantityList.GasVolRate, 1000.0#)
-                .FuelOil_Per_kW = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel oil per unit power").Value), PhysicalQuantityList.LiqVolRate)
+                .FuelGas_Per_kW = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel gas per unit power").Value), PhysicalQuantityList.ftGasRate, 1000.0#)
+                .FuelOil_Per_kW = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Fuel oil per unit power").Value), PhysicalQuantityList.ftLiquidRate)
             End If
 
             .IsGhgSource = CBool(xRow.Cells("Source of Greenhouse Gases (GHG)").Value)
             .CalculateGhgFromCompositionFlag = CBool(xRow.Cells("Calculate from composition").Value)
-            .CO2_Per_Stb = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("GHG from Oil").Value), PhysicalQuantityList.per_LiqVol)
-            .CO2_Per_Kscf = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("GHG from Gas").Value), PhysicalQuantityList.perGasVol)
+            .CO2_Per_Stb = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("GHG from Oil").Value), PhysicalQuantityList.ftInverseLiquid)
+            .CO2_Per_Kscf = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("GHG from Gas").Value), PhysicalQuantityList.ftInverseGas)
 
             .UseTransformationFactors = CBool(xRow.Cells("Apply Fluid Conversion").Value)
             .GasToGasTransFactor = CDbl(xRow.Cells("Gas to Gas").Value)
             ' Both extra factors are 0.001 here, reciprocal to the 1000 used when reading.
-            .GasToOilTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas to Oil").Value), PhysicalQuantityList.per_GasVol, 0.001, 0.001)
-            .GasToWaterTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas to Water").Value), PhysicalQuantityList.per_GasVol, 0.001, 0.001)
+            .GasToOilTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas to Oil").Value), PhysicalQuantityList.ftCGR, 0.001, 0.001)
+            .GasToWaterTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas to Water").Value), PhysicalQuantityList.ftCGR, 0.001, 0.001)
             ' Divides by the same UDF gas-weight multiplier that the read multiplies by.
             .GasToUdfTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(TransFactorColumnName("Gas", "Udf")).Value), ParentModel.UdfGasWeightPhysicalQuantity, 1.0# / ParentModel.UdfGasWeightFieldToMetricConversionMultiplier)
-            .OilToGasTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil to Gas").Value), PhysicalQuantityList.GVFperLVF)
+            .OilToGasTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil to Gas").Value), PhysicalQuantityList.ftGOR)
             .OilToOilTransFactor = CDbl(xRow.Cells("Oil to Oil").Value)
             .OilToWaterTransFactor = CDbl(xRow.Cells("Oil to Water").Value)
             .OilToUdfTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(TransFactorColumnName("Oil", "Udf")).Value), ParentModel.UdfLiquidWeightPhysicalQuantity)
-            .WaterToGasTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water to Gas").Value), PhysicalQuantityList.GVFperLVF)
+            .WaterToGasTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water to Gas").Value), PhysicalQuantityList.ftGOR)
             .WaterToOilTransFactor = CDbl(xRow.Cells("Water to Oil").Value)
             .WaterToWaterTransFactor = CDbl(xRow.Cells("Water to Water").Value)
             .WaterToUdfTransFactor = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(TransFactorColumnName("Water", "Udf")).Value), ParentModel.UdfLiquidWeightPhysicalQuantity)

@@ -122,7 +122,7 @@ Public Class TableEditReservoirForm
 			' Only these two join options are offered, in this order. Any other
 			' TableJoinOptions value is not selectable.
 			.Sorted = False
-			.Items.AddRange(EnumDescriptorUtilities.GetEnumDescription(TableFromDbProfile.TableJoinOptions.DateAdjust), EnumDescriptorUtilities.GetEnumDescription(TableFromDbProfile.TableJoinOptions.DateWhenSwapped))
+			.Items.AddRange(EnumDescriptorUtilities.GetEnumDescription(TableFromDbProfile.TableJoinOptions.StandardJoin), EnumDescriptorUtilities.GetEnumDescription(TableFromDbProfile.TableJoinOptions.SpecifyPoints))
 		End With
 
 		With CType(DGVEditTable.Columns("DeclineEquation"), DataGridViewComboBoxColumn)

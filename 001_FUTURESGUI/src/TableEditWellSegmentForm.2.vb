@@ -65,7 +65,7 @@ Partial Public Class TableEditWellSegmentForm
                 xRow.Cells("Activity Group").Value = ""
             End If
             ' Every linkage other than group end is shown as linked to group start.
-            If .CompletionLinkage = ActivityProperties.LinkageToGroup.LinkToGroupEnd Then
+            If .CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd Then
                 xRow.Cells("Activity Group Link").Value = "Link to Group End"
             Else
                 xRow.Cells("Activity Group Link").Value = "Link to Group Start"
@@ -73,20 +73,20 @@ Partial Public Class TableEditWellSegmentForm
 
             xRow.Cells("Activity Group Lag").Value = .CompletionLag.ToString
 
-            xRow.Cells("BHP Limit").Value = ConvertFromFieldToGuiUnitsString(.ManifoldPressureLimit, PhysicalQuantityList.Pressure, 1, 1)
+            xRow.Cells("BHP Limit").Value = ConvertFromFieldToGuiUnitsString(.ManifoldPressureLimit, PhysicalQuantityList.ftPressure, 1, 1)
             xRow.Cells("Calculate THP").Value = xEntity2.IsCalculatingPressures
             ' Every option other than the two honour options is shown as user specified. The same
             ' mapping is used for the other start and limit options below.
             Select Case xEntity2.ThpLimitOption
-                Case ParameterSpecification.HonourLastHistorical
+                Case ParameterSpecification.HonorLastPriorHistorical
                     xRow.Cells("THP Limit Option").Value = "Honor last prior historical"
-                Case ParameterSpecification.HonourLastWellTest
+                Case ParameterSpecification.HonorLastPriorWellTest
                     xRow.Cells("THP Limit Option").Value = "Honor last prior well-test"
                 Case Else
                     xRow.Cells("THP Limit Option").Value = "User specified"
             End Select
 
-            xRow.Cells("THP Limit").Value = ConvertFromFieldToGuiUnitsString(.ThpLimit, PhysicalQuantityList.Pressure, 1, 1)
+            xRow.Cells("THP Limit").Value = ConvertFromFieldToGuiUnitsString(.ThpLimit, PhysicalQuantityList.ftPressure, 1, 1)
 
 
             ' Without a top pipeline, the tubing name cell is not written at all.
@@ -96,7 +96,7 @@ Partial Public Class TableEditWellSegmentForm
 
             xRow.Cells("Extrapolate VFP Table").Value = xEntity2.IsAllowedToExtrapolatePipelineTable
 
-            xRow.Cells("Unstable Flow Uptime Loss").Value = ConvertFromFieldToGuiUnitsString(.UnstableFlowUptimeLoss, PhysicalQuantityList.UptimeLoss, 1, 1)
+            xRow.Cells("Unstable Flow Uptime Loss").Value = ConvertFromFieldToGuiUnitsString(.UnstableFlowUptimeLoss, PhysicalQuantityList.ftOther, 1, 1)
 
             ' TopChoke is read without a Nothing check, here and again for the abandonment limits.
             xRow.Cells("Controllable Pressure Drop").Value = .TopChoke.ControllablePressureDrop
@@ -107,7 +107,7 @@ Partial Public Class TableEditWellSegmentForm
             If Double.IsNaN(.APIatZeroCumOil) Then
                 xRow.Cells("Original oil density").Value = ""
             Else
-                xRow.Cells("Original oil density").Value = ConvertFromFieldToGuiUnitsString(.APIatZeroCumOil, PhysicalQuantityList.API, 1, 1)
+                xRow.Cells("Original oil density").Value = ConvertFromFieldToGuiUnitsString(.APIatZeroCumOil, PhysicalQuantityList.ftOilDensity, 1, 1)
             End If
 
             ' A NaN density gradient is shown as empty. Otherwise it is converted with both scale
@@ -115,7 +115,7 @@ Partial Public Class TableEditWellSegmentForm
             If Double.IsNaN(.delAPI_delCumOil) Then
                 xRow.Cells("dDensity_dCumOil").Value = ""
             Else
-                xRow.Cells("dDensity_dCumOil").Value = ConvertFromFieldToGuiUnitsString(.delAPI_delCumOil, PhysicalQuantityList.RateOfDecline, 1000000.0, 1000000.0)
+                xRow.Cells("dDensity_dCumOil").Value = ConvertFromFieldToGuiUnitsString(.delAPI_delCumOil, PhysicalQuantityList.ftDelOilDensityDelOil, 1000000.0, 1000000.0)
             End If
 
             ' Each network type shows only its own phase cumulatives. Phases a network does not
@@ -124,18 +124,18 @@ Partial Public Class TableEditWellSegmentForm
             ' their own scale factors. A network type not listed leaves all three cells as they
             ' were.
             Select Case xEntity2.Well.ParentNetwork.NetworkType
-                Case NetworkTypeList.ProductionNetwork
-                    xRow.Cells("Oil at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumOilAtPredStart / 1000000, PhysicalQuantityList.Oil, 1, 1)
-                    xRow.Cells("Total Gas at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumTotalGasAtPredStart, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
-                    xRow.Cells("Water at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumWaterAtPredStart / 1000000, PhysicalQuantityList.Oil, 1, 1)
-                Case NetworkTypeList.GasInjectionNetwork
+                Case NetworkTypeList.ftProduction
+                    xRow.Cells("Oil at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumOilAtPredStart / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
+                    xRow.Cells("Total Gas at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumTotalGasAtPredStart, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                    xRow.Cells("Water at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumWaterAtPredStart / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
+                Case NetworkTypeList.ftGasInjection
                     xRow.Cells("Oil at start").Value = "0.0"
-                    xRow.Cells("Total Gas at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumGasInjAtPredStart, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
+                    xRow.Cells("Total Gas at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumGasInjAtPredStart, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
                     xRow.Cells("Water at start").Value = "0.0"
-                Case NetworkTypeList.WaterInjectionNetwork
+                Case NetworkTypeList.ftWaterInjection
                     xRow.Cells("Oil at start").Value = "0.0"
                     xRow.Cells("Total Gas at start").Value = "0.0"
-                    xRow.Cells("Water at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumWaterInjAtPredStart / 1000000, PhysicalQuantityList.Oil, 1, 1)
+                    xRow.Cells("Water at start").Value = ConvertFromFieldToGuiUnitsString(xEntity2.Well.CumWaterInjAtPredStart / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
             End Select
             If xEntity2.Well.ReadCumsAtPredStartFromHistFlag Then
                 xRow.Cells("Read from Historical").Value = True
@@ -147,9 +147,9 @@ Partial Public Class TableEditWellSegmentForm
             Select Case xEntity2.Well.ProfileType
                 Case xEntity2.Well.ProfileTypes.Simple
                     xRow.Cells("Profile Type").Value = "Simple"
-                Case xEntity2.Well.ProfileTypes.SimpleInfill
+                Case xEntity2.Well.ProfileTypes.Infill
                     xRow.Cells("Profile Type").Value = "Infill"
-                Case xEntity2.Well.ProfileTypes.Incremental
+                Case xEntity2.Well.ProfileTypes.Increment
                     xRow.Cells("Profile Type").Value = "Incremental"
             End Select
 
@@ -158,15 +158,15 @@ Partial Public Class TableEditWellSegmentForm
             Select Case xEntity2.Well.IncrementRecipient
                 Case xEntity2.Well.IncrementRecipients.Reservoir
                     xRow.Cells("Accelerate from / Increment to").Value = "Reservoir"
-                Case xEntity2.Well.IncrementRecipients.Node_AllWells
+                Case xEntity2.Well.IncrementRecipients.NodeAllLowerWells
                     xRow.Cells("Accelerate from / Increment to").Value = "Node (all wells)"
-                Case xEntity2.Well.IncrementRecipients.Node_DownstreamWells
+                Case xEntity2.Well.IncrementRecipients.NodeDirectDescendentWells
                     xRow.Cells("Accelerate from / Increment to").Value = "Node (direct descendent wells)"
-                Case xEntity2.Well.IncrementRecipients.Node_AllWellsWithSameReservoir
+                Case xEntity2.Well.IncrementRecipients.NodeAllLowerWellsWithSameReservoir
                     xRow.Cells("Accelerate from / Increment to").Value = "Node (all wells) With Same Reservoir"
-                Case xEntity2.Well.IncrementRecipients.Node_DownstreamWellsWithSameReservoir
+                Case xEntity2.Well.IncrementRecipients.NodeDirectDescendentWellsWithSameReservoir
                     xRow.Cells("Accelerate from / Increment to").Value = "Node (direct descendent wells) With Same Reservoir"
-                Case xEntity2.Well.IncrementRecipients.SingleWell
+                Case xEntity2.Well.IncrementRecipients.IndividualWell
                     xRow.Cells("Accelerate from / Increment to").Value = "Individual well"
                     If Not IsNothing(xEntity2.Well.SingleWellForIncAcc) Then
                         xRow.Cells("Name of Single Well for Acc./Incr.").Value = xEntity2.Well.SingleWellForIncAcc.Name
@@ -185,34 +185,34 @@ Partial Public Class TableEditWellSegmentForm
             ' use the uptime-loss quantity. An index variable not listed leaves all three cells
             ' unchanged.
             Select Case .ProductionModel.Table.IndexVariable
-                Case TableIndexVariables.CumOil
+                Case TableIndexVariables.ftOil
                     xRow.Cells("Table Look-up By").Value = "Cumulative Oil"
-                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Oil, 0.000001, 0.000001)
-                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Oil, 0.000001, 0.000001)
-                Case TableIndexVariables.CumProdGas
+                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                Case TableIndexVariables.ftProdGas
                     xRow.Cells("Table Look-up By").Value = "Cumulative Prod Gas "
-                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
-                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
-                Case TableIndexVariables.CumInjGas
+                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                Case TableIndexVariables.ftInjectionGas
                     xRow.Cells("Table Look-up By").Value = "Cumulative Inj Gas"
-                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
-                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
-                Case TableIndexVariables.CumInjWater
+                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                Case TableIndexVariables.ftInjectionWater
                     xRow.Cells("Table Look-up By").Value = "Cumulative Inj Water"
-                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.Oil, 0.000001, 0.000001)
-                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.Oil, 0.000001, 0.000001)
-                Case TableIndexVariables.OperatingDays
+                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                Case TableIndexVariables.ftOperatingDays
                     xRow.Cells("Table Look-up By").Value = "Operating Days"
-                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.UptimeLoss, 1, 1)
-                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.UptimeLoss, 1, 1)
+                    xRow.Cells("Table Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinTableCumulative, PhysicalQuantityList.ftOther, 1, 1)
+                    xRow.Cells("Historical Cumulative Value").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.TableFromProfile.JoinHistoricalCumulative, PhysicalQuantityList.ftOther, 1, 1)
             End Select
 
             xRow.Cells("Join of Table to History").Value = EnumDescriptorUtilities.GetEnumDescription(.ProductionModel.TableFromProfile.JoinOption)
 
             Select Case .ProductionModel.DeclineFitOption
-                Case ProductionModel.DeclineFitOptions.FitToVarioyForecast
+                Case ProductionModel.DeclineFitOptions.AutoFitHistoricalData
                     xRow.Cells("Decline Fit Method").Value = "Autofit to historical data"
-                Case ProductionModel.DeclineFitOptions.FitToVarioyWelltestData
+                Case ProductionModel.DeclineFitOptions.AutoFitWellTestData
                     xRow.Cells("Decline Fit Method").Value = "Autofit to welltest data"
                 Case Else
                     xRow.Cells("Decline Fit Method").Value = "Manually fit"
@@ -222,13 +222,13 @@ Partial Public Class TableEditWellSegmentForm
             ' OilGasWaterDecline. Within it, "Production Model" is written only for those two
             ' types, so any other type leaves that cell unchanged.
             Select Case .ProductionModel.ProductionModelType
-                Case ProductionModel.ProductionModelTypes.ConstantRateII
+                Case ProductionModel.ProductionModelTypes.ConstantPI
                     xRow.Cells("Production Model").Value = "Constant II"
-                Case ProductionModel.ProductionModelTypes.Reservoir_Model
+                Case ProductionModel.ProductionModelTypes.Reservoir
                     xRow.Cells("Production Model").Value = "Share of Reservoir Model"
-                    xRow.Cells("Share of Production").Value = ConvertFromFieldToGuiUnitsString(.ShareOfReservoirProductionUserSpecified, PhysicalQuantityList.Quantity, 1, 1)
+                    xRow.Cells("Share of Production").Value = ConvertFromFieldToGuiUnitsString(.ShareOfReservoirProductionUserSpecified, PhysicalQuantityList.ftOther, 1, 1)
 
-                Case ProductionModel.ProductionModelTypes.Constant
+                Case ProductionModel.ProductionModelTypes.Table
                     xRow.Cells("Production Model").Value = "Well Table"
                     xRow.Cells("Adjustable Table").Value = .ProductionModel.TableIsAdjustable
                     ' The adjustable point count is read even when the table is not adjustable, so
@@ -244,7 +244,7 @@ Partial Public Class TableEditWellSegmentForm
                     End If
 
                 Case Else
-                    If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasRateBased Then
+                    If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
                         xRow.Cells("Production Model").Value = "Gas Decline" 'GasRateBased o ProductionModelTypes has this string associated with it
                     End If
 
@@ -255,12 +255,12 @@ Partial Public Class TableEditWellSegmentForm
 
                         With .ProductionModel.GasDeclineModel
                             Select Case .Equation
-                                Case DeclineModel.DeclineEquation.Exponential
+                                Case DeclineModel.DeclineEquation.ftExponential
                                     xRow.Cells("Gas-rate Decline Curve Type").Value = "Exponential"
-                                Case DeclineModel.DeclineEquation.Hyperbolic
+                                Case DeclineModel.DeclineEquation.ftHyperbolic
                                     xRow.Cells("Gas-rate Decline Curve Type").Value = "Hyperbolic"
                                     xRow.Cells("Gas-rate b").Value = .bh
-                                Case DeclineModel.DeclineEquation.Harmonic
+                                Case DeclineModel.DeclineEquation.ftHarmonic
                                     xRow.Cells("Gas-rate Decline Curve Type").Value = "Harmonic"
                                 Case Else
                                     xRow.Cells("Gas-rate Decline Curve Type").Value = "C-curve"
@@ -274,16 +274,16 @@ Partial Public Class TableEditWellSegmentForm
                             ' before the move to the rate input point.
                             .MoveToPointOnCurves_CumHC(.CumHydrocarbonForInputOfDeclineRate)
 
-                            xRow.Cells("Gas-rate Gas Ultimate Recovery").Value = ConvertFromFieldToGuiUnitsString(.TechnicalUR, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
-                            xRow.Cells(m_Decline_d_GasRateText).Value = ConvertFromFieldToGuiUnitsString(.d_Nominal_PerOperatingYear, PhysicalQuantityList.Quantity, 1, 1)
+                            xRow.Cells("Gas-rate Gas Ultimate Recovery").Value = ConvertFromFieldToGuiUnitsString(.TechnicalUR, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
+                            xRow.Cells(m_Decline_d_GasRateText).Value = ConvertFromFieldToGuiUnitsString(.d_Nominal_PerOperatingYear, PhysicalQuantityList.ftOther, 1, 1)
                             ' Without a plateau, the plateau start is shown as empty, but the
                             ' plateau end is still shown.
                             If .UsePlateau Then
-                                xRow.Cells("Cum. Gas at Decline Plateau Start").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
+                                xRow.Cells("Cum. Gas at Decline Plateau Start").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
                             Else
                                 xRow.Cells("Cum. Gas at Decline Plateau Start").Value = ""
                             End If
-                            xRow.Cells("Cum. Gas at Decline Plateau End").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd, PhysicalQuantityList.Gas, 0.000000001, 0.000001)
+                            xRow.Cells("Cum. Gas at Decline Plateau End").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001)
 
                             ' The gas curve is moved again, to the point where the initial rate
                             ' was entered, so that HydrocarbonRate below is read there. Swapping
@@ -293,12 +293,12 @@ Partial Public Class TableEditWellSegmentForm
 
                             ' Small gas volumes are converted with factors 0.001 and 1. The same
                             ' factors are used for the gas rate limits further down.
-                            xRow.Cells(m_DeclineInitialGasRateText).Value = ConvertFromFieldToGuiUnitsString(.HydrocarbonRate, PhysicalQuantityList.SmallVolumeGas, 0.001, 1)
+                            xRow.Cells(m_DeclineInitialGasRateText).Value = ConvertFromFieldToGuiUnitsString(.HydrocarbonRate, PhysicalQuantityList.ftGasRate, 0.001, 1)
 
                             Select Case .PredictionStartOption
-                                Case ParameterSpecification.HonourLastHistorical
+                                Case ParameterSpecification.HonorLastPriorHistorical
                                     xRow.Cells("Gas-rate Start Option").Value = "Honor last prior historical"
-                                Case ParameterSpecification.HonourLastWellTest
+                                Case ParameterSpecification.HonorLastPriorWellTest
                                     xRow.Cells("Gas-rate Start Option").Value = "Honor last prior well-test"
                                 Case Else
                                     xRow.Cells("Gas-rate Start Option").Value = "User specified"
@@ -307,21 +307,21 @@ Partial Public Class TableEditWellSegmentForm
                             ' CGR/WGR values are filled only for gas-rate-based models. Other
                             ' models get "User specified" as the start option, and their CGR/WGR
                             ' value cells are left as they were.
-                            If xEntity2.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasRateBased Then
-                                Select Case .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.GasRate)
-                                    Case ParameterSpecification.HonourLastHistorical
+                            If xEntity2.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
+                                Select Case .CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)
+                                    Case ParameterSpecification.HonorLastPriorHistorical
                                         xRow.Cells("CGR/WGR Start Option").Value = "Honor last prior historical"
-                                    Case ParameterSpecification.HonourLastWellTest
+                                    Case ParameterSpecification.HonorLastPriorWellTest
                                         xRow.Cells("CGR/WGR Start Option").Value = "Honor last prior well-test"
                                     Case Else
                                         xRow.Cells("CGR/WGR Start Option").Value = "User specified"
                                 End Select
                                 ' CGR and WGR are multiplied by 1000 before conversion. For
                                 ' example, a ratio of 0.05 is shown as 50.
-                                xRow.Cells(m_DeclineInitialCgrText).Value = ConvertFromFieldToGuiUnitsString(.Cgr_AtChosenStart * 1000, PhysicalQuantityList.GasCondensateRatio, 1, 1)
-                                xRow.Cells("Terminal CGR").Value = ConvertFromFieldToGuiUnitsString(.Cgr_Terminal * 1000, PhysicalQuantityList.GasCondensateRatio, 1, 1)
-                                xRow.Cells(m_DeclineInitialWgrText).Value = ConvertFromFieldToGuiUnitsString(.Wgr_AtChosenStart * 1000, PhysicalQuantityList.GasCondensateRatio, 1, 1)
-                                xRow.Cells("Terminal WGR").Value = ConvertFromFieldToGuiUnitsString(.Wgr_Terminal * 1000, PhysicalQuantityList.GasCondensateRatio, 1, 1)
+                                xRow.Cells(m_DeclineInitialCgrText).Value = ConvertFromFieldToGuiUnitsString(.Cgr_AtChosenStart * 1000, PhysicalQuantityList.ftCGR, 1, 1)
+                                xRow.Cells("Terminal CGR").Value = ConvertFromFieldToGuiUnitsString(.Cgr_Terminal * 1000, PhysicalQuantityList.ftCGR, 1, 1)
+                                xRow.Cells(m_DeclineInitialWgrText).Value = ConvertFromFieldToGuiUnitsString(.Wgr_AtChosenStart * 1000, PhysicalQuantityList.ftCGR, 1, 1)
+                                xRow.Cells("Terminal WGR").Value = ConvertFromFieldToGuiUnitsString(.Wgr_Terminal * 1000, PhysicalQuantityList.ftCGR, 1, 1)
                                 xRow.Cells("CGR changing in Plateau").Value = .IsCgrChangingInPlateau
                             Else
                                 xRow.Cells("CGR/WGR Start Option").Value = "User specified"
@@ -330,32 +330,32 @@ Partial Public Class TableEditWellSegmentForm
 
                     ' The FGLR breakthrough half-life is a cumulative quantity, so it is converted
                     ' with oil volume units and a factor of 0.000001.
-                    ElseIf .ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.FGLR_Trend Then
+                    ElseIf .ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.FglrTrend Then
 
                         xRow.Cells("Type of Gas Calculation").Value = "FGLR trend"
-                        xRow.Cells("Initial free-gas / liquid ratio").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.FGLRmodel.InitialFGLR, PhysicalQuantityList.FGLR, 1, 1)
-                        xRow.Cells("Equilibrium free-gas / liquid ratio").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.FGLRmodel.EquilibriumFGLR, PhysicalQuantityList.FGLR, 1, 1)
-                        xRow.Cells("Gas breakthrough").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.FGLRmodel.GasBreakThroughHalfLife, PhysicalQuantityList.Oil, 0.000001, 0.000001)
-                    ElseIf .ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.GOR_Trend Then
+                        xRow.Cells("Initial free-gas / liquid ratio").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.FGLRmodel.InitialFGLR, PhysicalQuantityList.ftGOR, 1, 1)
+                        xRow.Cells("Equilibrium free-gas / liquid ratio").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.FGLRmodel.EquilibriumFGLR, PhysicalQuantityList.ftGOR, 1, 1)
+                        xRow.Cells("Gas breakthrough").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.FGLRmodel.GasBreakThroughHalfLife, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                    ElseIf .ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.GorTrend Then
                         xRow.Cells("Type of Gas Calculation").Value = "GOR trend"
                         ' The GOR start option is read from the oil/water decline model, relative
                         ' to the oil rate.
-                        Select Case .ProductionModel.OilWaterDeclineModel.GorStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.OilRate)
-                            Case ParameterSpecification.HonourLastHistorical
+                        Select Case .ProductionModel.OilWaterDeclineModel.GorStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)
+                            Case ParameterSpecification.HonorLastPriorHistorical
                                 xRow.Cells("GOR Start Option").Value = "Honor last prior historical"
-                            Case ParameterSpecification.HonourLastWellTest
+                            Case ParameterSpecification.HonorLastPriorWellTest
                                 xRow.Cells("GOR Start Option").Value = "Honor last prior well-test"
                             Case Else
                                 xRow.Cells("GOR Start Option").Value = "User specified"
                         End Select
-                        xRow.Cells(m_GorTrendInitialText).Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.OilWaterDeclineModel.Gor_AtChosenStart, PhysicalQuantityList.GOR, 1, 1)
-                        xRow.Cells("Terminal GOR").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.OilWaterDeclineModel.Gor_Terminal, PhysicalQuantityList.GOR, 1, 1)
+                        xRow.Cells(m_GorTrendInitialText).Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.OilWaterDeclineModel.Gor_AtChosenStart, PhysicalQuantityList.ftGOR, 1, 1)
+                        xRow.Cells("Terminal GOR").Value = ConvertFromFieldToGuiUnitsString(.ProductionModel.OilWaterDeclineModel.Gor_Terminal, PhysicalQuantityList.ftGOR, 1, 1)
                     Else
                         ' Any gas option other than gas-rate decline, FGLR trend or GOR trend
                         ' throws. This stops the row fill part way through.
                         Throw New ApplicationException("Unexpected gas option with decline. Please contact Evvezo - tel +44 20 7946 0000 or email support@vendor.example. ")
                     End If
-                    If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.OilGasWaterDecline Then
+                    If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Then
 
                         xRow.Cells("Production Model").Value = "Oil/gas/water Decline"
                     End If
@@ -366,9 +366,9 @@ Partial Public Class TableEditWellSegmentForm
             ' decline types. It must therefore exist even for table and reservoir-share models.
             With .ProductionModel.OilWaterDeclineModel
                 'Oil water model: liquid
-                If .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.LimitLiquidRate Then
+                If .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines Then
                     xRow.Cells("Decline Liquid Calculation").Value = indepRateAndCutString
-                ElseIf .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.UseDeclineCurveForLiquid Then
+                ElseIf .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend Then
                     xRow.Cells("Decline Liquid Calculation").Value = rateDeclineString
                 Else
                     xRow.Cells("Decline Liquid Calculation").Value = cutDeclineString
@@ -377,12 +377,12 @@ Partial Public Class TableEditWellSegmentForm
                 'Oil water model: rate
                 With .RateModel
                     Select Case .Equation
-                        Case DeclineModel.DeclineEquation.Exponential
+                        Case DeclineModel.DeclineEquation.ftExponential
                             xRow.Cells("Oil-rate Decline Curve Type").Value = "Exponential"
-                        Case DeclineModel.DeclineEquation.Hyperbolic
+                        Case DeclineModel.DeclineEquation.ftHyperbolic
                             xRow.Cells("Oil-rate Decline Curve Type").Value = "Hyperbolic"
                             xRow.Cells("Oil-rate b").Value = .bh
-                        Case DeclineModel.DeclineEquation.Harmonic
+                        Case DeclineModel.DeclineEquation.ftHarmonic
                             xRow.Cells("Oil-rate Decline Curve Type").Value = "Harmonic"
                         Case Else
                             xRow.Cells("Oil-rate Decline Curve Type").Value = "C-curve"
@@ -394,52 +394,52 @@ Partial Public Class TableEditWellSegmentForm
                     .MoveToPointOnCurves_CumHC(.CumHydrocarbonForInputOfDeclineRate)
                     ' Oil ultimate recovery and plateau cumulatives are divided by 1,000,000
                     ' before conversion. For example, 4,000,000 is shown from 4.
-                    xRow.Cells("Oil-rate Oil Ultimate Recovery").Value = ConvertFromFieldToGuiUnitsString(.TechnicalUR / 1000000, PhysicalQuantityList.Oil, 1, 1)
-                    xRow.Cells(m_Decline_d_OilRateText).Value = ConvertFromFieldToGuiUnitsString(.d_Nominal_PerOperatingYear, PhysicalQuantityList.Quantity, 1, 1)
+                    xRow.Cells("Oil-rate Oil Ultimate Recovery").Value = ConvertFromFieldToGuiUnitsString(.TechnicalUR / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
+                    xRow.Cells(m_Decline_d_OilRateText).Value = ConvertFromFieldToGuiUnitsString(.d_Nominal_PerOperatingYear, PhysicalQuantityList.ftOther, 1, 1)
                     ' Without a plateau, the plateau start cell is emptied and the plateau end is
                     ' still shown. The same applies to the cut curve below.
                     If .UsePlateau Then
-                        xRow.Cells("Cum. Oil at Rate Decline Plateau Start").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart / 1000000, PhysicalQuantityList.Oil, 1, 1)
+                        xRow.Cells("Cum. Oil at Rate Decline Plateau Start").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                     Else
                         xRow.Cells("Cum. Oil at Rate Decline Plateau Start").Value = ""
                     End If
-                    xRow.Cells("Cum. Oil at Rate Decline Plateau End").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd / 1000000, PhysicalQuantityList.Oil, 1, 1)
+                    xRow.Cells("Cum. Oil at Rate Decline Plateau End").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
 
                     .MoveToPointOnCurves_CumHC(.CumHydrocarbonForInputOfRate)
-                    xRow.Cells(m_DeclineInitialOilRateText).Value = ConvertFromFieldToGuiUnitsString(xEntity2.ProductionModel.OilWaterDeclineModel.HydrocarbonRate, PhysicalQuantityList.VolumeLiquid, 1, 1)
+                    xRow.Cells(m_DeclineInitialOilRateText).Value = ConvertFromFieldToGuiUnitsString(xEntity2.ProductionModel.OilWaterDeclineModel.HydrocarbonRate, PhysicalQuantityList.ftLiquidRate, 1, 1)
 
                     Select Case .PredictionStartOption
-                        Case ParameterSpecification.HonourLastHistorical
+                        Case ParameterSpecification.HonorLastPriorHistorical
                             xRow.Cells("Oil-rate Start Option").Value = "Honor last prior historical"
-                        Case ParameterSpecification.HonourLastWellTest
+                        Case ParameterSpecification.HonorLastPriorWellTest
                             xRow.Cells("Oil-rate Start Option").Value = "Honor last prior well-test"
                         Case Else
                             xRow.Cells("Oil-rate Start Option").Value = "User specified"
                     End Select
                     ' The liquid-rate start option and rates come from the oil/water model,
                     ' relative to the oil rate. They do not come from the rate curve itself.
-                    Select Case xEntity2.ProductionModel.OilWaterDeclineModel.LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.OilRate)
-                        Case ParameterSpecification.HonourLastHistorical
+                    Select Case xEntity2.ProductionModel.OilWaterDeclineModel.LiquidRateStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)
+                        Case ParameterSpecification.HonorLastPriorHistorical
                             xRow.Cells("Liquid-rate Start Option").Value = "Honor last prior historical"
-                        Case ParameterSpecification.HonourLastWellTest
+                        Case ParameterSpecification.HonorLastPriorWellTest
                             xRow.Cells("Liquid-rate Start Option").Value = "Honor last prior well-test"
                         Case Else
                             xRow.Cells("Liquid-rate Start Option").Value = "User specified"
                     End Select
-                    xRow.Cells(m_DeclineInitialLiquidRateText).Value = ConvertFromFieldToGuiUnitsString(xEntity2.ProductionModel.OilWaterDeclineModel.LiquidRate_AtChosenStart, PhysicalQuantityList.VolumeLiquid, 1, 1)
-                    xRow.Cells("Terminal Liquid-rate").Value = ConvertFromFieldToGuiUnitsString(xEntity2.ProductionModel.OilWaterDeclineModel.LiquidRate_Terminal, PhysicalQuantityList.VolumeLiquid, 1, 1)
+                    xRow.Cells(m_DeclineInitialLiquidRateText).Value = ConvertFromFieldToGuiUnitsString(xEntity2.ProductionModel.OilWaterDeclineModel.LiquidRate_AtChosenStart, PhysicalQuantityList.ftLiquidRate, 1, 1)
+                    xRow.Cells("Terminal Liquid-rate").Value = ConvertFromFieldToGuiUnitsString(xEntity2.ProductionModel.OilWaterDeclineModel.LiquidRate_Terminal, PhysicalQuantityList.ftLiquidRate, 1, 1)
 
                 End With
 
                 'Oil water model: oil cut
                 With .CutModel
                     Select Case .Equation
-                        Case DeclineModel.DeclineEquation.Exponential
+                        Case DeclineModel.DeclineEquation.ftExponential
                             xRow.Cells("Oil-cut Decline Curve Type").Value = "Exponential"
-                        Case DeclineModel.DeclineEquation.Hyperbolic
+                        Case DeclineModel.DeclineEquation.ftHyperbolic
                             xRow.Cells("Oil-cut Decline Curve Type").Value = "Hyperbolic"
                             xRow.Cells("Oil-cut b").Value = .bh
-                        Case DeclineModel.DeclineEquation.Harmonic
+                        Case DeclineModel.DeclineEquation.ftHarmonic
                             xRow.Cells("Oil-cut Decline Curve Type").Value = "Harmonic"
                         Case Else
                             xRow.Cells("Oil-cut Decline Curve Type").Value = "C-curve"
@@ -449,16 +449,16 @@ Partial Public Class TableEditWellSegmentForm
                     ' For the oil-cut curve, decline values are read at the decline-rate input
                     ' point, and the cut is read only after the second move.
                     .MoveToPointOnCurves_CumHC(.CumHydrocarbonForInputOfDeclineRate)
-                    xRow.Cells("Oil-cut Oil Ultimate Recovery").Value = ConvertFromFieldToGuiUnitsString(.TechnicalUR / 1000000, PhysicalQuantityList.Oil, 1, 1)
+                    xRow.Cells("Oil-cut Oil Ultimate Recovery").Value = ConvertFromFieldToGuiUnitsString(.TechnicalUR / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                     ' The nominal cut decline is scaled by 1,000,000 before unit conversion. For
                     ' example, 0.0000025 becomes 2.5.
-                    xRow.Cells(m_Decline_d_OilCutText).Value = ConvertFromFieldToGuiUnitsString(.d_Nominal * 1000000, PhysicalQuantityList.RateOfDeclineCut, 1, 1)
+                    xRow.Cells(m_Decline_d_OilCutText).Value = ConvertFromFieldToGuiUnitsString(.d_Nominal * 1000000, PhysicalQuantityList.ftInverseLiquid, 1, 1)
                     If .UsePlateau Then
-                        xRow.Cells("Cum. Oil at Cut Decline Plateau Start").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart / 1000000, PhysicalQuantityList.Oil, 1, 1)
+                        xRow.Cells("Cum. Oil at Cut Decline Plateau Start").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
                     Else
                         xRow.Cells("Cum. Oil at Cut Decline Plateau Start").Value = ""
                     End If
-                    xRow.Cells("Cum. Oil at Cut Decline Plateau End").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd / 1000000, PhysicalQuantityList.Oil, 1, 1)
+                    xRow.Cells("Cum. Oil at Cut Decline Plateau End").Value = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd / 1000000, PhysicalQuantityList.ftLiquidCumulative, 1, 1)
 
                     .MoveToPointOnCurves_CumHC(.CumHydrocarbonForInputOfRate)
                     ' The cell shows water cut, derived from the hydrocarbon cut at the rate input
@@ -466,9 +466,9 @@ Partial Public Class TableEditWellSegmentForm
                     xRow.Cells(m_DeclineInitialWcText).Value = 1.0 - .HydrocarbonCut
 
                     Select Case .PredictionStartOption
-                        Case ParameterSpecification.HonourLastHistorical
+                        Case ParameterSpecification.HonorLastPriorHistorical
                             xRow.Cells("Water-cut Start Option").Value = "Honor last prior historical"
-                        Case ParameterSpecification.HonourLastWellTest
+                        Case ParameterSpecification.HonorLastPriorWellTest
                             xRow.Cells("Water-cut Start Option").Value = "Honor last prior well-test"
                         Case Else
                             xRow.Cells("Water-cut Start Option").Value = "User specified"
@@ -480,12 +480,12 @@ Partial Public Class TableEditWellSegmentForm
             ' table is used.
             xRow.Cells("Honor Table Shut-In Periods").Value = .ProductionModel.TableFromProfile.HonourShutInPeriods
 
-            xRow.Cells("Rates Multiplier").Value = ConvertFromFieldToGuiUnitsString(.RateMultiplier, PhysicalQuantityList.Quantity, 1, 1)
-            xRow.Cells("Reserves Multiplier").Value = ConvertFromFieldToGuiUnitsString(.ReservesMultiplier, PhysicalQuantityList.Quantity, 1, 1)
-            xRow.Cells("Value Multiplier").Value = ConvertFromFieldToGuiUnitsString(.ValueMultiplier, PhysicalQuantityList.Quantity, 1, 1)
+            xRow.Cells("Rates Multiplier").Value = ConvertFromFieldToGuiUnitsString(.RateMultiplier, PhysicalQuantityList.ftOther, 1, 1)
+            xRow.Cells("Reserves Multiplier").Value = ConvertFromFieldToGuiUnitsString(.ReservesMultiplier, PhysicalQuantityList.ftOther, 1, 1)
+            xRow.Cells("Value Multiplier").Value = ConvertFromFieldToGuiUnitsString(.ValueMultiplier, PhysicalQuantityList.ftOther, 1, 1)
 
-            xRow.Cells("Ramp-up Duration").Value = ConvertFromFieldToGuiUnitsString(.RampUpDuration, PhysicalQuantityList.Quantity, 1, 1)
-            xRow.Cells("Ramp-up Start Fraction").Value = ConvertFromFieldToGuiUnitsString(.RampUpStartFraction, PhysicalQuantityList.Quantity, 1, 1)
+            xRow.Cells("Ramp-up Duration").Value = ConvertFromFieldToGuiUnitsString(.RampUpDuration, PhysicalQuantityList.ftOther, 1, 1)
+            xRow.Cells("Ramp-up Start Fraction").Value = ConvertFromFieldToGuiUnitsString(.RampUpStartFraction, PhysicalQuantityList.ftOther, 1, 1)
 
             ' Column names and physical quantities for the UDF weights come from the model. Gas
             ' weights also take the model's own conversion multiplier.
@@ -494,42 +494,42 @@ Partial Public Class TableEditWellSegmentForm
             xRow.Cells(UdfProducedGasWeightColumnName).Value = ConvertFromFieldToGuiUnitsString(.UdfProdGasWeight, ParentModel.UdfGasWeightPhysicalQuantity, ParentModel.UdfGasWeightFieldToMetricConversionMultiplier, 1)
             xRow.Cells(UdfLiftGasWeightColumnName).Value = ConvertFromFieldToGuiUnitsString(.UdfLiftGasWeight, ParentModel.UdfGasWeightPhysicalQuantity, ParentModel.UdfGasWeightFieldToMetricConversionMultiplier, 1)
 
-            xRow.Cells("Max Oil Rate").Value = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.VolumeLiquid, 1, 1)
-            xRow.Cells("Max Water Rate").Value = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.VolumeLiquid, 1, 1)
-            xRow.Cells("Max Liquid Rate").Value = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.VolumeLiquid, 1, 1)
-            xRow.Cells("Max Total Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.SmallVolumeGas, 0.001, 1)
-            xRow.Cells("Max LiftGas Rate").Value = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.SmallVolumeGas, 0.001, 1)
-            xRow.Cells("Max Produced Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.SmallVolumeGas, 0.001, 1)
+            xRow.Cells("Max Oil Rate").Value = ConvertFromFieldToGuiUnitsString(.OilConstraint, PhysicalQuantityList.ftLiquidRate, 1, 1)
+            xRow.Cells("Max Water Rate").Value = ConvertFromFieldToGuiUnitsString(.WaterConstraint, PhysicalQuantityList.ftLiquidRate, 1, 1)
+            xRow.Cells("Max Liquid Rate").Value = ConvertFromFieldToGuiUnitsString(.LiquidConstraint, PhysicalQuantityList.ftLiquidRate, 1, 1)
+            xRow.Cells("Max Total Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.TotalGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1)
+            xRow.Cells("Max LiftGas Rate").Value = ConvertFromFieldToGuiUnitsString(.LiftGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1)
+            xRow.Cells("Max Produced Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.ProdGasConstraint, PhysicalQuantityList.ftGasRate, 0.001, 1)
 
             Select Case .TGLRConstraintOption
-                Case ParameterSpecification.HonourLastHistorical
+                Case ParameterSpecification.HonorLastPriorHistorical
                     xRow.Cells("Min TGLR Option").Value = "Honor last prior historical"
-                Case ParameterSpecification.HonourLastWellTest
+                Case ParameterSpecification.HonorLastPriorWellTest
                     xRow.Cells("Min TGLR Option").Value = "Honor last prior well-test"
                 Case Else
                     xRow.Cells("Min TGLR Option").Value = "User specified"
             End Select
 
-            xRow.Cells("Min TGLR (for gaslift)").Value = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.GOR, 1, 1)
+            xRow.Cells("Min TGLR (for gaslift)").Value = ConvertFromFieldToGuiUnitsString(.TGLRConstraint, PhysicalQuantityList.ftGOR, 1, 1)
             xRow.Cells("TGLR only below Max LiftGas").Value = .TGLRonlyBelowMaxLiftGas
 
 
             With .TopChoke
-                xRow.Cells("Abandonment Oil Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.VolumeLiquid, 1, 1)
-                xRow.Cells("Abandonment Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.SmallVolumeGas, 0.001, 1)
+                xRow.Cells("Abandonment Oil Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentOilRate, PhysicalQuantityList.ftLiquidRate, 1, 1)
+                xRow.Cells("Abandonment Gas Rate").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, 0.001, 1)
                 ' The abandonment water-cut is written as a raw number without unit conversion.
                 xRow.Cells("Abandonment Water-cut").Value = .AbandonmentWaterCut
-                xRow.Cells("Abandonment GOR").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.GOR, 1, 1)
+                xRow.Cells("Abandonment GOR").Value = ConvertFromFieldToGuiUnitsString(.AbandonmentPGOR, PhysicalQuantityList.ftGOR, 1, 1)
             End With
 
-            xRow.Cells("Power used base load").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.Quantity, 1, 1)
+            xRow.Cells("Power used base load").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedConstant, PhysicalQuantityList.ftOther, 1, 1)
 
-            xRow.Cells("Power used for Oil").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.PowerPerDay, 1, 1)
-            xRow.Cells("Power used for Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.PowerPerDay, 1, 1)
-            xRow.Cells("Power used for Total Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.PowerPerMscf, 1, 1)
-            xRow.Cells("Power used for Lift Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.PowerPerMscf, 1, 1)
-            xRow.Cells("Power used for Injection Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.PowerPerDay, 1, 1)
-            xRow.Cells("Power used for Injection Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.PowerPerMscf, 1, 1)
+            xRow.Cells("Power used for Oil").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Oil, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+            xRow.Cells("Power used for Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.Water, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+            xRow.Cells("Power used for Total Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.TotalGas, PhysicalQuantityList.ftInverseGas, 1, 1)
+            xRow.Cells("Power used for Lift Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.LiftGas, PhysicalQuantityList.ftInverseGas, 1, 1)
+            xRow.Cells("Power used for Injection Water").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionWater, PhysicalQuantityList.ftInverseLiquid, 1, 1)
+            xRow.Cells("Power used for Injection Gas").Value = ConvertFromFieldToGuiUnitsString(.PowerUsedPerFluid.InjectionGas, PhysicalQuantityList.ftInverseGas, 1, 1)
 
             ' A missing project is shown as a single space, not an empty string.
             If IsNothing(.Well.Project) Then
@@ -550,27 +550,27 @@ Partial Public Class TableEditWellSegmentForm
 
             With xRow.Cells("Pressure Datum Shift Option")
                 Select Case xEntity2.PressureDatumShiftOption
-                    Case ParameterSpecification.HonourLastHistorical
+                    Case ParameterSpecification.HonorLastPriorHistorical
                         .Value = "Honor last prior historical"
-                    Case ParameterSpecification.HonourLastWellTest
+                    Case ParameterSpecification.HonorLastPriorWellTest
                         .Value = "Honor last prior well-test"
                     Case Else
                         .Value = "User specified"
                 End Select
             End With
 
-            xRow.Cells("Reservoir-Well Datum Shift").Value = ConvertFromFieldToGuiUnitsString(xEntity2.ReservoirWellDatumShift, PhysicalQuantityList.Pressure, 1, 1)
-            xRow.Cells("Well-Tubing Datum Shift").Value = ConvertFromFieldToGuiUnitsString(xEntity2.NodeToPipelineDatumShift, PhysicalQuantityList.Pressure, 1, 1)
+            xRow.Cells("Reservoir-Well Datum Shift").Value = ConvertFromFieldToGuiUnitsString(xEntity2.ReservoirWellDatumShift, PhysicalQuantityList.ftPressure, 1, 1)
+            xRow.Cells("Well-Tubing Datum Shift").Value = ConvertFromFieldToGuiUnitsString(xEntity2.NodeToPipelineDatumShift, PhysicalQuantityList.ftPressure, 1, 1)
 
             ' Every inflow equation other than Linear/Vogel is shown as gas pseudo-pressure.
-            If xEntity2.InflowEquation = WellProperties.InflowEquationTypes.LinearVogel Then
+            If xEntity2.InflowEquation = WellProperties.InflowEquationTypes.Linear Then
                 xRow.Cells("Inflow Equation").Value = "Linear/Vogel"
             Else
                 xRow.Cells("Inflow Equation").Value = "GasPseudoPressure"
             End If
 
             Select Case xEntity2.LocalReservoirPressureOption
-                Case WellProperties.LocalReservoirPressureOptions.FromReservoirPressure
+                Case WellProperties.LocalReservoirPressureOptions.FromReservoir
                     xRow.Cells("Local Reservoir Pressure Option").Value = "From Reservoir"
                 Case WellProperties.LocalReservoirPressureOptions.FromWellTableBHP
                     xRow.Cells("Local Reservoir Pressure Option").Value = "From Well Table BHP"
@@ -588,19 +588,19 @@ Partial Public Class TableEditWellSegmentForm
             If .InitialLiquidPI < 1.0E+20 Then
                 ' Gas-rate-based wells and wells on a gas injection network show PI as an inverse
                 ' flow resistance. All others show it as a liquid PI.
-                If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasRateBased Or _
-                     .Well.ParentNetwork.NetworkType = NetworkTypeList.GasInjectionNetwork Then
+                If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Or _
+                     .Well.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection Then
 
-                    xRow.Cells("Productivity Index").Value = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.InverseFlowResistance, 1, 1)
+                    xRow.Cells("Productivity Index").Value = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.ftGasProdIndex, 1, 1)
                 Else
-                    xRow.Cells("Productivity Index").Value = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.LiquidPI, 1, 1)
+                    xRow.Cells("Productivity Index").Value = ConvertFromFieldToGuiUnitsString(.InitialLiquidPI, PhysicalQuantityList.ftLiquidProdIndex, 1, 1)
                 End If
             Else
                 xRow.Cells("Productivity Index").Value = ""
             End If
 
-            xRow.Cells("Pseudo-pressure A").Value = ConvertFromFieldToGuiUnitsString(.GPP_A, PhysicalQuantityList.GasPseudoPressure, 1, 1)
-            xRow.Cells("Pseudo-pressure F").Value = ConvertFromFieldToGuiUnitsString(.GPP_F, PhysicalQuantityList.GasPseudoPressureArea, 1, 1)
+            xRow.Cells("Pseudo-pressure A").Value = ConvertFromFieldToGuiUnitsString(.GPP_A, PhysicalQuantityList.ftGpp_A, 1, 1)
+            xRow.Cells("Pseudo-pressure F").Value = ConvertFromFieldToGuiUnitsString(.GPP_F, PhysicalQuantityList.ftGpp_F, 1, 1)
 
             ' Only the Disabled status clears the Enabled box. Every other node state shows as
             ' enabled.

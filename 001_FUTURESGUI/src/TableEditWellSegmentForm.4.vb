@@ -82,7 +82,7 @@ Partial Public Class TableEditWellSegmentForm
         cbc = DGVEditTable.Columns("Join of Table to History")
         ' Unsorted keeps the options in the order they are added here.
         cbc.Sorted = False
-        cbc.Items.AddRange({TableFromDbProfile.TableJoinOptions.NoJoin.GetEnumDescription, TableFromDbProfile.TableJoinOptions.OilTo0OperDaysTo1.GetEnumDescription})
+        cbc.Items.AddRange({TableFromDbProfile.TableJoinOptions.StandardJoin.GetEnumDescription, TableFromDbProfile.TableJoinOptions.SpecifyPoints.GetEnumDescription})
 
         cbc = DGVEditTable.Columns("Table Look-up By")
         cbc.Items.AddRange({"Cumulative Oil", "Cumulative Prod Gas ", "Operating Days", "Cumulative Inj Gas", "Cumulative Inj Water"})

@@ -74,7 +74,7 @@ Partial Public Class TableEditWellSegmentForm
 
                     ' The cumulative-value cells are editable only when the join text equals
                     ' the NormalPhaseRate description exactly.
-                    If CStr(currentRow.Cells("Join of Table to History").Value) = EnumDescriptorUtilities.GetEnumDescription(TableFromDbProfile.TableJoinOptions.NormalPhaseRate) Then
+                    If CStr(currentRow.Cells("Join of Table to History").Value) = EnumDescriptorUtilities.GetEnumDescription(TableFromDbProfile.TableJoinOptions.SpecifyPoints) Then
                         JoinTableWellsIsAllowed = True
                     End If
                 End If

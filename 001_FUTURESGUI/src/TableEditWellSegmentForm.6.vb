@@ -80,33 +80,33 @@ Partial Public Class TableEditWellSegmentForm
         Else
             'this option is not active; set cumulatives at start from data in table
             xWell.ReadCumsAtPredStartFromHistFlag = False
-            If xWell.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.Production Then
+            If xWell.ParentNetwork.NetworkType = FUTURES.Core.NetworkTypeList.ftProduction Then
                 If IsNumeric(xRow.Cells("Oil at start").Value) Then
-                    xWell.CumOilAtPredStart = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil at start").Value), PhysicalQuantityList.kst, 1.0#, 1.0#)
+                    xWell.CumOilAtPredStart = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil at start").Value), PhysicalQuantityList.ftLiquidCumulative, 1.0#, 1.0#)
                 Else
                     xWell.CumOilAtPredStart = 0
                 End If
 
                 If IsNumeric(xRow.Cells("Total Gas at start").Value) Then
-                    xWell.CumProdGasAtPredStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Total Gas at start").Value), PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
+                    xWell.CumProdGasAtPredStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Total Gas at start").Value), PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
                 Else
                     xWell.CumProdGasAtPredStart = 0
                 End If
 
                 If IsNumeric(xRow.Cells("Water at start").Value) Then
-                    xWell.CumWaterAtPredStart = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water at start").Value), PhysicalQuantityList.kst, 1.0#, 1.0#)
+                    xWell.CumWaterAtPredStart = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water at start").Value), PhysicalQuantityList.ftLiquidCumulative, 1.0#, 1.0#)
                 Else
                     xWell.CumWaterAtPredStart = 0
                 End If
             Else
                 If IsNumeric(xRow.Cells("Total Gas at start").Value) Then
-                    xWell.CumGasInjAtPredStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Total Gas at start").Value), PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
+                    xWell.CumGasInjAtPredStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Total Gas at start").Value), PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
                 Else
                     xWell.CumGasInjAtPredStart = 0
                 End If
 
                 If IsNumeric(xRow.Cells("Water at start").Value) Then
-                    xWell.CumWaterInjAtPredStart = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water at start").Value), PhysicalQuantityList.kst, 1.0#, 1.0#)
+                    xWell.CumWaterInjAtPredStart = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Water at start").Value), PhysicalQuantityList.ftLiquidCumulative, 1.0#, 1.0#)
                 Else
                     xWell.CumWaterInjAtPredStart = 0
                 End If
@@ -117,7 +117,7 @@ Partial Public Class TableEditWellSegmentForm
             Case "Simple"
                 xWell.ProfileType = Core.Well.ProfileTypes.Simple
             Case "Infill"
-                xWell.ProfileType = Core.Well.ProfileTypes.Accelerate
+                xWell.ProfileType = Core.Well.ProfileTypes.Infill
             Case "Incremental"
                 xWell.ProfileType = Core.Well.ProfileTypes.Increment
         End Select
@@ -127,13 +127,13 @@ Partial Public Class TableEditWellSegmentForm
                 Case "Reservoir"
                     xWell.IncrementRecipient = Core.Well.IncrementRecipients.Reservoir
                 Case "Node (all wells)"
-                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.Node
+                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeAllLowerWells
                 Case "Node (direct descendent wells)"
-                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeImmediateWells
+                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeDirectDescendentWells
                 Case "Node (all wells) With Same Reservoir"
-                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeSameReservoir
+                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeAllLowerWellsWithSameReservoir
                 Case "Node (direct descendent wells) With Same Reservoir"
-                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeImmediateWellsSameReservoir
+                    xWell.IncrementRecipient = Core.Well.IncrementRecipients.NodeDirectDescendentWellsWithSameReservoir
                 Case "Individual well"
                     xWell.IncrementRecipient = Core.Well.IncrementRecipients.IndividualWell
                     xWell.SingleWellForIncAcc = ParentModel.WellSegmentFoundFromName(CStr(xRow.Cells("Name of Single Well for Acc./Incr.").Value), False)
@@ -153,28 +153,28 @@ Partial Public Class TableEditWellSegmentForm
             If Not CBool(xRow.Cells("Enabled").Value) Then
                 .Status = NodeStates.Disabled
             Else
-                If .ParentNodeProperties.Status <= NodeStates.PredictionStartOfCandidateNode Then
-                    .Status = NodeStates.PredictionStartOfCandidateNode
+                If .ParentNodeProperties.Status <= NodeStates.AncestorDisabled Then
+                    .Status = NodeStates.AncestorDisabled
                 Else
-                    .Status = NodeStates.PredictionStart
+                    .Status = NodeStates.Enabled
                 End If
             End If
             .UptimeFactor = TextToNumericVar(CStr(xRow.Cells("Well Uptime").Value), 1.0#, Double.NaN)
-            .ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("BHP Limit").Value), PhysicalQuantityList.pressure, 1.0#, 1.0#)
+            .ManifoldPressureLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("BHP Limit").Value), PhysicalQuantityList.ftPressure, 1.0#, 1.0#)
             If CBool(xRow.Cells("Calculate THP").Value) Then
-                .PressureCalcType = NodeProperties.PressureCalcTypes.NodePressureIsChoke
+                .PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable
             Else
-                .PressureCalcType = NodeProperties.PressureCalcTypes.NodePressureIsArbitrary
+                .PressureCalcType = NodeProperties.PressureCalcTypes.None
             End If
             'For historical sections set the THP limit option if required, otherwise use supplied limit
             Select Case CStr(xRow.Cells("THP Limit Option").Value)
                 Case "Honor last prior historical"
-                    .ThpLimitOption = Core.ParameterSpecification.UseLastPriorHistorical
+                    .ThpLimitOption = Core.ParameterSpecification.HonorLastPriorHistorical
                 Case "Honor last prior well-test"
-                    .ThpLimitOption = Core.ParameterSpecification.UseLastPriorWellTest
+                    .ThpLimitOption = Core.ParameterSpecification.HonorLastPriorWellTest
                 Case Else
-                    .ThpLimitOption = Core.ParameterSpecification.InputValueChangedWithCalenderTime
-                    .ThpLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("THP Limit").Value), PhysicalQuantityList.pressure, 1.0#, 1.0#)
+                    .ThpLimitOption = Core.ParameterSpecification.UserSpecified
+                    .ThpLimit = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("THP Limit").Value), PhysicalQuantityList.ftPressure, 1.0#, 1.0#)
             End Select
 
             .CreatePipelineFromLongName(CStr(xRow.Cells("Tubing Name").Value))
@@ -186,13 +186,13 @@ Partial Public Class TableEditWellSegmentForm
             .Well.ReportFlowPressureRelationFlag = CBool(xRow.Cells("Report Flow-Pressure Relation").Value)
 
             If IsNumeric(xRow.Cells("Original oil density").Value) Then
-                .APIatZeroCumOil = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Original oil density").Value), PhysicalQuantityList.API, 1.0#, 1.0#)
+                .APIatZeroCumOil = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Original oil density").Value), PhysicalQuantityList.ftOilDensity, 1.0#, 1.0#)
             Else
                 .APIatZeroCumOil = Double.NaN
             End If
 
             If IsNumeric(xRow.Cells("dDensity_dCumOil").Value) Then
-                .delAPI_delCumOil = 0.000001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dDensity_dCumOil").Value), PhysicalQuantityList.kst, 1.0#, 1.0#)
+                .delAPI_delCumOil = 0.000001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("dDensity_dCumOil").Value), PhysicalQuantityList.ftLiquidCumulative, 1.0#, 1.0#)
             Else
                 .delAPI_delCumOil = Double.NaN
             End If
@@ -206,9 +206,9 @@ Partial Public Class TableEditWellSegmentForm
                     'the activity IS in the activity group
                     Select Case CStr(xRow.Cells("Activity Group Link").Value)
                         Case "Link to Group Start"
-                            .CompletionLinkage = ActivityProperties.LinkageToGroup.LinkageToStart
+                            .CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupStart
                         Case Else   'this also deals with the old ("Link to Predecessor") and "Link to Group End" option
-                            .CompletionLinkage = ActivityProperties.LinkageToGroup.LinkageToEnd
+                            .CompletionLinkage = ActivityProperties.LinkageToGroup.ToGroupEnd
                     End Select
 
                     Dim tempLag As Double
@@ -223,7 +223,7 @@ Partial Public Class TableEditWellSegmentForm
                     .TerminationDate = CDate(xRow.Cells("Date on stream").Value)
                 End If
 
-                .Cost = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cost").Value), PhysicalQuantityList.money, 1.0#, 1.0#)
+                .Cost = 1000000.0# * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cost").Value), PhysicalQuantityList.ftOther, 1.0#, 1.0#)
                 .Well.CurrencyUnit = CStr(xRow.Cells("Currency").Value)
                 .Well.CashFlowName = CStr(xRow.Cells("Cash-Flow").Value)
             End If
@@ -231,11 +231,11 @@ Partial Public Class TableEditWellSegmentForm
             'fitting options
             Select Case CStr(xRow.Cells("Decline Fit Method").Value)
                 Case "Autofit to historical data"
-                    .ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.HistoricalData
+                    .ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.AutoFitHistoricalData
                 Case "Autofit to welltest data"
-                    .ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.WellTestData
+                    .ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.AutoFitWellTestData
                 Case Else
-                    .ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.NoFit
+                    .ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters
             End Select
 
             If CStr(xRow.Cells("Primary Control").Value) = "Rates" Then
@@ -246,16 +246,16 @@ Partial Public Class TableEditWellSegmentForm
 
             Select Case CStr(xRow.Cells("Production Model").Value)
                 Case "Constant II"
-                    If .Well.ParentNetwork.NetworkType = NetworkTypeList.Production Then
+                    If .Well.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         Throw New ApplicationException(.Name & " cannot be set to use a 'Constant Injectivity Index' production model, since the well is a producer")
                     Else
-                        .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.ConstantII
+                        .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.ConstantPI
                     End If
                 Case "Share of Reservoir Model"
-                    .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.FromReservoir
+                    .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Reservoir
                     .ShareOfReservoirProductionUserSpecified = TextToNumericVar(CStr(xRow.Cells("Share of Production").Value), 1.0#, Double.NaN)
                 Case "Well Table"
-                    .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Conventional
+                    .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table
                     Dim numberOfAdjPoints As Integer
                     If IsNumeric(xRow.Cells("Number of Points").Value) Then
                         numberOfAdjPoints = CInt(xRow.Cells("Number of Points").Value)
@@ -272,17 +272,17 @@ Partial Public Class TableEditWellSegmentForm
                     .ProductionModel.SetIsAdjustable(CBool(xRow.Cells("Adjustable Table").Value), True)
                     Select Case CStr(xRow.Cells("Table Look-up By").Value)
                         Case "Cumulative Oil"
-                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumOil)
+                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOil)
                         Case "Cumulative Prod Gas "
-                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumGas)
+                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftProdGas)
                         Case "Operating Days"
-                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.OperatingTime)
+                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOperatingDays)
                         Case "Cumulative Inj Gas"
-                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumGasInj)
+                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftInjectionGas)
                         Case "Cumulative Inj Water"
-                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumWaterInj)
+                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftInjectionWater)
                         Case Else
-                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.CumOil)
+                            .ProductionModel.TableFromProfile.SetIndexVariable(TableIndexVariables.ftOil)
                     End Select
 
                     If .ProductionModel.TableIsAdjustable Then
@@ -298,26 +298,26 @@ Partial Public Class TableEditWellSegmentForm
                         End If
 
 
-                        If .ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.JoinTableAndHistoriicalProfilesOnCumVariable Then
+                        If .ProductionModel.TableFromProfile.JoinOption = TableFromDbProfile.TableJoinOptions.SpecifyPoints Then
                             Dim tableCumulativeVariableValue As Double
                             Dim histCumulativeVariableValue As Double
 
                             Select Case .ProductionModel.Table.IndexVariable
-                                Case TableIndexVariables.CumGas
+                                Case TableIndexVariables.ftProdGas
                                     tableCumulativeVariableValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Table Cumulative Value").Value),
-                                         PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
+                                         PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
                                     histCumulativeVariableValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Historical Cumulative Value").Value),
-                                         PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
-                                Case TableIndexVariables.OperatingTime
+                                         PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
+                                Case TableIndexVariables.ftOperatingDays
                                     tableCumulativeVariableValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Table Cumulative Value").Value),
-                                        PhysicalQuantityList.percent, 1.0#, 1.0#)
+                                        PhysicalQuantityList.ftOther, 1.0#, 1.0#)
                                     histCumulativeVariableValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Historical Cumulative Value").Value),
-                                       PhysicalQuantityList.percent, 1.0#, 1.0#)
+                                       PhysicalQuantityList.ftOther, 1.0#, 1.0#)
                                 Case Else
                                     tableCumulativeVariableValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Table Cumulative Value").Value),
-                                         PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                                         PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                     histCumulativeVariableValue = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Historical Cumulative Value").Value),
-                                         PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                                         PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                             End Select
 
                             .ProductionModel.TableFromProfile.JoinTableCumulative = tableCumulativeVariableValue
@@ -327,24 +327,24 @@ Partial Public Class TableEditWellSegmentForm
 
                 Case "Gas Decline", "Oil/gas/water Decline"
                     If CStr(xRow.Cells("Production Model").Value) = "Gas Decline" Then
-                        .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Gas
+                        .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly
                     Else
-                        .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.OilWater
+                        .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline
                     End If
                     Dim typeOfGasCalculation As String = CStr(xRow.Cells("Type of Gas Calculation").Value)
-                    If typeOfGasCalculation = "Gas-rate decline" Or .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Gas Then
-                        .ProductionModel.GasOptionWithDecline = FUTURES.Core.ProductionModel.GasOptionsWithDecline.GasRateCurvesFit
+                    If typeOfGasCalculation = "Gas-rate decline" Or .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
+                        .ProductionModel.GasOptionWithDecline = FUTURES.Core.ProductionModel.GasOptionsWithDecline.DeclineModel
                         With .ProductionModel.GasDeclineModel
                             Select Case CStr(xRow.Cells("Gas-rate Decline Curve Type").Value)
                                 Case "Exponential"
-                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Exponential
+                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftExponential
                                 Case "Hyperbolic"
-                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Hyperbolic
+                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftHyperbolic
                                     .bh = Val(xRow.Cells("Gas-rate b").Value)
                                 Case "Harmonic"
-                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Harmonic
+                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftHarmonic
                                 Case "C-curve"
-                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.C
+                                    .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftCcurve
                                     .ac = Val(xRow.Cells("Gas-rate a").Value)
                                     .bc = Val(xRow.Cells("Gas-rate b").Value)
                             End Select
@@ -352,7 +352,7 @@ Partial Public Class TableEditWellSegmentForm
                             'Read data about ultimate recovery
                             If ParentModel.UserInputsDeclineRateNotUR = False Then
                                 .TechnicalUR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas-rate Gas Ultimate Recovery").Value),
-                                      PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
+                                      PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
                             End If
 
                             'Read terminal CumHC
@@ -361,30 +361,30 @@ Partial Public Class TableEditWellSegmentForm
                             Else
                                 .UsePlateau = True
                                 .CumHydrocarbonAtPlateauStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cum. Gas at Decline Plateau Start").Value),
-                            PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
+                            PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
                             End If
                             .CumHydrocarbonAtPlateauEnd = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cum. Gas at Decline Plateau End").Value),
-                                PhysicalQuantityList.bCuFt, 1000000000.0#, 1000000.0#)
+                                PhysicalQuantityList.ftGasCumulative, 1000000000.0#, 1000000.0#)
                             'Read Pred Start option
                             Select Case CStr(xRow.Cells("Gas-rate Start Option").Value)
                                 Case "Honor last prior historical"
-                                    .PredictionStartOption = Core.ParameterSpecification.UseLastPriorHistorical
+                                    .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorHistorical
                                 Case "Honor last prior well-test"
-                                    .PredictionStartOption = Core.ParameterSpecification.UseLastPriorWellTest
+                                    .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorWellTest
                                 Case Else
-                                    .PredictionStartOption = Core.ParameterSpecification.InputValueChangedWithCalenderTime
-                                    If .ParentModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.NoFit Then
+                                    .PredictionStartOption = Core.ParameterSpecification.UserSpecified
+                                    If .ParentModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                         If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
-                                            .HydrocarbonRateOnPlateau(False) = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialGasRateText).Value), PhysicalQuantityList.mscfd, 1000.0#, 1.0#)
+                                            .HydrocarbonRateOnPlateau(False) = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialGasRateText).Value), PhysicalQuantityList.ftGasRate, 1000.0#, 1.0#)
                                         Else
-                                            .SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialGasRateText).Value), PhysicalQuantityList.mscfd, 1000.0#, 1.0#), xWellProperties.CumProdGasAtPredStart())
+                                            .SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialGasRateText).Value), PhysicalQuantityList.ftGasRate, 1000.0#, 1.0#), xWellProperties.CumProdGasAtPredStart())
                                         End If
                                     End If
                             End Select
                             If ParentModel.UserInputsDeclineRateNotUR = True Then
 
                                 Dim declineRateAtPlateauEnd As Double = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_Decline_d_GasRateText).Value),
-                                       PhysicalQuantityList.yearDecline, 1.0#, 1.0#) / 365.25
+                                       PhysicalQuantityList.ftOther, 1.0#, 1.0#) / 365.25
 
                                 Dim cumHCAtDeclineStart As Double
                                 Dim QAtDeclineStart As Double
@@ -398,7 +398,7 @@ Partial Public Class TableEditWellSegmentForm
                                 End If
                                 Dim cumHCAtDeclineEnd As Double = cumHCAtDeclineStart
 
-                                If .PredictionStartOption <> Core.ParameterSpecification.InputValueChangedWithCalenderTime Then
+                                If .PredictionStartOption <> Core.ParameterSpecification.UserSpecified Then
                                     'we need to use Q at start and start as additional points
                                     QAtDeclineStart = .dQ_dXatPointThatPredictionStartHonours
                                     cumHCAtDeclineEnd = .CumHydrocarbonAtPointThatPredictionStartHonours
@@ -408,19 +408,19 @@ Partial Public Class TableEditWellSegmentForm
                             End If
 
 
-                            If xWellProperties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Gas Then
-                                .Cgr_Terminal = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal CGR").Value), PhysicalQuantityList.bbl_mscf, 1.0#, 1.0#)
-                                .Wgr_Terminal = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal WGR").Value), PhysicalQuantityList.bbl_mscf, 1.0#, 1.0#)
+                            If xWellProperties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
+                                .Cgr_Terminal = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal CGR").Value), PhysicalQuantityList.ftCGR, 1.0#, 1.0#)
+                                .Wgr_Terminal = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal WGR").Value), PhysicalQuantityList.ftCGR, 1.0#, 1.0#)
                                 .IsCgrChangingInPlateau = CBool(xRow.Cells("CGR changing in Plateau").Value)
                                 Select Case CStr(xRow.Cells("CGR/WGR Start Option").Value)
                                     Case "Honor last prior historical"
-                                        .CgrWgrStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = FUTURES.Core.ParameterSpecification.UseLastPriorHistorical
+                                        .CgrWgrStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = FUTURES.Core.ParameterSpecification.HonorLastPriorHistorical
                                     Case "Honor last prior well-test"
-                                        .CgrWgrStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = FUTURES.Core.ParameterSpecification.UseLastPriorWellTest
+                                        .CgrWgrStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = FUTURES.Core.ParameterSpecification.HonorLastPriorWellTest
                                     Case Else
-                                        .CgrWgrStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = Core.ParameterSpecification.InputValueChangedWithCalenderTime
-                                        .Cgr_AtChosenStart = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialCgrText).Value), PhysicalQuantityList.bbl_mscf, 1.0#, 1.0#)
-                                        .Wgr_AtChosenStart = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialWgrText).Value), PhysicalQuantityList.bbl_mscf, 1.0#, 1.0#)
+                                        .CgrWgrStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = Core.ParameterSpecification.UserSpecified
+                                        .Cgr_AtChosenStart = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialCgrText).Value), PhysicalQuantityList.ftCGR, 1.0#, 1.0#)
+                                        .Wgr_AtChosenStart = 0.001 * ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialWgrText).Value), PhysicalQuantityList.ftCGR, 1.0#, 1.0#)
                                 End Select
                             End If
                         End With
@@ -429,10 +429,10 @@ Partial Public Class TableEditWellSegmentForm
                         'Gas decline option
                         .ProductionModel.GasOptionWithDecline = FUTURES.Core.ProductionModel.GasOptionsWithDecline.FGLRtrend
                         With .ProductionModel.FGLRmodel
-                            .InitialFGLR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Initial free-gas / liquid ratio").Value), PhysicalQuantityList.mass_weight_per_mass_weight, 1.0#, 1.0#)
-                            .EquilibriumFGLR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Equilibrium free-gas / liquid ratio").Value), PhysicalQuantityList.mass_weight_per_mass_weight, 1.0#, 1.0#)
+                            .InitialFGLR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Initial free-gas / liquid ratio").Value), PhysicalQuantityList.ftGOR, 1.0#, 1.0#)
+                            .EquilibriumFGLR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Equilibrium free-gas / liquid ratio").Value), PhysicalQuantityList.ftGOR, 1.0#, 1.0#)
                             .GasBreakThroughHalfLife = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Gas breakthrough").Value),
-                                 PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                                 PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                         End With
                     ElseIf typeOfGasCalculation = "GOR trend" Then
 
@@ -446,15 +446,15 @@ Partial Public Class TableEditWellSegmentForm
                         'Water decline option
                         Select Case CStr(xRow.Cells("Decline Liquid Calculation").Value)
                             Case indepRateAndCutString
-                                .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRate
+                                .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines
                                 cutNeeded = True
                                 rateNeeded = True
                             Case cutDeclineString
-                                .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDecline
+                                .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend
                                 cutNeeded = True
                                 liquidRateNeeded = True
                             Case rateDeclineString
-                                .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDecline
+                                .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
                                 rateNeeded = True
                                 liquidRateNeeded = True
                         End Select
@@ -462,14 +462,14 @@ Partial Public Class TableEditWellSegmentForm
                             With .RateModel
                                 Select Case CStr(xRow.Cells("Oil-rate Decline Curve Type").Value)
                                     Case "Exponential"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Exponential
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftExponential
                                     Case "Hyperbolic"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Hyperbolic
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftHyperbolic
                                         .bh = Val(xRow.Cells("Oil-rate b").Value)
                                     Case "Harmonic"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Harmonic
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftHarmonic
                                     Case "C-curve"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.C
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftCcurve
                                         .ac = Val(xRow.Cells("Oil-rate a").Value)
                                         .bc = Val(xRow.Cells("Oil-rate b").Value)
                                 End Select
@@ -477,7 +477,7 @@ Partial Public Class TableEditWellSegmentForm
                                 'Read data about ultimate recovery
                                 If ParentModel.UserInputsDeclineRateNotUR = False Then
                                     .TechnicalUR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil-rate Oil Ultimate Recovery").Value),
-                                   PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                                   PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                 End If
                                 'Read terminal CumHC 
                                 If CStr(xRow.Cells("Cum. Oil at Rate Decline Plateau Start").Value) = "" Then
@@ -485,32 +485,32 @@ Partial Public Class TableEditWellSegmentForm
                                 Else
                                     .UsePlateau = True
                                     .CumHydrocarbonAtPlateauStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cum. Oil at Rate Decline Plateau Start").Value),
-                               PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                               PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                 End If
                                 .CumHydrocarbonAtPlateauEnd = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cum. Oil at Rate Decline Plateau End").Value),
-                              PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                              PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                 Select Case CStr(xRow.Cells("Oil-rate Start Option").Value)
 
                                     Case "Honor last prior historical"
-                                        .PredictionStartOption = Core.ParameterSpecification.UseLastPriorHistorical
+                                        .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorHistorical
                                     Case "Honor last prior well-test"
-                                        .PredictionStartOption = Core.ParameterSpecification.UseLastPriorWellTest
+                                        .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorWellTest
                                     Case Else
-                                        .PredictionStartOption = Core.ParameterSpecification.InputValueChangedWithCalenderTime
-                                        If .ParentModel.DeclineFitOption() = ProductionModel.DeclineFitOptions.NoFit Then
+                                        .PredictionStartOption = Core.ParameterSpecification.UserSpecified
+                                        If .ParentModel.DeclineFitOption() = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
 
                                             If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                                                 .HydrocarbonRateOnPlateau(False) = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialOilRateText).Value),
-                                             PhysicalQuantityList.stbd, 1.0#, 1.0#)
+                                             PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
                                             Else
-                                                .SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialOilRateText).Value), PhysicalQuantityList.stbd, 1.0#, 1.0#), xWellProperties.Well.CumOilAtPredStart)
+                                                .SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialOilRateText).Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#), xWellProperties.Well.CumOilAtPredStart)
                                             End If
                                         End If
                                 End Select
                                 If ParentModel.UserInputsDeclineRateNotUR = True Then
 
                                     Dim declineRateAtPlateauEnd As Double = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_Decline_d_OilRateText).Value),
-                                       PhysicalQuantityList.yearDecline, 1.0#, 1.0#) / 365.25
+                                       PhysicalQuantityList.ftOther, 1.0#, 1.0#) / 365.25
 
                                     Dim cumHCAtDeclineStart As Double
                                     Dim QAtDeclineStart As Double
@@ -524,7 +524,7 @@ Partial Public Class TableEditWellSegmentForm
                                     End If
                                     Dim cumHCAtDeclineEnd As Double = cumHCAtDeclineStart
 
-                                    If .PredictionStartOption <> Core.ParameterSpecification.InputValueChangedWithCalenderTime Then
+                                    If .PredictionStartOption <> Core.ParameterSpecification.UserSpecified Then
                                         'we need to use Q at start and start as additional points
                                         QAtDeclineStart = .dQ_dXatPointThatPredictionStartHonours
                                         cumHCAtDeclineEnd = .CumHydrocarbonAtPointThatPredictionStartHonours
@@ -539,14 +539,14 @@ Partial Public Class TableEditWellSegmentForm
                             With .CutModel
                                 Select Case CStr(xRow.Cells("Oil-cut Decline Curve Type").Value)
                                     Case "Exponential"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Exponential
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftExponential
                                     Case "Hyperbolic"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Hyperbolic
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftHyperbolic
                                         .bh = Val(xRow.Cells("Oil-cut b").Value)
                                     Case "Harmonic"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.Harmonic
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftHarmonic
                                     Case "C-curve"
-                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.C
+                                        .Equation = FUTURES.Core.DeclineModel.DeclineEquation.ftCcurve
                                         .ac = Val(xRow.Cells("Oil-cut a").Value)
                                         .bc = Val(xRow.Cells("Oil-cut b").Value)
                                 End Select
@@ -554,7 +554,7 @@ Partial Public Class TableEditWellSegmentForm
                                 'Read data about ultimate recovery
                                 If ParentModel.UserInputsDeclineRateNotUR = False Then
                                     .TechnicalUR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Oil-cut Oil Ultimate Recovery").Value),
-                                  PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                                  PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                 End If
                                 'Read terminal CumHC 
                                 If CStr(xRow.Cells("Cum. Oil at Cut Decline Plateau Start").Value) = "" Then
@@ -562,19 +562,19 @@ Partial Public Class TableEditWellSegmentForm
                                 Else
                                     .UsePlateau = True
                                     .CumHydrocarbonAtPlateauStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cum. Oil at Cut Decline Plateau Start").Value),
-                             PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                             PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                 End If
                                 .CumHydrocarbonAtPlateauEnd = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Cum. Oil at Cut Decline Plateau End").Value),
-                                PhysicalQuantityList.kst, 1000000.0#, 1000000.0#)
+                                PhysicalQuantityList.ftLiquidCumulative, 1000000.0#, 1000000.0#)
                                 'Read Oil Pred Start
                                 Select Case CStr(xRow.Cells("Water-cut Start Option").Value)
                                     Case "Honor last prior historical"
-                                        .PredictionStartOption = Core.ParameterSpecification.UseLastPriorHistorical
+                                        .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorHistorical
                                     Case "Honor last prior well-test"
-                                        .PredictionStartOption = Core.ParameterSpecification.UseLastPriorWellTest
+                                        .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorWellTest
                                     Case Else
-                                        .PredictionStartOption = Core.ParameterSpecification.InputValueChangedWithCalenderTime
-                                        If .ParentModel.DeclineFitOption() = ProductionModel.DeclineFitOptions.NoFit Then
+                                        .PredictionStartOption = Core.ParameterSpecification.UserSpecified
+                                        If .ParentModel.DeclineFitOption() = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                             If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                                                 .HydrocarbonCutOnPlateau = 1 - Val(xRow.Cells(m_DeclineInitialWcText).Value)
                                             Else
@@ -585,7 +585,7 @@ Partial Public Class TableEditWellSegmentForm
                                 If ParentModel.UserInputsDeclineRateNotUR = True Then
 
                                     Dim declineRateAtPlateauEnd As Double = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_Decline_d_OilCutText).Value),
-                                       PhysicalQuantityList.WCdeclinePerTstd, 0.000001, 0.000001)
+                                       PhysicalQuantityList.ftInverseLiquid, 0.000001, 0.000001)
 
                                     Dim cumHCAtDeclineStart As Double
                                     Dim QAtDeclineStart As Double
@@ -599,7 +599,7 @@ Partial Public Class TableEditWellSegmentForm
                                     End If
                                     Dim cumHCAtDeclineEnd As Double = cumHCAtDeclineStart
 
-                                    If .PredictionStartOption <> Core.ParameterSpecification.InputValueChangedWithCalenderTime Then
+                                    If .PredictionStartOption <> Core.ParameterSpecification.UserSpecified Then
                                         'we need to use Q at start and start as additional points
                                         QAtDeclineStart = .dQ_dXatPointThatPredictionStartHonours
                                         cumHCAtDeclineEnd = .CumHydrocarbonAtPointThatPredictionStartHonours
@@ -610,15 +610,15 @@ Partial Public Class TableEditWellSegmentForm
                             End With
                         End If
                         If liquidRateNeeded Then
-                            .LiquidRate_Terminal = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal Liquid-rate").Value), PhysicalQuantityList.stbd, 1.0#, 1.0#)
+                            .LiquidRate_Terminal = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal Liquid-rate").Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
                             Select Case CStr(xRow.Cells("Liquid-rate Start Option").Value)
                                 Case "Honor last prior historical"
-                                    .LiquidRateStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = ParameterSpecification.UseLastPriorHistorical
+                                    .LiquidRateStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.HonorLastPriorHistorical
                                 Case "Honor last prior well-test"
-                                    .LiquidRateStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = ParameterSpecification.UseLastPriorWellTest
+                                    .LiquidRateStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.HonorLastPriorWellTest
                                 Case Else
-                                    .LiquidRateStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = ParameterSpecification.InputValueChangedWithCalenderTime
-                                    .LiquidRate_AtChosenStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialLiquidRateText).Value), PhysicalQuantityList.stbd, 1.0#, 1.0#)
+                                    .LiquidRateStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified
+                                    .LiquidRate_AtChosenStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialLiquidRateText).Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
                             End Select
                         End If
                     End With 'oilWaterModel
@@ -626,17 +626,17 @@ Partial Public Class TableEditWellSegmentForm
                         'Gas decline option
                         .ProductionModel.GasOptionWithDecline = FUTURES.Core.ProductionModel.GasOptionsWithDecline.GORtrend
                         With .ProductionModel.OilWaterDeclineModel
-                            .Gor_Terminal = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal GOR").Value), PhysicalQuantityList.mass_weight_per_mass_weight, 1.0#, 1.0#)
+                            .Gor_Terminal = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Terminal GOR").Value), PhysicalQuantityList.ftGOR, 1.0#, 1.0#)
                             Select Case CStr(xRow.Cells("GOR Start Option").Value)
 
                                 Case "Honor last prior historical"
-                                    .GorStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = ParameterSpecification.UseLastPriorHistorical
+                                    .GorStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.HonorLastPriorHistorical
                                 Case "Honor last prior well-test"
-                                    .GorStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = ParameterSpecification.UseLastPriorWellTest
+                                    .GorStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.HonorLastPriorWellTest
                                 Case Else
-                                    .GorStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.UseParentWellPredsStart) = ParameterSpecification.InputValueChangedWithCalenderTime
+                                    .GorStartOption(FUTURES.Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified
                                     .Gor_AtChosenStart = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_GorTrendInitialText).Value),
-                                    PhysicalQuantityList.mass_weight_per_mass_weight, 1.0#, 1.0#)
+                                    PhysicalQuantityList.ftGOR, 1.0#, 1.0#)
 
                             End Select
                         End With
@@ -648,49 +648,49 @@ Partial Public Class TableEditWellSegmentForm
 
             Select Case CStr(xRow.Cells("Pressure Datum Shift Option").Value)
                 Case "Honor last prior historical"
-                    .PressureDatumShiftOption = ParameterSpecification.UseLastPriorHistorical
+                    .PressureDatumShiftOption = ParameterSpecification.HonorLastPriorHistorical
                 Case "Honor last prior well-test"
-                    .PressureDatumShiftOption = ParameterSpecification.UseLastPriorWellTest
+                    .PressureDatumShiftOption = ParameterSpecification.HonorLastPriorWellTest
                 Case Else
-                    .PressureDatumShiftOption = ParameterSpecification.InputValueChangedWithCalenderTime
-                    .ReservoirWellDatumShift = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Reservoir-Well Datum Shift").Value), PhysicalQuantityList.pressure, 1.0#, 1.0#)
-                    .NodeToPipelineDatumShift = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Well-Tubing Datum Shift").Value), PhysicalQuantityList.pressure, 1.0#, 1.0#)
+                    .PressureDatumShiftOption = ParameterSpecification.UserSpecified
+                    .ReservoirWellDatumShift = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Reservoir-Well Datum Shift").Value), PhysicalQuantityList.ftPressure, 1.0#, 1.0#)
+                    .NodeToPipelineDatumShift = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Well-Tubing Datum Shift").Value), PhysicalQuantityList.ftPressure, 1.0#, 1.0#)
             End Select
 
             If CStr(xRow.Cells("Inflow Equation").Value) = "Linear/Vogel" Then
-                .InflowEquation = WellProperties.InflowEquationTypes.LinearOrVogel
+                .InflowEquation = WellProperties.InflowEquationTypes.Linear
             Else
-                .InflowEquation = WellProperties.InflowEquationTypes.Joshi
+                .InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure
             End If
 
             Select Case CStr(xRow.Cells("Local Reservoir Pressure Option").Value)
                 Case "From Reservoir"
-                    .LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.LocalReservoirPressureSupplied
+                    .LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromReservoir
                 Case "From Well Table BHP"
-                    .LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.UseTableExtrapolateFromBHP
+                    .LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromWellTableBhp
                 Case "From Well Table THP"
-                    .LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.UseTableExtrapolateFromTHP
+                    .LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromWellTableThp
                 Case Else
                     Throw New FUTUREException("Unexpected value ('" & CStr(xRow.Cells("Local Reservoir Pressure Option").Value) & "') for well Local Reservoir Pressure option.Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
             End Select
             If Trim(CStr(xRow.Cells("Productivity Index").Value)) <> "" Then
-                If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Gas Or .Well.ParentNetwork.NetworkType = NetworkTypeList.ProductionWithoutHistoricalData Then
-                    .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Productivity Index").Value), PhysicalQuantityList.PI, 1.0#, 1.0#)
+                If .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Or .Well.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection Then
+                    .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Productivity Index").Value), PhysicalQuantityList.ftGasProdIndex, 1.0#, 1.0#)
                 Else
-                    .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Productivity Index").Value), PhysicalQuantityList.msid, 1.0#, 1.0#)
+                    .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Productivity Index").Value), PhysicalQuantityList.ftLiquidProdIndex, 1.0#, 1.0#)
                 End If
             Else
                 .InitialLiquidPI = 1.0E+20
             End If
-            .GPP_A = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pseudo-pressure A").Value), PhysicalQuantityList.psiaSqd_cP_per_MMbbl, 1.0#, 1.0#)
-            .GPP_F = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pseudo-pressure F").Value), PhysicalQuantityList.psiaCu_cP_sqRt_MMmsCu, 1.0#, 1.0#)
+            .GPP_A = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pseudo-pressure A").Value), PhysicalQuantityList.ftGpp_A, 1.0#, 1.0#)
+            .GPP_F = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Pseudo-pressure F").Value), PhysicalQuantityList.ftGpp_F, 1.0#, 1.0#)
             .ProductionModel.TableFromProfile.HonourShutInPeriods = CBool(xRow.Cells("Honor Table Shut-In Periods").Value)
             .RateMultiplier = TextToNumericVar(CStr(xRow.Cells("Rates Multiplier").Value), 1.0#, 1.0#)
 
             .ReservesMultiplier = TextToNumericVar(CStr(xRow.Cells("Reserves Multiplier").Value), 1.0#, 1.0#)
             .ValueMultiplier = TextToNumericVar(CStr(xRow.Cells("Value Multiplier").Value), 1.0#, 1.0#)
-            .RampUpDuration = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Ramp-up Duration").Value), PhysicalQuantityList.yeardate, 1.0#, 1.0#)
-            .RampUpStartFraction = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Ramp-up Start Fraction").Value), PhysicalQuantityList.yeardate, 1.0#, 1.0#)
+            .RampUpDuration = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Ramp-up Duration").Value), PhysicalQuantityList.ftOther, 1.0#, 1.0#)
+            .RampUpStartFraction = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Ramp-up Start Fraction").Value), PhysicalQuantityList.ftOther, 1.0#, 1.0#)
 
             Dim oneOverGwConversion As Double = 1.0# / ParentModel.UdfGasWeightFieldToMetricConversionMultiplier
             .UdfOilWeight = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(UdfOilWeightColumnName).Value), ParentModel.UdfLiquidWeightPhysicalQuantity, 1.0#, 1.0#)
@@ -698,22 +698,22 @@ Partial Public Class TableEditWellSegmentForm
             .UdfProdGasWeight = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(UdfProducedGasWeightColumnName).Value), ParentModel.UdfGasWeightPhysicalQuantity, oneOverGwConversion, 1.0#)
             .UdfLiftGasWeight = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(UdfLiftGasWeightColumnName).Value), ParentModel.UdfGasWeightPhysicalQuantity, oneOverGwConversion, 1.0#)
 
-            .OilConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Oil Rate").Value), PhysicalQuantityList.stbd, 1.0#, 1.0#)
-            .WaterConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Water Rate").Value), PhysicalQuantityList.stbd, 1.0#, 1.0#)
-            .LiquidConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Liquid Rate").Value), PhysicalQuantityList.stbd, 1.0#, 1.0#)
-            .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Total Gas Rate").Value), PhysicalQuantityList.mscfd, 1000.0#, 1.0#)
-            .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max LiftGas Rate").Value), PhysicalQuantityList.mscfd, 1000.0#, 1.0#)
-            .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Produced Gas Rate").Value), PhysicalQuantityList.mscfd, 1000.0#, 1.0#)
+            .OilConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Oil Rate").Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
+            .WaterConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Water Rate").Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
+            .LiquidConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Liquid Rate").Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
+            .TotalGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Total Gas Rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#, 1.0#)
+            .LiftGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max LiftGas Rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#, 1.0#)
+            .ProdGasConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Max Produced Gas Rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#, 1.0#)
 
 
             Select Case CStr(xRow.Cells("Min TGLR Option").Value)
                 Case "Honor last prior historical"
-                    .TGLRConstraintOption = ParameterSpecification.UseLastPriorHistorical
+                    .TGLRConstraintOption = ParameterSpecification.HonorLastPriorHistorical
                 Case "Honor last prior well-test"
-                    .TGLRConstraintOption = ParameterSpecification.UseLastPriorWellTest
+                    .TGLRConstraintOption = ParameterSpecification.HonorLastPriorWellTest
                 Case Else
-                    .TGLRConstraintOption = ParameterSpecification.InputValueChangedWithCalenderTime
-                    .TGLRConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Min TGLR (for gaslift)").Value), PhysicalQuantityList.mass_weight_per_mass_weight, 1.0#, 1.0#)
+                    .TGLRConstraintOption = ParameterSpecification.UserSpecified
+                    .TGLRConstraint = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Min TGLR (for gaslift)").Value), PhysicalQuantityList.ftGOR, 1.0#, 1.0#)
             End Select
             .TGLRonlyBelowMaxLiftGas = CBool(xRow.Cells("TGLR only below Max LiftGas").Value)
 
@@ -727,18 +727,18 @@ Partial Public Class TableEditWellSegmentForm
 
 
         With xWellProperties.TopChoke
-            .AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Oil Rate").Value), PhysicalQuantityList.stbd, 1.0#, 1.0#)
-            .AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Gas Rate").Value), PhysicalQuantityList.mscfd, 1000.0#, 1.0#)
+            .AbandonmentOilRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Oil Rate").Value), PhysicalQuantityList.ftLiquidRate, 1.0#, 1.0#)
+            .AbandonmentGasRate = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment Gas Rate").Value), PhysicalQuantityList.ftGasRate, 1000.0#, 1.0#)
             .AbandonmentWaterCut = Core.Utilities.TextToNumericVar(CStr(xRow.Cells("Abandonment Water-cut").Value), 1.0#, Double.NaN)
-            .AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment GOR").Value), PhysicalQuantityList.mass_weight_per_mass_weight, 1.0#, 1.0#)
+            .AbandonmentPGOR = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Abandonment GOR").Value), PhysicalQuantityList.ftGOR, 1.0#, 1.0#)
 
-            xWellProperties.PowerUsedConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used base load").Value), PhysicalQuantityList.power, 1.0#, 1.0#)
-            xWellProperties.PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Oil").Value), PhysicalQuantityList.power_per_mass_rate, 1.0#, 1.0#)
-            xWellProperties.PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Water").Value), PhysicalQuantityList.power_per_mass_rate, 1.0#, 1.0#)
-            xWellProperties.PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Total Gas").Value), PhysicalQuantityList.power_per_mass_rate_gas, 1.0#, 1.0#)
-            xWellProperties.PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Lift Gas").Value), PhysicalQuantityList.power_per_mass_rate_gas, 1.0#, 1.0#)
-            xWellProperties.PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Water").Value), PhysicalQuantityList.power_per_mass_rate, 1.0#, 1.0#)
-            xWellProperties.PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Gas").Value), PhysicalQuantityList.power_per_mass_rate_gas, 1.0#, 1.0#)
+            xWellProperties.PowerUsedConstant = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used base load").Value), PhysicalQuantityList.ftOther, 1.0#, 1.0#)
+            xWellProperties.PowerUsedPerFluid.Oil = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Oil").Value), PhysicalQuantityList.ftInverseLiquid, 1.0#, 1.0#)
+            xWellProperties.PowerUsedPerFluid.Water = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Water").Value), PhysicalQuantityList.ftInverseLiquid, 1.0#, 1.0#)
+            xWellProperties.PowerUsedPerFluid.TotalGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Total Gas").Value), PhysicalQuantityList.ftInverseGas, 1.0#, 1.0#)
+            xWellProperties.PowerUsedPerFluid.LiftGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Lift Gas").Value), PhysicalQuantityList.ftInverseGas, 1.0#, 1.0#)
+            xWellProperties.PowerUsedPerFluid.InjectionWater = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Water").Value), PhysicalQuantityList.ftInverseLiquid, 1.0#, 1.0#)
+            xWellProperties.PowerUsedPerFluid.InjectionGas = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Power used for Injection Gas").Value), PhysicalQuantityList.ftInverseGas, 1.0#, 1.0#)
         End With 'choke
 #End Region
 

@@ -34,14 +34,14 @@ Module TemporaryTestCode
 
 
             C = New Constraint(Nothing)
-            C.ConstraintType = Constraint.ConstraintTypes.LessThan
+            C.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
             C.ConstraintFunction.AddNewVariable(1.0, V)
             C.ValueofConstraint = 1.0
             LP.AddConstraint(C)
 
         Next
 
-        RightHandSide.ConstraintType = Constraint.ConstraintTypes.LessThan
+        RightHandSide.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
         ' Sum of all variables <= 0.5 * N, that is 50000 for N = 100000.
         RightHandSide.ValueofConstraint = 0.5 * N
 
@@ -73,26 +73,26 @@ Module TemporaryTestCode
 
         ' Define the constraints.
         Dim c1 As New Constraint(Nothing)
-        c1.ConstraintType = Constraint.ConstraintTypes.LessThan
+        c1.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
         c1.ValueofConstraint = 20.0
         c1.ConstraintFunction.AddNewVariable(2, x)
         c1.ConstraintFunction.AddNewVariable(1, y)
 
         Dim c2 As New Constraint(Nothing)
-        c2.ConstraintType = Constraint.ConstraintTypes.GreaterThan
+        c2.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
         ' A negative bound here means 4x - 5y >= -10.
         c2.ValueofConstraint = -10.0
         c2.ConstraintFunction.AddNewVariable(4, x)
         c2.ConstraintFunction.AddNewVariable(-5, y)
 
         Dim c3 As New Constraint(Nothing)
-        c3.ConstraintType = Constraint.ConstraintTypes.GreaterThan
+        c3.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
         c3.ValueofConstraint = -2.0
         c3.ConstraintFunction.AddNewVariable(-1, x)
         c3.ConstraintFunction.AddNewVariable(2, y)
 
         Dim c4 As New Constraint(Nothing)
-        c4.ConstraintType = Constraint.ConstraintTypes.EqualTo
+        c4.ConstraintType = Constraint.ConstraintTypes.Equality
         c4.ValueofConstraint = 15.0
         c4.ConstraintFunction.AddNewVariable(-1, x)
         c4.ConstraintFunction.AddNewVariable(5, y)

@@ -58,11 +58,11 @@ Friend Class TextBoxButtonEditingControl
                     ' Spectres and Pipelines each have their own recent-folder list. Every other
                     ' filter uses the Runs list.
                     If masterColumn.DBItemFilter = EvvezoBrowser.TypesToOpen.Spectres Then
-                        recentFolderType = FUTUREDatabase.RecentFolderTypes.SpectreFolders
+                        recentFolderType = FUTUREDatabase.RecentFolderTypes.OpenSpectre
                     ElseIf masterColumn.DBItemFilter = EvvezoBrowser.TypesToOpen.Pipelines Then
-                        recentFolderType = FUTUREDatabase.RecentFolderTypes.Pipelines
+                        recentFolderType = FUTUREDatabase.RecentFolderTypes.OpenPipeline
                     Else
-                        recentFolderType = FUTUREDatabase.RecentFolderTypes.Runs
+                        recentFolderType = FUTUREDatabase.RecentFolderTypes.OpenRun
                     End If
                     ' Open the database browser
                     chosenDialogResult = ShowOpenDatabaseItemDialog(txtControl, masterColumn.DBAddress, recentFolderType, masterColumn.DBItemFilter)

@@ -117,8 +117,8 @@ Partial Class UncompressProfilesForm
         Me.DBItemBrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DBItemBrowseControl.DBItemFilter = FUTURES.GUI.EvvezoBrowser.TypesToOpen.All
-        Me.DBItemBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.GeneralRunsAndResults
-        Me.DBItemBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenFileBrowser
+        Me.DBItemBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
+        Me.DBItemBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DBItemBrowseControl.FileDialogTitle = "Open"
         Me.DBItemBrowseControl.Location = New System.Drawing.Point(126, 45)
         Me.DBItemBrowseControl.Name = "DBItemBrowseControl"
@@ -130,8 +130,8 @@ Partial Class UncompressProfilesForm
         Me.DatabaseBrowseControl.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DatabaseBrowseControl.DBItemFilter = FUTURES.GUI.EvvezoBrowser.TypesToOpen.All
-        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.GeneralRunsAndResults
-        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.OpenFileBrowser
+        Me.DatabaseBrowseControl.DBRecentFolderType = FUTURES.Core.FUTUREDatabase.RecentFolderTypes.OpenRun
+        Me.DatabaseBrowseControl.FileBrowserMode = FUTURES.Core.ftrBrowserMode.Open
         Me.DatabaseBrowseControl.FileDialogTitle = "Open"
         Me.DatabaseBrowseControl.Location = New System.Drawing.Point(126, 19)
         Me.DatabaseBrowseControl.Name = "DatabaseBrowseControl"

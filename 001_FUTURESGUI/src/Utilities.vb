@@ -101,13 +101,13 @@ Public Module Utilities
                 NewEntry.EntryType = LogEntryTypes.Bug
                 NewEntry.TextOfEntry = "***BUG*** "
             ElseIf EntryIsInvalidInput Then
-                NewEntry.EntryType = LogEntryTypes.Minor
+                NewEntry.EntryType = LogEntryTypes.Invalid_Input
                 NewEntry.TextOfEntry = "Invalid input - "
             ElseIf EntryIsSolverNumericalError Then
-                NewEntry.EntryType = LogEntryTypes.Warning
+                NewEntry.EntryType = LogEntryTypes.Calculation_Problem
                 NewEntry.TextOfEntry = "Solver numerical problem - "
             Else
-                NewEntry.EntryType = LogEntryTypes.Major
+                NewEntry.EntryType = LogEntryTypes.ErrorMessage
                 NewEntry.TextOfEntry = "ERROR - "
             End If
             ' Without ex, the Err source and number are logged. With ex, the stack trace is

@@ -107,7 +107,7 @@ Public Class XMLEditorForm
 
                 ' TryCast turns any chosen item that is not a DatabaseAutoImport into Nothing,
                 ' which is then ignored.
-                Dim importItem As FUTURES.Core.DatabaseAutoImport = TryCast(FileUtilities.ShowOpenDBItemDialog(FD, FUTUREDatabase.RecentFolderTypes.Project, EvvezoBrowser.TypesToOpen.AutoImports, "", "", False, True, True), FUTURES.Core.DatabaseAutoImport)
+                Dim importItem As FUTURES.Core.DatabaseAutoImport = TryCast(FileUtilities.ShowOpenDBItemDialog(FD, FUTUREDatabase.RecentFolderTypes.OpenAutoImport, EvvezoBrowser.TypesToOpen.AutoImports, "", "", False, True, True), FUTURES.Core.DatabaseAutoImport)
 
                 If importItem IsNot Nothing Then
 
@@ -177,7 +177,7 @@ Public Class XMLEditorForm
 
             If FD IsNot Nothing Then
 
-                Dim ItemName As String = FileUtilities.ShowSaveDBItemDialog(FD, FUTUREDatabase.RecentFolderTypes.Project, EvvezoBrowser.TypesToOpen.AutoImports, "", "", True)
+                Dim ItemName As String = FileUtilities.ShowSaveDBItemDialog(FD, FUTUREDatabase.RecentFolderTypes.SaveAutoImport, EvvezoBrowser.TypesToOpen.AutoImports, "", "", True)
 
                 If Not String.IsNullOrWhiteSpace(ItemName) Then
 

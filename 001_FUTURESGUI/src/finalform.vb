@@ -18,8 +18,8 @@ Friend Class finalform
             Throw New FUTUREException("Model to calculate was not specified.")
         End If
 
-        Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.ftrOpen, "")
-        Me.ModelBrowseControl.Initialize(ftrBrowserMode.ftrSave, "", FUTUREDatabase.RecentFolderTypes.Models, EvvezoBrowser.TypesToOpen.All, False)
+        Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
+        Me.ModelBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SaveRun, EvvezoBrowser.TypesToOpen.All, False)
         ' When the model belongs to the database for new runs, nothing is prefilled and the model
         ' box stays disabled until a database is chosen.
         If Me.m_Run.Database IsNot FUTUREApplication.Instance.DBForNewRuns Then
@@ -80,11 +80,11 @@ Friend Class finalform
             Me.StartDateTimePicker.Value = m_Run.StartDate
             Me.EndDateTimePicker.Value = m_Run.EndDate
             Select Case m_Run.ForecastOutputOption
-                Case Is = ForecastOutputOptions.DatabaseAndMemory
+                Case Is = ForecastOutputOptions.ToDatabaseAndMemory
                     Me.ToDatabaseAndMemoryRadioButton.Checked = True
-                Case Is = ForecastOutputOptions.DatabaseOnly
+                Case Is = ForecastOutputOptions.OnlyToDatabase
                     Me.OnlyToDatabaseRadioButton.Checked = True
-                Case Is = ForecastOutputOptions.MemoryOnly
+                Case Is = ForecastOutputOptions.OnlyToMemory
                     Me.OnlyToMemoryRadioButton.Checked = True
             End Select
 
@@ -323,11 +323,11 @@ Friend Class finalform
             Me.m_Run.TimeSteps.EndDate = Me.EndDateTimePicker.Value
 
             If Me.OnlyToMemoryRadioButton.Checked Then
-                m_Run.ForecastOutputOption = ForecastOutputOptions.MemoryOnly
+                m_Run.ForecastOutputOption = ForecastOutputOptions.OnlyToMemory
             ElseIf Me.OnlyToDatabaseRadioButton.Checked Then
-                m_Run.ForecastOutputOption = ForecastOutputOptions.DatabaseOnly
+                m_Run.ForecastOutputOption = ForecastOutputOptions.OnlyToDatabase
             Else
-                m_Run.ForecastOutputOption = ForecastOutputOptions.DatabaseAndMemory
+                m_Run.ForecastOutputOption = ForecastOutputOptions.ToDatabaseAndMemory
             End If
             frmMainV2.Instance.RaiseModelChanged(New FUTURESEventArgs(Me.m_Run, "StartDate"))
             m_Run.RaiseUserActionCompletedEvent(Me) 'this line is needed to avoid a "pending save" appearing on the status bar when this screen is used

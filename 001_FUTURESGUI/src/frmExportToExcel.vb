@@ -193,13 +193,13 @@ Friend Class frmExportToExcel
                 End If
                 ' Writing the chosen run into RunSelectedTextBox raises its TextChanged, which
                 ' refills EvvezoListTable1.
-                FileUtilities.ShowOpenRunDialog(RunSelectedTextBox, DBBox.Text, FUTUREDatabase.RecentFolderTypes.Model, EvvezoBrowser.TypesToOpen.Models, False)
+                FileUtilities.ShowOpenRunDialog(RunSelectedTextBox, DBBox.Text, FUTUREDatabase.RecentFolderTypes.ExportToExcel, EvvezoBrowser.TypesToOpen.Models, False)
             ElseIf sender Is BrowseRunsButton2 Then
                 If Len(DBBox2.Text) = 0 Then
                     EvvezoTaskDialog.EvvezoMessageBox.Show("Please specify a valid database.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub
                 End If
-                FileUtilities.ShowOpenRunDialog(RunSelectedTextBox2, DBBox2.Text, FUTUREDatabase.RecentFolderTypes.Model, EvvezoBrowser.TypesToOpen.Models, False)
+                FileUtilities.ShowOpenRunDialog(RunSelectedTextBox2, DBBox2.Text, FUTUREDatabase.RecentFolderTypes.ExportToExcel, EvvezoBrowser.TypesToOpen.Models, False)
 
             End If
 

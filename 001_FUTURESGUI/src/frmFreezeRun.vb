@@ -218,7 +218,7 @@ Friend Class frmFreezeRun
 
         ' Writes the chosen run into runTextBox, which refreshes the status through
         ' runTextBox_TextChanged.
-        ShowOpenRunDialog(runTextBox, Me.DBBox.Text, Core.FUTUREDatabase.RecentFolderTypes.AllModels, EvvezoBrowser.TypesToOpen.Models, False)
+        ShowOpenRunDialog(runTextBox, Me.DBBox.Text, Core.FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.Models, False)
 
     End Sub
 

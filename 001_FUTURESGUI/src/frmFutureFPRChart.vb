@@ -227,7 +227,7 @@ Friend Class frmFutureFPRChart
         Dim dataFound As Boolean = False
         ' Only single-plant profile runs are read directly; a run group recurses into its
         ' sub-runs, and any other run type returns False.
-        If DBrun.RunType = Core.DatabaseRun.RunTypes.BCProfileForSinglePlt Then
+        If DBrun.RunType = Core.DatabaseRun.RunTypes.Forecast Then
             With DBrun
                 Dim fpr As New Core.DatabaseFlowPressureRelation(DBrun, entityName)
                 If fpr IsNot Nothing Then
@@ -239,9 +239,9 @@ Friend Class frmFutureFPRChart
                     End If
                 End If
             End With
-        ElseIf DBrun.RunType = Core.DatabaseRun.RunTypes.RunGroup Then
+        ElseIf DBrun.RunType = Core.DatabaseRun.RunTypes.Model Then
             For Each subRun As FUTURES.Core.DatabaseRun In DBrun.GetSubRuns()
-                If subRun.RunType = Core.DatabaseRun.RunTypes.BCProfileForSinglePlt Then
+                If subRun.RunType = Core.DatabaseRun.RunTypes.Forecast Then
                     ' Or, not OrElse, so every sub-run is still added after one has already found
                     ' data.
                     dataFound = dataFound Or AddFlowPressureCurvesForOneEntityAtFirstDate(subRun, entityName, plotAsReference)
@@ -348,7 +348,7 @@ Friend Class frmFutureFPRChart
             End If
 
             Select Case .FlowType
-                Case Core.FprFlowType.GasLift
+                Case Core.FprFlowType.LiftGasBhp
                     AddFastLineToChart(Me.LiftGasFPRTChart, _
                         .LiftGasPerOpDays(IsMetricUnits), _
                         PressureArray, _
@@ -357,7 +357,7 @@ Friend Class frmFutureFPRChart
                         xFPRDataArray.ParentDatabaseFPR, _
                         False)
 
-                Case Core.FprFlowType.LiftGasOil
+                Case Core.FprFlowType.LiftGasOilRate
                     ' LiftGasOil arrays have no boundary-pressure curve.
                     If plotBoundaryPressure Then Exit Select
                     Dim oilLiftGasTitle As String = .FlowType.ToString & "-" & .CalcType & "_" & EntityTitle
@@ -371,8 +371,8 @@ Friend Class frmFutureFPRChart
 
                 ' The boundary flag is passed through as UseStairs, so boundary curves on these
                 ' three charts are drawn as stairs.
-                Case Core.FprFlowType.All, Core.FprFlowType.ProductionWell, _
-                    Core.FprFlowType.InjectionWell
+                Case Core.FprFlowType.Pipe, Core.FprFlowType.Reservoir, _
+                    Core.FprFlowType.Manifold
                     AddFastLineToChart(Me.OilFPRTChart, _
                         .OilPerOpDays(IsMetricUnits), _
                         PressureArray, _
@@ -551,7 +551,7 @@ Friend Class frmFutureFPRChart
                     ' Production markers are set only for All, GasLift and LiftGasOil arrays, and
                     ' only when the profile has data; every other case gets NaN, so no marker is
                     ' drawn.
-                    If DoProductionPointCheck And (XYarray.FlowType = Core.FprFlowType.All Or XYarray.FlowType = Core.FprFlowType.GasLift Or XYarray.FlowType = Core.FprFlowType.LiftGasOil) Then
+                    If DoProductionPointCheck And (XYarray.FlowType = Core.FprFlowType.Pipe Or XYarray.FlowType = Core.FprFlowType.LiftGasBhp Or XYarray.FlowType = Core.FprFlowType.LiftGasOilRate) Then
                         addProdAnnot = True
                     Else
                         addProdAnnot = False

@@ -71,11 +71,11 @@ Friend Class frmFutureProfileChart
         ' A ranged run is expanded recursively into its sub-runs, and each sub-run with data
         ' counts as a separate entity with its own suffix. The result is True if any sub-run added
         ' a profile. Run types other than ranged and production add nothing and return False.
-        If DBrun.RunType = Core.DatabaseRun.RunTypes.RangedRun Then
+        If DBrun.RunType = Core.DatabaseRun.RunTypes.Model Then
             For Each subRun In DBrun.GetSubRuns
                 If AddProfilesForOneEntity(subRun, entityName) Then added = True
             Next
-        ElseIf DBrun.RunType = Core.DatabaseRun.RunTypes.ProductionRun Then
+        ElseIf DBrun.RunType = Core.DatabaseRun.RunTypes.Forecast Then
             Dim Profile As Core.DatabaseProductionProfile = Core.FUTUREApplication.Instance.GetDatabaseProfile(DBrun, entityName, True)
             If AddProfilesForOneEntity(Profile) Then added = True
         End If
@@ -207,7 +207,7 @@ Friend Class frmFutureProfileChart
             Dim showPointsInsteadOfLines As Boolean
             ' Pressures are drawn as separate points for this run type, or when the entity has no
             ' liquid, gas or injection rates at all; otherwise they are drawn as lines.
-            If Profile.ParentRun.RunType = Core.DatabaseRun.RunTypes.cProductionPlusBudget Or
+            If Profile.ParentRun.RunType = Core.DatabaseRun.RunTypes.HistoricalSpectre Or
                     (Profile.Liquid.HasAllZeroRates And Profile.TotalGas.HasAllZeroRates And Profile.InjectionGas.HasAllZeroRates And Profile.InjectionWater.HasAllZeroRates) Then
                 'Show points instead of lines
                 showPointsInsteadOfLines = True

@@ -80,7 +80,7 @@ Friend Class frmFutureVLPChart
         FLOVLPChart.Header.Text = "BHP vs Flow Rate"
         Dim FloStr As String = VLPTable.GetParamName(0)
         ' Gas flow is labelled in gas units. Every other flow type uses liquid units.
-        If VLPTable.FLO = PipelineTable.FLO_Setting.Gaz Then
+        If VLPTable.FLO = PipelineTable.FLO_Setting.GAS Then
             FLOVLPChart.Axes.Bottom.Title.Text = String.Format("{0} [{1}/day]", FloStr, unitsGas)
         Else
             FLOVLPChart.Axes.Bottom.Title.Text = String.Format("{0} [{1}/day]", FloStr, unitsLiquid)

@@ -33,7 +33,7 @@ Partial Public Class frmMainV2
             Dim currentDatabase As FUTUREDatabase = GetActiveModel(True).Database
             ' The save dialog opens on the active model's own database, and the type cannot be
             ' changed, so the result is always a spectre.
-            Dim boxSaveAsExplorer As New frmSaveAsExplorer(currentDatabase.Address, FUTUREDatabase.RecentFolderTypes.Spectres)
+            Dim boxSaveAsExplorer As New frmSaveAsExplorer(currentDatabase.Address, FUTUREDatabase.RecentFolderTypes.SaveSpectre)
 
             With boxSaveAsExplorer
                 .NameTextBox.Text = GetActiveModel(True).HistoricalSpectre.Name + "_Aggregate"
@@ -168,7 +168,7 @@ Partial Public Class frmMainV2
 
 
             Dim pickSaveAsExplorer As New OpenRunExplorer(myModel.Database.Address,
-                                                          FUTUREDatabase.RecentFolderTypes.Models,
+                                                          FUTUREDatabase.RecentFolderTypes.OpenRun,
                                                           EvvezoBrowser.TypesToOpen.Models,
                                                    False)
 
@@ -313,7 +313,7 @@ Partial Public Class frmMainV2
             ' saved to a database. All three end in the message below.
             If modelGUI?.ModelRepresented?.DatabaseRunOpenedFrom(False) IsNot Nothing Then
                 modelGUI.IsGUIRefreshSuspended = True
-                Dim autoImportItemLongName As String = FileUtilities.ShowOpenDBItemDialog(modelGUI.ModelRepresented.Database, FUTUREDatabase.RecentFolderTypes.AutoImports, EvvezoBrowser.TypesToOpen.AutoImports, "", "", False)
+                Dim autoImportItemLongName As String = FileUtilities.ShowOpenDBItemDialog(modelGUI.ModelRepresented.Database, FUTUREDatabase.RecentFolderTypes.OpenAutoImport, EvvezoBrowser.TypesToOpen.AutoImports, "", "", False)
 
                 If Not String.IsNullOrWhiteSpace(autoImportItemLongName) Then
                     Dim autoImportRun = modelGUI.ModelRepresented.Database.DatabaseAutoImportFromLongName(autoImportItemLongName, True)

@@ -326,11 +326,11 @@ Partial Public Class frmMainV2
         ' Other start-up values open no extra view. FirstNetworkMap does nothing when the model
         ' has no networks.
         Select Case RunStartUpItem
-            Case Core.RunStartUpItems.ApprovalsView
+            Case Core.RunStartUpItems.WellApprovalManager
                 modelGUI.DisplayApprovalsView()
-            Case Core.RunStartUpItems.ReservoirsMap
+            Case Core.RunStartUpItems.Reservoirs
                 modelGUI.DisplayMapView(modelGUI.ModelRepresented.MyReservoirsContainer)
-            Case Core.RunStartUpItems.FirstNetworkMap
+            Case Core.RunStartUpItems.Networks
                 Dim firstNetwork = modelGUI.ModelRepresented.Networks.FirstOrDefault
                 If firstNetwork Is Nothing = False Then
 
@@ -453,7 +453,7 @@ Partial Public Class frmMainV2
             If AlwaysPromptForRunLocationFlag = True Then
                 ' A new name and folder chosen here are set before the conflict loop, so the loop
                 ' checks the chosen folder.
-                Dim myForm As New frmSaveAsExplorer(DatabaseAddressToSaveTo, Core.FUTUREDatabase.RecentFolderTypes.Models)
+                Dim myForm As New frmSaveAsExplorer(DatabaseAddressToSaveTo, Core.FUTUREDatabase.RecentFolderTypes.SaveRun)
 
                 With myForm
                     .NameTextBox.Text = ModelToSave.Name
@@ -569,7 +569,7 @@ Partial Public Class frmMainV2
                             If displayLocked Then DatabaseRun.RemoveLock(False)
                             If DatabaseRun.Frozen = True Then DatabaseRun.Unfreeze("")
                             If DatabaseRun.WritePermission = False Then
-                                DatabaseRun.WritePermissionRule = DatabaseItem.RunPermissionRules.AlwaysPermitSessionSaveAndDelete
+                                DatabaseRun.WritePermissionRule = DatabaseItem.RunPermissionRules.ftPublic
                             End If
                             DatabaseRun.DeleteFromDatabase()
                             DatabaseRunForm.Close()
@@ -754,7 +754,7 @@ Partial Public Class frmMainV2
             ' first. A missing map also leads to the message below.
             If activeMap?.ParentModel().DatabaseRunOpenedFrom Is Nothing = False Then
                 Dim ChosenNetworkName As String = FileUtilities.ShowOpenDBItemDialog(activeMap.EntityRepresented.ParentModel.Database,
-                                                                                     Core.FUTUREDatabase.RecentFolderTypes.Images,
+                                                                                     Core.FUTUREDatabase.RecentFolderTypes.OpenImage,
                                                                                      EvvezoBrowser.TypesToOpen.Images, "", "", False)
                 If String.IsNullOrWhiteSpace(ChosenNetworkName) = False Then
                     ' Import the image file to the active database

@@ -332,7 +332,7 @@ Partial Public Class frmMainV2
 
             ' The action runs only for a model whose client variant is GALMELIA. Without an active
             ' model, nothing happens.
-            If currentModel IsNot Nothing AndAlso currentModel.ClientVariant = ClientVariants.GALMELIA Then
+            If currentModel IsNot Nothing AndAlso currentModel.ClientVariant = ClientVariants.RenaissanceGalmelia Then
                 currentModel.CreatePseudoWellsForChangeOfParentInGalmelia()
             End If
 
@@ -431,17 +431,17 @@ Partial Public Class frmMainV2
 
         Select Case StartUpPreference
             ' A missing most recent database file means nothing is opened and no message is shown.
-            Case StartUpPreferences.OpenMostRecent
+            Case StartUpPreferences.MostRecentDatabase
                 If System.IO.File.Exists(MyFutureUserSettings.MostRecentDatabase) Then
                     Await BrowseForAndOpenDBRunsAsync(MyFutureUserSettings.MostRecentDatabase)
                 End If
 
             ' Safe start opens nothing.
-            Case StartUpPreferences.SafeStart
+            Case StartUpPreferences.EmptyMainForm
 
             ' With database authorisation, the licence database is opened if its file exists.
             ' Without it, a new empty model is created instead.
-            Case StartUpPreferences.OpenMostRecentActive
+            Case StartUpPreferences.NewRun
                 If MyFutureUserSettings.AuthorisationFromDatabase Then
                     If System.IO.File.Exists(MyFutureUserSettings.DatabaseForLicenseAuthorisation) Then
                         Await BrowseForAndOpenDBRunsAsync(MyFutureUserSettings.DatabaseForLicenseAuthorisation)
@@ -452,7 +452,7 @@ Partial Public Class frmMainV2
             ' If the database resolves but the run cannot be found by its long name, the user is
             ' told and then given the browse dialog for that database. If the database file is
             ' missing or does not resolve, nothing opens.
-            Case StartUpPreferences.OpenMostRecentRun
+            Case StartUpPreferences.MostRecentRun
                 If System.IO.File.Exists(MyFutureUserSettings.MostRecentDatabase) Then
                     Dim thisDB As FUTUREDatabase = FUTURES.Core.FUTUREApplication.Instance.FutureDatabaseFromAddress(MyFutureUserSettings.MostRecentDatabase)
                     If thisDB IsNot Nothing Then

@@ -51,9 +51,9 @@ Partial Public Class frmMainV2
         ' core app that raised the event.
         Try
             Select Case e.Icon
-                Case FTR_MessageIcon.Error
+                Case FTR_MessageIcon.Critical
                     EvvezoTaskDialog.ShowErrorMessage(Me, e.Message, "", "", "")
-                Case FTR_MessageIcon.Warning
+                Case FTR_MessageIcon.Exclamation
                     EvvezoTaskDialog.ShowWarningMessage(Me, e.Message, "", "", "")
                 Case Else
                     EvvezoTaskDialog.ShowInformationMessage(Me, e.Message, "", "", "")

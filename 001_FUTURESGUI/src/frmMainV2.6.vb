@@ -192,7 +192,7 @@ Partial Public Class frmMainV2
             Next
             ' last Removed all the sales to customer categories that are needed for the sales allocations
             For Each Network In ModelCand.Networks
-                If Network.NetworkType = NetworkTypeList.Sales Then
+                If Network.NetworkType = NetworkTypeList.ftProduction Then
                     For Each Node In Network.Nodes
                         If Node.IsSalesPoint = True Then
                             Dim cat = Node.CategoryForSalesAllocation

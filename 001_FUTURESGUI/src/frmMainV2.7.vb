@@ -228,7 +228,7 @@ Partial Public Class frmMainV2
                 .RaiseUserActionCompletedEvent(Me)
             End With
 
-            LogEntry.WriteToLog("Changes undone", True, m, LogEntryTypes.General)
+            LogEntry.WriteToLog("Changes undone", True, m, LogEntryTypes.Information)
 
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
@@ -757,7 +757,7 @@ Partial Public Class frmMainV2
                 If db Is Nothing Then
                     Exit Sub
                 End If
-                Dim ln As String = FileUtilities.ShowOpenDBItemDialog(db, FUTUREDatabase.RecentFolderTypes.NotApplicable,
+                Dim ln As String = FileUtilities.ShowOpenDBItemDialog(db, FUTUREDatabase.RecentFolderTypes.OpenRun,
                                                                       EvvezoBrowser.TypesToOpen.Models, "", "", False)
                 If Not String.IsNullOrWhiteSpace(ln) Then
                     dbrunForReport = db.DatabaseRunFromLongName(ln)

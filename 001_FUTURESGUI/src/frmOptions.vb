@@ -89,16 +89,16 @@ Friend Class frmOptions
             Select Case frmMainV2.Instance.StartUpPreference
 
                 Case StartUpPreferences.NewRun : Me.ShowNewRunButton.Checked = True
-                Case StartUpPreferences.OpenMostRecentDatabase : Me.RecentDatabaseButton.Checked = True
-                Case StartUpPreferences.OpenMostRecentlySavedRun : Me.RecentRunButton.Checked = True
-                Case StartUpPreferences.BlankWindow : Me.ShowBlankButton.Checked = True
+                Case StartUpPreferences.MostRecentDatabase : Me.RecentDatabaseButton.Checked = True
+                Case StartUpPreferences.MostRecentRun : Me.RecentRunButton.Checked = True
+                Case StartUpPreferences.EmptyMainForm : Me.ShowBlankButton.Checked = True
 
             End Select
 
             Select Case (frmMainV2.Instance.RunStartUpItem)
                 Case RunStartUpItems.NETWORKS : Me.StartupItemComboBox.SelectedItem = "Networks"
-                Case RunStartUpItems.RESEROIRS : Me.StartupItemComboBox.SelectedItem = "Reservoirs"
-                Case RunStartUpItems.WELL_APPROVALS : Me.StartupItemComboBox.SelectedItem = "Approval Manager"
+                Case RunStartUpItems.Reservoirs : Me.StartupItemComboBox.SelectedItem = "Reservoirs"
+                Case RunStartUpItems.WellApprovalManager : Me.StartupItemComboBox.SelectedItem = "Approval Manager"
             End Select
 
             Me.OpenMaximizedCheckBox.Checked = frmMainV2.Instance.MyFutureUserSettings.OpenRunMaximized
@@ -234,11 +234,11 @@ Friend Class frmOptions
 
             If Me.ShowNewRunButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.NewRun
 
-            If Me.ShowBlankButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.BlankWindow
+            If Me.ShowBlankButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.EmptyMainForm
 
-            If Me.RecentDatabaseButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.OpenMostRecentDatabase
+            If Me.RecentDatabaseButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.MostRecentDatabase
 
-            If Me.RecentRunButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.OpenMostRecentlySavedRun
+            If Me.RecentRunButton.Checked Then frmMainV2.Instance.StartUpPreference = StartUpPreferences.MostRecentRun
 
             ' Runs only when the chosen folder differs from the full path of the current one. It
             ' then moves the undo database to the new folder.
@@ -289,8 +289,8 @@ Friend Class frmOptions
             Select Case SelectedStartupItem
 
                 Case "Networks" : frmMainV2.Instance.RunStartUpItem = RunStartUpItems.NETWORKS
-                Case "Reservoirs" : frmMainV2.Instance.RunStartUpItem = RunStartUpItems.RESEROIRS
-                Case Else : frmMainV2.Instance.RunStartUpItem = RunStartUpItems.WELL_APPROVALS
+                Case "Reservoirs" : frmMainV2.Instance.RunStartUpItem = RunStartUpItems.Reservoirs
+                Case Else : frmMainV2.Instance.RunStartUpItem = RunStartUpItems.WellApprovalManager
             End Select
 
 

@@ -29,21 +29,21 @@ Partial Friend Class frmPermissionLists
 
             ' clear everything - permission rules, user lists etc
             If writePrivateOption.Checked Then
-                activeModel.SetWritePermissionRule(DatabaseItem.RunPermissionRules.OnlyTheCurrentUserCanWrite)
+                activeModel.SetWritePermissionRule(DatabaseItem.RunPermissionRules.ftPrivate)
             ElseIf writeListOption.Checked Then
-                activeModel.SetWritePermissionRule(DatabaseItem.RunPermissionRules.OnlyUsersOnTheListCanWrite)
+                activeModel.SetWritePermissionRule(DatabaseItem.RunPermissionRules.ftList)
             Else
                 ' Anything other than private or list is saved as AnyoneCanWrite. This matches the
                 ' load, which shows unknown rules as public.
-                activeModel.SetWritePermissionRule(DatabaseItem.RunPermissionRules.AnyoneCanWrite)
+                activeModel.SetWritePermissionRule(DatabaseItem.RunPermissionRules.ftPublic)
             End If
 
             If readPrivateOption.Checked Then
-                activeModel.SetReadPermissionRule(DatabaseItem.RunPermissionRules.OnlyTheCurrentUserCanRead)
+                activeModel.SetReadPermissionRule(DatabaseItem.RunPermissionRules.ftPrivate)
             ElseIf readListOption.Checked Then
-                activeModel.SetReadPermissionRule(DatabaseItem.RunPermissionRules.OnlyUsersOnTheListCanRead)
+                activeModel.SetReadPermissionRule(DatabaseItem.RunPermissionRules.ftList)
             Else
-                activeModel.SetReadPermissionRule(DatabaseItem.RunPermissionRules.AnyoneCanRead)
+                activeModel.SetReadPermissionRule(DatabaseItem.RunPermissionRules.ftPublic)
             End If
 
             ' Both lists are cleared, so the saved lists hold exactly what the boxes show. Users
@@ -231,18 +231,18 @@ Partial Friend Class frmPermissionLists
 
             ' Any rule not matched here is shown as public.
             Select Case activeModel.WritePermissionRule
-                Case DatabaseItem.RunPermissionRules.OnlyUsersOnTheListCanWrite
+                Case DatabaseItem.RunPermissionRules.ftList
                     writeListOption.Checked = True
-                Case DatabaseItem.RunPermissionRules.OnlyTheCurrentUserCanWrite
+                Case DatabaseItem.RunPermissionRules.ftPrivate
                     writePrivateOption.Checked = True
                 Case Else
                     writePublicOption.Checked = True
             End Select
 
             Select Case activeModel.ReadPermissionRule
-                Case DatabaseItem.RunPermissionRules.OnlyUsersOnTheListCanRead
+                Case DatabaseItem.RunPermissionRules.ftList
                     readListOption.Checked = True
-                Case DatabaseItem.RunPermissionRules.OnlyTheCurrentUserCanRead
+                Case DatabaseItem.RunPermissionRules.ftPrivate
                     readPrivateOption.Checked = True
                 Case Else
                     readPublicOption.Checked = True

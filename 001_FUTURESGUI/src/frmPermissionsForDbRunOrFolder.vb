@@ -135,19 +135,19 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
             Dim wpr As DatabaseItem.RunPermissionRules
             ' If no option is checked the rule falls back to Public.
             If Me.writePrivateOption.Checked Then
-                wpr = DatabaseItem.RunPermissionRules.Private
+                wpr = DatabaseItem.RunPermissionRules.ftPrivate
             ElseIf Me.writeListOption.Checked Then
-                wpr = DatabaseItem.RunPermissionRules.TopList
+                wpr = DatabaseItem.RunPermissionRules.ftList
             Else
-                wpr = DatabaseItem.RunPermissionRules.Public
+                wpr = DatabaseItem.RunPermissionRules.ftPublic
             End If
             Dim rpr As DatabaseItem.RunPermissionRules
             If Me.readPrivateOption.Checked Then
-                rpr = DatabaseItem.RunPermissionRules.Private
+                rpr = DatabaseItem.RunPermissionRules.ftPrivate
             ElseIf Me.readListOption.Checked Then
-                rpr = DatabaseItem.RunPermissionRules.TopList
+                rpr = DatabaseItem.RunPermissionRules.ftList
             Else
-                rpr = DatabaseItem.RunPermissionRules.Public
+                rpr = DatabaseItem.RunPermissionRules.ftPublic
             End If
             idb.WritePermissionRule = wpr
             idb.ReadPermissionRule = rpr
@@ -360,10 +360,10 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
                     ' Setting Checked raises the option's CheckedChanged handler, which runs
                     ' adjustEnabledControls.
                     Select Case idb.WritePermissionRule
-                        Case DatabaseItem.RunPermissionRules.TopList
+                        Case DatabaseItem.RunPermissionRules.ftList
                             writeListOption.Checked = True
                             writePrivateOption.Text = "Private (current user only)"
-                        Case DatabaseItem.RunPermissionRules.Private
+                        Case DatabaseItem.RunPermissionRules.ftPrivate
                             writePrivateOption.Checked = True
                             ' A stored Private rule names the owner; the other cases put back the
                             ' plain label from the designer.
@@ -374,10 +374,10 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
                     End Select
 
                     Select Case idb.ReadPermissionRule
-                        Case DatabaseItem.RunPermissionRules.TopList
+                        Case DatabaseItem.RunPermissionRules.ftList
                             readListOption.Checked = True
                             readPrivateOption.Text = "Private (current user only)"
-                        Case DatabaseItem.RunPermissionRules.Private
+                        Case DatabaseItem.RunPermissionRules.ftPrivate
                             readPrivateOption.Checked = True
                             readPrivateOption.Text = "Private (was " & idb.Owner & " only)"
                         Case Else 'DatabaseItem.RunPermissionRules.Public
@@ -494,7 +494,7 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
 
     Private Sub runBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles runBrowse.Click
         Try
-            FileUtilities.ShowOpenRunDialog(runNameBox, DBBox.Text, FUTUREDatabase.RecentFolderTypes.Runs, EvvezoBrowser.TypesToOpen.All, False)
+            FileUtilities.ShowOpenRunDialog(runNameBox, DBBox.Text, FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try

@@ -11,11 +11,11 @@ Partial Public Class frmProfileOnScreen
         InitializeComponent()
         FormTools.ApplyOSFont(Me)
 
-        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.ftOpen, "")
-        ModelBrowseControl.Initialize(ftrBrowserMode.ftOpen, "", FUTUREDatabase.RecentFolderTypes.FutureModels, EvvezoBrowser.TypesToOpen.All, False)
+        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
+        ModelBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
 
-        DB2BrowseControl.Initialize("Databases", ftrBrowserMode.ftOpen, "")
-        ModelBrowseControl.Initialize(ftrBrowserMode.ftOpen, "", FUTUREDatabase.RecentFolderTypes.FutureModels, EvvezoBrowser.TypesToOpen.All, False)
+        DB2BrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
+        ModelBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
@@ -117,10 +117,10 @@ Partial Public Class frmProfileOnScreen
                     ' Input spectres come from BigDataSpectre sub-runs for a sole model, or from
                     ' the parent run for a scenario. For any other run type the list stays empty
                     ' and no input profiles are added.
-                    If Run.RunType = DatabaseRun.RunTypes.SoleModel Then
+                    If Run.RunType = DatabaseRun.RunTypes.Model Then
                         For Each dbi In Run.GetSubRuns()
                             Dim Dbr As DatabaseRun = dbi
-                            If Dbr.RunType = DatabaseRun.RunTypes.BigDataSpectre Then
+                            If Dbr.RunType = DatabaseRun.RunTypes.Forecast Then
                                 ListOfRunsContainingInputSpectres.Add(Dbr)
                             End If
                         Next
@@ -158,7 +158,7 @@ Partial Public Class frmProfileOnScreen
                 If RunBelowButton.Checked And SameEntitiesButton.Checked Then
                     If ChartForm.AddProfilesForOneEntity(Run2, EntityToProfile) Then
                         AreProfilesReadyForChart = True
-                    ElseIf Run.RunType = DatabaseRun.RunTypes.SoleModel Or Run.RunType = DatabaseRun.RunTypes.BigDataSpectre Or Run.RunType = DatabaseRun.RunTypes.Scenario Then
+                    ElseIf Run.RunType = DatabaseRun.RunTypes.Model Or Run.RunType = DatabaseRun.RunTypes.Forecast Or Run.RunType = DatabaseRun.RunTypes.Scenario Then
                         Dim ProfileToAdd As New DatabaseProductionProfile(Run2, Run.WellMembership(EntityToProfile))
                         If ProfileToAdd.NoDataFound = False Then
                             ProfileToAdd.EntityName = EntityToProfile

@@ -66,14 +66,14 @@ Friend Class frmUsersAndAdmins
             For i = 0 To dgvUsers.RowCount - 1
                 With New SqlInsertion(m_FutureDB)
                     .TableName = "UserWindowsIDs"
-                    .AddField("FutureUser", dgvUsers("clmUserName", i).Value, FutureDataType.iText)
-                    .AddField("Administrator", dgvUsers("clmAdministrator", i).Value, FutureDataType.iBoolean)
-                    .AddField("Approver", dgvUsers("clmApprover", i).Value, FutureDataType.iBoolean)
-                    .AddField("Endorser", dgvUsers("clmEndorser", i).Value, FutureDataType.iBoolean)
-                    .AddField("SubmitWells", dgvUsers("clmSubmitWells", i).Value, FutureDataType.iBoolean)
-                    .AddField("SubmitNodes", dgvUsers("clmSubmitNodes", i).Value, FutureDataType.iBoolean)
-                    .AddField("SubmitModifications", dgvUsers("clmSubmitMods", i).Value, FutureDataType.iBoolean)
-                    .AddField("Calculate", dgvUsers("clmCalculate", i).Value, FutureDataType.iBoolean)
+                    .AddField("FutureUser", dgvUsers("clmUserName", i).Value, FutureDataType.ftString)
+                    .AddField("Administrator", dgvUsers("clmAdministrator", i).Value, FutureDataType.ftBoolean)
+                    .AddField("Approver", dgvUsers("clmApprover", i).Value, FutureDataType.ftBoolean)
+                    .AddField("Endorser", dgvUsers("clmEndorser", i).Value, FutureDataType.ftBoolean)
+                    .AddField("SubmitWells", dgvUsers("clmSubmitWells", i).Value, FutureDataType.ftBoolean)
+                    .AddField("SubmitNodes", dgvUsers("clmSubmitNodes", i).Value, FutureDataType.ftBoolean)
+                    .AddField("SubmitModifications", dgvUsers("clmSubmitMods", i).Value, FutureDataType.ftBoolean)
+                    .AddField("Calculate", dgvUsers("clmCalculate", i).Value, FutureDataType.ftBoolean)
                     .SubmitSingleRecordImmediately()
                 End With
             Next i

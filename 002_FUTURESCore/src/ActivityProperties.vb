@@ -168,7 +168,7 @@ Public MustInherit Class ActivityProperties
             End If
             ' The group's properties are looked up for this scenario, so the dates below
             ' follow the group as set in ParentScenario.
-            Return DirectCast(Group.Item(ParentScenario), ActivityGroupProperties)
+            Return DirectCast(Group(ParentScenario), ActivityGroupProperties)
         End Get
     End Property
 

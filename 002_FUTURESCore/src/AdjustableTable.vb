@@ -193,7 +193,7 @@ Public Class AdjustableTable
         Next
         ' The dragged point is always rebuilt, even if it moved less than the tolerance.
         WhetherPointNeedsSpecialHandling(IndexOfPointBeingDragged) = True
-        IndexOfSegmentBeingDraggedBackwardsFrom = FUTURES.Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(OADates, StartOADate, False)
+        IndexOfSegmentBeingDraggedBackwardsFrom = Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(OADates, StartOADate, False)
         If WhetherPointNeedsSpecialHandling(IndexOfSegmentBeingDraggedBackwardsFrom) Or WhetherPointNeedsSpecialHandling(IndexOfSegmentBeingDraggedBackwardsFrom + 1) Then
             ' ArbitraryBSW_1 takes the left point's rate in operating-day units, and
             ' ArbitraryBSW_0 takes the right point's rate.
@@ -334,7 +334,7 @@ Public Class AdjustableTable
             End If
         Next
         WhetherPointNeedsSpecialHandling(IndexOfPointBeingDragged) = True
-        IndexOfSegmentBeingDraggedBackwardsFrom = FUTURES.Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(OADates, StartOADate, False)
+        IndexOfSegmentBeingDraggedBackwardsFrom = Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(OADates, StartOADate, False)
         If WhetherPointNeedsSpecialHandling(IndexOfSegmentBeingDraggedBackwardsFrom) Or WhetherPointNeedsSpecialHandling(IndexOfSegmentBeingDraggedBackwardsFrom + 1) Then
             Dim InjectionRate0 As Double = FactorToConvertOutOfOperatingDayVariable * RateVals(IndexOfSegmentBeingDraggedBackwardsFrom)
             Dim InjectionRate1 As Double = FactorToConvertOutOfOperatingDayVariable * RateVals(IndexOfSegmentBeingDraggedBackwardsFrom + 1)
@@ -622,14 +622,14 @@ Public Class AdjustableTable
         ' One operating-days value is required per point.
         If OpDays.GetUpperBound(0) <> NumberOfAdjustablePoints - 1 Then Throw New ApplicationException("Operating days array must have the same number of points as the adjustable table")
         If Me.IsLinearInLiquidRate Then Return False 'currently you cannot use this method to force a specified volume to be produced if the fluid flow is linear in liquid rate
-        Dim myfunction As New FUTURES.Utilities.xyFunction
+        Dim myfunction As New xyFunction
         ' X is loaded against operating days, so a slope of this function is volume per operating
         ' day, the unit of the rates.
         myfunction.LoadData(OpDays, Me.AdjPt_XValues)
         For i = 0 To NumberOfAdjustablePoints - 1
             ' Only AdjPt_RefFluidRate changes here. Segments and the running totals keep their old
             ' values until SetUpFromArrays or RereadArrays runs.
-            AdjPt_RefFluidRate(i) = myfunction.get_dF_Quadratic(OpDays(i))
+            AdjPt_RefFluidRate(i) = myfunction.dF_Quadratic(OpDays(i))
         Next
         Return True
     End Function
@@ -835,7 +835,7 @@ Public Class AdjustableTable
                 Return 1.0
             Case TableIndexVariables.ftOADate
                 Throw New NotImplementedException("Todo. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
-            Case TableIndexVariables.ftWater, TableIndexVariables.ftGas
+            Case TableIndexVariables.ftWater, TableIndexVariables.ftProdGas
                 Return 0.0
             Case Else
                 Throw New NotSupportedException("Unexpected index variable. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
@@ -953,7 +953,7 @@ Public Class AdjustableTable
                 Else
                     Return LinearInterpOnArrays(CumulativeOil, AdjPt_XValues, AdjPt_RefFluidRate, False)
                 End If
-            Case TableIndexVariables.ftWater, TableIndexVariables.ftGas
+            Case TableIndexVariables.ftWater, TableIndexVariables.ftProdGas
                 Return 0.0
             Case Else
                 Throw New NotImplementedException("Functionality needs updating. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
@@ -995,13 +995,13 @@ Public Class AdjustableTable
         End If
     End Function
     Private Function IndexOfPtBelowThisValue(ValueOfIndexVariable As Double) As Integer
-        Return FUTURES.Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(AdjPt_XValues, ValueOfIndexVariable, False)
+        Return Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(AdjPt_XValues, ValueOfIndexVariable, False)
     End Function
     Private Function IndexOfPtBelowThisOpDaysSinceTableStart(OpDaysSinceTableStart As Double) As Integer
-        Return FUTURES.Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(AdjPt_OpDaysFromTableStart, OpDaysSinceTableStart, False)
+        Return Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(AdjPt_OpDaysFromTableStart, OpDaysSinceTableStart, False)
     End Function
     Private Function IndexOfPtBelowThisCumProdGasSinceTableStart(CumProdGasSinceTableStart As Double) As Integer
-        Return FUTURES.Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(AdjPt_CumProdGasFromTableStart, CumProdGasSinceTableStart, False)
+        Return Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(AdjPt_CumProdGasFromTableStart, CumProdGasSinceTableStart, False)
     End Function
     Friend Overrides Function CgrFromCumulativeProdGas(CumulativeProdGas As Double) As Double
         Return 0.0
@@ -1013,7 +1013,7 @@ Public Class AdjustableTable
         Select Case IndexVariable
             Case TableIndexVariables.ftOil
                 Return LinearInterpOnArrays(CumulativeOil, Me.AdjPt_XValues, AdjPt_PGOR, False)
-            Case TableIndexVariables.ftWater, TableIndexVariables.ftGas
+            Case TableIndexVariables.ftWater, TableIndexVariables.ftProdGas
                 Return 0.0
             Case Else
                 Throw New NotImplementedException("Functionality needs updating. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")

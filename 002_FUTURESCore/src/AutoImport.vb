@@ -17,13 +17,13 @@ Public Class AutoImport
     <XmlIgnore>
     Public Property ModelToApplyTo As Model
     Public Sub SaveToXMLFile(filename As String)
-        PowerSerializer.XMLUtilities.SerializeToXMLFile(Me, filename, "")
+        XMLUtilities.SerializeToXMLFile(Me, filename, "")
     End Sub
     Public Shared Function LoadFromXMLFile(filename As String) As AutoImport
-        Return PowerSerializer.XMLUtilities.DeserializeFromXMLFile(Of AutoImport)(filename)
+        Return XMLUtilities.DeserializeFromXMLFile(Of AutoImport)(filename)
     End Function
     Public Shared Function CreateFromXMLString(XMLString As String) As AutoImport
-        Return PowerSerializer.XMLUtilities.DeserializeFromXMLString(Of AutoImport)(XMLString)
+        Return XMLUtilities.DeserializeFromXMLString(Of AutoImport)(XMLString)
     End Function
     Private Function GetNumItems() As Integer
         Return ImportList.Count

@@ -272,7 +272,7 @@ Public Class AutoImportEntitiesInModel
     ''' instance property of the presentation model type; the name lookup ignores case.
     ''' </summary>
     Private Sub ValidateEntries(entityType As Type)
-        ArgumentNullException.ThrowIfNull(entityType, NameOf(entityType))
+        If entityType Is Nothing Then Throw New ArgumentNullException(NameOf(entityType))
         Dim pmType As Type = EntityPresentationModel.GetPMType(entityType)
         ' A table with no columns gives -1 here, so every index fails the range check.
         Dim lastColIndex = m_sourceDT.Columns.Count - 1
@@ -282,7 +282,7 @@ Public Class AutoImportEntitiesInModel
             Throw New FUTUREException($"Entity Name has an invalid index value of {EntityNameZeroIndex}")
         End If
         Dim scenarioOption = GetScenarioOption()
-        If scenarioOption = ScenarioOptions.ApplyToScenarioByName Then
+        If scenarioOption = ScenarioOptions.ApplyToSingleScenario Then
             Dim scnName = ModelToApplyTo.ScenarioFoundFromName(SelectedScenarioName)
             If scnName Is Nothing Then
                 Throw New FUTUREException($"Scenario Name has an invalid index value of {ScenarioNameZeroIndex}")
@@ -315,7 +315,7 @@ Public Class AutoImportEntitiesInModel
         ' entities are updated once, whatever the scenarios are.
         If targetEntity.HasScenarioProperties Then
             For Each scn In scenarios
-                Dim entInScn = targetEntity.Item(scn) 'this creates the entity in scenario if it does not exist
+                Dim entInScn = targetEntity(scn) 'this creates the entity in scenario if it does not exist
                 'if created, there will be edits that should be added to the undo
                 UpdateEntity(entInScn, sourceRow)
             Next

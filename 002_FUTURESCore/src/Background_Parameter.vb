@@ -364,7 +364,7 @@ Public Class MapLabel
 		End Get
 	End Property
 
-	Public Property parentEntity As IEntityWithMapGUI
+	Public Property parentEntity As IEntityWithMapGUI Implements IEntityWithGUI.parentEntity
 		Get
 			Return m_ParentEntity
 		End Get

@@ -176,7 +176,7 @@ Public Class Category
         'If we are reading Categories for constant run we should reading category membership from the scenario dataset not the constant run categorymembership table
         Dim targetCategoryMembershipDT As DataTable
         Dim useScenarioDataTable As Boolean
-        If Me.ParentModel.DataTableOfAllCategoryMembers IsNot Nothing And Me.ParentModel.ConstantsRun IsNot Nothing AndAlso RunID = Me.ParentModel.ConstantsRun.ID Then
+        If Me.ParentModel.DataTableOfAllCategoryMembers IsNot Nothing And Me.ParentModel(False) IsNot Nothing AndAlso RunID = Me.ParentModel(False).ID Then
             useScenarioDataTable = True
         End If
         If useScenarioDataTable Then

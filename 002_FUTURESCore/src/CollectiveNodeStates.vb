@@ -10,4 +10,6 @@ Public Enum CollectiveNodeStates
     MixedState = 1
     AllDisabled = 2
     AllEnabled = 3
+    cns_Error = 4
+    Dependent = 5
 End Enum

@@ -63,7 +63,7 @@ Public Module ColorUtilities
         Get
             ' Every KnownColor except system colors, ordered by hue, then saturation, then
             ' brightness.
-            If _ColorsList Is Nothing Then _ColorsList = [Enum].GetValues(Of KnownColor)().Cast(Of KnownColor)().Select(Function(kc) Color.FromKnownColor(kc)).OrderBy(Function(c) c.GetHue).ThenBy(Function(c) c.GetSaturation).ThenBy(Function(c) c.GetBrightness).Where(Function(c) Not c.IsSystemColor).ToList
+            If _ColorsList Is Nothing Then _ColorsList = [Enum].GetValues(GetType(KnownColor)).Cast(Of KnownColor)().Select(Function(kc) Color.FromKnownColor(kc)).OrderBy(Function(c) c.GetHue).ThenBy(Function(c) c.GetSaturation).ThenBy(Function(c) c.GetBrightness).Where(Function(c) Not c.IsSystemColor).ToList
 
             Return _ColorsList
         End Get

@@ -73,7 +73,7 @@ Public Class CompositionAsXYFns
             ' oil and water cumulatives, and Fluid adds total gas as well. A TableIndexVariables
             ' value with no case here leaves column 0 at zeros.
             Select Case IndexVariable
-                Case TableIndexVariables.ftOADate : For i = 0 To p : itsValues(i, 0) = .Item(i).ToOADate : Next
+                Case TableIndexVariables.ftOADate : For i = 0 To p : itsValues(i, 0) = .Dates(i).ToOADate : Next
                 Case TableIndexVariables.ftOil : For i = 0 To p : itsValues(i, 0) = .ParentDbProductionProfile.Oil.Cumulative(i) : Next
                 Case TableIndexVariables.ftProdGas : For i = 0 To p : itsValues(i, 0) = .ParentDbProductionProfile.ProdGas.Cumulative(i) : Next
                 Case TableIndexVariables.ftWater : For i = 0 To p : itsValues(i, 0) = .ParentDbProductionProfile.Water.Cumulative(i) : Next

@@ -30,7 +30,7 @@ Public Class DatabaseCompositionProfile
                 m_CumulativesAsXYfnsOfTime = Nothing
             ElseIf m_CumulativesAsXYfnsOfTime Is Nothing Then
                 m_CumulativesAsXYfnsOfTime = New CompositionAsXYFns()
-                m_CumulativesAsXYfnsOfTime.IndexVariable = Interfaces.TableIndexVariables.ftOADate
+                m_CumulativesAsXYfnsOfTime.IndexVariable = TableIndexVariables.ftOADate
                 m_CumulativesAsXYfnsOfTime.Populate(Me)
             End If
 

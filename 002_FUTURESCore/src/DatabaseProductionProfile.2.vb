@@ -49,7 +49,7 @@ Partial Public Class DatabaseProductionProfile
             For Index = 0 To Me.UpperBound - 1
                 ' The magnitude of the coefficient is used for the reference fluid, while the
                 ' well counts below use the signed coefficient.
-                Rate = Me.ReferenceFluidPotentialInPeriod(Index) + Math.Abs(ConstantCoefficient) * AnotherProfile.ReferenceFluidPotentialInPeriod(Index)
+                Rate = Me.ReferenceFluidPotentialRate(Index) + Math.Abs(ConstantCoefficient) * AnotherProfile.ReferenceFluidPotentialRate(Index)
                 Cumulative = Me.ReferenceFluidActualInPeriod(Index) + Math.Abs(ConstantCoefficient) * AnotherProfile.ReferenceFluidActualInPeriod(Index)
                 ' A zero combined potential adds no operating days.
                 If Rate <> 0.0 Then UptimeFraction = Cumulative / Rate Else UptimeFraction = 0.0
@@ -510,6 +510,7 @@ Partial Public Class DatabaseProductionProfile
     ''' the last index returns 1.0. Otherwise, a stored value below ZeroThreshold is reset to 0
     ''' in place, and a stored value above 1 is reported as 1 without being changed.
     ''' </summary>
+    Private Const ZeroThreshold As Double = 0.000001
     Public Property UptimeFraction(ByVal Index As Integer) As Double
         Get
             If Me.RatesCalculatedFromCumulatives Then

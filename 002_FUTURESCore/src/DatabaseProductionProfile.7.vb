@@ -466,7 +466,7 @@ Partial Public Class DatabaseProductionProfile
             'This probably would have worked anyway, but explicitly flag as NoDataFound
             m_NoDataFound = True
         Else
-            m_EntityType = ParentRun.Item(Entity_Name)
+            m_EntityType = ParentRun.EntityTypeFromName(Entity_Name)
 
             If ParentRun.UseCompressedProfiles Then
                 PopulateFromEntityName_Compressed()

@@ -1125,7 +1125,7 @@ Public Class DatabaseRun
                                 Else
                                     newsqlInsertion.SubmitCurrentValuesToGroup()
                                     If ArraysOfSqlCommandsAwaitingWrite.Count >= NumberOfCommandsToSubmitInEachGroup Then
-                                        DestinationFolder.Database.SubmitToBackgroundWritingQueueIfPossible(ArraysOfSqlCommandsAwaitingWrite)
+                                        DestinationFolder.Database.SubmitToBackgroundWritingQueueIfPossible(ArraysOfSqlCommandsAwaitingWrite, Nothing, Nothing, 0)
                                     End If
                                 End If
                             Next
@@ -1193,7 +1193,7 @@ Public Class DatabaseRun
                             Else
                                 newsqlInsertion.SubmitCurrentValuesToGroup()
                                 If ArraysOfSqlCommandsAwaitingWrite.Count >= NumberOfCommandsToSubmitInEachGroup Then
-                                    DestinationFolder.Database.SubmitToBackgroundWritingQueueIfPossible(ArraysOfSqlCommandsAwaitingWrite)
+                                    DestinationFolder.Database.SubmitToBackgroundWritingQueueIfPossible(ArraysOfSqlCommandsAwaitingWrite, Nothing, Nothing, 0)
                                 End If
                             End If
                         Next
@@ -1204,7 +1204,7 @@ Public Class DatabaseRun
                 End If
             End If
         Next
-        DestinationFolder.Database.SubmitToBackgroundWritingQueueIfPossible(ArraysOfSqlCommandsAwaitingWrite)
+        DestinationFolder.Database.SubmitToBackgroundWritingQueueIfPossible(ArraysOfSqlCommandsAwaitingWrite, Nothing, Nothing, 0)
 
         If CopyingAcrossDatabases Then
             OwnerForCopy = Owner
@@ -1822,7 +1822,7 @@ Public Class DatabaseRun
             End If
             Threading.Thread.Sleep(500)
         End While
-        LogEntry.WriteToLog("Waited " & Now.Subtract(FirstAttempt).TotalSeconds.ToString & " secs for completion of background profiles write for " & LongName)
+        LogEntry.WriteToLog("Waited " & Now.Subtract(FirstAttempt).TotalSeconds.ToString & " secs for completion of background profiles write for " & LongName, False, Nothing, LogEntryTypes.Information)
     End Sub
     Friend Sub EnsureProfilesWriteCompleted(ct As System.Threading.CancellationToken)
         Dim sw As Stopwatch = Stopwatch.StartNew

@@ -22,7 +22,7 @@ Public Class DeclineModel_Gas
     Public Sub New(ByVal ParentProdModel As ProductionModel)
         MyBase.New(DeclineModel.HydrocarbonFluids.Gas, ParentProdModel)
 
-        Me.GuessDateFormat_FoundIssues_Score(False) = 20
+        Me(False) = 20
     End Sub
 #End Region
 
@@ -59,7 +59,7 @@ Public Class DeclineModel_Gas
         Dim CumAtStartOfFit As Double = Double.NaN
         Dim CgrOrWgrAtStartOfFit As Double = Double.NaN
         ' With MaintainCurrentRate, both anchors stay NaN and the fit is given no start point.
-        If Me.CgrWgrStartOption <> ParameterSpecification.MaintainCurrentRate Then
+        If Me.CgrWgrStartOption <> ParameterSpecification.UserSpecified Then
             CumAtStartOfFit = Me.CumProdGasAtPointThatCgrWgrStartHonours
             CgrOrWgrAtStartOfFit = Me.CgrAtPointThatPredictionStartHonours
         End If
@@ -78,7 +78,7 @@ Public Class DeclineModel_Gas
         ' get WGR trend
         Trend_Array = Me.PrimaryMeasuredProductionProfile.WGR.GetArray(False, 1, Double.NaN)
         ' The cumulative anchor found for CGR is reused; only the ratio anchor changes.
-        If Me.CgrWgrStartOption <> ParameterSpecification.MaintainCurrentRate Then
+        If Me.CgrWgrStartOption <> ParameterSpecification.UserSpecified Then
             CgrOrWgrAtStartOfFit = Me.WgrAtPointThatPredictionStartHonours
         End If
         ' fit Subsidiary trend or set to NaN
@@ -182,7 +182,7 @@ Public Class DeclineModel_Gas
             ' VB's And binds tighter than Or, so NaN always becomes zero, but a negative terminal
             ' is kept for the LanviRix client variant. Or and And do not short-circuit, so the
             ' parent chain is read on every set, even for NaN.
-            If Double.IsNaN(Value) Or Value < 0 And Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.LanviRix Then Value = 0
+            If Double.IsNaN(Value) Or Value < 0 And Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.RenaissanceGalmelia Then Value = 0
             m_Cgr_Terminal = Value
         End Set
         Get
@@ -194,7 +194,7 @@ Public Class DeclineModel_Gas
         Set(ByVal Value As Double)
             ' Same rules as Cgr_Terminal: NaN always becomes zero, and a negative value is kept
             ' only for the LanviRix client variant.
-            If Double.IsNaN(Value) Or Value < 0 And Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.LanviRix Then Value = 0
+            If Double.IsNaN(Value) Or Value < 0 And Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.RenaissanceGalmelia Then Value = 0
             m_Wgr_Terminal = Value
         End Set
         Get
@@ -314,7 +314,7 @@ Public Class DeclineModel_Gas
 
         ' get new values for TRENDS
         NewParameters = GetSubsidiaryTrendFromTwoPoints(CumGas_1, Cgr_1, CumGas_2, Cgr_2, _
-         ActionOnNegativeValues, Not (Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.LanviRix), Me.IsCgrChangingInPlateau)
+         ActionOnNegativeValues, Not (Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.RenaissanceGalmelia), Me.IsCgrChangingInPlateau)
         ' only set values for this trend if a good trend was found -- else, leave as is
         If Double.IsNaN(NewParameters(0)) Then Exit Sub
         ' The locals shadow the properties of the same name, so the assignments below need Me. to
@@ -342,7 +342,7 @@ Public Class DeclineModel_Gas
 
         ' get new values for TRENDS
         NewParameters = GetSubsidiaryTrendFromTwoPoints(CumGas_1, Wgr_1, CumGas_2, Wgr_2, _
-         ActionOnNegativeValues, Not (Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.LanviRix), False)
+         ActionOnNegativeValues, Not (Me.ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.RenaissanceGalmelia), False)
         ' only set values for this trend if a good trend was found -- else, leave as is
         If Double.IsNaN(NewParameters(0)) Then Exit Sub
         Wgr_Initial = NewParameters(0)
@@ -548,7 +548,7 @@ Public Class DeclineModel_Gas
 
     Public Function CumProdGasAtPointThatCgrWgrStartHonours() As Double
         Dim PriorProfile As DatabaseProductionProfile = Nothing
-        If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then Return Double.NaN
+        If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return Double.NaN
         ' get WellTest 
         If Not Me.ParentModel.ParentMsEntity.GetType Is GetType(Well) Then Return Double.NaN
         With CType(Me.ParentModel.ParentMsEntity, Well)
@@ -571,7 +571,7 @@ Public Class DeclineModel_Gas
         Dim Cgr_AtPointThatPredStartHonours As Double
         ' Nothing needs honouring, so this counts as success. OmitChecks also skips honouring and
         ' reports success.
-        If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then Return True
+        If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return True
         If CType(Me.ParentModel.ParentMsEntity, EntityInModel).ParentModel.OmitChecks Then Return True
         ' A missing prior profile, or an anchor at or beyond TechnicalUR, returns False and leaves
         ' the trend unchanged. The option setter uses False to restore the previous option.
@@ -616,7 +616,7 @@ Public Class DeclineModel_Gas
     Public Function CgrAtPointThatPredictionStartHonours() As Double
         Dim PriorProfile As DatabaseProductionProfile = Nothing
         ' only wells be LineOfBestFitModel
-        If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then Return Double.NaN
+        If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return Double.NaN
         ' get WellTest 
         If Not Me.ParentModel.ParentMsEntity.GetType Is GetType(Well) Then Return Double.NaN
         With CType(Me.ParentModel.ParentMsEntity, Well)
@@ -642,7 +642,7 @@ Public Class DeclineModel_Gas
     Public Function SetWgrToHonorPredictionStartOption(Optional ByVal MaintainOption As DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption = DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) As Boolean
         ' see Cgr function above for imp comments..
         Dim Wgr_AtPointThatPredStartHonours As Double
-        If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then Return True
+        If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return True
         If CType(Me.ParentModel.ParentMsEntity, EntityInModel).ParentModel.OmitChecks Then Return True
         Dim CumAtPointThatCgrWgrStartHonours As Double = CumProdGasAtPointThatCgrWgrStartHonours()
         ' if no Well test, get out
@@ -680,7 +680,7 @@ Public Class DeclineModel_Gas
     Public Function WgrAtPointThatPredictionStartHonours() As Double
         Dim PriorProfile As DatabaseProductionProfile = Nothing
         ' only wells be LineOfBestFitModel
-        If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then Return Double.NaN
+        If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return Double.NaN
         ' get WellTest 
         If Not Me.ParentModel.ParentMsEntity.GetType Is GetType(Well) Then Return Double.NaN
         With CType(Me.ParentModel.ParentMsEntity, Well)
@@ -765,7 +765,7 @@ Public Class DeclineModel_Gas
             ' move to Index - 1 below changes the current point.
             OilOrGasTimeInConvertedUnits2 = RateVals(Index) * ConversionFactor / Me.HydrocarbonRate
             cumvisible2 = Me.CumHydrocarbon
-            If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then
+            If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then
                 ' USE PID OPTION SO WE DONT ACCIDENTLY MUCK UP CUM OIL in END and BACKUP CASES
                 ActionOnNegativeValues = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourSecondPoint
                 ' set first pt to be Plateau End.
@@ -792,7 +792,7 @@ Public Class DeclineModel_Gas
             OilOrGasTimeInConvertedUnits1 = RateVals(IndexOfPointBeingDragged) * ConversionFactor / Me.HydrocarbonRate
             ' trend passes through CUM GAS END AT PLATEAU END.//we are using rate at cum at plat end(prediction start) Ult
             cumvisible1 = Me.CumHydrocarbonAtPlateauEnd
-            If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then
+            If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then
                 ' USE PID OPTION SO WE DONT ACCIDENTLY MUCK UP CUM OIL in END and BACKUP CASES
                 ActionOnNegativeValues = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourFirstPoint
                 ' set second pt to be Well Test.
@@ -863,7 +863,7 @@ Public Class DeclineModel_Gas
         If IndexOfPointBeingDragged = Index Then
             CgrOrWgr_Pt_2 = CgrOrWgrVals(Index)
             cumvisible2 = GasCumVals(Index)
-            If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then
+            If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then
                 ' USE PId OPTION SO WE DONT ACCIDENTLY MUCK UP CUM OIL in FC and P
                 ActionOnNegativeValues = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourSecondPoint
                 ' set first pt to be Wtr End
@@ -893,7 +893,7 @@ Public Class DeclineModel_Gas
                 cumvisible1 = Me.CumHydrocarbonAtPlateauEnd
             End If
 
-            If Me.CgrWgrStartOption = ParameterSpecification.MaintainCurrentRate Then
+            If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then
                 ' USE PTU OPTION SO WE DONT ACCIDENTLY MUCK UP the rate at prediction start
                 ActionOnNegativeValues = DeclineModel.SubsidiaryTrendActionOnNegativeValues.HonourFirstPoint
                 ' set second pt to be Wtr End

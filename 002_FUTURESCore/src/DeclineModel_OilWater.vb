@@ -85,7 +85,7 @@ Public Class DeclineModel_OilWater
     Friend ReadOnly Property IsSubjectToCutUrGreaterOrEqualRateUr() As Boolean
         Get
             ' True only in independent mode and outside one client variant.
-            If LiquidCalculationType = LiquidCalculationTypes.IndependentCutAndRateDeclines And ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.LanviRix Then Return True
+            If LiquidCalculationType = LiquidCalculationTypes.IndependentCutAndRateDeclines And ParentModel.ParentMsEntity.ParentModel.ClientVariant <> ClientVariants.RenaissanceGalmelia Then Return True
             Return False
         End Get
     End Property
@@ -131,7 +131,7 @@ Public Class DeclineModel_OilWater
                 Case LiquidCalculationTypes.RateDeclineWithLiquidTrend : Return RateModel
                 Case LiquidCalculationTypes.CutDeclineWithLiquidTrend : Return CutModel
                 Case Else
-                    If RateModel.CumHydrocarbonAtPlateauEnd < CutModel.CumHydrocarbonAtPlateauEnd Or ParentModel.ParentMsEntity.ParentModel.ClientVariant = ClientVariants.LanviRix Then
+                    If RateModel.CumHydrocarbonAtPlateauEnd < CutModel.CumHydrocarbonAtPlateauEnd Or ParentModel.ParentMsEntity.ParentModel.ClientVariant = ClientVariants.RenaissanceGalmelia Then
                         Return RateModel
                     Else
                         Return CutModel
@@ -562,8 +562,8 @@ Public Class DeclineModel_OilWater
         Get
             ' This getter writes the field. In rate-decline mode the initial liquid rate never
             ' reads below the rate model's starting rate.
-            If Me.LiquidCalculationType = LiquidCalculationTypes.RateDeclineWithLiquidTrend AndAlso m_LiquidRate_Initial < RateModel.RateQ_AtBeginningOfXrange(False) Then
-                m_LiquidRate_Initial = RateModel.RateQ_AtBeginningOfXrange(False)
+            If Me.LiquidCalculationType = LiquidCalculationTypes.RateDeclineWithLiquidTrend AndAlso m_LiquidRate_Initial < RateModel.HydrocarbonRateOnPlateau(False) Then
+                m_LiquidRate_Initial = RateModel.HydrocarbonRateOnPlateau(False)
             End If
             Return m_LiquidRate_Initial
         End Get
@@ -787,7 +787,7 @@ Public Class DeclineModel_OilWater
         If LiquidCalculationType = LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
             LiquidRateAtStartOfRateData = CutModel.HydrocarbonCutOnPlateau * LiquidRate
         Else
-            LiquidRateAtStartOfRateData = RateModel.RateQ_AtBeginningOfXrange(False)
+            LiquidRateAtStartOfRateData = RateModel.HydrocarbonRateOnPlateau(False)
         End If
 
         Dim TempOilRateArray(0) As Double
@@ -802,7 +802,7 @@ Public Class DeclineModel_OilWater
         ' Only RateVals(0) is read. Despite its name, this holds the dragged liquid rate per
         ' operating day.
         Dim VolumeToChartRate As Double = RateVals(0) / Me.ParentModel.FactorToConvertFromOperatingDayRateToChartRate
-        Dim CutAtStartOfRateData As Double = RateModel.RateQ_AtBeginningOfXrange(False)
+        Dim CutAtStartOfRateData As Double = RateModel.HydrocarbonRateOnPlateau(False)
         If CutModel.PredictionStartOption = ParameterSpecification.UserSpecified Then
             ' Change plateau dQ_dX and therefore PlateauStart cum...
             If (RateModel.CumHydrocarbonAtPlateauStart <= CutModel.CumHydrocarbonAtPlateauEnd) Then

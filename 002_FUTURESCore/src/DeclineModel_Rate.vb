@@ -155,7 +155,7 @@ GetOut:
         End Set
     End Property
     Public Function DateOfPointThatPredictionStartHonours() As Date
-        If Me.PredictionStartOption = OptionsWhenSettingRatesToHonourPredStartOption.DoNotUse Then Return Date.MinValue
+        If Me.PredictionStartOption = ParameterSpecification.UserSpecified Then Return Date.MinValue
         ' This leaves the current point at the honoured cumulative; it is not moved back.
         Me.MoveToPointOnCurves_CumHC(Me.CumHydrocarbonAtPointThatPredictionStartHonours)
         ' Operating days divided by uptime give calendar days: 90 at uptime 0.9 puts the point 100
@@ -165,15 +165,15 @@ GetOut:
         Return Me.ParentModel.PredictionStartDate.AddDays(-OperatingDaysToHistoryMatchPoint)
     End Function
     Public Overrides Function dQ_dXatPointThatPredictionStartHonours() As Double
-        If Me.PredictionStartOption = OptionsWhenSettingRatesToHonourPredStartOption.DoNotUse Then Return Double.NaN
+        If Me.PredictionStartOption = ParameterSpecification.UserSpecified Then Return Double.NaN
         ' Only an object whose type is exactly Well passes; subclasses return NaN.
         If Me.ParentModel.ParentMsEntity.GetType IsNot GetType(Well) Then Return Double.NaN
         Dim AsWell As Well = Me.ParentModel.ParentMsEntity
         Dim LatestPrior As DatabaseProductionProfile
-        If Me.PredictionStartOption = OptionsWhenSettingRatesToHonourPredStartOption.HonorLastPriorHistorical Then
+        If Me.PredictionStartOption = ParameterSpecification.HonorLastPriorHistorical Then
             LatestPrior = AsWell.LastHistoricalPriorToStart
         End If
-        If Me.PredictionStartOption = OptionsWhenSettingRatesToHonourPredStartOption.HonorLastPriorWellTest Then
+        If Me.PredictionStartOption = ParameterSpecification.HonorLastPriorWellTest Then
             LatestPrior = AsWell.LastWellTestPriorToStart
         End If
         With LatestPrior
@@ -279,7 +279,7 @@ eek:
         ' before the throw.
         Try
 
-            If Me.PredictionStartOption = OptionsWhenSettingRatesToHonourPredStartOption.DoNotUse Then
+            If Me.PredictionStartOption = ParameterSpecification.UserSpecified Then
                 'Most common case - no adjustment of cum-rate curves due to rate histories in wells (or production periods)
                 If Me.UsePlateau Then
                     Me.CumHydrocarbonAtPlateauStart = CumVals(0)

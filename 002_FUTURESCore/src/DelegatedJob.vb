@@ -501,7 +501,7 @@ Public Class DelegatedJob
       If provider Is Nothing Then provider = CultureInfo.InvariantCulture
 
       Dim parsedDate As Date
-      If Date.TryParse(value, provider, parsedDate) Then
+      If Date.TryParse(value, provider, DateTimeStyles.None, parsedDate) Then
          Return parsedDate
       Else
          Return Nothing
@@ -540,8 +540,7 @@ Public Class DelegatedJob
             ' another line ending stays one entry.
             If Not String.IsNullOrWhiteSpace(forecastNames) Then
                 forecastNamesList =
-               forecastNames.Split(Environment.NewLine, StringSplitOptions.RemoveEmptyEntries Or
-                                                        StringSplitOptions.TrimEntries).ToList()
+               forecastNames.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Select(Function(n) n.Trim).Where(Function(n) n <> "").ToList()
             End If
 
             ' A non-empty list enables exactly the named forecasts, matched ignoring case, and
@@ -616,8 +615,7 @@ Public Class DelegatedJob
             Dim forecastNamesList As List(Of String) = Nothing
             If Not String.IsNullOrWhiteSpace(forecastNames) Then
                 forecastNamesList =
-                forecastNames.Split(Environment.NewLine, StringSplitOptions.RemoveEmptyEntries Or
-                                                        StringSplitOptions.TrimEntries).ToList()
+                forecastNames.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Select(Function(n) n.Trim).Where(Function(n) n <> "").ToList()
             End If
 
             If forecastNamesList IsNot Nothing AndAlso forecastNamesList.Count > 0 Then
@@ -1056,8 +1054,8 @@ Public Class DelegatedJob
    ''' <param name="destinationDB">Database where Job Properties are proposed to be written to.</param>
    Friend Sub WritePropertiesToDropboxDB(jobIDToUse As String, destinationDB As FUTUREDatabase)
 
-      ArgumentException.ThrowIfNullOrWhiteSpace(jobIDToUse, NameOf(jobIDToUse))
-      ArgumentNullException.ThrowIfNull(destinationDB, NameOf(destinationDB))
+      If String.IsNullOrWhiteSpace(jobIDToUse) Then Throw New ArgumentException("The value cannot be empty.", NameOf(jobIDToUse))
+      If destinationDB Is Nothing Then Throw New ArgumentNullException(NameOf(destinationDB))
 
       ' Create the main entry in Jobs
       Dim allCommands = Me.CreateCommandsToWritePropertiesToJobCommandsTable(jobIDToUse, destinationDB)
@@ -1099,7 +1097,7 @@ Public Class DelegatedJob
       For i As Integer = 0 To JobCommands.Count - 1
          currentRec = JobCommands.Item(i)
          ' Sequence is the zero-based list index, which ReadPropertiesFromDropboxDB orders by.
-         sqlInsert.ChangeValue(NameOf(currentRec.Sequence), i)
+         sqlInsert.ChangeValue("Sequence", i)
          sqlInsert.ChangeValue("CommandText", currentRec.commandText)
          ' Only columns Parameter1 to Parameter5 are declared. Parameters(j) maps to
          ' Parameter(j+1).
@@ -1119,7 +1117,7 @@ Public Class DelegatedJob
       ' Fields are declared with no value; CreateCommandsToWritePropertiesToJobCommandsTable fills
       ' them per row.
       sqlInsert.AddField(NameOf(JobID), Nothing, FutureDataType.ftString)
-      sqlInsert.AddField(NameOf(JobCommand.Sequence), Nothing, FutureDataType.ftInteger)
+      sqlInsert.AddField("Sequence", Nothing, FutureDataType.ftInteger)
       sqlInsert.AddField("CommandText", Nothing, FutureDataType.ftString)
       sqlInsert.AddField("Parameter1", Nothing, FutureDataType.ftString)
       sqlInsert.AddField("Parameter2", Nothing, FutureDataType.ftString)

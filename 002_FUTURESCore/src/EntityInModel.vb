@@ -141,7 +141,7 @@ Public MustInherit Class EntityInModel
     ''' This entity's properties in the given scenario, made (with their defaults) if the entity
     ''' has scenario properties but none there yet.
     ''' </summary>
-    Default Public ReadOnly Property Item(InScenario As Scenario) As EntityInScenario
+    Default Public ReadOnly Property ScenarioEntity(InScenario As Scenario) As EntityInScenario
         Get
             For Each ScEntity In m_ScenarioEntities
                 If ScEntity.ParentScenario Is InScenario Then Return ScEntity
@@ -155,7 +155,7 @@ Public MustInherit Class EntityInModel
 
     Public ReadOnly Property EntityInActiveScenario As EntityInScenario
         Get
-            Return Item(ParentModel.ActiveScenario)
+            Return ScenarioEntity(ParentModel.ActiveScenario)
         End Get
     End Property
 

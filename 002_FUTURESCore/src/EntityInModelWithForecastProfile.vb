@@ -355,13 +355,13 @@ Public MustInherit Class EntityInModelWithForecastProfile
             ' A UserEdit is recorded only for edits in a base model that is not closing. Forecast
             ' runs and closing models just remove the entity.
             If Not (ParentModel.IsClosing Or ParentModel.MeAsForecastRun IsNot Nothing) Then
-                Call New UserEdit(ReportingGroup, m_UserEditSpecificallyForDeletingThisEntity)
+                Dim ReportingGroupEdit As New UserEdit(ReportingGroup, m_UserEditSpecificallyForDeletingThisEntity)
             End If
             ReportingGroup.RemoveEntity(Me)
         Next
 
         'Categorisations
-        For Each category As Categorisation In ParentModel(Me.GetType)
+        For Each category As Categorisation In ParentModel.CategorisationsApplyingToType(Me.GetType)
             SetCategoryToNothing(category)
         Next
 
@@ -734,10 +734,10 @@ Public MustInherit Class EntityInModelWithForecastProfile
 
     Public Property CumOilAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Oil)
+            Return CumulativeAtPredStart(DoubleFluidSet.OIL_INDEX)
         End Get
         Set(ByVal value As Double)
-            CumulativeAtPredStart(Fluidindexes.Oil) = value
+            CumulativeAtPredStart(DoubleFluidSet.OIL_INDEX) = value
             ' Liquid at start is kept equal to Oil plus Water, so the oil and water setters can be
             ' called in either order.
             ResultsProfile.Liquid.Cumulative(0) = ResultsProfile.Water.Cumulative(0) + value
@@ -746,53 +746,53 @@ Public MustInherit Class EntityInModelWithForecastProfile
 
     Public Property CumWaterInjAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Water_injected)
+            Return CumulativeAtPredStart(DoubleFluidSet.INJECTIONWATER_INDEX)
         End Get
         Set(ByVal value As Double)
-            CumulativeAtPredStart(Fluidindexes.Water_injected) = value
+            CumulativeAtPredStart(DoubleFluidSet.INJECTIONWATER_INDEX) = value
         End Set
     End Property
 
     Public Property CumGasInjAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Non_hydrocarbon)
+            Return CumulativeAtPredStart(DoubleFluidSet.INJECTIONGAS_INDEX)
         End Get
         Set(ByVal value As Double)
-            CumulativeAtPredStart(Fluidindexes.Non_hydrocarbon) = value
+            CumulativeAtPredStart(DoubleFluidSet.INJECTIONGAS_INDEX) = value
         End Set
     End Property
 
     Public ReadOnly Property CumTotalGasAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Total_Gas)
+            Return CumulativeAtPredStart(DoubleFluidSet.TOTALGAS_INDEX)
         End Get
     End Property
 
     Public Property CumProdGasAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Hydrocarbon_gas_produced)
+            Return CumulativeAtPredStart(DoubleFluidSet.PRODUCEDGAS_INDEX)
         End Get
         Set(ByVal value As Double)
             ' Setting produced gas also sets total gas to the same value and zeroes lift gas. Any
             ' earlier total or lift gas start value is overwritten.
-            CumulativeAtPredStart(Fluidindexes.Hydrocarbon_gas_produced) = value
-            CumulativeAtPredStart(Fluidindexes.Total_Gas) = value
-            CumulativeAtPredStart(Fluidindexes.Lift_gas) = 0
+            CumulativeAtPredStart(DoubleFluidSet.PRODUCEDGAS_INDEX) = value
+            CumulativeAtPredStart(DoubleFluidSet.TOTALGAS_INDEX) = value
+            CumulativeAtPredStart(DoubleFluidSet.LIFTGAS_INDEX) = 0
         End Set
     End Property
 
     Public ReadOnly Property CumLiftGasAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Lift_gas)
+            Return CumulativeAtPredStart(DoubleFluidSet.LIFTGAS_INDEX)
         End Get
     End Property
 
     Public Property CumWaterAtPredStart() As Double
         Get
-            Return CumulativeAtPredStart(Fluidindexes.Water_produced)
+            Return CumulativeAtPredStart(DoubleFluidSet.WATER_INDEX)
         End Get
         Set(ByVal value As Double)
-            CumulativeAtPredStart(Fluidindexes.Water_produced) = value
+            CumulativeAtPredStart(DoubleFluidSet.WATER_INDEX) = value
             ResultsProfile.Liquid.Cumulative(0) = ResultsProfile.Oil.Cumulative(0) + value
         End Set
     End Property

@@ -36,10 +36,10 @@ Public Module ExpressionGetSetModule
     End Function
 
     Private Function CreateGetter(targetType As Type, propInfo As PropertyInfo) As Func(Of Object, Object)
-        Dim p = Expression.Parameter(GetType(Object), "target")
-        Return Expression.Lambda(Of Func(Of Object, Object))(
-        Expression.Convert(
-            Expression.Property(Expression.Convert(p, targetType), propInfo),
+        Dim p = Linq.Expressions.Expression.Parameter(GetType(Object), "target")
+        Return Linq.Expressions.Expression.Lambda(Of Func(Of Object, Object))(
+        Linq.Expressions.Expression.Convert(
+            Linq.Expressions.Expression.Property(Linq.Expressions.Expression.Convert(p, targetType), propInfo),
             GetType(Object)), p).Compile()
     End Function
 
@@ -115,15 +115,15 @@ Public Module ExpressionGetSetModule
     End Function
 
     Private Function CreateSetter(targetType As Type, propInfo As PropertyInfo) As Action(Of Object, Object)
-        Dim pTarget = Expression.Parameter(GetType(Object), "target")
-        Dim pValue = Expression.Parameter(GetType(Object), "value")
+        Dim pTarget = Linq.Expressions.Expression.Parameter(GetType(Object), "target")
+        Dim pValue = Linq.Expressions.Expression.Parameter(GetType(Object), "value")
 
-        Dim castTarget = Expression.Convert(pTarget, targetType)
+        Dim castTarget = Linq.Expressions.Expression.Convert(pTarget, targetType)
         'the property type is known at compile-time, so a convertion only called for once when the expression is created
-        Dim castValue = Expression.Convert(pValue, propInfo.PropertyType)
+        Dim castValue = Linq.Expressions.Expression.Convert(pValue, propInfo.PropertyType)
 
-        Dim body = Expression.Assign(Expression.[Property](castTarget, propInfo), castValue)
-        Return Expression.Lambda(Of Action(Of Object, Object))(body, pTarget, pValue).Compile()
+        Dim body = Linq.Expressions.Expression.Assign(Linq.Expressions.Expression.[Property](castTarget, propInfo), castValue)
+        Return Linq.Expressions.Expression.Lambda(Of Action(Of Object, Object))(body, pTarget, pValue).Compile()
     End Function
 
 End Module

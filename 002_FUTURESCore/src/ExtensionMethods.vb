@@ -172,6 +172,8 @@ Public Enum LicenceLevels
 	Community
 	Professional
 	Enterprise
+	Developer
+	SAW
 End Enum
 
 Public Enum GasCompositionCorrelation

@@ -6,22 +6,22 @@ Imports MathNet.Numerics.Statistics
 
 Public Module Extensions
 
-    Public Function ToFUTUREStoredDateFormat(ByVal dt As Date) As String
+    <Runtime.CompilerServices.Extension> Public Function ToFUTUREStoredDateFormat(ByVal dt As Date) As String
         ' Invariant culture keeps stored dates independent of the user's locale.
         Return dt.ToString(FUTUREApplication.Instance.StoredDateFormat, CultureInfo.InvariantCulture)
     End Function
 
-    Public Function ToFUTUREStoredDateAndTimeFormat(ByVal dt As Date) As String
+    <Runtime.CompilerServices.Extension> Public Function ToFUTUREStoredDateAndTimeFormat(ByVal dt As Date) As String
         Return dt.ToString(FUTUREApplication.Instance.StoredDateAndTimeFormat, CultureInfo.InvariantCulture)
     End Function
 
-    Public Function ToIso8601Format(ByVal dt As Date) As String
+    <Runtime.CompilerServices.Extension> Public Function ToIso8601Format(ByVal dt As Date) As String
         ' Kind is ignored and no offset is written, so local and UTC values with the same clock
         ' time give the same text.
         Return dt.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
     End Function
 
-    Public Function ToIso8601AutoTruncateTimeString(ByVal DateToFormat As Date) As String
+    <Runtime.CompilerServices.Extension> Public Function ToIso8601AutoTruncateTimeString(ByVal DateToFormat As Date) As String
         ' Exactly midnight gives the date alone; otherwise milliseconds are kept.
         If DateToFormat.TimeOfDay.TotalSeconds = 0 Then
             Return DateToFormat.ToString("yyyy-MM-dd")
@@ -30,13 +30,13 @@ Public Module Extensions
         End If
     End Function
 
-    Public Function ToEpochSeconds(ByVal dt As Date) As Long
+    <Runtime.CompilerServices.Extension> Public Function ToEpochSeconds(ByVal dt As Date) As Long
         ' Kind is ignored, so a local time is counted as if it were UTC. CLng rounds to the
         ' nearest second, halves to even.
-        Return CLng((dt - Date.UnixEpoch).TotalSeconds)
+        Return CLng((dt - New Date(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)).TotalSeconds)
     End Function
 
-    Public Function ToAutoFormattedString(ByVal ts As TimeSpan) As String
+    <Runtime.CompilerServices.Extension> Public Function ToAutoFormattedString(ByVal ts As TimeSpan) As String
         ' CInt rounds, so 0.4 s shows as 0 and 1.4 s as 1; 90 s shows as 01:30 minutes.
         If ts.TotalSeconds < 1.5 Then
             Return String.Format("{0} second", CInt(ts.TotalSeconds))
@@ -51,7 +51,7 @@ Public Module Extensions
         End If
     End Function
 
-    Public Function BucketMidPoints(ByVal xHistogram As Histogram) As Double()
+    <Runtime.CompilerServices.Extension> Public Function BucketMidPoints(ByVal xHistogram As Histogram) As Double()
         Dim midPoints(xHistogram.BucketCount - 1) As Double
         For index As Integer = 0 To xHistogram.BucketCount - 1
             midPoints(index) = xHistogram(index).LowerBound + xHistogram(index).Width * 0.5
@@ -59,7 +59,7 @@ Public Module Extensions
         Return midPoints
     End Function
 
-    Public Function BucketDataCounts(ByVal xHistogram As Histogram) As Double()
+    <Runtime.CompilerServices.Extension> Public Function BucketDataCounts(ByVal xHistogram As Histogram) As Double()
         Dim counts(xHistogram.BucketCount - 1) As Double
         For index As Integer = 0 To xHistogram.BucketCount - 1
             counts(index) = xHistogram(index).Count
@@ -67,7 +67,7 @@ Public Module Extensions
         Return counts
     End Function
 
-    Public Function BucketDataFractions(ByVal xHistogram As Histogram) As Double()
+    <Runtime.CompilerServices.Extension> Public Function BucketDataFractions(ByVal xHistogram As Histogram) As Double()
         Dim fractions(xHistogram.BucketCount - 1) As Double
         ' An empty histogram gives NaN fractions.
         Dim dataCount As Double = xHistogram.DataCount
@@ -83,7 +83,7 @@ Public Module Extensions
     ''' groupBy 2 this gives "a, b, ", a new line, "c, d, ", a new line, "e". An empty list appends
     ''' nothing.
     ''' </summary>
-    Public Sub AppendGroupedList(Of T)(ByVal sb As StringBuilder, ByVal separator As String, ByVal listToAdd As List(Of T), Optional ByVal maxNumItemsToAppend As Integer = 0, Optional ByVal groupBy As Integer = 0, Optional ByVal groupSeparator As String = "")
+    <Runtime.CompilerServices.Extension> Public Sub AppendGroupedList(Of T)(ByVal sb As StringBuilder, ByVal separator As String, ByVal listToAdd As List(Of T), Optional ByVal maxNumItemsToAppend As Integer = 0, Optional ByVal groupBy As Integer = 0, Optional ByVal groupSeparator As String = "")
         If listToAdd.Count <> 0 Then
             If groupSeparator = "" Then
                 groupSeparator = Environment.NewLine
@@ -117,13 +117,13 @@ Public Module Extensions
         End If
     End Sub
 
-    Public Sub AppendEscapedCSVValue(ByVal sb As StringBuilder, ByVal value As Double)
+    <Runtime.CompilerServices.Extension> Public Sub AppendEscapedCSVValue(ByVal sb As StringBuilder, ByVal value As Double)
         ' In .NET, "G" gives the shortest text that parses back to the same Double, with a dot
         ' decimal under invariant culture.
         AppendEscapedCSVValue(sb, value.ToString("G", CultureInfo.InvariantCulture))
     End Sub
 
-    Public Sub AppendEscapedCSVValue(ByVal sb As StringBuilder, ByVal value As String)
+    <Runtime.CompilerServices.Extension> Public Sub AppendEscapedCSVValue(ByVal sb As StringBuilder, ByVal value As String)
         ' Nothing becomes an empty field.
         If value Is Nothing Then
             sb.Append("")
@@ -138,7 +138,7 @@ Public Module Extensions
         sb.Append(value)
     End Sub
 
-    Public Function ToDataTable(Of TKey, TValue)(ByVal sourceDictionary As IDictionary(Of TKey, TValue)) As DataTable
+    <Runtime.CompilerServices.Extension> Public Function ToDataTable(Of TKey, TValue)(ByVal sourceDictionary As IDictionary(Of TKey, TValue)) As DataTable
         Dim table As New DataTable()
         table.Columns.Add("KeysColumn", GetType(TKey))
         table.Columns.Add("ValuesColumn", GetType(TValue))
@@ -148,7 +148,7 @@ Public Module Extensions
         Return table
     End Function
 
-    Public Sub Move(Of T)(ByVal baseList As List(Of T), ByVal item As T, ByVal newIndex As Integer)
+    <Runtime.CompilerServices.Extension> Public Sub Move(Of T)(ByVal baseList As List(Of T), ByVal item As T, ByVal newIndex As Integer)
         ' Does nothing if the item is absent, and only the first occurrence moves. newIndex counts
         ' positions after removal, so it must lie from 0 to Count - 1 of the original list.
         If baseList.Remove(item) Then
@@ -156,7 +156,7 @@ Public Module Extensions
         End If
     End Sub
 
-    Public Sub ClearBlockingCollection(Of T)(ByVal collection As BlockingCollection(Of T))
+    <Runtime.CompilerServices.Extension> Public Sub ClearBlockingCollection(Of T)(ByVal collection As BlockingCollection(Of T))
         Dim item As T
         ' Drains without blocking; items added meanwhile may remain.
         Do
@@ -168,7 +168,7 @@ Public Module Extensions
     ''' Returns False when adding is completed and the collection is empty, or when timeoutMs
     ''' passes.
     ''' </summary>
-    Public Function TryPeekAndWait(Of T)(ByVal collection As BlockingCollection(Of T), ByRef item As T, Optional ByVal timeoutMs As Integer = 3000, Optional ByVal pollIntervalMs As Integer = 50) As Boolean
+    <Runtime.CompilerServices.Extension> Public Function TryPeekAndWait(Of T)(ByVal collection As BlockingCollection(Of T), ByRef item As T, Optional ByVal timeoutMs As Integer = 3000, Optional ByVal pollIntervalMs As Integer = 50) As Boolean
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do
             Dim items As T() = collection.ToArray()
@@ -205,7 +205,7 @@ Public Module Extensions
     ''' Lists the outer message and each inner message separated by blank lines; only the outer
     ''' stack trace is included.
     ''' </summary>
-    Public Function GetNestedMessagesAndStackTrace(ByVal ex As Exception) As String
+    <Runtime.CompilerServices.Extension> Public Function GetNestedMessagesAndStackTrace(ByVal ex As Exception) As String
         Dim message As String = "ERROR - " & ex.Message & Environment.NewLine
         Dim inner As Exception = ex.InnerException
         Do While inner IsNot Nothing

@@ -57,7 +57,7 @@ Public Class FPRDataArray
             Dim outBool As Boolean = False
 
             If FUTUREApplication.Instance.CoreSettings.FprChart_ShowThp Then
-                If FlowType = FprFlowType.THP Then
+                If FlowType = FprFlowType.Pipe Then
                     outBool = True
                 ElseIf FlowType = FprFlowType.Reservoir Then
                     If Not (CalcType = "AfterShutIns" Or CalcType = "Linear") Then
@@ -82,12 +82,12 @@ Public Class FPRDataArray
             Dim outCalcType As String
             Dim outFlowStr As String
             Select Case FlowType
-                Case FprFlowType.THP
+                Case FprFlowType.Pipe
                     outFlowStr = "VLP"
                     If CalcType = "Linear" Then
                         outCalcType = "-Linear"
                     End If
-                Case FprFlowType.Reservoir, FprFlowType.BHP
+                Case FprFlowType.Reservoir, FprFlowType.Reservoir
                     outFlowStr = "IPR"
                     If CalcType = "Linear" Then
                         outCalcType = "-Linear"
@@ -110,7 +110,7 @@ Public Class FPRDataArray
     Public ReadOnly Property BoundarySubString As String
         Get
             Select Case FlowType
-                Case FprFlowType.THP
+                Case FprFlowType.Pipe
                     Return "_THP_"
                 Case FprFlowType.Reservoir
                     Return "_Reservoir_"

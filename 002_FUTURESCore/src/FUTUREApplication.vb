@@ -153,7 +153,7 @@ Public Class FUTUREApplication
     Public Shared Function OpenModel(dbRunToOpen As DatabaseRun, openAsReadOnly As Boolean, Optional progressReporter As IProgress(Of (percentComplete As Int32, message As String)) = Nothing,
                                      Optional openOverrides As DBRunOpenOverrides = DBRunOpenOverrides.None, Optional restoreLocation As DBItemFileEntry = Nothing) As Model
 
-        ArgumentNullException.ThrowIfNull(dbRunToOpen, NameOf(dbRunToOpen))
+        If dbRunToOpen Is Nothing Then Throw New ArgumentNullException(NameOf(dbRunToOpen))
 
         If dbRunToOpen.RunType <> DatabaseRun.RunTypes.Model Then
             Throw New FUTUREException($"'{dbRunToOpen.Name}' is not a Model and cannot be opened.")
@@ -895,7 +895,7 @@ Public Class FUTUREApplication
     ''' last three calls, because all of them read it.
     ''' </summary>
     Private Sub New(license As String, Optional CoreSettingsToApply As FUTURESCoreSettings = Nothing)
-        If Not RuntimeInformation.IsOSPlatform(OSPlatform.Windows) Then
+        If Not RuntimeInformation.IsOSPlatform(OSPlatform.Windows) AndAlso Type.GetType("Mono.Runtime") Is Nothing Then ' Mono stands in for Windows
             Throw New PlatformNotSupportedException("This DLL supports Windows only.")
         End If
 
@@ -1103,7 +1103,7 @@ Public Class FUTUREApplication
         '...Get the sub keys...
         Dim UninstallSubKeyList As String() = uKey.GetSubKeyNames
         Dim UninstallationKeyFound As Boolean = False
-        Dim ProductName As String = System.Reflection.Assembly.GetExecutingAssembly.GetCustomAttribute(Of System.Reflection.AssemblyProductAttribute)().Product
+        Dim ProductName As String = System.Reflection.CustomAttributeExtensions.GetCustomAttribute(Of System.Reflection.AssemblyProductAttribute)(System.Reflection.Assembly.GetExecutingAssembly).Product
 
         '...Iterate through each one of the subkeys...
         For Each subKeyName In UninstallSubKeyList
@@ -1205,7 +1205,7 @@ Public Class FUTUREApplication
             m_CutCopyStatus = value
             ' Only the None state clears EntitiesInClipboard. Cut and copy states leave it as
             ' it is.
-            If value = CutCopyStates.None Then
+            If value = CutCopyStates.ftNothing Then
                 EntitiesInClipboard.Clear()
             End If
         End Set

@@ -556,6 +556,10 @@ Partial Public Class FUTUREDatabase
         End Get
     End Property
 
+    ' Format numbers at which the database layout changed; DatabaseRun reads older layouts by them.
+    Friend Const r430_IntroducingScenarios As Integer = 430, r464_UsingFlowPressureTables As Integer = 464, r520_Flow_Pressure_Tables_combined_with_Cum_Prod_Tables As Integer = 520,
+        r563_UsePercentageShares As Integer = 563, r565_ProfileEntityTypesStoredCentrally As Integer = 565
+
     Public Shared ReadOnly Property MinDBformatToOpen As Integer
         Get
             Return 20  'this property holds the lowest database format (PriorDbFormat) which can be opened by current FUTURES version

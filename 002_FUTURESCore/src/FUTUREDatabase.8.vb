@@ -216,7 +216,7 @@ Partial Public Class FUTUREDatabase
 				' For catalog queries, an empty result means the table is missing. For existing
 				' tables, the table is queried again with WHERE 1 = 2 to get its column layout
 				' without any rows.
-				If ParentDatabase.DatabaseType <> FUTURES.Core.DatabaseType.ftMicrosoftAccess Then
+				If ParentDatabase.DatabaseType <> FUTURES.Core.DatabaseType.ftMicrosoftJet Then
 					If DT.Rows.Count = 0 Then ' the previous successful command returns 0 rows of data if the table does not exist
 						m_TableExistenceState = TableExistenceStates.NotInDatabase
 						DT.Dispose()
@@ -230,7 +230,7 @@ Partial Public Class FUTUREDatabase
 				End If
 			Catch ex As Exception
 				' For Access, any failure of the probe is taken to mean the table does not exist.
-				If ParentDatabase.DatabaseType = FUTURES.Core.DatabaseType.ftMicrosoftAccess Then
+				If ParentDatabase.DatabaseType = FUTURES.Core.DatabaseType.ftMicrosoftJet Then
 					m_TableExistenceState = TableExistenceStates.NotInDatabase
 					CreateInDatabase()
 				Else
@@ -290,13 +290,13 @@ Partial Public Class FUTUREDatabase
 						Select Case ParentDatabase.DatabaseType
 							Case FUTURES.Core.DatabaseType.ftMicrosoftSQLServer, FUTURES.Core.DatabaseType.ftSqlServerCompact, FUTURES.Core.DatabaseType.ftVistaDb, FUTURES.Core.DatabaseType.ftSQLite
 								SQL = "ALTER TABLE " & Name & " DROP COLUMN " & NameOfColumn
-								ParentDatabase.ExecuteDDL(SQL, Conn)
+								ParentDatabase.Execute(SQL, Conn, True)
 							Case FUTURES.Core.DatabaseType.ftOracle
 								SQL = "ALTER TABLE " & Name & " DROP COLUMN " & NameOfColumn
-								ParentDatabase.ExecuteDDL(SQL, Conn)
+								ParentDatabase.Execute(SQL, Conn, True)
 							Case Else
 								SQL = "ALTER TABLE " & Name & " DROP COLUMN " & NameOfColumn & ";"
-								ParentDatabase.ExecuteDDL(SQL, Conn)
+								ParentDatabase.Execute(SQL, Conn, True)
 						End Select
 					End With
 				End Using

@@ -163,7 +163,7 @@ Partial Public Class FUTUREDatabase
     ''' and a null completion time Nothing. It throws for a null, empty or whitespace ID.
     ''' </summary>
     Public Function TryGetJobQueueEntryStatus(jobID As String, ByRef statusInfo As JobQueueEntryStatus) As Boolean
-        ArgumentException.ThrowIfNullOrWhiteSpace(jobID, NameOf(jobID))
+        If String.IsNullOrWhiteSpace(jobID) Then Throw New ArgumentException("The value cannot be empty.", NameOf(jobID))
         ' Doubling single quotes keeps the ID inside the SQL string literal, e.g. a'b becomes
         ' 'a''b'.
         Dim escapedJobID As String = jobID.Replace("'", "''")
@@ -356,7 +356,7 @@ Partial Public Class FUTUREDatabase
                     Case RecentFolderTypes.SaveRun
                         folderID = RecentFolderID(RecentFolderTypes.OpenRun)
                     Case Else
-                        folderID = m_RecentFolderIDs(CInt(RecentFolderTypes.OpenRoot))
+                        folderID = m_RecentFolderIDs(CInt(RecentFolderTypes.OpenRun))
                 End Select
             End If
             Return folderID

@@ -121,7 +121,7 @@ Public Class FlowRatePaymentTerm
         ' properties for the same scenario.
         If ParentPaymentProps.RecurrentPayment.Name <> theParentPaymentName Then
             Dim MyParentPayment As RecurrentPayment = ParentPaymentProps.RecurrentPayment.ParentModel.RecurrentPaymentFoundFromName(theParentPaymentName, True)
-            m_ParentPaymentProps = MyParentPayment.Item(ParentPaymentProps.ParentScenario)
+            m_ParentPaymentProps = MyParentPayment(ParentPaymentProps.ParentScenario)
         End If
         ' IndexNumber is read before Name because the fallback name "Item_n" is built from it.
         ' Setting it moves this term within its parent's list.

@@ -1036,7 +1036,7 @@ Public Class ForecastDefinition
     Friend Overrides Sub WritePropertiesToDatabase(ByVal Database As FUTUREDatabase, ByVal RunID As String)
         MyBase.WritePropertiesToDatabase(Database, RunID)
         Dim SharedSqlInsertion As SqlInsertion
-        SharedSqlInsertion = Database.SqlInsertionForMembershipOfForecast()
+        SharedSqlInsertion = Database.SqlInsertionForMembershipOfForecast
         With SharedSqlInsertion
             .ChangeValue("Run", RunID)
             .ChangeValue("CalculationCase", Name)

@@ -251,7 +251,7 @@ Partial Public Class ForecastRun
 
             For Each ssCalc As SpreadsheetCalculation In NewCalculations
                 ssCalc.DisposeOfSsgWorkbook()
-                Dim DateCells As SpreadsheetGear.IRange = ssCalc(ssCalc.DateRange, False)
+                Dim DateCells As SpreadsheetGear.IRange = ssCalc.SsgRange(ssCalc.DateRange, False)
                 ' A single cell, a single column, or more than one row is treated as dates running
                 ' down a column; only a single row spanning several columns is treated as a row of
                 ' dates.

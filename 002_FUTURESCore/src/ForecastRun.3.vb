@@ -582,15 +582,5 @@ Me.ForecastDefinition.DurationsSumProbability.ToString("G3") &
 
     End Sub
 
-    Private Sub ApplyStandardForecast(clearCoreOnly As Boolean)
-
-        ' The core forecast runs first, because current rates and rate increase factors are then
-        ' worked out for the scenarios.
-        ApplyStandardCoreForecast(clearCoreOnly)
-
-        'Now do current rates and rate increase factors
-        ApplyCalculationOfCurrentRatesAndReservesForScenarios()
-    End Sub
-
 
 End Class

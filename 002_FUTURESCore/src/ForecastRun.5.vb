@@ -256,7 +256,7 @@ Partial Public Class ForecastRun
                 m_EncounteredCalculationExceptionInThisTimeStep = True
                 m_RequiresIdentificationOfCauseOfCalculationException = True
                 solutionFound = False
-            ElseIf FlowAndPressureCalculation.SolutionResultType = LinearOptimizationProblem.SolutionResultTypes.AlgorithmCompleted Then
+            ElseIf FlowAndPressureCalculation.SolutionResultType = LinearOptimizationProblem.SolutionResultTypes.SolutionFound Then
                 For Each aNetwork In Networks
                     For Each aNode In aNetwork.Nodes
                         aNode.ReadSolutionValuesFromVariablesAndExpressions()

@@ -71,6 +71,87 @@ Partial Public Class ForecastRun
         End If
     End Sub
 
+    ''' <summary>
+    ''' Allocates this tranche's increment of sales at each sales point (its sales less those of the base tranche) to
+    ''' the wells that the tranche adds, writing each well's share to that well in the sales increment forecast of
+    ''' the sales point. Shares follow the wells' quantities in each calculation step: at the wellhead, or along the
+    ''' path from well to sales point when the sales point allocates by that flow; only wells in the sales point's
+    ''' allocation category share, when it has one. A fluid no added well produces in a step is shared by the
+    ''' secondary fluid (e.g. oil by condensate), and otherwise equally.
+    ''' </summary>
+    Private Sub RollUpThisTranche_Execution()
+        Dim RollUpRun As ForecastRun = If(ForecastDefinition.ParentRollupForecastDefinitionIfEnabled IsNot Nothing, ForecastDefinition.ParentRollupForecastDefinitionIfEnabled.ForecastRun, Me)
+        If RollUpRun Is Nothing OrElse RollUpRun.SalesIncrementForecasts Is Nothing Then Exit Sub
+        Dim BaseRun As ForecastRun = BaseForecastRunInRollup
+        Dim FluidSpecs As New List(Of FluidRollUpSpec)
+        For FluidIndex As Integer = 0 To 20
+            Select Case FluidIndex
+                Case DoubleFluidSet.OIL_INDEX : FluidSpecs.Add(New FluidRollUpSpec(FluidIndex, -1, DoubleFluidSet.CONDENSATE_INDEX, DoubleFluidSet.FUELOIL_INDEX))
+                Case DoubleFluidSet.CONDENSATE_INDEX : FluidSpecs.Add(New FluidRollUpSpec(FluidIndex, -1, DoubleFluidSet.OIL_INDEX, -1))
+                Case DoubleFluidSet.TOTALGAS_INDEX, DoubleFluidSet.PRODUCEDGAS_INDEX
+                    FluidSpecs.Add(New FluidRollUpSpec(FluidIndex, -1, If(FluidIndex = DoubleFluidSet.TOTALGAS_INDEX, DoubleFluidSet.PRODUCEDGAS_INDEX, DoubleFluidSet.TOTALGAS_INDEX), DoubleFluidSet.FUELGAS_INDEX))
+                Case Else : FluidSpecs.Add(New FluidRollUpSpec(FluidIndex, -1, -1, -1))
+            End Select
+        Next
+        Dim NSteps As Integer = NumberOfCalculationSteps
+        For Each SalesForecast In RollUpRun.SalesIncrementForecasts
+            Dim SalesPoint As Node = NodeFoundFromName(SalesForecast.SalesEntityInRollUp.Name, False)
+            If SalesPoint Is Nothing Then Continue For
+            Dim BaseSalesPoint As Node = If(BaseRun Is Nothing, Nothing, BaseRun.NodeFoundFromName(SalesPoint.Name, False))
+            Dim UsePaths As Boolean = SalesPoint.IsUsingWellPathRatesForSalesAllocation AndAlso SalesPoint.PathProfilesForWellsInTranche IsNot Nothing
+            Dim AllocationCategory As Category = SalesPoint.CategoryForSalesAllocation
+            ' The wells this tranche adds, each with its copy in the sales increment forecast.
+            Dim RollUps As New List(Of WellRollUp)
+            For Each Res In Reservoirs
+                For Each Wll In Res.WellSegments
+                    If Not Wll.IsIncludedInForecast Then Continue For
+                    Dim BaseWell As Well = If(BaseRun Is Nothing, Nothing, BaseRun.WellSegmentFoundFromName(Wll.Name))
+                    If BaseWell IsNot Nothing AndAlso BaseWell.IsIncludedInForecast Then Continue For
+                    If AllocationCategory IsNot Nothing AndAlso Wll.GetCategory(AllocationCategory.ParentCategorisation) IsNot AllocationCategory Then Continue For
+                    Dim SalesWell As Well = SalesForecast.WellSegmentFoundFromName(Wll.Name)
+                    If SalesWell Is Nothing Then Continue For
+                    With SalesWell.ResultsProfileForReporting
+                        If .UpperBound < NSteps Then .ReDimArrays(NSteps, True)
+                    End With
+                    RollUps.Add(New WellRollUp With {.WellHeadWell = Wll, .SalesIncrementWell = SalesWell})
+                Next
+            Next
+            If RollUps.Count = 0 Then Continue For
+            For TimeIndex As Integer = 1 To NSteps
+                Dim CalDays As Double = (TimeStepArray(TimeIndex) - TimeStepArray(TimeIndex - 1)).TotalDays
+                If CalDays <= 0 Then Continue For
+                For Each Spec In FluidSpecs
+                    Dim SalesIncrement As Double = QuantityInStep(SalesPoint.ResultsProfileForReporting, Spec.SalesFluidIndex, TimeIndex)
+                    If BaseSalesPoint IsNot Nothing Then SalesIncrement -= QuantityInStep(BaseSalesPoint.ResultsProfileForReporting, Spec.SalesFluidIndex, TimeIndex)
+                    Dim SumPrimary, SumSecondary As Double
+                    For Each RollUp In RollUps
+                        Dim KeyProfile As DatabaseProductionProfile = Nothing
+                        If Not UsePaths OrElse Not SalesPoint.PathProfilesForWellsInTranche.TryGetValue(RollUp.WellHeadWell, KeyProfile) Then KeyProfile = RollUp.WellHeadWell.ResultsProfileForReporting
+                        With RollUp
+                            .WellHeadQuantity = QuantityInStep(KeyProfile, Spec.WellFluidIndex, TimeIndex)
+                            If Spec.RemovedFluidIndex >= 0 Then .WellHeadQuantity -= QuantityInStep(KeyProfile, Spec.RemovedFluidIndex, TimeIndex)
+                            .WellHeadQuantity = Math.Max(0.0, .WellHeadQuantity)
+                            .SecondaryWellHeadQuantity = If(Spec.SecondaryWellFluidIndex >= 0, Math.Max(0.0, QuantityInStep(KeyProfile, Spec.SecondaryWellFluidIndex, TimeIndex)), 0.0)
+                            SumPrimary += .WellHeadQuantity : SumSecondary += .SecondaryWellHeadQuantity
+                        End With
+                    Next
+                    For Each RollUp In RollUps
+                        Dim Share As Double = If(SumPrimary > 0, RollUp.WellHeadQuantity / SumPrimary, If(SumSecondary > 0, RollUp.SecondaryWellHeadQuantity / SumSecondary, 1.0 / RollUps.Count))
+                        RollUp.WriteScaledRate(Share * SalesIncrement / CalDays, TimeIndex, Spec.SalesFluidIndex, CalDays)
+                    Next
+                Next
+            Next
+        Next
+    End Sub
+
+    ''' <summary> The quantity of a fluid in a profile over the calculation step ending at TimeIndex (0 if the profile is too short). </summary>
+    Private Function QuantityInStep(Profile As DatabaseProductionProfile, FluidIndex As Integer, TimeIndex As Integer) As Double
+        If Profile Is Nothing OrElse FluidIndex < 0 OrElse Profile.UpperBound < TimeIndex Then Return 0.0
+        With Profile.RateAndCumulativeArrays(FluidIndex)
+            Return .Cumulative(TimeIndex) - .Cumulative(TimeIndex - 1)
+        End With
+    End Function
+
     Private Sub ExecuteCalculationQueueAction() Implements IForecastCalculation.ExecuteCalculationQueueAction
         Me.RollUpThisTranche()
     End Sub

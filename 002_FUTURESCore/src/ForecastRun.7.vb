@@ -464,7 +464,7 @@ Partial Public Class ForecastRun
                 m_LastCompletedTimeStepIndex = m_CurrentTimeStepIndex
 
                 For Each SpreadsheetCalcuation In Me.SpreadsheetCalculations
-                    If SpreadsheetCalcuation.DatesForWriteRead = Calculation.CalculationDateSetOption.Continuous Then
+                    If SpreadsheetCalcuation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.EveryReportStep Then
                         SpreadsheetCalcuation.WriteAndReadNow()
                     End If
                 Next
@@ -521,7 +521,7 @@ Partial Public Class ForecastRun
             ' failed solve only trims the profiles.
             If m_CurrentTimeStepIndex = NumberOfCalculationSteps Then
                 For Each SpreadsheetCalcuation In SpreadsheetCalculations
-                    If SpreadsheetCalcuation.DatesForWriteRead = Calculation.CalculationDateSetOption.Continuous Then
+                    If SpreadsheetCalcuation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.EveryReportStep Then
                         For Each SpreadsheetOutput In SpreadsheetCalcuation.SpreadsheetOutputs
                             SpreadsheetOutput.ReadFromSpreadsheet()
                         Next

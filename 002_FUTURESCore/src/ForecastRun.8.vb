@@ -315,7 +315,7 @@ Partial Public Class ForecastRun
         m_ForecastDefinition = Case_Definition
         m_ParentScenario = Case_Definition.ScenarioRun
 
-        OpenAndReadDbRun(DbRunToOpen, False, New Progress(Of (Integer, String))())
+        MyBase.OpenAndReadDbRun(DbRunToOpen, False, New Progress(Of (Integer, String))())
         Description = Case_Definition.Description
 
         'Set Well status to NodeStates.Disabled for Wells that are not included for the Forecast

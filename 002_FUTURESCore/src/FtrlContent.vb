@@ -390,7 +390,7 @@ SuccessfulOracleHome:
             Dim result As Boolean = False
             ' Azure is detected only by this host-name fragment, ignoring case. A server reached
             ' through any other name gets no retries and no Entra ID authentication.
-            If Me.DatabaseType = DatabaseType.ftMicrosoftSQLServer And Me.ServerName.Contains("database.windows.net", StringComparison.InvariantCultureIgnoreCase) Then
+            If Me.DatabaseType = DatabaseType.ftMicrosoftSQLServer And Me.ServerName.IndexOf("database.windows.net", StringComparison.InvariantCultureIgnoreCase) >= 0 Then
                 result = True
             End If
             Return result

@@ -38,18 +38,18 @@ Public Class GeneralExpression
         ' Forward difference (f(x+h) - f(x)) / h; for x² at x=3, h=0.01: (9.0601 - 9)/0.01 =
         ' 6.01. The variable is restored and the expression re-evaluated, so it is left at the
         ' original point. A DeltaVariable of 0 divides by zero.
-        Dim currentvariablevalue As Double = WrtVariable(False)
+        Dim currentvariablevalue As Double = WrtVariable.CurrentValue(False)
         Dim changeinvariable As Double = DeltaVariable
 
         WrtVariable.SetValue(currentvariablevalue + changeinvariable)
         Me.Evaluate()
 
-        Dim endgeneralexp As Double = Me(False)
+        Dim endgeneralexp As Double = Me.CurrentValue(False)
 
         WrtVariable.SetValue(currentvariablevalue)
         Me.Evaluate()
 
-        Return (endgeneralexp - Me(False)) / changeinvariable
+        Return (endgeneralexp - Me.CurrentValue(False)) / changeinvariable
 
     End Function
 
@@ -100,7 +100,7 @@ Public Class GeneralExpression
             Dim argumentsarray(Me.LowerTerms.Count - 1) As Double
 
             For LowerCtr = 0 To Me.LowerTerms.Count - 1
-                argumentsarray(LowerCtr) = Me.LowerTerms(LowerCtr)(False)
+                argumentsarray(LowerCtr) = Me.LowerTerms(LowerCtr).CurrentValue(False)
             Next
 
             Me.m_Currentvalue = Me.FunctionalForm(argumentsarray)

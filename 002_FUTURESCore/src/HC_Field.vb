@@ -426,17 +426,17 @@ Public Class HCField
         Return "GUIHCFields"
     End Function
 
-    Public ReadOnly Property ReservesDistribution As RandomVariable
+    Public ReadOnly Property ReservesDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.ReservesDistribution
         Get
             Return m_ReservesDistribution
         End Get
     End Property
-    Public ReadOnly Property RatesDistribution As RandomVariable
+    Public ReadOnly Property RatesDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.RatesDistribution
         Get
             Return m_RatesDistribution
         End Get
     End Property
-    Public ReadOnly Property DurationsDistribution As RandomVariable
+    Public ReadOnly Property DurationsDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.DurationsDistribution
         Get
             ' Always Nothing, matching SetUpDurationsDistribution, which always returns False.
             Return Nothing

@@ -10,6 +10,8 @@ Public Interface IEntityWithGUI
 
 	ReadOnly Property ParentContainer() As MapContainerLabel
 
+	ReadOnly Property parentEntity() As IEntityWithMapGUI
+
 	ReadOnly Property ToolTipForGUI() As String
 
 	ReadOnly Property DetailsTextForGUI() As String
@@ -105,6 +107,9 @@ Public Interface IEntityWithGUI
        Function SetUpReservesDistribution() As Boolean
        Function SetUpRatesDistribution() As Boolean
        Function SetUpDurationsDistribution() As Boolean
+       ReadOnly Property ReservesDistribution As RandomVariable
+       ReadOnly Property RatesDistribution As RandomVariable
+       ReadOnly Property DurationsDistribution As RandomVariable
    End Interface
 
    'Interface for DBI File

@@ -379,7 +379,7 @@ Public Class InterTankFlow
         m_FlowInCurrentForecastStep *= 0.0
     End Sub
 
-    Public ReadOnly Property parentEntity As IEntityWithMapGUI
+    Public ReadOnly Property parentEntity As IEntityWithMapGUI Implements IEntityWithGUI.parentEntity
         Get
             Return ParentModel.MyReservoirsContainer
         End Get

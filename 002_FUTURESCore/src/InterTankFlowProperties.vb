@@ -74,13 +74,13 @@ Public Class InterTankFlowProperties
 
     Friend ReadOnly Property SourceReservoirProperties As ReservoirProperties
         Get
-            Return CType(ParentInterTankFlow.SourceReservoir.Item(ParentScenario), ReservoirProperties)
+            Return CType(ParentInterTankFlow.SourceReservoir(ParentScenario), ReservoirProperties)
         End Get
     End Property
 
     Friend ReadOnly Property EndReservoirProperties As ReservoirProperties
         Get
-            Return CType(ParentInterTankFlow.EndReservoir.Item(ParentScenario), ReservoirProperties)
+            Return CType(ParentInterTankFlow.EndReservoir(ParentScenario), ReservoirProperties)
         End Get
     End Property
 

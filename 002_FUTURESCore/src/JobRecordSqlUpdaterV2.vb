@@ -33,7 +33,7 @@ Public Class JobRecordSqlUpdaterV2
         Dim SqlDataType As FutureDataType = GetDataType(fieldName)
 
         'Truncate long string fields
-        If SqlDataType = FutureDataType.TextType Then
+        If SqlDataType = FutureDataType.ftString Then
             Dim thisStr As String = fieldValue
             ' Text values longer than 250 characters are cut to their first 250. For example, a
             ' 300-character note is stored as its first 250 characters.
@@ -77,7 +77,7 @@ Public Class JobRecordSqlUpdaterV2
     End Function
 
     Public Function GetParamAlias(fieldName As String) As String
-        ArgumentException.ThrowIfNullOrWhiteSpace(fieldName, NameOf(fieldName))
+        If String.IsNullOrWhiteSpace(fieldName) Then Throw New ArgumentException("The value cannot be empty.", NameOf(fieldName))
 
         Dim testParameterName As String
         ' Field names over 25 characters are cut to their first 25 before formatting. A

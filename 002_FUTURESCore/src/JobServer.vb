@@ -157,7 +157,7 @@ Public NotInheritable Class JobServer
         ' The server row must exist before the loop starts, because every cycle updates its
         ' heartbeat by ServerID.
         InsertJobServerInDatabaseTable()
-        RunningJobs.Clear()
+        m_RunningJobs = New ConcurrentBag(Of Task)()
         JobCancelationTokenSourcesDictionary.Clear()
         m_semaphore = New SemaphoreSlim(MaxConcurrentJobs, MaxConcurrentJobs)
         m_cts = New CancellationTokenSource()

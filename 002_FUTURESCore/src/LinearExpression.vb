@@ -191,7 +191,7 @@ Public Class LinearExpression
     Public Sub DeleteEntry(ForVariable As Variable)
 
         Dim handle As NeumaierDouble() = Nothing
-        Call Me.VariableCoefficients.Remove(ForVariable, handle)
+        If Me.VariableCoefficients.TryGetValue(ForVariable, handle) Then Me.VariableCoefficients.Remove(ForVariable)
         If Me.IsTrackingEntries Then
             ForVariable.UpdateSumOfSquares(-handle(0).Value * handle(0).Value)
             ForVariable.TrackedLinearExpressions_Remove(Me)
@@ -459,7 +459,7 @@ Public Class LinearExpression
 
         ' NaN and ±infinity are rejected before any entry changes, so this expression is left
         ' as it was.
-        If Not Double.IsFinite(CoefficientOfLinExp) Then Throw New System.ApplicationException("PROBLEM - Coefficient for adding '" & LinearExpressionToAdd.Name & "' to linear expression '" & Name & "' is improperly-defined (i.e infinite or Double.NaN)")
+        If Double.IsNaN(CoefficientOfLinExp) OrElse Double.IsInfinity(CoefficientOfLinExp) Then Throw New System.ApplicationException("PROBLEM - Coefficient for adding '" & LinearExpressionToAdd.Name & "' to linear expression '" & Name & "' is improperly-defined (i.e infinite or Double.NaN)")
 
         For Each variableandcoeff As KeyValuePair(Of Variable, NeumaierDouble()) In LinearExpressionToAdd.VariableCoefficients
             AddVariable(variableandcoeff.Value(0) * CoefficientOfLinExp, variableandcoeff.Key)
@@ -494,7 +494,7 @@ Public Class LinearExpression
 
             If IsTrackingEntries Then
                 For Each variableandcoeff As KeyValuePair(Of Variable, NeumaierDouble()) In VariableCoefficients
-                    EvaluationReturn += variableandcoeff.Value(0).Value * variableandcoeff.Key(False)
+                    EvaluationReturn += variableandcoeff.Value(0).Value * variableandcoeff.Key.CurrentValue(False)
                 Next
             Else
                 For Each variableandcoeff As KeyValuePair(Of Variable, NeumaierDouble()) In VariableCoefficients

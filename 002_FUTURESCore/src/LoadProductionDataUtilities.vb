@@ -516,7 +516,7 @@ Public Module LoadProductionDataUtilities
 
         ' A blank name throws. The name is trimmed before matching. An existing profile is
         ' returned as is, and the caller's transfer then replaces its arrays.
-        ArgumentException.ThrowIfNullOrWhiteSpace(entityName, NameOf(entityName))
+        If String.IsNullOrWhiteSpace(entityName) Then Throw New ArgumentException("The value cannot be empty.", NameOf(entityName))
 
         entityName = Trim(entityName)
 

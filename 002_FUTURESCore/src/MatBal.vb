@@ -711,7 +711,7 @@ Public Class MatBal
 
         ' With no CO2, specific gravity is taken as 0.7 and every impurity fraction stays 0. The
         ' composition's own gravity is then not used.
-        If Me.ParentReservoirProps.GasComposition(GasProperty.CO2, 0) = 0 Then
+        If Me.ParentReservoirProps.GasComposition.CO2(0) = 0 Then
             Ag = 0.7
         Else
             Ag = Me.ParentReservoirProps.GasComposition.SpecificGravity(0)

@@ -25,6 +25,8 @@ Public Class MemoryHelper
 
     ' Public function to retrieve current available physical memory in bytes
     Public Shared Function GetAvailableMemoryFloor() As ULong
+        ' Under Mono (the stand-in for Windows) kernel32 is absent: the kernel's estimate of available memory is read instead.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then Return CULng(IO.File.ReadAllLines("/proc/meminfo").First(Function(L) L.StartsWith("MemAvailable:")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(1)) * 1024UL
         Dim memStatusEx As New MEMORYSTATUSEX
         ' The structure size must be written into dwLength before the call, or the call fails.
         memStatusEx.dwLength = CUInt(Marshal.SizeOf(memStatusEx))

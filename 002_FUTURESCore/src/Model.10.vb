@@ -42,6 +42,11 @@ Partial Public Class Model : Inherits Run : Implements IComparable
         Friend Sub UpdateKeyPriorToNameChange(ForEntity As T, NewName As String)
             ChangeItemKey(ForEntity, NewName.ToLower)
         End Sub
+
+        Friend Function TryGetValue(Key As String, ByRef Item As T) As Boolean
+            Item = If(Contains(Key), Me(Key), Nothing)
+            Return Item IsNot Nothing
+        End Function
     End Class
 
     Public Class KeyedCollectionOfWorkItems : Inherits KeyedCollection(Of String, WorkItem)
@@ -55,6 +60,11 @@ Partial Public Class Model : Inherits Run : Implements IComparable
         Friend Sub UpdateKeyPriorToNameChange(ForWorkItem As WorkItem, NewName As String)
             ChangeItemKey(ForWorkItem, NewName.ToLower)
         End Sub
+
+        Friend Function TryGetValue(Key As String, ByRef Item As WorkItem) As Boolean
+            Item = If(Contains(Key), Me(Key), Nothing)
+            Return Item IsNot Nothing
+        End Function
     End Class
 
 #End Region

@@ -80,7 +80,7 @@ Partial Public Class Model
     ''' If a different job was previously monitored, monitoring for that prior job is stopped first.
     ''' </summary>
     Public Sub StartMonitoringSubmittedCalculationJob(jobID As String, maxHeartbeatInterval As TimeSpan, Optional pollingInterval As TimeSpan = Nothing)
-        ArgumentException.ThrowIfNullOrWhiteSpace(jobID, NameOf(jobID))
+        If String.IsNullOrWhiteSpace(jobID) Then Throw New ArgumentException("The value cannot be empty.", NameOf(jobID))
 
         ' Unlike pollingInterval, zero is not turned into a default here and is rejected.
         If maxHeartbeatInterval <= TimeSpan.Zero Then

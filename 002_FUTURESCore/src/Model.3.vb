@@ -193,7 +193,7 @@ Partial Public Class Model
             ' Only outputs of type InteractiveOutputToGraph are included. Other spreadsheet
             ' outputs carry no profile for this list.
             For Each TheOutput In SpreadsheetOutputs
-                If TheOutput.OutputType = SpreadsheetOutput.OutputTypes.InteractiveOutputToGraph Then EntityList.Add(TheOutput)
+                If TheOutput.OutputType = SpreadsheetOutput.OutputTypes.ProfileRatesPerCalendarDay Then EntityList.Add(TheOutput)
             Next
             Return EntityList
         End Get

@@ -243,7 +243,7 @@ Partial Public Class Model
                 ' A full, blocking, compacting collection runs only when the first estimate is too
                 ' small, so that cost is paid only when memory is tight. The estimate is then
                 ' taken again.
-                System.GC.Collect(System.GC.MaxGeneration, GCCollectionMode.Aggressive, True, True)
+                System.GC.Collect(System.GC.MaxGeneration, GCCollectionMode.Forced, True, True)
                 NumberOfThreadsAllowedForMemoryReasons = CInt(FUTUREApplication.GetMemoryAvailable() \ MemoryRequiredPerForecast) - 1
                 If NumberOfThreadsAllowedForMemoryReasons < TotalNumberOfCalculations Then
                     ' If memory is still short, the results cannot all stay in memory.
@@ -373,7 +373,7 @@ Partial Public Class Model
                         IsClosingModel = True
                         Exit For
                     End If
-                    Dim tmp As ProductionProfile = well.HistoricalProductionProfile
+                    Dim tmp As DatabaseProductionProfile = well.HistoricalProductionProfile
                 Next
                 ' Leaves the reading early when the model is closing or deleted. The decline
                 ' auto-fit below still runs.
@@ -444,7 +444,7 @@ Partial Public Class Model
 
                                         ' These property reads are made only to force the data to
                                         ' load.
-                                        Dim p As EntityProfileTypeWithoutSubEntity_CashFlowModel = .TableFromProfile.Run.EntitiesWithProfiles
+                                        Dim p As SortedDictionary(Of String, String) = .TableFromProfile.Run.EntitiesWithProfiles
                                     Catch ex As Exception
                                         If Me.IsClosing Then Exit Try
                                         Utilities.ErrorsFromCoreApp(False, ex, "Error occurred in background thread reading table data for " & senarioName, Nothing)
@@ -467,9 +467,9 @@ Partial Public Class Model
                                 Select Case .ProductionModelType
                                     Case ProductionModel.ProductionModelTypes.Table
                                         If Not .TableIsAdjustable AndAlso Not .Table.NoDataAvailable Then
-                                            Dim p As EntityProfileTypeWithoutSubEntity_CashFlowModel = .TableFromProfile.Run.EntitiesWithProfiles
-                                            Dim d As Double = WellProperty.GetOilUR_Limit
-                                            Dim d1 As Double = WellProperty.GetProducedGasUR_Limit
+                                            Dim p As SortedDictionary(Of String, String) = .TableFromProfile.Run.EntitiesWithProfiles
+                                            WellProperty.GetOilUR_Limit()
+                                            WellProperty.GetProducedGasUR_Limit()
                                         End If
 
                                     Case ProductionModel.ProductionModelTypes.Decline
@@ -484,7 +484,7 @@ Partial Public Class Model
                                         .GasDeclineModel.SetWgrToHonorPredictionStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR)
                                 End Select
                             End With
-                            Dim tmp As Pipeline = WellProperty.TopPipeline 'Forces pipeline to be loaded from database
+                            Dim tmp As PipelineTable = WellProperty.TopPipeline 'Forces pipeline to be loaded from database
 
                         Catch ex As Exception
                             If Me.IsClosing Then Exit Try
@@ -500,7 +500,7 @@ Partial Public Class Model
                 Try
                     ' Head-node failures are reported on their own. They do not set ErrorMessage
                     ' and are not suppressed while closing.
-                    Dim Prof As SetOfTimeStepsSpecifications.ProfileSpecification = Network.HeadNode.HistoricalProductionProfile
+                    Dim Prof As DatabaseProductionProfile = Network.HeadNode.HistoricalProductionProfile
                 Catch ex As Exception
                     Utilities.ErrorsFromCoreApp(False, ex, $"Error while generating historicals for head node of network '{Network.Name}'", Nothing)
                 End Try
@@ -509,7 +509,7 @@ Partial Public Class Model
                         For Each NodeProperty As NodeProperties In nd.ScenarioEntities.GetRange(0, nd.ScenarioEntities.Count)
                             senarioName = "Node '" & nd.Name & "'; Scenario '" & NodeProperty.ParentScenario.ScenarioName & "'"
                             Try
-                                Dim tmp As Pipeline = NodeProperty.TopPipeline 'Forces pipeline to be loaded from database
+                                Dim tmp As PipelineTable = NodeProperty.TopPipeline 'Forces pipeline to be loaded from database
                             Catch ex As Exception
                                 If Me.IsClosing Then Exit Try
                                 Utilities.ErrorsFromCoreApp(False, ex, "Error occurred in background thread reading table data for " & senarioName, Nothing)

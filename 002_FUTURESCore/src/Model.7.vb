@@ -361,10 +361,10 @@ Partial Public Class Model
         UdfName = RemoveDBNullsFromString(RS.Fields("UdfName").Value, "UserDefinedFluid")
         ' Enum.Parse is case-sensitive here, and text that does not match an enum member throws.
         ' Only a null column falls back to the default name.
-        UdfType = [Enum].Parse(Of UdfTypes)(RemoveDBNullsFromString(RS.Fields("UdfType").Value, "Gas"))
+        UdfType = CType([Enum].Parse(GetType(UdfTypes), RemoveDBNullsFromString(RS.Fields("UdfType").Value, "Gas")), UdfTypes)
         KscfGasPerBoe = RemoveDBNulls(RS.Fields("KscfGasPerBoe").Value, 10.0)
-        LinearSolver = [Enum].Parse(Of LinearSolvers)(RemoveDBNullsFromString(RS.Fields("LinearSolver").Value, "EvvezoSimplex"))
-        ClientVariant = [Enum].Parse(Of ClientVariants)(RemoveDBNullsFromString(RS.Fields("ClientVariant").Value, "Standard"))
+        LinearSolver = CType([Enum].Parse(GetType(LinearSolvers), RemoveDBNullsFromString(RS.Fields("LinearSolver").Value, "EvvezoSimplex")), LinearSolvers)
+        ClientVariant = CType([Enum].Parse(GetType(ClientVariants), RemoveDBNullsFromString(RS.Fields("ClientVariant").Value, "Standard")), ClientVariants)
 
     End Sub
 

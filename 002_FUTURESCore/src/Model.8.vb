@@ -493,7 +493,7 @@ Partial Public Class Model
             If OneOrMoreScenarioEntitiesCalculateReservoirPressures Then
                 ' The property is read only so the profile is loaded before calculation. The local
                 ' variable is not used.
-                Dim hist As HistoricalReservoirProductionProfile = R.HistoricalProductionProfile
+                Dim hist As DatabaseProductionProfile = R.HistoricalProductionProfile
             End If
         Next
     End Sub
@@ -632,7 +632,7 @@ Partial Public Class Model
         ' Each worker task runs the same loop over the shared queue. One further task, added
         ' below, writes queued data to the database.
         For ThreadCounter As Integer = 1 To GetNumberOfCalculationThreadsToBeUsed()
-            CalculationTasks.Add(System.Threading.Tasks.Task.Run(Sub() CalculateForecastScenarioRuns(ct), ct))
+            CalculationTasks.Add(System.Threading.Tasks.Task.Run(Sub() CalculateForecastsFromThoseAwaiting(ct), ct))
         Next
 
         'Handle the difference forecasts with incremental sales now, if they are required

@@ -67,7 +67,7 @@ Partial Public Class Model
     End Sub
 
     Friend Overridable Sub SaveRunToFile(setNewID As Boolean)
-        If setNewID Then SetNewID()
+        If setNewID Then Me.SetNewID()
         SaveRunToFile()
     End Sub
 
@@ -75,7 +75,7 @@ Partial Public Class Model
 
         If m_IsDeleted Then Throw New FUTUREException("FUTURES is trying to save a run, '" & Name & "', that has already been deleted. Please contact support - tel 555 0100 or email help@vendor.example. ")
 
-        If FUTUREApplication.Instance.LicenceLevelHeld = LicenceLevelAvailable.None Then
+        If FUTUREApplication.Instance.LicenceLevelHeld = LicenceLevels.None Then
             Throw New ApplicationException("Invalid license. Save operation has been cancelled. Please contact support - tel 555 0100 or email help@vendor.example. ")
         End If
 
@@ -554,6 +554,22 @@ Partial Public Class Model
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' The writer task of a calculation: waits until every other calculation task has finished, then until the
+    ''' database's background writers have emptied the queue of results.
+    ''' </summary>
+    Private Sub WriteQueuedDataToDatabase(ByVal ct As CancellationToken)
+        Do While Not ct.IsCancellationRequested AndAlso CalculationTasks.ToArray().Any(Function(T) T IsNot Nothing AndAlso T.Id <> Tasks.Task.CurrentId AndAlso Not T.IsCompleted)
+            Thread.Sleep(100)
+        Loop
+        If Not ct.IsCancellationRequested Then Database.EnsureBackgroundWriteCompleted(Nothing, ct)
+    End Sub
+
+    ''' <summary> True if an enabled forecast has NamePart as one of the '_'-separated parts of its name (e.g. "Mid" in "Potential_Mid"). </summary>
+    Friend Function HasMatchingEnabledForecast(NamePart As String) As Boolean
+        Return ForecastDefinitions.Any(Function(FD) FD.Enabled AndAlso FD.Name.Split("_"c).Contains(NamePart))
+    End Function
 
     ''' <summary> The list of all variable names from HC fields, reservoirs, nodes and curbs that are set in this Model. </summary>
     Public Overrides ReadOnly Property CashFlows As List(Of String)

@@ -26,15 +26,15 @@ Implements IComparable
 #End Region
 
 #Region "Collections of entities"
-    Private m_Reservoirs As List(Of Reservoir)
-    Private m_Networks As List(Of Network)
-    Private m_HCFields As List(Of HCField)
-    Private m_NonbaseNodes As List(Of Node)
-    Private m_WellElements As List(Of Well)
-    Private m_Categorisations As List(Of Categorisation)
-    Private m_Categories As List(Of Category)
-    Private m_InterTankFlows As List(Of InterTankFlow)
-    Private m_Connectors As List(Of Connector)
+    Private m_Reservoirs As New List(Of Reservoir)
+    Private m_Networks As New List(Of Network)
+    Private m_HCFields As New List(Of HCField)
+    Private m_NonbaseNodes As New List(Of Node)
+    Private m_WellElements As New List(Of Well)
+    Private m_Categorisations As New List(Of Categorisation)
+    Private m_Categories As New List(Of Category)
+    Private m_InterTankFlows As New List(Of InterTankFlow)
+    Private m_Connectors As New List(Of Connector)
 
 #End Region
 
@@ -51,25 +51,25 @@ Implements IComparable
     Private m_WellTestSpectre As DatabaseRun
     Private m_DataTableOfAllCategoryMembers As DataTable
 
-    Private m_PlannedChanges As List(Of PlannedChange)
+    Private m_PlannedChanges As New List(Of PlannedChange)
 
-    Private m_ReportingGroups As List(Of ReportingGroup)
-    Private m_RecurrentPayments As List(Of RecurrentPayment)
+    Private m_ReportingGroups As New List(Of ReportingGroup)
+    Private m_RecurrentPayments As New List(Of RecurrentPayment)
 
-    Private m_SpreadsheetCalculations As List(Of SpreadsheetCalculation)
-    Private m_InternalSpreadsheetInputs As List(Of SpreadsheetInput)
-    Private m_ExternalSpreadsheetInputs As List(Of SpreadsheetExport)
-    Private m_SpreadsheetOutputs As List(Of SpreadsheetOutput)
+    Private m_SpreadsheetCalculations As New List(Of SpreadsheetCalculation)
+    Private m_InternalSpreadsheetInputs As New List(Of SpreadsheetInput)
+    Private m_ExternalSpreadsheetInputs As New List(Of SpreadsheetExport)
+    Private m_SpreadsheetOutputs As New List(Of SpreadsheetOutput)
 
-    Private m_Curbs As List(Of Curb)
+    Private m_Curbs As New List(Of Curb)
 
-    Private m_ActivityGroups As List(Of ActivityGroup)
+    Private m_ActivityGroups As New List(Of ActivityGroup)
 
-    Friend Entities As KeyedCollectionOfEntities(Of EntityInModel)
-    Friend OtherWorkItems As KeyedCollectionOfWorkItems
+    Friend Entities As New KeyedCollectionOfEntities(Of EntityInModel)
+    Friend OtherWorkItems As New KeyedCollectionOfWorkItems
 
     Private m_ReservoirsContainer As ReservoirsContainer
-    Friend EntitiesByLowerCaseIds As Dictionary(Of String, EntityInModel)
+    Friend EntitiesByLowerCaseIds As New Dictionary(Of String, EntityInModel)
 
     Public ReportingYearStartMonth As Integer
     Public ReportingYearStartDayInMonth As Integer
@@ -78,7 +78,7 @@ Implements IComparable
 
     Private m_VariantSalesFlag As Boolean
 
-    Private m_WorkSequences As List(Of WorkSequence)
+    Private m_WorkSequences As New List(Of WorkSequence)
     Public CalculationInProgress As Boolean
     Public ForecastOutputOption As ForecastOutputOptions
     Private m_ChangesMadeButNotSaved As Boolean
@@ -90,7 +90,7 @@ Implements IComparable
     Private m_SubmittedCalculationJobMonitorCts As CancellationTokenSource
     Private m_SubmittedCalculationJobID As String
 
-    Friend SpreadsheetExportsLock As Object
+    Friend SpreadsheetExportsLock As New Object
 
     Private m_ExecuteSpreadsheetExportsFlag As Boolean
     Private m_IsReportingDiagnostics As Boolean
@@ -99,10 +99,10 @@ Implements IComparable
 
     Private m_Units As String
 
-    Private m_Units_Label As UnitsLabel
+    Private m_Units_Label As New UnitsLabel(False)
     Private m_CurrencyString As String
-    Private m_Currencies As List(Of String)
-    Private m_CashFlows As List(Of String)
+    Private m_Currencies As New List(Of String)
+    Private m_CashFlows As New List(Of String)
 
     Private m_UdfName As String
     Public UdfType As UdfTypes
@@ -115,8 +115,8 @@ Implements IComparable
 
     Private m_ReadPermissionRule As DatabaseItem.RunPermissionRules
     Private m_WritePermissionRule As DatabaseItem.RunPermissionRules
-    Private m_UsersWithReadPermission As Collections.Specialized.StringCollection
-    Private m_UsersWithWritePermission As Collections.Specialized.StringCollection
+    Private m_UsersWithReadPermission As New Collections.Specialized.StringCollection
+    Private m_UsersWithWritePermission As New Collections.Specialized.StringCollection
 
     Private m_Database As FUTUREDatabase
 
@@ -148,26 +148,26 @@ Implements IComparable
 #End Region
 
 #Region "Events"
-    Private Event ScenariosEdited As ScenariosEditedEventHandler
-    Private Event ModelPropertiesEdited As ModelPropertiesEditedEventHandler
-    Private Event EntityAdded As EntityAddedEventHandler
-    Private Event EntityRemoved As EntityRemovedEventHandler
-    Private Event EntityChanged As EntityChangedEventHandler
-    Private Event UserActionCompleted As UserActionCompletedEventHandler
-    Private Event ApprovalsFullRefreshNeeded As ApprovalsFullRefreshNeededEventHandler
-    Private Event SubmittedCalculationJobEnded As SubmittedCalculationJobEndedEventHandler
+    Public Event ScenariosEdited As ScenariosEditedEventHandler
+    Public Event ModelPropertiesEdited As ModelPropertiesEditedEventHandler
+    Public Event EntityAdded As EntityAddedEventHandler
+    Public Event EntityRemoved As EntityRemovedEventHandler
+    Public Event EntityChanged As EntityChangedEventHandler
+    Public Event UserActionCompleted As UserActionCompletedEventHandler
+    Public Event ApprovalsFullRefreshNeeded As ApprovalsFullRefreshNeededEventHandler
+    Public Event SubmittedCalculationJobEnded As SubmittedCalculationJobEndedEventHandler
 
 #End Region
 
-    Private m_Projects As List(Of Project)
-    Private m_ProjectGroups As List(Of ProjectGroup)
+    Private m_Projects As New List(Of Project)
+    Private m_ProjectGroups As New List(Of ProjectGroup)
     Private m_UseProjectGroups As Boolean
-    Private m_Forecasts As List(Of ForecastDefinition)
-    Private m_DifferenceForecasts As List(Of DifferenceForecast)
-    Public Scenarios As List(Of Scenario)
+    Private m_Forecasts As New List(Of ForecastDefinition)
+    Private m_DifferenceForecasts As New List(Of DifferenceForecast)
+    Public Scenarios As New List(Of Scenario)
     Private m_ActiveScenario As Scenario
-    Private Event ActiveScenarioChanged As ActiveScenarioChangedEventHandler
-    Private Event ActiveScenarioChanging As ActiveScenarioChangingEventHandler
+    Public Event ActiveScenarioChanged As ActiveScenarioChangedEventHandler
+    Public Event ActiveScenarioChanging As ActiveScenarioChangingEventHandler
     Public UseScenarioMappingForGUICopy As Boolean
 
 #End Region

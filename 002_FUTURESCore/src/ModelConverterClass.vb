@@ -228,8 +228,8 @@ Public Class SpreadsheetCalculation
     Public Sub ClearAllInputs()
         ' Iterates over a copy so Delete can change the list during the loop.
         Dim Inputs = Me.SpreadsheetInputOrExports.ToArray
-        For Each Input In Inputs
-            Input.Delete(Nothing)
+        For Each InputToDelete In Inputs
+            InputToDelete.Delete(Nothing)
         Next
     End Sub
 
@@ -266,8 +266,8 @@ Public Class SpreadsheetCalculation
         DisposeOfSsgWorkbook()
 
         Dim Inputs = Me.SpreadsheetInputOrExports.ToArray
-        For Each Input In Inputs
-            Input.Delete(m_UserEditSpecificallyForDeletingThisEntity)
+        For Each InputToDelete In Inputs
+            InputToDelete.Delete(m_UserEditSpecificallyForDeletingThisEntity)
         Next
 
         Dim Outputs = Me.SpreadsheetOutputs.ToArray

@@ -96,7 +96,7 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
         ' above ftBelowMinTHP are limited.
         For i = EnabledNonbaseNodesWithAncestorsPreceeding.Count - 1 To 0 Step -1
             Dim NNode As Node = EnabledNonbaseNodesWithAncestorsPreceeding(i)
-            If NNode.ForecastProperties.Status >= StatusType.ftBelowMinTHP Then NNode.ApplyMaxWellCount(NNode.ForecastProperties.MaxWellCount)
+            If NNode.ForecastProperties.Status >= NodeStates.ShutInForCurrentTimestep Then NNode.ApplyMaxWellCount(NNode.ForecastProperties.MaxWellCount)
         Next
     End Sub
     Friend Sub ReopenShutinNodes()
@@ -119,7 +119,7 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
     ''' <summary>
     ''' Gets a list of Nodes which are all in a specified generation
     ''' </summary>
-    Default Public ReadOnly Property NodesInSpecifiedGeneration(ByVal Generation As Integer) As List(Of Node)
+    Public ReadOnly Property NodesInSpecifiedGeneration(ByVal Generation As Integer) As List(Of Node)
         Get
             ' Builds a new list on each read by scanning every node. A generation with no
             ' nodes gives an empty list.
@@ -186,7 +186,7 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
         For Each NodeI In Me.Nodes
             ' Only enabled non-base nodes have to end up in the order. Wells and disabled
             ' nodes are never put here, so the loop below finishes once these are all placed.
-            If NodeI.NodeTypeIsBase = False And NodeI.ForecastProperties.Status > StatusType.ftDISABLED Then RemainingList.Add(NodeI)
+            If NodeI.NodeTypeIsBase = False And NodeI.ForecastProperties.Status > NodeStates.Disabled Then RemainingList.Add(NodeI)
         Next
 
         'After establishing the first-start to go through adding all the direct children of the head node which have no step parents ('Homes' are unless step parent is disabled)
@@ -219,14 +219,14 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
         Else
             Dim AddToListOfPreceedingNodesIfPossible As Boolean = False
             'nodes added to the list of nodes if all parents (and step parents - whether adjacent higher node is disabled or not block the node from being added (adjacent disabled node stops node being defined) and child nodes are not considered)
-            If NodeToAdd.IsHeadNode OrElse (NodesPreceedingHashSet.Contains(NodeToAdd.ParentNode) And (NodeToAdd.StepParentNode Is Nothing OrElse (NodesPreceedingHashSet.Contains(NodeToAdd.StepParentNode) Or NodeToAdd.StepParentNode.ForecastProperties.Status <= StatusType.ftDISABLED))) Then
+            If NodeToAdd.IsHeadNode OrElse (NodesPreceedingHashSet.Contains(NodeToAdd.ParentNode) And (NodeToAdd.StepParentNode Is Nothing OrElse (NodesPreceedingHashSet.Contains(NodeToAdd.StepParentNode) Or NodeToAdd.StepParentNode.ForecastProperties.Status <= NodeStates.Disabled))) Then
                 NodesPreceedingList.Add(NodeToAdd)
                 NodesPreceedingHashSet.Add(NodeToAdd)
                 RemainingList.Remove(NodeToAdd)
                 AddToListOfPreceedingNodesIfPossible = True
                 'Need at next to consider child nodes - if a child node has a step parent which is higher on the  list then it can't yet be added - they will get added in turn when they have a step parent added
                 For Each NI In NodeToAdd.ChildNodes
-                    If NI.NodeTypeIsBase = False And NI.ForecastProperties.Status > StatusType.ftDISABLED Then
+                    If NI.NodeTypeIsBase = False And NI.ForecastProperties.Status > NodeStates.Disabled Then
                         AddToNodesPreceedingListIfPossible(NI, NodesPreceedingList, NodesPreceedingHashSet, RemainingList)
                     End If
                 Next

@@ -126,7 +126,7 @@ Partial Public Class Node
             If Double.IsNaN(ReservoirPressure) Then ReservoirPressure = Me.ParentNetwork.ForecastProperties.BoundaryPressure
 
             For Index As Integer = 0 To .NFLO - 1
-                Dim ratenow As Double = .Item(Index)
+                Dim ratenow As Double = .FloVals(Index)
                 oil = oilgas * ratenow
                 gas = oilwater * ratenow
                 water = oiloil * ratenow
@@ -138,7 +138,7 @@ Partial Public Class Node
                 ManifoldPressures(Index) = BoundaryPressureForTable
                 ' Pressures use the rates before RateMultiplier. Only the stored rate columns are
                 ' multiplied.
-                fprPressures(Index) = Me.PipelineTableCalculation.PipeBoundaryPressure(oil, gas, water, BoundaryPressureForTable, LiftGasRate)
+                fprPressures(Index) = Me.PipelineTableCalculation.ManifoldPressure_Exact(oil, gas, water, BoundaryPressureForTable, LiftGasRate)
                 linearPresn = Me.PipelineTableCalculation.ManifoldPressure_LinearApproximation(oil, gas, water, BoundaryPressureForTable, LiftGasRate)
                 ' The linear approximation can go negative at high rates, so it is clamped at
                 ' zero.
@@ -214,7 +214,7 @@ Partial Public Class Node
                 BoundaryPressures(Index) = .THP_lm
                 ' Only lift gas varies across these points. The reservoir rates and THP stay at
                 ' their last values.
-                Bhps(Index) = .PipeBoundaryPressure(Oil_lm, Gas_lm, Water_lm, .THP_lm, LiftGasRate)
+                Bhps(Index) = .ManifoldPressure_Exact(Oil_lm, Gas_lm, Water_lm, .THP_lm, LiftGasRate)
                 ManifoldPressures(Index) = .ManifoldPressure_LinearApproximation(Oil_lm, Gas_lm, Water_lm, .THP_lm, LiftGasRate)
             End With
         Next
@@ -263,7 +263,7 @@ Partial Public Class Node
                     WaterPerOpDay(GOR_Index) = ratesAtFLO(2) * RateMultiplier
                     GLPerOpDay(GOR_Index) = ratesAtFLO(3) * RateMultiplier
                     BoundaryPressures(GOR_Index) = .THP_lm
-                    Bhps(GOR_Index) = .PipeBoundaryPressure(ratesAtFLO(0), ratesAtFLO(1), ratesAtFLO(2), .THP_lm, ratesAtFLO(3))
+                    Bhps(GOR_Index) = .ManifoldPressure_Exact(ratesAtFLO(0), ratesAtFLO(1), ratesAtFLO(2), .THP_lm, ratesAtFLO(3))
                     AlQ += ALQStep
                 Next
                 FprInsertString.ChangeValue("CalculationType", "VfpTable")

@@ -231,7 +231,7 @@ Partial Public Class Node
 				Dim GasToStepParent, OilToStepParent, WaterToStepParent As Double
 				' Without a step-parent or a Carryover setting, the step-parent shares stay 0, so
 				' the parent gets the whole transformed flow and the step-parent gets nothing.
-				If StepParentNode IsNot Nothing AndAlso .TopChoke.FractionToStepParent = Activity.FractionToStepParent.Carryover Then
+				If StepParentNode IsNot Nothing AndAlso .TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed Then
 					GasToStepParent = 1 - .TopChoke.GasCarryThroughFactor
 					OilToStepParent = 1 - .TopChoke.OilCarryThroughFactor
 					WaterToStepParent = 1 - .TopChoke.WaterCarryThroughFactor
@@ -325,7 +325,7 @@ Partial Public Class Node
 		' is abandoned only when requested, so callers must handle NaN.
 		If BoundsCheck.IsProhibitedViolation And Not ForecastProperties.IsAllowedToExtrapolatePipelineTable Then
 			If AbandonIfProhibitedViolation Then
-				Dim ProhibitedViolationType As PipelineTable.BoundsTypes = BoundsCheck.TypeOfViolation  'Just inserting a breakpoint spot here
+				Dim ProhibitedViolationType As PipelineTable.BoundsViolationTypes = BoundsCheck.TypeOfViolation  'Just inserting a breakpoint spot here
 				Dim MessageText As String = "Calculation of local reservoir pressure from THP uses values outside of the tubing table's range. " & BoundsCheck.Message
 				Abandon(MessageText)
 			End If
@@ -405,7 +405,7 @@ Partial Public Class Node
 		End Get
 	End Property
 
-	Public ReadOnly Property parentEntity As IEntityWithMapGUI
+	Public ReadOnly Property parentEntity As IEntityWithMapGUI Implements IEntityWithGUI.parentEntity
 		Get
 			Return ParentNetwork
 		End Get
@@ -419,7 +419,7 @@ Partial Public Class Node
 
 	Public ReadOnly Property ToolTipForGUI As String Implements IEntityWithGUI.ToolTipForGUI
 		Get
-			Dim ToolTip As New Text.StringBuilder
+			Dim ToolTip As New System.Text.StringBuilder
 			ToolTip.Append(MyBase.Name)
 			If ParentNode IsNot Nothing Then ToolTip.Append(vbLf & "Parent: " & ParentNode.Name) Else ToolTip.Append(" (Head Node)")
 			If StepParentNode IsNot Nothing Then ToolTip.Append(vbLf & "Step-Parent: " & StepParentNode.Name)

@@ -16,7 +16,7 @@ Partial Public Class Node
         ' GOR constraints must be set up before this is called. An empty list of allocation
         ' variables means they have not been, so this throws.
         If GasLiftAllocationVariables.Count = 0 Then
-            Throw New Exception("It seems that GOR constraints have not yet been set up for node " & ActivityNameForMessages)
+            Throw New Exception("It seems that GOR constraints have not yet been set up for node " & Name)
         End If
     End Sub
 
@@ -452,7 +452,7 @@ Partial Public Class Node
                     ' variable. For example, a maximum of 6000 with 3 variables gives steps of
                     ' 2000, and a lift gas rate of 4500 is then charged as 2000 at gradient 0,
                     ' 2000 at gradient 1 and 500 at gradient 2.
-                    Dim StepMaxRate As Double = .MaxLiftGasRateInCalculations(False)
+                    Dim StepMaxRate As Double = MaxLiftGasRateInCalculations(False)
                     If Not Double.IsNaN(StepMaxRate) Then
                         LiftGasRateInInitialStep = StepMaxRate / .NumberOfGasLiftAllocationVariables
                     Else
@@ -565,7 +565,7 @@ Partial Public Class Node
                 CalculatedExpression.AddLinearExpression(-.GhgCost, RateExpressions.GHG)
                 CalculatedExpression.AddLinearExpression(-.PowerCost, RateExpressions.PowerSupplied)
             End If
-            If Not NoFlowExpressionsNeededToFromStepParent And .TopChoke.FractionToStepParent <> active_inactive.Inactive Then
+            If Not NoFlowExpressionsNeededToFromStepParent And .TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.Fixed Then
                 If RateToFromStepParentExpressions IsNot Nothing Then
                     ' Factor slightly below 1 that grows smaller as the ID grows. For example, ID
                     ' 12345 gives about 0.998765, so flow to the step parent is valued about 0.12%

@@ -28,7 +28,7 @@ Partial Public Class Node
                     ' Children are ranked by LastNonZeroRatesCD.BOEProdGas per active well. For
                     ' example, 3000 over 3 wells gives 1000. A child with no active wells or a
                     ' zero rate is never chosen.
-                    Dim rateperwell = nd.LastNonZeroRatesCD.BOEProdGas(ParentModel) / ndwellcount
+                    Dim rateperwell = (nd.LastNonZeroRatesCD.Oil + ParentModel.BoePerKscfProdGas * nd.LastNonZeroRatesCD.ProducedGas) / ndwellcount
                     If ((rateperwell <> 0d) And (rateperwell < MinRate)) Then
                         MinRate = rateperwell
                         NodeToAbandon = nd

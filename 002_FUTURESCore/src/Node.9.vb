@@ -79,8 +79,8 @@ Partial Public Class Node
 
         RateToFromParentCompositionExpressions = New CompositionExpressionsSet
 
-        RateToFromParentExpressions = New RateExpressionsSet(ParentModel)
-        RateToFromStepParentExpressions = New RateExpressionsSet(ParentModel)
+        RateToFromParentExpressions = New RateExpressionsSet
+        RateToFromStepParentExpressions = New RateExpressionsSet
 
     End Sub
 
@@ -326,7 +326,7 @@ Partial Public Class Node
         ' Relies on the order of the NodeStates values: only statuses ranked above
         ' ShutInForOtherReasons_InReverseOfForecastedFlow update the reporting profile, so
         ' reordering that enum changes which nodes are reported.
-        If ForecastProperties.Status > NodeStates.ShutInForOtherReasons_InReverseOfForecastedFlow Then
+        If ForecastProperties.Status > NodeStates.ShutInForCurrentTimestep Then
             MyBase.UpdateReportingProfile()
         End If
     End Sub
@@ -460,7 +460,7 @@ Partial Public Class Node
 
         ' Same status-order rule as UpdateReportingProfile, so the nodes written here match
         ' the nodes reported there.
-        If ForecastProperties.Status > NodeStates.ShutInForOtherReasons_InReverseOfForecastedFlow Then
+        If ForecastProperties.Status > NodeStates.ShutInForCurrentTimestep Then
             MyBase.WriteResultsToDatabase_Uncompressed()
         End If
 
@@ -604,7 +604,7 @@ Partial Public Class Node
         If ParentModel.TrackOilAndGasComposition Then
 
             If NoFlowExpressionsNeededToFromStepParent Then Exit Function
-            If ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.NoStepParent Then Exit Function
+            If ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed Then Exit Function
 
             If RatesCD.TotalGas <= 0.001 Then Exit Function
 
@@ -638,7 +638,7 @@ Partial Public Class Node
         If ParentModel.TrackOilAndGasComposition Then
 
             If NoFlowExpressionsNeededToFromStepParent Then Exit Function
-            If ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.NoStepParent Then Exit Function
+            If ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed Then Exit Function
 
             If RatesCD.TotalGas <= 0.001 Then Exit Function
 
@@ -666,7 +666,7 @@ Partial Public Class Node
 
         SplitProdGasFractionResidual = 0
         If NoFlowExpressionsNeededToFromStepParent Then Exit Function
-        If ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.NoStepParent Then Exit Function
+        If ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed Then Exit Function
 
         If ProdGasIsIndeterminate Then Exit Function
 
@@ -852,7 +852,7 @@ Partial Public Class Node
         End If
 
         pa(0) = TopPressure
-        tf(0) = Me(0, 0, 0, TopPressure, 0)
+        tf(0) = Me.ManifoldPressure_LinearApproximation(0, 0, 0, TopPressure, 0)
 
         ' Doubling places the second point beyond the current operating rate. For example, 100
         ' oil to the parent with a conversion factor of 1.25 gives 250.
@@ -865,7 +865,7 @@ Partial Public Class Node
         wa(1) = WaterPerCalDay
 
         pa(1) = TopPressure
-        tf(1) = Me(OilPerCalDay, TotalGasPerCalDay, WaterPerCalDay, TopPressure, 0)
+        tf(1) = Me.ManifoldPressure_LinearApproximation(OilPerCalDay, TotalGasPerCalDay, WaterPerCalDay, TopPressure, 0)
 
         fprSqlInsert.ChangeValue("OilPerOpDay", ConvertDoubleArrayToByteArray(oa, False))
         fprSqlInsert.ChangeValue("TotalGasPerOpDay", ConvertDoubleArrayToByteArray(ga, False))

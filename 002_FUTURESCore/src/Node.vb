@@ -120,6 +120,9 @@ Partial Public Class Node
     Private m_Generation As Integer = 0
     Private Const TRIVIAL_PRESSURE_DIFFERENCE As Double = 1D
     Private WithEvents m_PictogramProps As PictogramModel
+    Private m_PipelineTableCalculation As PipelineTable_Calculation
+    Private m_CompressorTableCalculation As CompressorTable_Calculation
+    Private m_PumpTableCalculation As PumpTable_Calculation
     Protected m_NodeStatusReadFromDatabase As String
 
 

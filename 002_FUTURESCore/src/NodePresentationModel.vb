@@ -408,7 +408,7 @@ Public Class NodePresentationModel
 			' Writes are kept only when TGLRConstraintOption is LoadedValues. Under any other
 			' option the entered value is dropped without notice. Set TGLRConstraintDataSource
 			' first when applying several values.
-			If Me.MyNodeProperties.TGLRConstraintOption = ParameterSpecification.LoadedValues Then MyBase.TGLRConstraint = Value
+			If Me.MyNodeProperties.TGLRConstraintOption = ParameterSpecification.UserSpecified Then MyBase.TGLRConstraint = Value
 		End Set
 	End Property
 
@@ -497,11 +497,11 @@ Public Class NodePresentationModel
 			' The getter factor 0.001 and the setter factor 1000 are reciprocals, as in
 			' FlareGasBaseRate below. Reading a value and writing it back leaves the stored
 			' number unchanged only while the two stay paired, so change both together.
-			If Me.IsPowerGenerator Then Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.FuelGas_Per_kW, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=0.001, , "G12") Else Return "#NA"
+			If Me.IsPowerGenerator Then Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.FuelGas_Per_kW, PhysicalQuantityList.ftGasRate, MetricMultiplier:=0.001, , "G12") Else Return "#NA"
 		End Get
 		Set(ByVal Value As String)
 			' Must stay the reciprocal of the 0.001 used by the getter.
-			If Me.IsPowerGenerator Then Me.MyNodeProperties.FuelGas_Per_kW = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=1000)
+			If Me.IsPowerGenerator Then Me.MyNodeProperties.FuelGas_Per_kW = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricMultiplier:=1000)
 		End Set
 	End Property
 	Public Property FuelOilBaseRate() As String
@@ -515,18 +515,18 @@ Public Class NodePresentationModel
 	Public Property FuelGasBaseRate() As String
 		Get
 			' Same reciprocal 0.001 and 1000 pairing as FuelGasPerKW.
-			If Me.IsPowerGenerator Then Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.FuelGasRateConstant, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=0.001, , "G12") Else Return "#NA"
+			If Me.IsPowerGenerator Then Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.FuelGasRateConstant, PhysicalQuantityList.ftGasRate, MetricMultiplier:=0.001, , "G12") Else Return "#NA"
 		End Get
 		Set(ByVal Value As String)
-			If Me.IsPowerGenerator Then Me.MyNodeProperties.FuelGasRateConstant = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=1000)
+			If Me.IsPowerGenerator Then Me.MyNodeProperties.FuelGasRateConstant = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricMultiplier:=1000)
 		End Set
 	End Property
 	Public Property FlareGasBaseRate() As String
 		Get
-			Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.FlareRateConstant, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=0.001, , "G12") 'cut of 3 zeros because of the 1000 ft3 alternative unit
+			Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.FlareRateConstant, PhysicalQuantityList.ftGasRate, MetricMultiplier:=0.001, , "G12") 'cut of 3 zeros because of the 1000 ft3 alternative unit
 		End Get
 		Set(ByVal Value As String)
-			Me.MyNodeProperties.FlareRateConstant = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=1000) 'cut of 3 zeros because of the 1000 ft3 alternative unit
+			Me.MyNodeProperties.FlareRateConstant = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricMultiplier:=1000) 'cut of 3 zeros because of the 1000 ft3 alternative unit
 		End Set
 	End Property
 	Public Property FlareFraction() As String
@@ -873,7 +873,7 @@ Public Class NodePresentationModel
 			' step-parent, stored as its complement in the carry-through factor. Switching the
 			' option does not convert the stored numbers, so set FractionToStepParentOption
 			' before this value when loading.
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.ValueOfOilToStepParent, PhysicalQuantityList.ftInverseLiquid, , , "G12")
 			Else
 				' The reported fraction is 1 minus the stored carry-through factor, so a
@@ -882,7 +882,7 @@ Public Class NodePresentationModel
 			End If
 		End Get
 		Set(ByVal Value As String)
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Me.MyNodeProperties.ValueOfOilToStepParent = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftInverseLiquid)
 			Else
 				' The stored factor is what carries through, so the entered fraction is
@@ -896,14 +896,14 @@ Public Class NodePresentationModel
 #Region "Water"
 	Public Property WaterToStepParentFraction() As String
 		Get
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.ValueOfWaterToStepParent, PhysicalQuantityList.ftInverseLiquid, , , "G12")
 			Else
 				Return Me.ConvertFromFieldToGuiUnitsString(1 - Me.MyNodeProperties.TopChoke.WaterCarryThroughFactor, PhysicalQuantityList.ftOther, , , "G12")
 			End If
 		End Get
 		Set(ByVal Value As String)
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Me.MyNodeProperties.ValueOfWaterToStepParent = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftInverseLiquid)
 			Else
 				' As for oil, entering 0.25 stores WaterCarryThroughFactor 0.75.
@@ -915,14 +915,14 @@ Public Class NodePresentationModel
 #Region "Gas"
 	Public Property GasToStepParentFraction() As String
 		Get
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.ValueOfGasToStepParent, PhysicalQuantityList.ftInverseGas, , , "G12")
 			Else
 				Return Me.ConvertFromFieldToGuiUnitsString(1 - Me.MyNodeProperties.TopChoke.GasCarryThroughFactor, PhysicalQuantityList.ftOther, , , "G12")
 			End If
 		End Get
 		Set(ByVal Value As String)
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Me.MyNodeProperties.ValueOfGasToStepParent = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftInverseGas)
 			Else
 				' As for oil, entering 0.4 stores GasCarryThroughFactor 0.6.
@@ -939,14 +939,14 @@ Public Class NodePresentationModel
 	''' </summary>
 	Public Property UDFToStepParentFraction() As String
 		Get
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.FlowToStepParentLimited Then
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.SingleVariableFraction Then
 				Return "" 'getting around circularity in script
 			Else
 				Return Me.ConvertFromFieldToGuiUnitsString(1 - Me.MyNodeProperties.TopChoke.UdfCarryThroughFactor, PhysicalQuantityList.ftOther, , , "G12")
 			End If
 		End Get
 		Set(ByVal Value As String)
-			If Me.MyNodeProperties.TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.FlowToStepParentLimited Then 'getting around circularity in script
+			If Me.MyNodeProperties.TopChoke.FractionToStepParent <> Choke.FractionToStepParentOptions.SingleVariableFraction Then 'getting around circularity in script
 				' Entering 0.1 stores UdfCarryThroughFactor 0.9.
 				Me.MyNodeProperties.TopChoke.UdfCarryThroughFactor = 1 - Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftOther)
 			End If
@@ -964,10 +964,10 @@ Public Class NodePresentationModel
 	Public Property AbandonmentGasRate() As String
 		Get
 			' Same reciprocal 0.001 and 1000 pairing as the fuel and flare gas rates.
-			Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.TopChoke.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=0.001, , "G12")
+			Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.TopChoke.AbandonmentGasRate, PhysicalQuantityList.ftGasRate, MetricMultiplier:=0.001, , "G12")
 		End Get
 		Set(ByVal Value As String)
-			Me.MyNodeProperties.TopChoke.AbandonmentGasRate = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricConversionFactor:=1000)
+			Me.MyNodeProperties.TopChoke.AbandonmentGasRate = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftGasRate, MetricMultiplier:=1000)
 		End Set
 	End Property
 	Public Property AbandonmentWaterCut() As String
@@ -1026,14 +1026,14 @@ Public Class NodePresentationModel
 			If Me.UseTransformationFactor Then
 				' The pairing here runs the other way from the gas rates: 1000 on display and
 				' 0.001 on save. Both must still stay reciprocal.
-				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.GasToOilTransFactor, PhysicalQuantityList.ftCGR, MetricConversionFactor:=1000, , "G12")
+				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.GasToOilTransFactor, PhysicalQuantityList.ftCGR, MetricMultiplier:=1000, , "G12")
 			Else
 				Return ""
 			End If
 		End Get
 		Set(ByVal Value As String)
 			If Me.UseTransformationFactor Then
-				Me.MyNodeProperties.GasToOilTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftCGR, MetricConversionFactor:=0.001)  'divide by 1000 to allow use of liters.
+				Me.MyNodeProperties.GasToOilTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftCGR, MetricMultiplier:=0.001)  'divide by 1000 to allow use of liters.
 			End If
 		End Set
 	End Property
@@ -1041,14 +1041,14 @@ Public Class NodePresentationModel
 		Get
 			If Me.UseTransformationFactor Then
 				' Same 1000 and 0.001 pairing as GasToOilTransformationFactor.
-				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.GasToWaterTransFactor, PhysicalQuantityList.ftCGR, MetricConversionFactor:=1000, , "G12")
+				Return Me.ConvertFromFieldToGuiUnitsString(Me.MyNodeProperties.GasToWaterTransFactor, PhysicalQuantityList.ftCGR, MetricMultiplier:=1000, , "G12")
 			Else
 				Return ""
 			End If
 		End Get
 		Set(ByVal Value As String)
 			If Me.UseTransformationFactor Then
-				Me.MyNodeProperties.GasToWaterTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftCGR, MetricConversionFactor:=0.001)  'divide by 1000 to allow use of liters.
+				Me.MyNodeProperties.GasToWaterTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftCGR, MetricMultiplier:=0.001)  'divide by 1000 to allow use of liters.
 			End If
 		End Set
 	End Property
@@ -1065,7 +1065,7 @@ Public Class NodePresentationModel
 		End Get
 		Set(ByVal Value As String)
 			If Me.UseTransformationFactor Then
-				Me.MyNodeProperties.GasToUdfTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, Me.ParentModel.UdfGasWeightPhysicalQuantity, MetricConversionFactor:=1 / Me.ParentModel.UdfGasWeightFieldToMetricConversionMultiplier)
+				Me.MyNodeProperties.GasToUdfTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, Me.ParentModel.UdfGasWeightPhysicalQuantity, MetricMultiplier:=1 / Me.ParentModel.UdfGasWeightFieldToMetricConversionMultiplier)
 			End If
 		End Set
 	End Property
@@ -1209,7 +1209,7 @@ Public Class NodePresentationModel
 		End Get
 		Set(ByVal Value As String)
 			If Me.UseTransformationFactor Then
-				Me.MyNodeProperties.UdfToOilTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, Me.ParentModel.UdfTransformationToLiquidPhysicalQuantity, MetricConversionFactor:=1 / Me.ParentModel.UdfTransformationToLiquidFieldToMetricConversionMultiplier)
+				Me.MyNodeProperties.UdfToOilTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, Me.ParentModel.UdfTransformationToLiquidPhysicalQuantity, MetricMultiplier:=1 / Me.ParentModel.UdfTransformationToLiquidFieldToMetricConversionMultiplier)
 			End If
 		End Set
 	End Property
@@ -1223,7 +1223,7 @@ Public Class NodePresentationModel
 		End Get
 		Set(ByVal Value As String)
 			If Me.UseTransformationFactor Then
-				Me.MyNodeProperties.UdfToWaterTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, Me.ParentModel.UdfTransformationToLiquidPhysicalQuantity, MetricConversionFactor:=1 / Me.ParentModel.UdfTransformationToLiquidFieldToMetricConversionMultiplier)
+				Me.MyNodeProperties.UdfToWaterTransFactor = Me.ConvertFromGuiStringToFieldUnits(Value, Me.ParentModel.UdfTransformationToLiquidPhysicalQuantity, MetricMultiplier:=1 / Me.ParentModel.UdfTransformationToLiquidFieldToMetricConversionMultiplier)
 			End If
 		End Set
 	End Property

@@ -172,7 +172,7 @@ Public Class NodeProperties : Inherits ActivityProperties
             Dim Sum As Double
             For Each ChildNode In Node.ChildNodes
                 If ChildNode.NodeTypeIsBase Then
-                    Sum += DirectCast(ChildNode, Well)(Me.ParentScenario).WellCountContribution
+                    Sum += DirectCast(DirectCast(ChildNode, Well)(Me.ParentScenario), WellProperties).WellCountContribution
                 End If
             Next
             Return Sum
@@ -829,6 +829,7 @@ Public Class NodeProperties : Inherits ActivityProperties
         <Description("Parent Uptime x Factor")> ProductOfUptimeFactorAndParentalUptime
         <Description("Uptime = Factor")> UptimeFactorOnly
         <Description("Max Child Uptime x Factor")> MaximumChildUptime
+        <Description("Dependent on Top Choke")> DependentOnTopChoke
     End Enum
 
     Enum TwoParentUptimeOptions
@@ -1008,7 +1009,7 @@ Public Class NodeProperties : Inherits ActivityProperties
             Return False
         End If
         If Not ThisWellProps Is Nothing Then
-            If (ThisWellProps.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromMaterialBalance) Then
+            If (ThisWellProps.LocalReservoirPressureOption = WellProperties.LocalReservoirPressureOptions.FromReservoir) Then
                 If ParentModel.MeAsForecastRun Is Nothing Then ThisWellProps.ParentReservoirProperties.MaterialBalance.Initialise_IgnoringInterTankFlows() ' Otherwise recently abandoned wells could use old pressures.
                 Dim ReservoirBeforePrediction = ThisWellProps.ParentReservoirProperties.Pressure
                 Dim ModeledLocalReservoirPressure As Double = ThisWellProps.LocalReservoirPressureFromRatesAndBhp(ProfileOil, ProfileGas, ProfileWater, ProfileRes)
@@ -1156,8 +1157,8 @@ Public Class NodeProperties : Inherits ActivityProperties
         End If
         ' Enum.Parse throws on any stored text that is not a member name. Only a null field falls
         ' back to the default.
-        UptimeOption = [Enum].Parse(Of UptimeOptions)(RemoveDBNullsFromString(RS.Fields("UptimeOption").Value, DefaultUptimeOption))
-        TwoParentUptimeOption = [Enum].Parse(Of TwoParentUptimeOptions)(RemoveDBNullsFromString(RS.Fields("TwoParentUptimeOption").Value, TwoParentUptimeOptions.FromSplit.ToString))
+        UptimeOption = CType([Enum].Parse(GetType(UptimeOptions), RemoveDBNullsFromString(RS.Fields("UptimeOption").Value, DefaultUptimeOption)), UptimeOptions)
+        TwoParentUptimeOption = CType([Enum].Parse(GetType(TwoParentUptimeOptions), RemoveDBNullsFromString(RS.Fields("TwoParentUptimeOption").Value, TwoParentUptimeOptions.FromSplit.ToString)), TwoParentUptimeOptions)
 
         OilConstraint = RemoveDBNulls(RS.Fields("MaxOilRate").Value, Double.NaN)
         WaterConstraint = RemoveDBNulls(RS.Fields("MaxWaterRate").Value, Double.NaN)
@@ -1179,7 +1180,7 @@ Public Class NodeProperties : Inherits ActivityProperties
         TGLRConstraint = RemoveDBNulls(RS.Fields("TGLRConstraint").Value, Double.NaN)
         ' Read after TGLRConstraint, so an honoured option overwrites the stored constraint value,
         ' and a failed one reverts to UserSpecified.
-        TGLRConstraintOption = [Enum].Parse(Of ParameterSpecification)(RemoveDBNullsFromString(RS.Fields("TglrConstraintOption").Value, ParameterSpecification.UserSpecified.ToString))
+        TGLRConstraintOption = CType([Enum].Parse(GetType(ParameterSpecification), RemoveDBNullsFromString(RS.Fields("TglrConstraintOption").Value, ParameterSpecification.UserSpecified.ToString)), ParameterSpecification)
         TGORConstraint = RemoveDBNulls(RS.Fields("TGORConstraint").Value, Double.NaN)
         PGORConstraint = RemoveDBNulls(RS.Fields("PGORConstraint").Value, Double.NaN)
         MaxWellCount = RemoveDBNulls(RS.Fields("MaxWellCount").Value, Double.NaN)
@@ -1276,7 +1277,7 @@ Public Class NodeProperties : Inherits ActivityProperties
                 DefaultPressureCalcType = PressureCalcTypes.Linear
             End If
         End If
-        PressureCalcType = [Enum].Parse(Of PressureCalcTypes)(RemoveDBNullsFromString(RS.Fields("PressureCalcType").Value, DefaultPressureCalcType.ToString))
+        PressureCalcType = CType([Enum].Parse(GetType(PressureCalcTypes), RemoveDBNullsFromString(RS.Fields("PressureCalcType").Value, DefaultPressureCalcType.ToString)), PressureCalcTypes)
         PressureCalcCompressionRatios = ConvertByteArrayToListOfDoubles(RemoveDBNullsFromDbBLOB(RS.Fields("PressureCalcCompressionRatios").Value), False)
         PressureCalcGasRates = ConvertByteArrayToListOfDoubles(RemoveDBNullsFromDbBLOB(RS.Fields("PressureCalcGasRates").Value), False)
         PressureCalcHeads = ConvertByteArrayToListOfDoubles(RemoveDBNullsFromDbBLOB(RS.Fields("PressureCalcHeads").Value), False)
@@ -1289,7 +1290,7 @@ Public Class NodeProperties : Inherits ActivityProperties
         ManifoldPressureLimit = RemoveDBNulls(RS.Fields("ManifoldPressureLimit").Value, Double.NaN)
         ThpLimit = RemoveDBNulls(RS.Fields("ThpLimit").Value, Double.NaN)
         ' Read after ThpLimit, so an honoured option replaces the stored limit.
-        ThpLimitOption = [Enum].Parse(Of ParameterSpecification)(RemoveDBNullsFromString(RS.Fields("ThpLimitOption").Value, ParameterSpecification.UserSpecified.ToString))
+        ThpLimitOption = CType([Enum].Parse(GetType(ParameterSpecification), RemoveDBNullsFromString(RS.Fields("ThpLimitOption").Value, ParameterSpecification.UserSpecified.ToString)), ParameterSpecification)
 
         ' Null or unrecognised text gives the network's default rate-limiting type, which keeps
         ' the behaviour described on ManifoldPressureConstraintType.
@@ -1319,7 +1320,7 @@ Public Class NodeProperties : Inherits ActivityProperties
         NodeToPipelineDatumShift = RemoveDBNulls(RS.Fields("NodeToPipelineDatumShift").Value, 0)
         ' Must come after TopPipelineId and NodeToPipelineDatumShift: honouring the option reads
         ' the pipeline table and overwrites the shift read just above.
-        PressureDatumShiftOption = [Enum].Parse(Of ParameterSpecification)(RemoveDBNullsFromString(RS.Fields("PressureDatumShiftOption").Value, ParameterSpecification.UserSpecified.ToString))
+        PressureDatumShiftOption = CType([Enum].Parse(GetType(ParameterSpecification), RemoveDBNullsFromString(RS.Fields("PressureDatumShiftOption").Value, ParameterSpecification.UserSpecified.ToString)), ParameterSpecification)
         BhpConstant_Fixed = RemoveDBNulls(RS.Fields("BhpConstant_Fixed").Value, 0)
         dBhp_dOil_Fixed = RemoveDBNulls(RS.Fields("dBhp_dOil_Fixed").Value, 0)
         dBhp_dGas_Fixed = RemoveDBNulls(RS.Fields("dBhp_dGas_Fixed").Value, 0)

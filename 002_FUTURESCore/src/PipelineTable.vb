@@ -951,7 +951,7 @@ Public Class PipelineTable
         If dbPipeline.ALQ_defn <> "" Then
             ' Enum.Parse needs the exact member name, such as "IGLR"; any other text throws. An
             ' empty definition becomes OTHER, not NONE.
-            ALQ = [Enum].Parse(Of ALQ_Setting)(dbPipeline.ALQ_defn)
+            ALQ = CType([Enum].Parse(GetType(ALQ_Setting), dbPipeline.ALQ_defn), ALQ_Setting)
         Else
             ALQ = ALQ_Setting.OTHER
         End If

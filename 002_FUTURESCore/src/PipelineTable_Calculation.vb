@@ -42,14 +42,14 @@ Partial Class Node
         ''' rate multiples are applied to the network and well rates, this recorded solution would be 
         ''' after the rate multiples have been applied.
         ''' </summary>
-        Dim m_bhp_niocf As Double = Double.NaN
+        Friend m_bhp_niocf As Double = Double.NaN
 
         ''' <summary>
         ''' These fields are only written by copying the ocf record in UpdateLinearConstants,
         ''' whenever the node's manifold pressure differs from m_bhp_ocf.
         ''' </summary>
-        Dim m_gas_niocf As Double = Double.NaN
-        Dim m_thp_niocf As Double = Double.NaN
+        Friend m_gas_niocf As Double = Double.NaN
+        Friend m_thp_niocf As Double = Double.NaN
         Dim m_oil_niocf As Double = Double.NaN
         Dim m_water_niocf As Double = Double.NaN
         Dim m_liftGas_niocf As Double = Double.NaN

@@ -442,7 +442,7 @@ Public Class PlannedChangeProperties
     ''' </summary>
     Public ReadOnly Property IsFractionsToStepParentChangeableConstants() As Boolean
         Get
-            Return Me.PlannedChange.EntityForModification.IsFractionsToStepParentChangeableConstants
+            Return DirectCast(Me.PlannedChange.EntityForModification(ParentScenario), NodeProperties).IsFractionsToStepParentChangeableConstants
         End Get
     End Property
 
@@ -611,8 +611,8 @@ Public Class PlannedChangeProperties
 
     Friend Overrides Sub ReadPropertiesFromRecordSet(ByVal RS As FutureRecordSet, ByVal RunID As String, ByVal DatabaseToRead As FUTUREDatabase)
         ' Matches the TerminationDate setter: the stored date is only used when there is no
-        ' implementation work. A null date becomes FUTUREdate.Undefined.
-        If Me.ImplementationWork Is Nothing Then Me.TerminationDate = RemoveDBNullsFromDate(RS.Fields("DateOfChange").Value, FUTUREdate.Undefined)
+        ' implementation work. A null date becomes 1/1/1900.
+        If Me.ImplementationWork Is Nothing Then Me.TerminationDate = RemoveDBNullsFromDate(RS.Fields("DateOfChange").Value, #1/1/1900#)
 
         Dim ActualNewParentNode, ActualNewStepParent As String
         ActualNewParentNode = RemoveDBNullsFromString(RS.Fields("DestinationPlatform").Value, "")
@@ -752,12 +752,12 @@ Public Class PlannedChangeProperties
             End If
         End If
         Me.HasRepeatEndDate = RemoveDBNullsFromBoolean(RS.Fields("HasRepeatEndDate").Value, False)
-        Me.RepeatEndDate = RemoveDBNullsFromDate(RS.Fields("RepeatEndDate").Value, Utilities.DateUndefined)
+        Me.RepeatEndDate = RemoveDBNullsFromDate(RS.Fields("RepeatEndDate").Value, #1/1/1900#)
         Me.Cost = RemoveDBNulls(RS.Fields("Cost").Value, ConstraintDefaultValue)
         Dim ReadCompletionLinkage As String = RemoveDBNullsFromString(RS.Fields("CompletionLinkage").Value, LinkageToGroup.ToGroupEnd.ToString)
         ' Enum.Parse throws if the stored text names no LinkageToGroup member. A null reads as
         ' ToGroupEnd.
-        Me.CompletionLinkage = [Enum].Parse(Of LinkageToGroup)(ReadCompletionLinkage)
+        Me.CompletionLinkage = CType([Enum].Parse(GetType(LinkageToGroup), ReadCompletionLinkage), LinkageToGroup)
 
         Me.CompletionLag = RemoveDBNulls(RS.Fields("CompletionLag").Value, 0R)
     End Sub

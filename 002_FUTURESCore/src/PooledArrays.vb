@@ -17,7 +17,7 @@ Public Class PooledArray(Of T)
     ''' <param name="ubound">The maximum index (size - 1).</param>
     Public Sub New(ByVal ubound As Integer)
         ' A ubound of 0 gives a length of 1, so an instance always has at least one element.
-        ArgumentOutOfRangeException.ThrowIfNegative(ubound, NameOf(ubound))
+        If ubound < 0 Then Throw New ArgumentOutOfRangeException(NameOf(ubound))
 
         m_length = ubound + 1
         ' Rent may return a buffer longer than m_length, and its contents are not guaranteed
@@ -95,7 +95,7 @@ Public Class PooledArray(Of T)
     ''' Copies data to a target PooledArray.
     ''' </summary>
     Public Sub CopyTo(ByVal target As PooledArray(Of T))
-        ArgumentNullException.ThrowIfNull(target, NameOf(target))
+        If target Is Nothing Then Throw New ArgumentNullException(NameOf(target))
 
         ' A longer target is allowed. Its elements from Length onward are left unchanged.
         If Length > target.Length Then
@@ -193,7 +193,7 @@ Public Class Pooled2DArray(Of T)
     ''' <exception cref="ArgumentOutOfRangeException">Thrown if any row index is out of bounds.</exception>
     ''' <exception cref="ArgumentException">Thrown if any row index appears more than once.</exception>
     Public Function FilterRows(ByVal keepIndices As IEnumerable(Of Integer)) As Pooled2DArray(Of T)
-        ArgumentNullException.ThrowIfNull(keepIndices, NameOf(keepIndices))
+        If keepIndices Is Nothing Then Throw New ArgumentNullException(NameOf(keepIndices))
 
         Dim seenIndices As New HashSet(Of Integer)()
         ' Materialising the sequence enumerates it once and allows lookup by position in the copy
@@ -237,7 +237,7 @@ Public Class Pooled2DArray(Of T)
     ''' <exception cref="ArgumentOutOfRangeException">Thrown if rowIndex is out of bounds.</exception>
     ''' <exception cref="ArgumentException">Thrown if targetArray is too small.</exception>
     Public Sub ExtractRowTo(ByVal rowIndex As Integer, ByVal targetArray As PooledArray(Of T))
-        ArgumentNullException.ThrowIfNull(targetArray, NameOf(targetArray))
+        If targetArray Is Nothing Then Throw New ArgumentNullException(NameOf(targetArray))
 
         If rowIndex < 0 OrElse rowIndex > UBoundRow Then
             Throw New ArgumentOutOfRangeException(NameOf(rowIndex), $"Row index {rowIndex} is out of bounds.")

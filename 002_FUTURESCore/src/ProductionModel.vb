@@ -360,7 +360,7 @@ Public Class ProductionModel
     ''' <summary>Re-reads the profile table when the spectre it comes from has been updated.</summary>
     Public Sub RefreshDataFromUpdatedSpectreIfNecessary(IdOfUpdatedSpectre As String)
         If Not m_TableIsAdjustable AndAlso m_TableFromProfile.RunID = IdOfUpdatedSpectre Then
-            m_TableFromProfile.SpecifyRunFromID(IdOfUpdatedSpectre)
+            m_TableFromProfile.RunID = "" : m_TableFromProfile.RunID = IdOfUpdatedSpectre ' drops the cached curves
             AutoFitWouldNeedRefreshing = True
         End If
     End Sub
@@ -431,7 +431,7 @@ Public Class ProductionModel
         Another.GasOptionWithDecline = GasOptionWithDecline
         Another.OilWaterDeclineModel.CopyAllValuesFromAnotherModel(OilWaterDeclineModel)
         Another.GasDeclineModel.CopyAllValuesFromAnotherModel(GasDeclineModel)
-        FGLRmodel.CopySettingsTo(Another.FGLRmodel)
+        FGLRmodel.CopySettings(Another.FGLRmodel)
         Another.SetIsAdjustable(TableIsAdjustable, False)
         TableFromProfile.CopySettingsTo(Another.TableFromProfile)
         AdjTable.CopySettingsTo(Another.AdjTable)

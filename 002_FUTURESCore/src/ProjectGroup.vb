@@ -71,10 +71,10 @@ Public Class ProjectGroup
 #Region "Textual output"
 
     Public Function GetProjectsAndEntitiesText() As String
-        Dim sb As New Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
         sb.AppendLine("Projects:")
         ' Each project is written with its ToString, one per line.
-        sb.AppendJoin(Environment.NewLine, Projects)
+        sb.Append(String.Join(Environment.NewLine, Projects))
         sb.AppendLine()
         sb.AppendLine()
         Dim allEntities = Me.SubEntities

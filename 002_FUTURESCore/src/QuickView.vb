@@ -13,7 +13,7 @@ Public Class QuickView
 #Region "Properties"
     Private m_Name As String
     Private m_ParentEntity As IEntityWithMapGUI
-    Public ReadOnly Property parentEntity As IEntityWithMapGUI
+    Public ReadOnly Property parentEntity As IEntityWithMapGUI Implements IEntityWithGUI.parentEntity
         Get
             Return m_ParentEntity
         End Get

@@ -217,7 +217,7 @@ Partial Public Class Reservoir
                 For Each WellSegment In WellSegments
                     Dim Props As WellProperties = DirectCast(WellSegment.EntityInActiveScenario, WellProperties)
                     Contribution = Props.WellCountContribution
-                    If Props.Status <> WellStatuses.Inactive Then
+                    If Props.Status <> NodeStates.Disabled Then
                         Result += Contribution
                     End If
                 Next
@@ -784,7 +784,7 @@ Partial Public Class Reservoir
         End Set
     End Property
 
-    Public ReadOnly Property parentEntity As IEntityWithMapGUI
+    Public ReadOnly Property parentEntity As IEntityWithMapGUI Implements IEntityWithGUI.parentEntity
         Get
             Return Me.ParentModel.MyReservoirsContainer
         End Get
@@ -815,7 +815,7 @@ Partial Public Class Reservoir
 
     Public Sub updateBoundsFromGUI(newBounds As System.Drawing.RectangleF, newAngle As Single) Implements IEntityWithGUI.updateBoundsFromGUI
         ' Only the left and top position is stored; the angle and the returned edit are not used.
-        Dim IgnoredEdit = PictogramProps.UpdateCoordinates(newBounds.Left, newBounds.Top, False)
+        PictogramProps.UpdateCoordinates(newBounds.Left, newBounds.Top, False)
     End Sub
 
     Public ReadOnly Property ParentContainer As MapContainerLabel Implements IEntityWithGUI.ParentContainer
@@ -825,7 +825,7 @@ Partial Public Class Reservoir
     End Property
 
     Public Sub updateContainerFromGUI(ByVal newValue As MapContainerLabel) Implements IEntityWithGUI.updateContainerFromGUI
-        Dim IgnoredEdit = PictogramProps.UpdateParentContainer(newValue, False)
+        PictogramProps.UpdateParentContainer(newValue, False)
     End Sub
 
     Public ReadOnly Property PictogramProps As PictogramModel Implements IEntityWithPrimaryDiagram.PictogramProps
@@ -845,18 +845,18 @@ Partial Public Class Reservoir
     Private m_RatesDistribution As RandomVariable
     Private m_DurationsDistribution As RandomVariable
 
-    Public ReadOnly Property ReservesDistribution As RandomVariable
+    Public ReadOnly Property ReservesDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.ReservesDistribution
         Get
             Return m_ReservesDistribution
         End Get
     End Property
 
-    Public ReadOnly Property RatesDistribution As RandomVariable
+    Public ReadOnly Property RatesDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.RatesDistribution
         Get
             Return m_RatesDistribution
         End Get
     End Property
-    Public ReadOnly Property DurationsDistribution As RandomVariable
+    Public ReadOnly Property DurationsDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.DurationsDistribution
         Get
             Return Nothing
         End Get

@@ -956,6 +956,7 @@ Public Class ReservoirPresentationModel
     End Property
 
     ''note that H2S units are in PPM in the GUI
+    Private Const ppmFraction As Double = 1000000.0
     Public Property GasComp_H2S As String
         Get
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.GasComposition.H2S * ppmFraction, PhysicalQuantityList.ftOther)
@@ -990,10 +991,10 @@ Public Class ReservoirPresentationModel
 
     Public Property OilGravityAtSurface As String
         Get
-            Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.OilComposition(OilComposition.Component.SpecificGravity), PhysicalQuantityList.ftOilDensity)
+            Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.OilComposition(0), PhysicalQuantityList.ftOilDensity)
         End Get
         Set(value As String)
-            MyReservoirProperties.OilComposition(OilComposition.Component.SpecificGravity) = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOilDensity)
+            MyReservoirProperties.OilComposition(0) = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOilDensity)
         End Set
     End Property
 
@@ -1011,16 +1012,16 @@ Public Class ReservoirPresentationModel
         ' A value left out arrives as NaN. A negative value is treated the same way, so both keep
         ' the stored component; Double.IsNegative is also true for -0.0. The only way to clear a
         ' component is to enter 0, never a negative or blank entry.
-        If Double.IsNaN(C1) OrElse Double.IsNegative(C1) Then C1 = GasCompInstance(GasComposition.Component.C1, 0)
-        If Double.IsNaN(C2) OrElse Double.IsNegative(C2) Then C2 = GasCompInstance(GasComposition.Component.C2, 0)
-        If Double.IsNaN(C3) OrElse Double.IsNegative(C3) Then C3 = GasCompInstance(GasComposition.Component.C3, 0)
-        If Double.IsNaN(C4) OrElse Double.IsNegative(C4) Then C4 = GasCompInstance(GasComposition.Component.C4, 0)
-        If Double.IsNaN(C5) OrElse Double.IsNegative(C5) Then C5 = GasCompInstance(GasComposition.Component.C5, 0)
-        If Double.IsNaN(C6) OrElse Double.IsNegative(C6) Then C6 = GasCompInstance(GasComposition.Component.C6, 0)
-        If Double.IsNaN(C7) OrElse Double.IsNegative(C7) Then C7 = GasCompInstance(GasComposition.Component.C7plus, 0)
-        If Double.IsNaN(CO2) OrElse Double.IsNegative(CO2) Then CO2 = GasCompInstance.CO2
-        If Double.IsNaN(N2) OrElse Double.IsNegative(N2) Then N2 = GasCompInstance.N2
-        If Double.IsNaN(H2S) OrElse Double.IsNegative(H2S) Then H2S = GasCompInstance.H2S
+        If Double.IsNaN(C1) OrElse BitConverter.DoubleToInt64Bits(C1) < 0 Then C1 = GasCompInstance(GasComposition.Component.C1, 0)
+        If Double.IsNaN(C2) OrElse BitConverter.DoubleToInt64Bits(C2) < 0 Then C2 = GasCompInstance(GasComposition.Component.C2, 0)
+        If Double.IsNaN(C3) OrElse BitConverter.DoubleToInt64Bits(C3) < 0 Then C3 = GasCompInstance(GasComposition.Component.C3, 0)
+        If Double.IsNaN(C4) OrElse BitConverter.DoubleToInt64Bits(C4) < 0 Then C4 = GasCompInstance(GasComposition.Component.C4, 0)
+        If Double.IsNaN(C5) OrElse BitConverter.DoubleToInt64Bits(C5) < 0 Then C5 = GasCompInstance(GasComposition.Component.C5, 0)
+        If Double.IsNaN(C6) OrElse BitConverter.DoubleToInt64Bits(C6) < 0 Then C6 = GasCompInstance(GasComposition.Component.C6, 0)
+        If Double.IsNaN(C7) OrElse BitConverter.DoubleToInt64Bits(C7) < 0 Then C7 = GasCompInstance(GasComposition.Component.C7plus, 0)
+        If Double.IsNaN(CO2) OrElse BitConverter.DoubleToInt64Bits(CO2) < 0 Then CO2 = GasCompInstance.CO2
+        If Double.IsNaN(N2) OrElse BitConverter.DoubleToInt64Bits(N2) < 0 Then N2 = GasCompInstance.N2
+        If Double.IsNaN(H2S) OrElse BitConverter.DoubleToInt64Bits(H2S) < 0 Then H2S = GasCompInstance.H2S
         ' The total check runs on the merged set of all ten values, with stored ones filling any
         ' not given, and it runs before anything is written. When it throws, no component of the
         ' composition has changed.

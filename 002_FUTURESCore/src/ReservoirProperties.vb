@@ -92,7 +92,7 @@ Public Class ReservoirProperties
             For Each wellProps In GetWellsProperties
                 ' Only wells in production networks with a status above ftDisabledWell are
                 ' counted. WellCountContribution is a Double, so the total can be fractional.
-                If wellProps.Well.ParentNetwork.NetworkType = NetworkTypeList.ftProduction And wellProps.Status > WellStatus.ftDisabledWell Then
+                If wellProps.Well.ParentNetwork.NetworkType = NetworkTypeList.ftProduction And wellProps.Status > NodeStates.AncestorDisabled Then
                     NoOfWells = NoOfWells + wellProps.WellCountContribution
                 End If
             Next
@@ -142,7 +142,7 @@ Public Class ReservoirProperties
 
         OtherResProp.GasCompBasedOnCorrelation = Me.GasCompBasedOnCorrelation
 
-        OtherResProp.OilComposition.Density_API(0) = Me.OilComposition.Density_API(0)
+        OtherResProp.OilComposition.OilDensityAtSurface_API(0) = Me.OilComposition.OilDensityAtSurface_API(0)
       
         ' NaN tells SetupOilGasWaterModel that there is no fixed free gas-liquid ratio. A real
         ' number is passed only when this reservoir has FixedFGLR set.
@@ -345,7 +345,7 @@ Public Class ReservoirProperties
 
         R.ChangeValue("GasCompBasedOnCorrelation", GasCompBasedOnCorrelation)
 
-        R.ChangeValue("OilDensity_API", OilComposition.Density_API(0))
+        R.ChangeValue("OilDensity_API", OilComposition.OilDensityAtSurface_API(0))
     End Sub
 
     Friend Overrides Sub ReadPropertiesFromRecordSet(ByVal RS As FutureRecordSet, ByVal RunID As String, ByVal DatabaseToRead As FUTUREDatabase)
@@ -572,7 +572,7 @@ Public Class ReservoirProperties
                 ' When disabled wells are excluded, each one still contributes its cumulative oil
                 ' at prediction start. For example, an enabled well with a 5,000,000 limit and a
                 ' disabled well with 1,000,000 produced sum to 6,000,000.
-                If IncludeDisabledWells OrElse Props.Status > WellStatus.ftDisabledWell Then
+                If IncludeDisabledWells OrElse Props.Status > NodeStates.AncestorDisabled Then
                     If ApplyReserveMultipliers Then
                         OilURSum += Props.OilUR_Limit
                     Else
@@ -593,7 +593,7 @@ Public Class ReservoirProperties
             Dim Props As WellProperties
             For Each Props In WellsProperties
                 ' Both operands are plain Booleans, so Or gives the same result here as OrElse.
-                If IncludeDisabledWells Or Props.Status > WellStatus.ftDisabledWell Then
+                If IncludeDisabledWells Or Props.Status > NodeStates.AncestorDisabled Then
                     If ApplyReserveMultipliers Then
                         GasURSum += Props.ProducedGasUR_Limit
                     Else

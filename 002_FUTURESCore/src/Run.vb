@@ -310,7 +310,7 @@ Public MustInherit Class Run
 	''' Cannot be used in as blocking propertpy in main application because GUI can freeze due to long time required to access database.
 	''' </remarks>
 	''' <summary>The run's database entry, as DatabaseRunOpenedFrom gives it; Run(False) reads it.</summary>
-	Default Public ReadOnly Property Item(RefreshOnlyInBackground As Boolean) As DatabaseRun
+	Default Public ReadOnly Property RunOpenedFrom(RefreshOnlyInBackground As Boolean) As DatabaseRun
 		Get
 			Return DatabaseRunOpenedFrom(RefreshOnlyInBackground)
 		End Get
@@ -361,7 +361,7 @@ Public MustInherit Class Run
 			' Errors are reported rather than thrown, because this runs on a thread-pool thread
 			' with no caller to catch them. The Finally block clears the flag, so later refreshes
 			' can still run.
-			SharedClasses.Utilities.ErrorsFromCoreApp(False, ex, "", Nothing)
+			Utilities.ErrorsFromCoreApp(False, ex, "", Nothing)
 		Finally
 			m_IsGettingDatabaseRunOpenedFrom = False
 		End Try
@@ -612,11 +612,11 @@ Public MustInherit Class Run
 
 	Friend Overridable Sub ReadPropertiesFromRecordSet(ByVal RS As FutureRecordSet)
 		' Null Source and Description columns become "".
-		Me.Source = SharedClasses.Utilities.RemoveDBNullsFromString(RS.Fields("Source").Value, "")
-		Description = SharedClasses.Utilities.RemoveDBNullsFromString(RS.Fields("Description").Value, "")
+		Me.Source = Utilities.RemoveDBNullsFromString(RS.Fields("Source").Value, "")
+		Description = Utilities.RemoveDBNullsFromString(RS.Fields("Description").Value, "")
 		' A null computation date reads back as 1/1/1900, the same value the writer uses for its
 		' placeholder dates.
-		Me.DateOfLastComputation = SharedClasses.Utilities.RemoveDBNullsFromDate(RS.Fields("DateOfComputation").Value, #1/1/1900#)
+		Me.DateOfLastComputation = Utilities.RemoveDBNullsFromDate(RS.Fields("DateOfComputation").Value, #1/1/1900#)
 	End Sub
 
 

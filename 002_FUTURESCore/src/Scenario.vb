@@ -533,7 +533,7 @@ Public Class Scenario
     Public ReadOnly Property LiftGasCostMinimum As Double
         Get
             Dim LowerSoFar As Double = Double.MaxValue
-            For Each resv As ReservoirProperties In ParentModel.Reservoirs.FindAllScenarioProperties(Me)
+            For Each resv As ReservoirProperties In ParentModel.Reservoirs.Select(Function(r) r(Me))
                 Dim thisCost As Double = resv.LiftGasCost
                 If LowerSoFar > thisCost Then LowerSoFar = thisCost
             Next

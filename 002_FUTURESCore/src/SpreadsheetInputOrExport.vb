@@ -391,7 +391,7 @@ Partial Public MustInherit Class SpreadsheetInputOrExport
         Dim ValuesForExcel As Object()
         ' EveryTimeStep reads the current step's stored values. Any other setting averages over
         ' the current read/write interval.
-        If ParentCalculation.DatesForWriteRead = DatesForSpreadsheetReadWrite.EveryTimeStep Then
+        If ParentCalculation.DatesForWriteRead = SpreadsheetCalculation.DatesForWriteReadOptions.EveryReportStep Then
             ValuesForExcel = GetValuesForExcel()
         Else
             ValuesForExcel = GetValuesForExcel(ParentCalculation.CurrentReadWriteStepStart, ParentCalculation.CurrentReadWriteStepEnd)

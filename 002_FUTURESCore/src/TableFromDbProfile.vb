@@ -488,9 +488,9 @@ Public Class TableFromDbProfile
 				If Not scen Is Nothing Then
 					Dim MatchingEntity As IProductionSource
 					If TypeOf Me.Parent.ParentMsEntity Is Reservoir Then
-						MatchingEntity = scen.ParentModel.ReservoirFoundFromName(Me.Parent.ParentMsEntity.Name, False).Item(scen)
+						MatchingEntity = scen.ParentModel.ReservoirFoundFromName(Me.Parent.ParentMsEntity.Name, False)(scen)
 					Else
-						MatchingEntity = scen.ParentModel.WellSegmentFoundFromName(Me.Parent.ParentMsEntity.Name, True).Item(scen)
+						MatchingEntity = scen.ParentModel.WellSegmentFoundFromName(Me.Parent.ParentMsEntity.Name, True)(scen)
 					End If
 					If Not MatchingEntity Is Nothing Then
 						Dim Model As ProductionModel = MatchingEntity.ProductionModel
@@ -795,9 +795,9 @@ Public Class TableFromDbProfile
 			' Dates before the first or after the last tabulated date (N_input is the last valid
 			' position) take the entry at that end instead of being inverted.
 			If TableDateDbl < .yInputData(0) Then
-				Idx4Date = .Item(0)
+				Idx4Date = .xInputData(0)
 			ElseIf TableDateDbl > .yInputData(.N_input) Then
-				Idx4Date = .Item(.N_input)
+				Idx4Date = .xInputData(.N_input)
 			Else
 				Idx4Date = Me.AsCumXYfns.OADate.invF(TableDateDbl, False, False) 'see if the forecast date corresponds to a date in the database table
 			End If
@@ -844,9 +844,9 @@ Public Class TableFromDbProfile
 
 		With Me.AsCumXYfns.OperatingDays
 			If OpDays4ForecastDate < .yInputData(0) Then
-				IdxForForecastDate = .Item(0)
+				IdxForForecastDate = .xInputData(0)
 			ElseIf OpDays4ForecastDate > .yInputData(.N_input) Then
-				IdxForForecastDate = .Item(.N_input)
+				IdxForForecastDate = .xInputData(.N_input)
 			Else
 				IdxForForecastDate = Me.AsCumXYfns.OperatingDays.invF(OpDays4ForecastDate, False, False)
 			End If
@@ -1534,8 +1534,8 @@ Public Class TableFromDbProfile
 
 		' A record with no join option is treated as the earlier schema and converted below.
 		' Enum.Parse throws on text it does not recognise.
-		JoinOption = [Enum].Parse(Of TableJoinOptions)(
-			Utilities.RemoveDBNullsFromString(RS.Fields("TableJoinOption").Value, TableJoinOptions.FromPreviousSchema.ToString()))
+		JoinOption = CType([Enum].Parse(GetType(TableJoinOptions), 
+			Utilities.RemoveDBNullsFromString(RS.Fields("TableJoinOption").Value, TableJoinOptions.FromPreviousSchema.ToString())), TableJoinOptions)
 
 		If JoinOption = TableJoinOptions.FromPreviousSchema Then
 			'read from old table structure and advise user to save in new format

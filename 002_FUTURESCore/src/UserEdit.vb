@@ -126,7 +126,7 @@ Public Class UserEdit
             ' The snapshot rows carry this GUID in their Run column. Undo selects on that column.
             EntityToBeEdited.WritePropertiesToDatabase(FUTUREApplication.Instance.DBForUndoChanges, Me.GUID) 'for the time being, while undo/redo is being developed, store me in the front database
             For Each EntryInScenario In EntityToBeEdited.ScenarioEntities
-                Call New ScenarioEdit(EntryInScenario, Me)
+                Dim NewScenarioEdit As New ScenarioEdit(EntryInScenario, Me)
             Next
         Else
             m_HasIndividualEdit = False
@@ -452,7 +452,7 @@ Public Class UserEdit
     ''' </summary>
     Public Sub AddIndividualEdit(EntityToBeEdited As EntityInModel)
         If Me.IsTopLevelEdit = True Then
-            Call New UserEdit(EntityToBeEdited, Me)
+            Dim NewSubEdit As New UserEdit(EntityToBeEdited, Me)
         End If
     End Sub
 End Class

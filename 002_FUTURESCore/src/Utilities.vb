@@ -1843,7 +1843,7 @@ CheckBounds:
 
     Public Function AddMonthsWithFraction(StartDate As Date, MonthsToAdd As Double) As Date
         ' Whole numbers of months are added exactly
-        If Double.IsInteger(MonthsToAdd) Then Return StartDate.AddMonths(CInt(MonthsToAdd))
+        If MonthsToAdd = Math.Floor(MonthsToAdd) Then Return StartDate.AddMonths(CInt(MonthsToAdd))
 
         Dim StartYear As Integer = StartDate.Year
         ' The fractional path works in month fractions, so the same fraction spans different
@@ -1869,7 +1869,7 @@ CheckBounds:
 
         ' AddYears moves 29 Feb to 28 Feb in a non-leap year. A fractional count goes through
         ' months, so 1.5 years is added exactly as 18 months.
-        If Double.IsInteger(YearsToAdd) Then Return StartDate.AddYears(CInt(YearsToAdd))
+        If YearsToAdd = Math.Floor(YearsToAdd) Then Return StartDate.AddYears(CInt(YearsToAdd))
 
         Return AddMonthsWithFraction(StartDate, YearsToAdd * 12.0)
 
@@ -2083,7 +2083,7 @@ CheckBounds:
         If FinalRowIndex = -1 Then FinalRowIndex = 0
 
         ' Split the 1st row into its horizontal (i.e. 1 dimensional) components and obtain the array size
-        Cols = Rows(0).Split(colDelimiter, StringSplitOptions.None)
+        Cols = Rows(0).Split({colDelimiter}, StringSplitOptions.None)
         FinalColIndex = Cols.GetUpperBound(0)
 
         ' Indexed (column, row), the reverse of the usual row-first order.
@@ -2092,7 +2092,7 @@ CheckBounds:
         ' Iterate through columns and rows to assign text to array if appropriate 
         For i = 0 To FinalRowIndex
 
-            Cols = Rows(i).Split(colDelimiter, StringSplitOptions.None)
+            Cols = Rows(i).Split({colDelimiter}, StringSplitOptions.None)
 
             If Cols.GetUpperBound(0) = FinalColIndex Then
                 For j = 0 To FinalColIndex

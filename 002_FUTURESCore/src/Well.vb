@@ -2299,7 +2299,7 @@ Partial Public Class Well
     End Sub
 
     Friend Sub SetReservoirWellDatumShiftFactor()
-        If ForecastProperties.PressureDatumShiftOption <> WellProperties.PressureDatumShiftOptions.FollowReservoirPressureAtPredictionStart Then 'ensures any warnings provided in validation
+        If ForecastProperties.PressureDatumShiftOption <> ParameterSpecification.UserSpecified Then 'ensures any warnings provided in validation
             ForecastProperties.SetPressureDatumShiftToHonorPredictionStartOption(True)
         End If
         ' The shift is kept as a ratio so it follows the reservoir pressure as it falls.
@@ -2723,7 +2723,7 @@ Partial Public Class Well
                         Return True
                     Case Else
                         If .ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
-                            Dim GasDecline As GasDeclineModel = .GasDeclineModel
+                            Dim GasDecline As DeclineModel_Gas = .GasDeclineModel
 
                             ' Gas-only fractions come from CGR and WGR per unit of gas.
                             ' Example: CGR 0.02 and WGR 0.03 give OFR 0.019, WFR 0.029 and
@@ -2741,7 +2741,7 @@ Partial Public Class Well
                             LiquidRate = OilWaterDecline.LiquidRate
 
                             ' the oil type may come from the curves, not cut model directly
-                            If OilWaterDecline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.ConstantCut Then
+                            If OilWaterDecline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                                 HydrocarbonRate_Oil = LiquidRate * OilWaterDecline.CutModel.HydrocarbonCut
                             Else
                                 HydrocarbonRate_Oil = OilWaterDecline.RateModel.HydrocarbonRate
@@ -3614,9 +3614,9 @@ Partial Public Class Well
             IncrementalProfile = "Simple"
         End If
         ' Enum.Parse throws on text that is not a member name.
-        m_ProfileType = [Enum].Parse(Of ProfileTypes)(RemoveDBNullsFromString(CType(RS.Fields("ProfileType").Value, Object), IncrementalProfile))
+        m_ProfileType = CType([Enum].Parse(GetType(ProfileTypes), RemoveDBNullsFromString(CType(RS.Fields("ProfileType").Value, Object), IncrementalProfile)), ProfileTypes)
 
-        IncrementRecipient = [Enum].Parse(Of IncrementRecipients)(RemoveDBNullsFromString(RS.Fields("IncrementRecipient").Value, "Reservoir"))
+        IncrementRecipient = CType([Enum].Parse(GetType(IncrementRecipients), RemoveDBNullsFromString(RS.Fields("IncrementRecipient").Value, "Reservoir")), IncrementRecipients)
         If IncrementRecipient = IncrementRecipients.IndividualWell Then
             NameOfSingleWellForIncAcc = RemoveDBNullsFromString(RS.Fields("SingleWellForIncAcc").Value, "")
         End If
@@ -4029,7 +4029,7 @@ Partial Public Class Well
         Return "GUIWells"
     End Function
 
-    Friend ReadOnly Property DurationsDistribution As RandomVariable
+    Friend ReadOnly Property DurationsDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.DurationsDistribution
         Get
             Return StartDistribution
         End Get
@@ -4039,7 +4039,7 @@ Partial Public Class Well
         Return SetUpStartDistribution()
     End Function
 
-    Friend ReadOnly Property ReservesDistribution As RandomVariable
+    Friend ReadOnly Property ReservesDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.ReservesDistribution
         Get
             Return m_ReservesDistribution
         End Get
@@ -4097,7 +4097,7 @@ Partial Public Class Well
     End Function
 
 
-    Friend ReadOnly Property RatesDistribution As RandomVariable
+    Friend ReadOnly Property RatesDistribution As RandomVariable Implements IEntityWithProbabilityDistribution.RatesDistribution
         Get
             Return m_RatesDistribution
         End Get
@@ -4151,7 +4151,7 @@ Partial Public Class Well
 
     Friend Overrides ReadOnly Property IsSuitableForStochasticStartCalculation As Boolean
         Get
-            Return MyBase.IsSuitableForStochasticStartCalculation And ForecastProperties.Status > NodeStates.TransferFunctionEnabled
+            Return MyBase.IsSuitableForStochasticStartCalculation And ForecastProperties.Status > NodeStates.AncestorDisabled
         End Get
     End Property
 
@@ -4159,7 +4159,7 @@ Partial Public Class Well
         Get
             ' Only wells of the forecast's own scenario take part: included, above
             ' TransferFunctionEnabled, not incremental, and flagged for rates.
-            If IsIncrementalProfile Or Not IsIncludedInForecast Or ForecastProperties.Status <= NodeStates.TransferFunctionEnabled Or Not InStochasticRates Or ScenarioNameUsedInForecast <> ParentModel.MeAsForecastRun.ForecastDefinition.ScenarioRun.ScenarioName Then Return False
+            If IsIncrementalProfile Or Not IsIncludedInForecast Or ForecastProperties.Status <= NodeStates.AncestorDisabled Or Not InStochasticRates Or ScenarioNameUsedInForecast <> ParentModel.MeAsForecastRun.ForecastDefinition.ScenarioRun.ScenarioName Then Return False
             Return True
         End Get
     End Property
@@ -4167,7 +4167,7 @@ Partial Public Class Well
     Friend ReadOnly Property IsSuitableForStochasticReservesCalculation As Boolean
         Get
             ' Same rule as IsSuitableForStochasticRatesCalculation, using the reserves flag.
-            If IsIncrementalProfile Or Not IsIncludedInForecast Or ForecastProperties.Status <= NodeStates.TransferFunctionEnabled Or Not InStochasticReserves Or ScenarioNameUsedInForecast <> ParentModel.MeAsForecastRun.ForecastDefinition.ScenarioRun.ScenarioName Then Return False
+            If IsIncrementalProfile Or Not IsIncludedInForecast Or ForecastProperties.Status <= NodeStates.AncestorDisabled Or Not InStochasticReserves Or ScenarioNameUsedInForecast <> ParentModel.MeAsForecastRun.ForecastDefinition.ScenarioRun.ScenarioName Then Return False
             Return True
         End Get
     End Property
@@ -4209,8 +4209,8 @@ Partial Public Class Well
                         End If
                     End If
 
-                    If .LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.ConstantCut AndAlso
-                            ScenarioAtStochasticHighLimit.ProductionModel.OilWaterDeclineModel.LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.ConstantCut Then
+                    If .LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend AndAlso
+                            ScenarioAtStochasticHighLimit.ProductionModel.OilWaterDeclineModel.LiquidCalculationType <> DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
                         SetScaledRateCurvature = True
                     End If
                     ' Rate curvature is scaled before cut curvature when UseCutThenRate is

@@ -675,7 +675,7 @@ Public Class WellPresentationModel
                ' The datum shifts accept input only when PressureDatumShiftOption is
                ' UseDefaultValue. Under any other source the entry is dropped while the getter
                ' still shows the stored shift.
-               If MyWellProperties.PressureDatumShiftOption = ParameterSpecification.UseDefaultValue Then
+               If MyWellProperties.PressureDatumShiftOption = ParameterSpecification.UserSpecified Then
                    MyWellProperties.ReservoirWellDatumShift = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressure)
                End If
            End Set
@@ -685,7 +685,7 @@ Public Class WellPresentationModel
                Return ConvertFromFieldToGuiUnitsString(MyWellProperties.NodeToPipelineDatumShift, PhysicalQuantityList.ftPressure)
            End Get
            Set(value As String)
-               If MyWellProperties.PressureDatumShiftOption = ParameterSpecification.UseDefaultValue Then
+               If MyWellProperties.PressureDatumShiftOption = ParameterSpecification.UserSpecified Then
                    MyWellProperties.NodeToPipelineDatumShift = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressure)
                End If
            End Set
@@ -717,7 +717,7 @@ Public Class WellPresentationModel
            End Get
            Set(value As String)
                ' The THP limit accepts input only when ThpLimitOption is UseDefaultValue.
-               If MyWellProperties.ThpLimitOption = ParameterSpecification.UseDefaultValue Then
+               If MyWellProperties.ThpLimitOption = ParameterSpecification.UserSpecified Then
                    MyWellProperties.ThpLimit = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftPressure)
                End If
            End Set
@@ -875,7 +875,7 @@ Public Class WellPresentationModel
                    ' RateDeclineTimesCutDecline uses the cut decline and the liquid trend, and
                    ' RateDeclineWithLiquidTrend uses the rate decline and the liquid trend.
                    Select Case MyWellProperties.ProductionModel.OilWaterDeclineModel.LiquidCalculationType
-                       Case DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines, DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineTimesCutDecline
+                       Case DeclineModel_OilWater.LiquidCalculationTypes.IndependentCutAndRateDeclines, DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend
                            Return True
                        Case Else
                            Return False
@@ -903,7 +903,7 @@ Public Class WellPresentationModel
                    Return False
                Else
                    Select Case MyWellProperties.ProductionModel.OilWaterDeclineModel.LiquidCalculationType
-                       Case DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineTimesCutDecline, DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
+                       Case DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend, DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
                            Return True
                        Case Else
                            Return False
@@ -986,7 +986,7 @@ Public Class WellPresentationModel
                        ' CumHydrocarbonForInputOfDeclineRate before d_Nominal_PerOperatingYear is
                        ' read. The point stays moved after the getter returns.
                        .RateModel.MoveToPointOnCurves_CumHC(.RateModel.CumHydrocarbonForInputOfDeclineRate)
-                       Return ConvertFromFieldToGuiUnitsString(.RateModel.d_Nominal_PerOperatingYear)
+                       Return ConvertFromFieldToGuiUnitsString(.RateModel.d_Nominal_PerOperatingYear, PhysicalQuantityList.ftOther)
                    End With
                End If
            End Get
@@ -1023,7 +1023,7 @@ Public Class WellPresentationModel
                            ' When prediction start does not use the default value, the slope and
                            ' the last cumulative argument come from the point that prediction
                            ' start honours. cumPoint itself stays at the chosen anchor.
-                           If .PredictionStartOption <> ParameterSpecification.UseDefaultValue Then
+                           If .PredictionStartOption <> ParameterSpecification.UserSpecified Then
                                qdqdX_Point = .dQ_dXatPointThatPredictionStartHonours
                                cumPointForUTX = .CumHydrocarbonAtPointThatPredictionStartHonours
                            Else
@@ -1061,7 +1061,7 @@ Public Class WellPresentationModel
                    ' The start rate is written only when prediction start uses the default value
                    ' and the parent model's fit option is UserSpecifiesParameters. In every other
                    ' state the entry is dropped.
-                   If UsesRateDecline AndAlso .PredictionStartOption = ParameterSpecification.UseDefaultValue _
+                   If UsesRateDecline AndAlso .PredictionStartOption = ParameterSpecification.UserSpecified _
                        AndAlso .ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                        ' With plateau input the value becomes the plateau slope directly.
                        ' Otherwise it is set together with the well's cumulative oil at
@@ -1142,10 +1142,10 @@ Public Class WellPresentationModel
                        ' listed here. Harmonic, hyperbolic and modified hyperbolic curves show
                        ' "#NA".
                        Select Case .Equation
-                           Case DeclineModel.DeclineEquation.ftHarmonic, DeclineModel.DeclineEquation.ftHyperbolic, DeclineModel.DeclineEquation.ftModifiedHyperbolic
+                           Case DeclineModel.DeclineEquation.ftHarmonic, DeclineModel.DeclineEquation.ftHyperbolic, DeclineModel.DeclineEquation.ftHyperbolic
                                Return "#NA"
                            Case Else
-                               Return ConvertFromFieldToGuiUnitsString(.ac)
+                               Return ConvertFromFieldToGuiUnitsString(.ac, PhysicalQuantityList.ftOther)
                        End Select
                    End With
                End If
@@ -1176,9 +1176,9 @@ Public Class WellPresentationModel
                            Case DeclineModel.DeclineEquation.ftExponential, DeclineModel.DeclineEquation.ftHarmonic
                                Return "#NA"
                            Case DeclineModel.DeclineEquation.ftHyperbolic
-                               Return ConvertFromFieldToGuiUnitsString(.bh)
+                               Return ConvertFromFieldToGuiUnitsString(.bh, PhysicalQuantityList.ftOther)
                            Case Else
-                               Return ConvertFromFieldToGuiUnitsString(.bc)
+                               Return ConvertFromFieldToGuiUnitsString(.bc, PhysicalQuantityList.ftOther)
                        End Select
                    End With
                End If
@@ -1226,10 +1226,10 @@ Public Class WellPresentationModel
                Else
                    With MyWellProperties.ProductionModel.OilWaterDeclineModel.CutModel
                        Select Case .Equation
-                           Case DeclineModel.DeclineEquation.ftHarmonic, DeclineModel.DeclineEquation.ftHyperbolic, DeclineModel.DeclineEquation.ftModifiedHyperbolic
+                           Case DeclineModel.DeclineEquation.ftHarmonic, DeclineModel.DeclineEquation.ftHyperbolic, DeclineModel.DeclineEquation.ftHyperbolic
                                Return "#NA"
                            Case Else
-                               Return ConvertFromFieldToGuiUnitsString(.ac)
+                               Return ConvertFromFieldToGuiUnitsString(.ac, PhysicalQuantityList.ftOther)
                        End Select
                    End With
                End If
@@ -1257,9 +1257,9 @@ Public Class WellPresentationModel
                            Case DeclineModel.DeclineEquation.ftExponential, DeclineModel.DeclineEquation.ftHarmonic
                                Return "#NA"
                            Case DeclineModel.DeclineEquation.ftHyperbolic
-                               Return ConvertFromFieldToGuiUnitsString(.bh)
+                               Return ConvertFromFieldToGuiUnitsString(.bh, PhysicalQuantityList.ftOther)
                            Case Else
-                               Return ConvertFromFieldToGuiUnitsString(.bc)
+                               Return ConvertFromFieldToGuiUnitsString(.bc, PhysicalQuantityList.ftOther)
                        End Select
                    End With
                End If
@@ -1360,7 +1360,7 @@ Public Class WellPresentationModel
                            Dim cumPointForUTX As Double = cumPoint
                            ' A prediction start that does not use the default value replaces the
                            ' slope and the last cumulative argument with the point it honours.
-                           If .PredictionStartOption <> ParameterSpecification.UseDefaultValue Then
+                           If .PredictionStartOption <> ParameterSpecification.UserSpecified Then
                                qdqdX_Point = .dQ_dXatPointThatPredictionStartHonours
                                cumPointForUTX = .CumHydrocarbonAtPointThatPredictionStartHonours
                            Else
@@ -1494,7 +1494,7 @@ Public Class WellPresentationModel
                With MyWellProperties.ProductionModel.OilWaterDeclineModel
                    ' The initial liquid rate is accepted only when a liquid trend is in use and
                    ' its start option is the default value.
-                   If UsesLiquidTrendDecline AndAlso .LiquidRateStartOption = ParameterSpecification.UseDefaultValue Then
+                   If UsesLiquidTrendDecline AndAlso .LiquidRateStartOption = ParameterSpecification.UserSpecified Then
                        .LiquidRate_AtChosenStart = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidRate)
                    Else
                    End If
@@ -1532,7 +1532,7 @@ Public Class WellPresentationModel
                With MyWellProperties.ProductionModel.OilWaterDeclineModel.cutModel
                    ' Same gate as the oil start rate: default prediction start and user-specified
                    ' fit parameters. Any other state drops the entry.
-                   If UsesCutDecline AndAlso .PredictionStartOption = ParameterSpecification.UseDefaultValue _
+                   If UsesCutDecline AndAlso .PredictionStartOption = ParameterSpecification.UserSpecified _
                        AndAlso .ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                        ' The entry is a water cut. The model takes hydrocarbon cut, so 1 minus
                        ' the entry is stored, and an entry of 0.25 gives a hydrocarbon cut of
@@ -1573,7 +1573,7 @@ Public Class WellPresentationModel
                            ' The gas a coefficient exists only for the exponential curve; every
                            ' other case shows an empty cell.
                            Case DeclineModel.DeclineEquation.ftExponential
-                               Return ConvertFromFieldToGuiUnitsString(.ac)
+                               Return ConvertFromFieldToGuiUnitsString(.ac, PhysicalQuantityList.ftOther)
                            Case Else
                                Return ""
                        End Select
@@ -1602,9 +1602,9 @@ Public Class WellPresentationModel
                        ' shows bc, hyperbolic shows bh, and other equations show an empty cell.
                        Select Case .Equation
                            Case DeclineModel.DeclineEquation.ftExponential
-                               Return ConvertFromFieldToGuiUnitsString(.bc)
+                               Return ConvertFromFieldToGuiUnitsString(.bc, PhysicalQuantityList.ftOther)
                            Case DeclineModel.DeclineEquation.ftHyperbolic
-                               Return ConvertFromFieldToGuiUnitsString(.bh)
+                               Return ConvertFromFieldToGuiUnitsString(.bh, PhysicalQuantityList.ftOther)
                            Case Else
                                Return ""
                        End Select
@@ -1652,7 +1652,7 @@ Public Class WellPresentationModel
        End Property
        Public Property GasDecline_RateDecline() As String
            Get
-               Return ConvertFromFieldToGuiUnitsString(MyWellProperties.ProductionModel.GasDeclineModel.d_Nominal_PerOperatingYear)
+               Return ConvertFromFieldToGuiUnitsString(MyWellProperties.ProductionModel.GasDeclineModel.d_Nominal_PerOperatingYear, PhysicalQuantityList.ftOther)
            End Get
            Set(value As String)
                If Not MyWellProperties.ProductionModel.UsingGasDecline Then
@@ -1677,7 +1677,7 @@ Public Class WellPresentationModel
                                qdqdX_Point = .dq_dX
                            End If
                            Dim cumPointForUTX As Double = cumPoint
-                           If .PredictionStartOption <> ParameterSpecification.UseDefaultValue Then
+                           If .PredictionStartOption <> ParameterSpecification.UserSpecified Then
                                qdqdX_Point = .dQ_dXatPointThatPredictionStartHonours
                                cumPointForUTX = .CumHydrocarbonAtPointThatPredictionStartHonours
                            Else
@@ -1761,7 +1761,7 @@ Public Class WellPresentationModel
                    If MyWellProperties.ProductionModel.UsingGasDecline Then
                        ' The initial gas rate is written only with default prediction start and
                        ' user-specified fit parameters, and only while gas decline is in use.
-                       If .PredictionStartOption = ParameterSpecification.UseDefaultValue _
+                       If .PredictionStartOption = ParameterSpecification.UserSpecified _
                            AndAlso .ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                            If InputForDeclinesIsOnPlateauNotPredictionStart Then
                                ' The setter's 1000 and 1 are the reciprocals of the getter's
@@ -1828,7 +1828,7 @@ Public Class WellPresentationModel
                    ' Initial CGR is accepted only for gas-only models whose prediction start uses
                    ' the default value.
                    If MyWellProperties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly _
-                       AndAlso .PredictionStartOption = ParameterSpecification.UseDefaultValue Then
+                       AndAlso .PredictionStartOption = ParameterSpecification.UserSpecified Then
                        .Cgr_AtChosenStart = (1 / 10 ^ 3) * ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftCGR)
                    Else
                    End If
@@ -1862,7 +1862,7 @@ Public Class WellPresentationModel
            Set(value As String)
                With MyWellProperties.ProductionModel.GasDeclineModel
                    If MyWellProperties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly _
-                       AndAlso .PredictionStartOption = ParameterSpecification.UseDefaultValue Then
+                       AndAlso .PredictionStartOption = ParameterSpecification.UserSpecified Then
                        .Wgr_AtChosenStart = (1 / 10 ^ 3) * ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftCGR)
                    Else
                    End If
@@ -2017,7 +2017,7 @@ Public Class WellPresentationModel
            Set(value As String)
                ' The initial GOR is accepted only while a GOR trend is in use and its start
                ' option is the default value. The terminal GOR needs only the trend.
-               If GasOptionUsesGORTrend AndAlso MyWellProperties.ProductionModel.OilWaterDeclineModel(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UseDefaultValue Then
+               If GasOptionUsesGORTrend AndAlso MyWellProperties.ProductionModel.OilWaterDeclineModel(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = ParameterSpecification.UserSpecified Then
                    With MyWellProperties.ProductionModel.OilWaterDeclineModel
                        .Gor_AtChosenStart = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftGOR)
                    End With

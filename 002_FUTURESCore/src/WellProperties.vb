@@ -583,7 +583,7 @@ Public Class WellProperties : Inherits NodeProperties
         Get
             ' The model-wide setting, or any profile other than Normal, forces production-model
             ' rates. The stored flag matters only for Normal wells when that setting is off.
-            If Well.ParentModel.PrimaryWellControlIsAlwaysProdModelRates Or Not Well.ProfileType = Well.ProfileTypes.Normal Then
+            If Well.ParentModel.PrimaryWellControlIsAlwaysProdModelRates Or Not Well.ProfileType = Well.ProfileTypes.Simple Then
                 Return True
             Else
                 Return m_PrimaryControlIsProdModelRates

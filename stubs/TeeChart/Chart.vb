@@ -146,7 +146,9 @@ Namespace Steema.TeeChart
                 Dim lh = CInt(g.MeasureString("Wg", f).Height) + 2, box = If(CheckBoxes, lh, 0)
                 Width = Math.Min(r.Width \ 3, CInt(items.Max(Function(s) g.MeasureString(If(s.Title, ""), f).Width)) + box + 30)
                 Height = lh * items.Count + 6 : Left = r.Right - Width : Top = r.Top
-                If Brush.Visible AndAlso Not Transparent Then g.FillRectangle(Brushes.White, Left, Top, Width, Height)
+                If Brush.Visible AndAlso Not Transparent Then
+                    Using bb As New SolidBrush(Brush.Color) : g.FillRectangle(bb, Left, Top, Width, Height) : End Using
+                End If
                 If Pen.Visible Then g.DrawRectangle(Pens.Black, Left, Top, Width, Height)
                 For i = 0 To items.Count - 1
                     Dim s = items(i), y = Top + 3 + i * lh, x = Left + 3

@@ -212,8 +212,11 @@ Namespace Steema.TeeChart.Styles
         Friend Sub SetChart(c As Chart)
             m_Chart = c
         End Sub
+        ''' <summary>The colour a series gets from the chart's palette; unset pen and pointer colours follow it.</summary>
         Friend Sub SetDefaultColor(c As Color)
-            m_Color = c
+            m_Color = c : FillEmptyColors()
+        End Sub
+        Friend Overridable Sub FillEmptyColors()
         End Sub
         Public Overridable Property Color As Color
             Get
@@ -290,29 +293,18 @@ Namespace Steema.TeeChart.Styles
         Public Function Add(x As Double, y As Double) As Integer
             Return AddPoint("", Color.Empty, x, y)
         End Function
-        Public Function Add(x As Double, y As Double, text As String) As Integer
-            Return AddPoint(text, Color.Empty, x, y)
-        End Function
-        Public Function Add(x As Double, y As Double, color As Color) As Integer
-            Return AddPoint("", color, x, y)
-        End Function
-        Public Function Add(x As Double, y As Double, text As String, color As Color) As Integer
-            Return AddPoint(text, color, x, y)
-        End Function
         Public Function Add(x As Date, y As Double) As Integer
             XValues.DateTime = True
             Return AddPoint("", Color.Empty, x.ToOADate(), y)
         End Function
-        ''' <summary>Adds the pairs of two arrays of numbers or dates (dates make XValues DateTime).</summary>
+        ''' <summary>Adds the pairs of two arrays of numbers or dates (dates make XValues DateTime); the points are
+        ''' always added to those already there, whatever append says.</summary>
         Public Sub Add(xValues As Array, yValues As Array, Optional append As Boolean = True)
             For i = 0 To Math.Min(xValues.Length, yValues.Length) - 1
                 Dim x = xValues.GetValue(i), y = yValues.GetValue(i)
                 If TypeOf x Is Date Then Me.XValues.DateTime = True : x = CDate(x).ToOADate()
                 AddPoint("", Color.Empty, CDbl(x), CDbl(y))
             Next
-        End Sub
-        Public Sub Add(xValues As Date(), yValues As Double())
-            Add(CType(xValues, Array), CType(yValues, Array))
         End Sub
         Public Sub Clear()
             For Each l In ValueLists() : l.Items.Clear() : Next
@@ -416,7 +408,7 @@ Namespace Steema.TeeChart.Styles
 
         ''' <summary>Names of the appearance settings that AssignFormat and templates carry.</summary>
         Friend Overridable Function FormatPaths() As String()
-            Return {"Color", "Transparency", "ValueFormat", "Marks.Visible", "Marks.Style", "Legend.Visible"}
+            Return {"Color", "Transparency", "ValueFormat", "VertAxis", "Marks.Visible", "Marks.Style", "Legend.Visible"}
         End Function
         Public Sub AssignFormat(source As Series)
             For Each p In source.FormatPaths().Intersect(FormatPaths())
@@ -479,6 +471,9 @@ Namespace Steema.TeeChart.Styles
                 Return If(LinePen.Color.IsEmpty, Color, LinePen.Color)
             End Get
         End Property
+        Friend Overrides Sub FillEmptyColors()
+            If LinePen.Color.IsEmpty Then LinePen.Color = Color
+        End Sub
         Friend Overrides Function FormatPaths() As String()
             Return MyBase.FormatPaths().Concat({"LinePen.Color", "LinePen.Width", "LinePen.Style", "LinePen.Visible", "Stairs"}).ToArray()
         End Function
@@ -543,6 +538,10 @@ Namespace Steema.TeeChart.Styles
                 Return If(Pointer.Brush.Color.IsEmpty, Color, Pointer.Brush.Color)
             End Get
         End Property
+        Friend Overrides Sub FillEmptyColors()
+            If Pointer.Brush.Color.IsEmpty Then Pointer.Brush.Color = Color
+            If LinePen.Color.IsEmpty Then LinePen.Color = Color
+        End Sub
         Friend Overrides Function FormatPaths() As String()
             Return MyBase.FormatPaths().Concat({"Pointer.Style", "Pointer.HorizSize", "Pointer.VertSize", "Pointer.Visible", "Pointer.Brush.Color", "Pointer.Pen.Color", "Pointer.Pen.Width", "Pointer.Pen.Visible", "LinePen.Color", "LinePen.Width", "LinePen.Style", "LinePen.Visible"}).ToArray()
         End Function
@@ -655,9 +654,6 @@ Namespace Steema.TeeChart.Styles
         Public Overloads Function Add(start As Date, [end] As Date, y As Double, text As String, color As Color) As Integer
             XValues.DateTime = True : EndValues.DateTime = True
             Return AddPoint(text, color, start.ToOADate(), y, [end].ToOADate())
-        End Function
-        Public Overloads Function Add(start As Double, [end] As Double, y As Double, text As String, color As Color) As Integer
-            Return AddPoint(text, color, start, y, [end])
         End Function
         Private Function Bar(i As Integer) As RectangleF
             Dim x1 = PX(i), x2 = GetHorizAxis.CalcPosValue(EndValues(i)), y = PY(i)

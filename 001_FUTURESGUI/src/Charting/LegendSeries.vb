@@ -95,14 +95,14 @@ Friend Class LegendSeries
         If ThisRun Is Nothing Then Exit Sub
         m_EntityName = sourceProdProfile.EntityName
         With ThisRun
-            If .RunType = DatabaseRun.RunTypes.ModelForecastCase Then
+            If .RunType = DatabaseRun.RunTypes.Forecast Then
                 m_CaseName = .CaseName
             Else
                 m_CaseName = .Name
             End If
         End With
         With ThisRun
-            If .RunType = DatabaseRun.RunTypes.ModelForecastCase AndAlso
+            If .RunType = DatabaseRun.RunTypes.Forecast AndAlso
                 Not .ParentRun Is Nothing Then
                 m_ModelName = .ParentRun.Name
             Else

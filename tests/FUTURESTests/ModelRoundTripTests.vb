@@ -1,0 +1,45 @@
+' Round trip of a model through a new .ftrs database by the program's own calls (API.vb): a model with a reservoir and
+' a well, given names and properties, is saved under the Community licence and opened again from the database file.
+Public Class ModelRoundTripTests
+
+    <Fact>
+    Public Sub SavesAModelWithAReservoirAndAWellAndOpensItAgain()
+        Dim App = API.GetFUTURESApp("")
+        Assert.Equal(LicenceLevels.Community, App.LicenceLevelHeld)
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_ModelRoundTrip_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Try
+            App.CreateFtrsDatabase(FileName)
+            Dim M = API.CreateNewModel("Round trip", App.FutureDatabaseFromAddress(FileName))
+            ' A new model holds one reservoir with one well under the head node of its production network.
+            Dim Res = Assert.Single(M.Reservoirs)
+            Dim Wll = Assert.Single(Res.WellSegments)
+            Res.Name = "North Reservoir"
+            Wll.Name = "N-1"
+            Wll.CumOilAtPredStart = 12345
+            Dim Sc = M.Scenarios.First
+            DirectCast(Res(Sc), ReservoirProperties).OilValue = 65
+            DirectCast(Wll(Sc), WellProperties).OilConstraint = 2500
+            M.SaveRunToFile()
+            Dim RunID = M(False).ID
+            ' The model is closed (Delete takes it out of memory, not out of the database) and the database let go.
+            M.Delete()
+            App.DisposeOfAllDatabasesInUse()
+            Dim Opened = API.OpenModel(App.FutureDatabaseFromAddress(FileName).DatabaseRunFromId(RunID), False)
+            Assert.NotSame(M, Opened)
+            Assert.Equal("Round trip", Opened.Name)
+            Dim Res2 = Assert.Single(Opened.Reservoirs)
+            Assert.Equal("North Reservoir", Res2.Name)
+            Dim Wll2 = Assert.Single(Res2.WellSegments)
+            Assert.Equal("N-1", Wll2.Name)
+            Assert.Same(Opened.Networks.First.HeadNode, Wll2.ParentNode)
+            Assert.Equal(12345.0, Wll2.CumOilAtPredStart, 6)
+            Dim Sc2 = Assert.Single(Opened.Scenarios)
+            Assert.Equal(65.0, DirectCast(Res2(Sc2), ReservoirProperties).OilValue, 6)
+            Assert.Equal(2500.0, DirectCast(Wll2(Sc2), WellProperties).OilConstraint, 6)
+        Finally
+            App.DisposeOfAllDatabasesInUse()
+            File.Delete(FileName)
+        End Try
+    End Sub
+
+End Class
