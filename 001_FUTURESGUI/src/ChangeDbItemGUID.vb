@@ -90,7 +90,7 @@ Friend Class ChangeDbItemGUID
             If FDB Is Nothing Then
                 Throw New ApplicationException("Unable to find database at " & DBLocationBox.Text)
             End If
-            Dim X As FutureRun = FDB.DatabaseRunFromLongName(spectreNameBox.Text, True)
+            Dim X As DatabaseRun = FDB.DatabaseRunFromLongName(spectreNameBox.Text, True)
             X.ChangeGuid(newGuidBox.Text)
             ' Views are told to refresh only after the change succeeds, and before the dialog
             ' closes.

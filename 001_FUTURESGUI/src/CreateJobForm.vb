@@ -180,7 +180,7 @@ Partial Public Class CreateJobForm
             If (JobCommandsDGV.CurrentCellAddress.X < 1 OrElse JobCommandsDGV.CurrentCellAddress.Y < 0) Then Exit Sub
             Dim strFileName As String = FileUtilities.ShowOpenDBItemDialog(m_serverDB, FUTUREDatabase.RecentFolderTypes.OpenRun,
                                                     EvvezoBrowser.TypesToOpen.All,
-                                                    "", "", False)
+                                                    "", "", False)?.LongName
             If (Not String.IsNullOrWhiteSpace(strFileName)) Then
                 'set the cell value here
                 JobCommandsDGV.CurrentCell.Value = strFileName

@@ -267,8 +267,8 @@ Friend Class DbLoginSpecificationForm
                 ' The Entra mode appears only for Windows sign-in to a server whose name contains
                 ' "database.windows.net", in any case. For example, "prod.DATABASE.windows.net"
                 ' shows it.
-                Dim AzureAuthenticationModeEnabled As Boolean = WindowsAuthenticationRadioButton.Checked AndAlso ServerNameTextBox.Text.Contains("database.windows.net",
-                                                                                                                   StringComparison.InvariantCultureIgnoreCase)
+                Dim AzureAuthenticationModeEnabled As Boolean = WindowsAuthenticationRadioButton.Checked AndAlso ServerNameTextBox.Text.IndexOf("database.windows.net",
+                                                                                                                   StringComparison.InvariantCultureIgnoreCase) >= 0
                 AzureAuthenticationModeLabel.Visible = AzureAuthenticationModeEnabled
                 AzureAuthenticationModeComboBox.Visible = AzureAuthenticationModeEnabled
                 AzureAuthenticationModeComboBox.Enabled = AzureAuthenticationModeEnabled

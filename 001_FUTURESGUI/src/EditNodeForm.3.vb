@@ -14,7 +14,7 @@ Partial Friend Class EditNodeForm
         ' on every tab and returns early, so none of the status-based enabling below can unlock
         ' the form.
         If MyModelEntity.ApprovalStatus = NodeProperties.ApprovalStatusOptions.UnapprovedEntity Then
-            pf1_name.BackColor = Utilities.commonPropertiesColor
+            pf1_name.BackColor = commonPropertiesColor
             For Each tp As TabPage In TabControl1.TabPages
                 For Each c As Control In tp.Controls
                     c.Enabled = True
@@ -212,7 +212,7 @@ Partial Friend Class EditNodeForm
                 pf1_uptime.Enabled = True
                 pf1_uptime.ReadOnly = False
                 pf1_uptime.BackColor = SystemColors.Window
-                ParentNodeComboBox.BackColor = Utilities.commonPropertiesColor
+                ParentNodeComboBox.BackColor = commonPropertiesColor
                 If GUINode.IsHeadNode = True Then
                     ' A head node has no parent, so parent choice, cross-network choice, delete
                     ' and dependent uptime are all locked.

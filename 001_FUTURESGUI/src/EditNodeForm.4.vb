@@ -210,7 +210,7 @@ Partial Class EditNodeForm
     Private Sub xCoordinateBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles xCoordinateBox.Validating
         Try
             ' Coordinates go to GUINode, not DataNode, and NaN is passed as the third argument.
-            GUINode.XCoordinate = Utilities.TextToNumericVar(xCoordinateBox.Text, , Double.NaN)
+            GUINode.XCoordinate = Core.Utilities.TextToNumericVar(xCoordinateBox.Text, , Double.NaN)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             ErrorsFromGUI(True, ex)
@@ -222,7 +222,7 @@ Partial Class EditNodeForm
 
     Private Sub yCoordinateBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles yCoordinateBox.Validating
         Try
-            GUINode.YCoordinate = Utilities.TextToNumericVar(yCoordinateBox.Text, , Double.NaN)
+            GUINode.YCoordinate = Core.Utilities.TextToNumericVar(yCoordinateBox.Text, , Double.NaN)
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             ErrorsFromGUI(True, ex)

@@ -254,7 +254,7 @@ Public Class EditSpreadsheetExportForm
             ' If no forecast matches the name, the row is logged and skipped, and no export is
             ' created for it.
             If xFC Is Nothing Then
-                Core.LogEntry.WriteToLog("Forecast not Found in edit SpreadsheetExport table.", False, m_Run)
+                Core.LogEntry.WriteToLog("Forecast not Found in edit SpreadsheetExport table.", False, m_Run, Core.LogEntryTypes.Input_Error)
                 Exit Sub
             End If
 

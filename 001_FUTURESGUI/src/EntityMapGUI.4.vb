@@ -174,7 +174,7 @@ Partial Public Class EntityMapGUI
             ' The tag holds the text "Production-Injection Link" on its first line and the
             ' connector name on its second, for example "Production-Injection Link" & NewLine &
             ' "C1".
-            Dim tagDetails As String() = CStr(xLink.Tag).Split(Environment.NewLine, StringSplitOptions.None)
+            Dim tagDetails As String() = CStr(xLink.Tag).Split({Environment.NewLine}, StringSplitOptions.None)
             If tagDetails(0) = "Production-Injection Link" Then
                 connectorRepresented = m_parentModel.ConnectorFoundFromName(tagDetails(1), False)
                 If connectorRepresented IsNot Nothing Then Return True

@@ -152,7 +152,7 @@ Partial Public Class EntityMapGUI
                 SaveFileDialog.DefaultExt = "png"
                 SaveFileDialog.Filter = "PNG files|*.png"
                 SaveFileDialog.AddExtension = True
-                SaveFileDialog.CheckWriteAccess = True
+                SaveFileDialog.CheckPathExists = True
                 SaveFileDialog.OverwritePrompt = True
 
                 If SaveFileDialog.ShowDialog(frmMainV2.Instance) = DialogResult.OK Then

@@ -175,26 +175,26 @@ Partial Public Class EvvezoBrowser
             '2) Get associated image index
             Select Case Run.RunType
                 Case DatabaseRun.RunTypes.Model
-                    If ((Me.TypesToOpen = TypesToOpen.Models) Or (Me.TypesToOpen = TypesToOpen.All)) Then
+                    If ((Me.TypeToOpen = TypesToOpen.Models) Or (Me.TypeToOpen = TypesToOpen.All)) Then
                         IsFound = False
                         ' ImageIndexToUse is not reset per run, but it is read only when IsFound
                         ' was set False in the same branch that assigns it.
                         ImageIndexToUse = 1
                     End If
                 Case DatabaseRun.RunTypes.Scenario
-                    If (Me.TypesToOpen = TypesToOpen.Scenarios) Or (Me.TypesToOpen = TypesToOpen.Scenarios_And_Forecasts) Or (Me.TypesToOpen = TypesToOpen.All) Then
+                    If (Me.TypeToOpen = TypesToOpen.Scenarios) Or (Me.TypeToOpen = TypesToOpen.Scenarios_And_Forecasts) Or (Me.TypeToOpen = TypesToOpen.All) Then
                         IsFound = False
                         ImageIndexToUse = 10
                     End If
                 Case DatabaseRun.RunTypes.Forecast
-                    If (Me.TypesToOpen = TypesToOpen.Forecasts) Or (Me.TypesToOpen = TypesToOpen.Scenarios_And_Forecasts) Or (Me.TypesToOpen = TypesToOpen.All) Then
+                    If (Me.TypeToOpen = TypesToOpen.Forecasts) Or (Me.TypeToOpen = TypesToOpen.Scenarios_And_Forecasts) Or (Me.TypeToOpen = TypesToOpen.All) Then
                         IsFound = False
                         ImageIndexToUse = 11
                     End If
                 ' Transports and dimension groups are listed under the Spectres filter; they get
                 ' image 7, and only Spectre runs get image 2.
                 Case DatabaseRun.RunTypes.Spectre, DatabaseRun.RunTypes.HistoricalSpectre, DatabaseRun.RunTypes.WellTestSpectre
-                    If (Me.TypesToOpen = TypesToOpen.Spectres) Or (Me.TypesToOpen = TypesToOpen.All) Then
+                    If (Me.TypeToOpen = TypesToOpen.Spectres) Or (Me.TypeToOpen = TypesToOpen.All) Then
                         IsFound = False
                         If Run.RunType = DatabaseRun.RunTypes.Spectre Then
                             ImageIndexToUse = 2
@@ -204,7 +204,7 @@ Partial Public Class EvvezoBrowser
                     End If
                 ' Run types not named above are shown only when TypesToOpen is All.
                 Case Else
-                    If Me.TypesToOpen = TypesToOpen.All Then
+                    If Me.TypeToOpen = TypesToOpen.All Then
                         IsFound = False
                         ImageIndexToUse = 12
                     End If
@@ -217,7 +217,7 @@ Partial Public Class EvvezoBrowser
             End If
         Next
 
-        If (Me.TypesToOpen = TypesToOpen.Spreadsheets) Or (Me.TypesToOpen = TypesToOpen.All) Then
+        If (Me.TypeToOpen = TypesToOpen.Spreadsheets) Or (Me.TypeToOpen = TypesToOpen.All) Then
             'Spreadsheets
             Dim sheet As DatabaseSpreadsheet
             For Each sheet In ParentFolder.DbSpreadsheets
@@ -226,14 +226,14 @@ Partial Public Class EvvezoBrowser
         End If
 
         'pipelines
-        If (Me.TypesToOpen = TypesToOpen.Pipelines) Or (Me.TypesToOpen = TypesToOpen.All) Then
+        If (Me.TypeToOpen = TypesToOpen.Pipelines) Or (Me.TypeToOpen = TypesToOpen.All) Then
             Dim pipeline As DatabasePipeline
             For Each pipeline In ParentFolder.DbPipelines
                 AddDbItemToListOfListViewItems(pipeline, 15, items)
             Next
         End If
 
-        If (Me.TypesToOpen = TypesToOpen.Images) Or (Me.TypesToOpen = TypesToOpen.All) Then
+        If (Me.TypeToOpen = TypesToOpen.Images) Or (Me.TypeToOpen = TypesToOpen.All) Then
             Dim Image As DatabaseImage
             For Each Image In ParentFolder.DbImages
 
@@ -242,7 +242,7 @@ Partial Public Class EvvezoBrowser
         End If
 
         'DatabaseAutoImports
-        If (Me.TypesToOpen = TypesToOpen.AutoImports) Or (Me.TypesToOpen = TypesToOpen.All) Then
+        If (Me.TypeToOpen = TypesToOpen.AutoImports) Or (Me.TypeToOpen = TypesToOpen.All) Then
             Dim AutoImport As DatabaseAutoImport
             For Each AutoImport In ParentFolder.DbAutoImports
                 AddDbItemToListOfListViewItems(AutoImport, 16, items)

@@ -241,7 +241,7 @@ Partial Public Class EvvezoBrowser
             End With
             frmAddToFolder = Nothing
 
-            Dim myRun As DatabaseRun = frmMainV2.Instance.CreateNewModel(strName, Database, SelectedNodeID)
+            Dim myRun As Model = frmMainV2.Instance.CreateNewModel(strName, Database, SelectedNodeID)
             ' The run is saved to file before the reload, so the list shows it.
             myRun.SaveRunToFile()
             ReloadData(False, False)

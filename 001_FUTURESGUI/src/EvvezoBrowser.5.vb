@@ -24,8 +24,8 @@ Partial Public Class EvvezoBrowser
     ''' <summary>
     ''' 10 is only the starting capacity. These stacks can grow past it.
     ''' </summary>
-    Private BackPath As New Stack(10)
-    Private ForwardPath As New Stack(10)
+    Friend BackPath As New Stack(10)
+    Friend ForwardPath As New Stack(10)
     Private m_IsNodeFound As Boolean = False
     Private m_TypeToOpen As TypesToOpen = TypesToOpen.All
     Public ShowBackupFolder As Boolean = False

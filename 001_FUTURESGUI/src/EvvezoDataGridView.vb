@@ -1770,7 +1770,7 @@ Partial Public Class EvvezoDataGridView
     End Property
 
     Private Function IsRowFilteredOut(rowToCheck As DataGridViewRow) As Boolean
-        For Each filter In ActiveFilters
+        For Each filter As FilterForDgv In ActiveFilters
             ' A row is hidden if any active filter rejects it.
             If filter.IsRowFilteredOut(rowToCheck) Then
                 Return True
@@ -1782,13 +1782,13 @@ Partial Public Class EvvezoDataGridView
     Friend Sub DeleteFilters()
         ' The loop runs over a copy of Filters, so it keeps working if Delete changes Filters. A
         ' List changed during For Each throws.
-        For Each filter In Filters.GetRange(0, Filters.Count)
+        For Each filter As FilterForDgv In Filters.GetRange(0, Filters.Count)
             filter.Delete()
         Next
     End Sub
 
     Friend Sub DeleteColumnFilters()
-        For Each filter In Filters.GetRange(0, Filters.Count)
+        For Each filter As FilterForDgv In Filters.GetRange(0, Filters.Count)
             If filter.GetType Is GetType(FilterForDgvOnColumn) Then
                 filter.Delete()
             End If
@@ -1820,7 +1820,7 @@ Partial Public Class EvvezoDataGridView
             Next
         End If
 
-        For Each filter In Filters
+        For Each filter As FilterForDgv In Filters
             filter.UpdateIndicator()
         Next
         ResumeLayout()

@@ -241,7 +241,7 @@ Public Class EvvezoDropdownBrowseMRU
                 End If
             ElseIf m_DB IsNot Nothing Then
                 If FileBrowserMode = ftrBrowserMode.Open Then
-                    newPath = FileUtilities.ShowOpenDBItemDialog(m_DB, DBRecentFolderType, DBItemFilter, FileDialogTitle, Text, ShowDBBackupFolder)
+                    newPath = FileUtilities.ShowOpenDBItemDialog(m_DB, DBRecentFolderType, DBItemFilter, FileDialogTitle, Text, ShowDBBackupFolder)?.LongName
                 Else
                     newPath = FileUtilities.ShowSaveDBItemDialog(m_DB, DBRecentFolderType, DBItemFilter, FileDialogTitle, Text)
                 End If
@@ -274,7 +274,7 @@ Public Class EvvezoDropdownBrowseMRU
             Else
                 ' Save mode only needs the target folder to exist, e.g. "C:\out\new.csv" is valid
                 ' when C:\out exists. A bare file name or a root path fails.
-                EntryIsValid = System.IO.Path.Exists(System.IO.Path.GetDirectoryName(entryToValidate)) ' Check if valid path (and file name) exists - but not the file itself 
+                EntryIsValid = System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(entryToValidate)) ' Check if valid path (and file name) exists - but not the file itself 
             End If
         Else
             ' If item is on a defined FUTURE database then make sure it is on the database and is a valid item

@@ -621,7 +621,7 @@ Public Class EvvezoFilteredSelectionBase
 
             'FilterTextBox.Text contains space separated search terms defined by the user in the filter GUI
             'Convert searchtext into terms
-            m_searchTerms = FilterTextBox.Text.Split(wordSeparators, StringSplitOptions.RemoveEmptyEntries Or StringSplitOptions.TrimEntries)
+            m_searchTerms = FilterTextBox.Text.Split(wordSeparators, StringSplitOptions.RemoveEmptyEntries).Select(Function(w) w.Trim).Where(Function(w) w.Length > 0).ToArray
 
             'Update enabling of search term boolean operators
             SetEnablingOfBooleanSearchOptions(m_searchTerms.GetUpperBound(0) > 0)

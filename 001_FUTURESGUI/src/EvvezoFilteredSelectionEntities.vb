@@ -65,7 +65,7 @@ Public Class EvvezoFilteredSelectionEntities
         ' Each type is listed once and sorted. The count of this list is what DropDownClosed
         ' compares against to detect "all checked".
         Dim uniqueOrderedEntityTypes As List(Of String) =
-            entityTypes.Distinct().Order().ToList()
+            entityTypes.Distinct().OrderBy(Function(t) t).ToList()
 
         typeFilterSfComboBox.BeginUpdate()
         typeFilterSfComboBox.DataSource = uniqueOrderedEntityTypes
@@ -175,7 +175,7 @@ Public Class EvvezoFilteredSelectionEntities
                 entities = New SortedDictionary(Of String, String)(StringComparer.Ordinal)
 
                 For Each entityName As String In sourceList
-                    entities.TryAdd(entityName, "")
+                    If Not entities.ContainsKey(entityName) Then entities.Add(entityName, "")
                 Next
             End If
 

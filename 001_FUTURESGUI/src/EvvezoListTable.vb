@@ -89,7 +89,7 @@ Public Class EvvezoListTable
                     referenceListing.AddRange(dbRun.EntitiesWithProfiles.Keys)
             End Select
 
-            For Each name In referenceListing
+            For Each name As String In referenceListing
                 ' NameValueCollection keys are case-insensitive by default, so names differing
                 ' only by case end up in one row.
                 realListing.Add(name, "")

@@ -17,7 +17,7 @@ Public Module Extensions
 	''' <param name="s">The series on which to apply the color change.</param>
 	''' <returns>The color associated with the relevant Future. If none are found, 
 	''' the series color is returned.</returns>
-	Public Function GetFTRColor(s As Series) As System.Drawing.Color
+	<System.Runtime.CompilerServices.Extension> Public Function GetFTRColor(s As Series) As System.Drawing.Color
 
 		' Matching is on the exact runtime type, so a subclass of these series types falls to Case
 		' Else and returns s.Color.
@@ -38,7 +38,7 @@ Public Module Extensions
 	''' Sets the color to use when displaying a series specified by the user. 
 	''' Should be called instead of setting the series color. Most recently used.
 	''' </summary>
-	Public Sub SetFTRColor(s As Series, newColor As System.Drawing.Color)
+	<System.Runtime.CompilerServices.Extension> Public Sub SetFTRColor(s As Series, newColor As System.Drawing.Color)
 		'Added to fix the legend color issue.
 		s.Color = newColor
 
@@ -73,7 +73,7 @@ Public Module Extensions
 	''' <param name="s">The series to get the image for.</param>
 	''' <param name="GetGrayImage">Optional parameter indicating if the color, or gray color, should be returned.</param>
 	''' <param name="imageSize">Optional image size to use.</param>
-	Public Function GetImage(s As Series, Optional GetGrayImage As Boolean = False, Optional imageSize As Integer = 16) As System.Drawing.Image
+	<System.Runtime.CompilerServices.Extension> Public Function GetImage(s As Series, Optional GetGrayImage As Boolean = False, Optional imageSize As Integer = 16) As System.Drawing.Image
 		Dim series_type As Type = s.GetType()
 		' The bitmap is returned undisposed, so the caller owns it and must dispose it.
 		Dim b As New System.Drawing.Bitmap(imageSize, imageSize)
@@ -365,4 +365,22 @@ Public Module Extensions
 		ApplyTransparency(c, Alpha256)
 		SetFTRColor(s, c)
 	End Sub
+
+	''' <summary>
+	''' Shows the form as a modal dialog once the caller has gone back to the message loop, and
+	''' completes with the dialog's result when it closes.
+	''' </summary>
+	<System.Runtime.CompilerServices.Extension>
+	Public Function ShowDialogAsync(dialog As Form, owner As IWin32Window) As Task(Of DialogResult)
+		Dim result As New TaskCompletionSource(Of DialogResult)
+		Threading.SynchronizationContext.Current.Post(Sub(state)
+												  Try
+													  result.SetResult(dialog.ShowDialog(owner))
+												  Catch ex As Exception
+													  result.SetException(ex)
+												  End Try
+											  End Sub, Nothing)
+		Return result.Task
+	End Function
+
 End Module

@@ -336,7 +336,7 @@ Public Class FUTUREApplicationInGui
     ''' <param name="dbItem"></param>
     ''' <remarks></remarks>
     Public Sub OpenDBItem(ByVal dbItem As FUTURES.Core.DatabaseItem)
-        ArgumentNullException.ThrowIfNull(dbItem, NameOf(dbItem))
+        If dbItem Is Nothing Then Throw New ArgumentNullException(NameOf(dbItem))
         Dim itemType As Type = dbItem.GetType 'Note: If an error happens on this declaration in Visual Studio Community edition, simply clean the solution and recompile.
         ' Types are matched exactly with Is GetType, not with TypeOf. A subclass of
         ' DatabasePipeline or DatabaseRun therefore falls through to the NotImplementedException

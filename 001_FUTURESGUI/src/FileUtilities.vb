@@ -153,7 +153,7 @@ Module FileUtilities
         Using MySaveAsDialog As New frmSaveAsExplorer(targetDB.Address, recentFolderType)
             With MySaveAsDialog
                 .DialogTitle = dialogTitle
-                .SaveAsEvvezoBrowser.ItemFilter = dbItemFilter
+                .SaveAsEvvezoBrowser.TypeToOpen = dbItemFilter
                 ' Only the short name part of initialValue is prefilled. The target folder comes
                 ' from the explorer.
                 .NameTextBox.Text = DatabaseItem.ShortNameFromLongNameString(initialValue)

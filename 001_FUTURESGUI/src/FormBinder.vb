@@ -21,7 +21,7 @@ Public Class FormBinder
     Private m_ReReadValuesAfterEdit As Boolean = False
 
     Public Sub New(formValues As BaseFormValues)
-        ArgumentNullException.ThrowIfNull(formValues, NameOf(formValues))
+        If formValues Is Nothing Then Throw New ArgumentNullException(NameOf(formValues))
         m_formValues = formValues
     End Sub
 

@@ -3,7 +3,7 @@ Imports MindFusion.Diagramming
 Module IEntityGUIExtensions
 
 
-    Public Sub UpdateParentContainerFromEntity(ByVal xEntityGUI As IEntityGUI, ByVal newContainerEntity As FUTURES.Core.MapContainerLabel)
+    <System.Runtime.CompilerServices.Extension> Public Sub UpdateParentContainerFromEntity(ByVal xEntityGUI As IEntityGUI, ByVal newContainerEntity As FUTURES.Core.MapContainerLabel)
 
         'code that allows to move the item from one map to another instead of using drag and drop.
         ' using this technique is the only way to have this work with histories 

@@ -354,7 +354,7 @@ Partial Friend MustInherit Class InteractiveChartForm
                 ' Splits at the first underscore only. For example, "OIL_WellA_B" gives property
                 ' "OIL" and name "WellA_B"; a title with no underscore sets only the property
                 ' name.
-                Dim A() As String = Series.Title.Split("_"c, 2)
+                Dim A() As String = Series.Title.Split({"_"c}, 2)
                 'Current series name looks like CURVE_DATASET
                 LS.PropertyName = A(0)
                 If A.Length > 1 Then

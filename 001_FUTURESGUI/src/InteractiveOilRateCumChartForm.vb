@@ -579,7 +579,7 @@ Friend Class InteractiveOilRateCumChartForm
                             CornerPoint = New AdjustablePoint(A, XS, D.CumHydrocarbonAtPlateauEnd)
 
                             '-------- POINT 3 ------ 
-                            Dim maxCumOil As Double = Utilities.Max(D.CumHydrocarbonAtPlateauEnd, DataProductionSource.CumOilAtPredStart)
+                            Dim maxCumOil As Double = Core.Utilities.Max(D.CumHydrocarbonAtPlateauEnd, DataProductionSource.CumOilAtPredStart)
                             ' This puts the third corner 80% of the way toward the cut-off UR. For
                             ' example, maxCumOil = 1,000,000 and UR = 5,000,000 give X = 200,000 +
                             ' 4,000,000 = 4,200,000. If UR is below maxCumOil, X falls short, and

@@ -209,7 +209,7 @@ Friend Class InteractiveRateTimeChartForm
 
                 ' The right-axis grid is turned off whether or not a count line is drawn.
                 Chart1.Axes.Right.Grid.Visible = False
-                Dim maxWellsproducing As Double = Utilities.MaxInArray(.ProducingWells)
+                Dim maxWellsproducing As Double = Core.Utilities.MaxInArray(.ProducingWells)
                 ' The count line is drawn only when the maximum is neither 0 nor 1. A single well
                 ' or a profile with no producing wells therefore adds no flat line, and the
                 ' right-axis title stays hidden.
@@ -672,7 +672,7 @@ Friend Class InteractiveRateTimeChartForm
                         ' A non-adjustable table curve starts at the earlier of its first table
                         ' date and the model start date, e.g. a table from 2030 in a model
                         ' starting in 2025 starts in 2025.
-                        MyCurve.Xminimum = Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
+                        MyCurve.Xminimum = Core.Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                     Else
                         MyCurve.Xminimum = .Table.OADateLowerBound
                         MyCurve.AdjustablePointsEnabled = True
@@ -728,7 +728,7 @@ Friend Class InteractiveRateTimeChartForm
             With SourceModel
                 If .ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                     If Not .TableIsAdjustable Then
-                        MyCurve.Xminimum = Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
+                        MyCurve.Xminimum = Core.Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                     Else
                         MyCurve.Xminimum = .Table.OADateLowerBound
                         MyCurve.AdjustablePointsEnabled = True
@@ -825,7 +825,7 @@ Friend Class InteractiveRateTimeChartForm
                     With SourceEntity.ProductionModel
                         If .ProductionModelType = ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                             If Not .TableIsAdjustable Then
-                                MyCurve.Xminimum = Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
+                                MyCurve.Xminimum = Core.Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                             Else
                                 MyCurve.Xminimum = .Table.OADateLowerBound
                                 MyCurve.AdjustablePointsEnabled = True
@@ -1110,7 +1110,7 @@ Friend Class InteractiveRateTimeChartForm
 
 
                     ' Xminimum is the smaller of ThisMinX and the model start date.
-                    MyCurve.Xminimum = Utilities.Min(ThisMinX, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
+                    MyCurve.Xminimum = Core.Utilities.Min(ThisMinX, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                 End If
 
 
@@ -1328,7 +1328,7 @@ Friend Class InteractiveRateTimeChartForm
                             If .TableIsAdjustable Then
                                 MyCurve.Xminimum = .Table.OADateLowerBound
                             Else
-                                MyCurve.Xminimum = Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
+                                MyCurve.Xminimum = Core.Utilities.Min(.Table.OADateLowerBound, MyScenarioEntity.ParentScenario.ParentModel.StartDate.ToOADate)
                             End If
                         End If
                     End With

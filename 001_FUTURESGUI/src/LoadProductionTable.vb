@@ -407,7 +407,7 @@ Partial Friend Class LoadProductionTable
             Dim DatabaseItemSaveCompletedCommand = False
             ' The write-complete wait happens only once, before the first refresh, and only if an
             ' open model uses this run's database. Models on other databases are skipped.
-            For Each m In frmMainV2.Instance.Models
+            For Each m In FUTUREApplication.Instance.Models
                 If m.Database Is DBspectre.Database Then
                     If Not DatabaseItemSaveCompletedCommand Then
                         ' Waits for the queued profile writes to complete before any open model

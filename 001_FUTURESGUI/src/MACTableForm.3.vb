@@ -328,8 +328,8 @@ Partial Friend Class MACTableForm
             ' off and in a Dummy or Existing network gets the combined font.
             If DisplayWellsItalicsCheckBox.Checked Then
 
-                If currentWell.ParentNetwork.NetworkType = NetworkTypes.Dummy _
-                        OrElse currentWell.ParentNetwork.NetworkType = NetworkTypes.Existing Then
+                If currentWell.ParentNetwork.NetworkType = NetworkTypeList.ftWaterInjection _
+                        OrElse currentWell.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection Then
 
                     If .DefaultCellStyle.Font Is Nothing Then
 
@@ -520,8 +520,8 @@ Partial Friend Class MACTableForm
 
             If DisplayNodesItalicsCheckBox.Checked Then
 
-                If currentNode.ParentNetwork.NetworkType = NetworkTypes.Dummy _
-                        OrElse currentNode.ParentNetwork.NetworkType = NetworkTypes.Existing Then
+                If currentNode.ParentNetwork.NetworkType = NetworkTypeList.ftWaterInjection _
+                        OrElse currentNode.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection Then
 
                     If .DefaultCellStyle.Font Is Nothing Then
 

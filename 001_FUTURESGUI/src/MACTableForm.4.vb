@@ -8,6 +8,11 @@ Partial Friend Class MACTableForm
 
 #Region "Variables"
 
+  ' Cumulatives are held in stb and Mscf and shown in millions of them (MM stb, B scf); metric gas
+  ' volumes and rates are shown in thousands of sm3.
+  Private Const CUM_CONV As Double = 0.000001, FIELD_TO_GUI_CUMVOL_CONV As Double = 1, FIELD_TO_GUI_CUMVOL_CONV_OFFSET As Double = 1
+  Private Const FIELD_TO_THOUSAND_SM3 As Double = 0.001, FIELD_TO_THOUSAND_SM3_PER_D As Double = 0.001
+
 #Region "Column indices"
 
 #End Region

@@ -94,7 +94,7 @@ Partial Class MACTableForm
     Private Sub ClearAllFiltersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClearAllFiltersToolStripMenuItem.Click
         Try
             ' All filter texts are cleared first so the filters are applied only once.
-            For Each filter In GetActiveDGV.Filters
+            For Each filter As FilterForDgv In GetActiveDGV.Filters
                 filter.ClearText()
             Next
             GetActiveDGV.ApplyFilters()
@@ -412,7 +412,7 @@ Partial Class MACTableForm
             ' Every filter is cleared, not just the one hiding the match, and they are applied
             ' once after all are cleared.
             If NeedToClearFilter Then
-                For Each filter In activeDGV.Filters
+                For Each filter As FilterForDgv In activeDGV.Filters
                     filter.ClearText()
                 Next
                 activeDGV.ApplyFilters()
@@ -439,7 +439,7 @@ Partial Class MACTableForm
             Dim Msg As String
             Dim warnMsg As New StringBuilder
             ' Except returns each missing name once, sorted for the message.
-            Dim NotFound As List(Of String) = Selection.Names.Except(SelStringFoundInTable).Order.ToList
+            Dim NotFound As List(Of String) = Selection.Names.Except(SelStringFoundInTable).OrderBy(Function(n) n).ToList
             If NotFoundCount = 1 Then
                 Msg = SelStringFoundInTable.Count.ToString & " names successfully found, but one name was not found."
                 warnMsg.AppendLine("The following item was not found:")

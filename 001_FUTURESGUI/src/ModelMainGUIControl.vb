@@ -263,11 +263,11 @@ Public Class ModelMainGUIControl
         If tab IsNot Nothing Then
             tab.Image = frmMainV2.Instance.GetFuturesImage("reservoirs")
         End If
-        For Each net In ModelRepresented.Networks
+        For Each nwk In ModelRepresented.Networks
             ' Only non-producing networks are reset to the gas-injection image. Tabs of producing
             ' networks keep their current image.
-            If net.NetworkType = FUTURES.Core.descNetworkType.NonProducing Then
-                tab = FindParentTab(net)
+            If nwk.NetworkType <> FUTURES.Core.NetworkTypeList.ftProduction Then
+                tab = FindParentTab(nwk)
                 If tab IsNot Nothing Then
                     tab.Image = frmMainV2.Instance.GetFuturesImage("networkgasinjection")
                 End If
@@ -391,7 +391,7 @@ Public Class ModelMainGUIControl
             If ModelRepresented Is Nothing OrElse ModelRepresented.IsClosing OrElse ModelRepresented.IsDeleted Then Exit Sub
             ' Closing is always cancelled here and handed to CloseModel instead. The window closes
             ' only once the model is gone, closing or deleted.
-            frmMainV2.Instance.CloseModel(ModelRepresented)
+            frmMainV2.Instance.CloseModel(ModelRepresented, False)
             e.Cancel = True
         Catch ex As Exception
             Utilities.ErrorsFromGUI(False, ex)
@@ -846,11 +846,11 @@ Public Class ModelMainGUIControl
             For Each parentNodeInvolvedInInitialPaste In Core.FUTUREApplication.Instance.NodesMissingStepParentAfterPaste
                 ' Step-parents are resolved by name only after every entity has been pasted. A
                 ' parent that arrives later in the same batch is therefore still found.
-                Dim stepParentFound As Core.Node = ModelRepresented.NodeFoundFromName(parentNodeInvolvedInInitialPaste.NameMissed)
+                Dim stepParentFound As Core.Node = ModelRepresented.NodeFoundFromName(parentNodeInvolvedInInitialPaste.NameMissed, True)
                 If stepParentFound IsNot Nothing Then
                     parentNodeInvolvedInInitialPaste.ForNode.StepParentNode = stepParentFound
                 Else
-                    Core.LogEntry.WriteToLog(parentNodeInvolvedInInitialPaste.ForNode.Name & " - PROBLEM - unable to find step-parent Node '" & parentNodeInvolvedInInitialPaste.NameMissed & "'", False, ModelRepresented)
+                    Core.LogEntry.WriteToLog(parentNodeInvolvedInInitialPaste.ForNode.Name & " - PROBLEM - unable to find step-parent Node '" & parentNodeInvolvedInInitialPaste.NameMissed & "'", False, ModelRepresented, Core.LogEntryTypes.Input_Error)
                     ErrorsOfLost = ErrorsOfLost & parentNodeInvolvedInInitialPaste.ForNode.Name & ControlChars.Lf
                 End If
             Next
@@ -858,7 +858,7 @@ Public Class ModelMainGUIControl
             For Each plannedChangeMissingLink In Core.FUTUREApplication.Instance.PlannedChangesMissingNewParentOrStepAfterPaste
                 ' New parent or step-parent nodes of planned changes are resolved by name in the
                 ' same way. Whatever is not found is logged and listed for the user.
-                Dim nodeFound As Core.Node = ModelRepresented.NodeFoundFromName(plannedChangeMissingLink.NameMissed)
+                Dim nodeFound As Core.Node = ModelRepresented.NodeFoundFromName(plannedChangeMissingLink.NameMissed, True)
                 If nodeFound IsNot Nothing Then
                     If plannedChangeMissingLink.IsStepParent Then
                         plannedChangeMissingLink.ForPlannedChangeProperties.NewStepParent = nodeFound
@@ -872,7 +872,7 @@ Public Class ModelMainGUIControl
                     Else
                         nodeTitle = "Parent"
                     End If
-                    Core.LogEntry.WriteToLog(plannedChangeMissingLink.ForPlannedChangeProperties.Name & " - PROBLEM - unable to find new " & nodeTitle & " Node '" & plannedChangeMissingLink.NameMissed & "'", False, ModelRepresented)
+                    Core.LogEntry.WriteToLog(plannedChangeMissingLink.ForPlannedChangeProperties.Name & " - PROBLEM - unable to find new " & nodeTitle & " Node '" & plannedChangeMissingLink.NameMissed & "'", False, ModelRepresented, Core.LogEntryTypes.Input_Error)
                     ErrorsOfLost = ErrorsOfLost & plannedChangeMissingLink.ForPlannedChangeProperties.Name & ControlChars.Lf
                 End If
             Next
@@ -1168,7 +1168,7 @@ Public Class ModelMainGUIControl
                     Dim nextEntity As Core.EntityInModelWithForecastProfile = CType(EntInt, Core.EntityInModelWithForecastProfile)
                     ' Or, not OrElse, so flow-pressure curves are added for every selected entity,
                     ' not just up to the first one that has data.
-                    HasProfiles = HasProfiles Or frmChart.AddFlowPressureCurvesForOneEntityAtFirstDate(DatabaseRun, nextEntity.Name)
+                    HasProfiles = HasProfiles Or frmChart.AddFlowPressureCurvesForOneEntityAtFirstDate(DatabaseRun, nextEntity.Name, False)
                 Next
             End If
 

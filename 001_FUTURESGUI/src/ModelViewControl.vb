@@ -88,7 +88,7 @@ Partial Public Class ModelViewControl
     Private Sub ModelViewControl_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
         Try
             ' In the designer there is no host, so the ParentModelGUI calls below would fail.
-            If Me.DesignMode OrElse Me.IsAncestorSiteInDesignMode Then Return
+            If Me.DesignMode OrElse ComponentModel.LicenseManager.UsageMode = ComponentModel.LicenseUsageMode.Designtime Then Return
 
             'Change context menu when the model view window becomes visible.
             If Me.Visible Then

@@ -86,8 +86,8 @@ Public Class OpenRunExplorer
         ' Read before EvvezoBrowser_Load below, which opens at this folder.
         Dim recentFolderId As String = OpenRunEvvezoBrowser.Database.RecentFolderID(m_recentFolderType)
         'It is possible for the recent folder to be the base folder, but if a filter has been specified then it isn't the base folder when opening.
-        If Not (m_dbItemFilter = EvvezoBrowser.TypesToOpen.Spectres And OpenRunEvvezoBrowser(True) = EvvezoBrowser.TypesToOpen.Forecasts) Then
-            OpenRunEvvezoBrowser(False) = m_dbItemFilter
+        If Not (m_dbItemFilter = EvvezoBrowser.TypesToOpen.Spectres And OpenRunEvvezoBrowser.TypeToOpen(True) = EvvezoBrowser.TypesToOpen.Forecasts) Then
+            OpenRunEvvezoBrowser.TypeToOpen(False) = m_dbItemFilter
         End If
         OpenRunEvvezoBrowser.ShowBackupFolder = m_ShowBackupFolder
         OpenRunEvvezoBrowser.EvvezoBrowser_Load(EvvezoBrowser.DisplayTypes.ftFolder, recentFolderId)
@@ -115,7 +115,7 @@ Public Class OpenRunExplorer
             Next
             ' Setting Text on a DropDownList picks the matching item. That raises
             ' SelectedIndexChanged, which writes the same type back to the browser.
-            DBTypeToOpenComboBox.Text = OpenRunEvvezoBrowser(True).ToString.Replace("_", " ")
+            DBTypeToOpenComboBox.Text = OpenRunEvvezoBrowser.TypeToOpen(True).ToString.Replace("_", " ")
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try
@@ -125,7 +125,7 @@ Public Class OpenRunExplorer
         Try
             ' Reverses the underscore-to-space mapping used when the list was filled. Text that
             ' matches no enum name makes Parse throw, which is reported below.
-            OpenRunEvvezoBrowser(True) = CType([Enum].Parse(GetType(EvvezoBrowser.TypesToOpen), DBTypeToOpenComboBox.Text.Replace(" ", "_")), EvvezoBrowser.TypesToOpen)
+            OpenRunEvvezoBrowser.TypeToOpen(True) = CType([Enum].Parse(GetType(EvvezoBrowser.TypesToOpen), DBTypeToOpenComboBox.Text.Replace(" ", "_")), EvvezoBrowser.TypesToOpen)
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try

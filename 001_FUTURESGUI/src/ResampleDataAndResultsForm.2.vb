@@ -94,6 +94,11 @@ Partial Public Class ResampleDataAndResultsForm
         Return pData
     End Function
 
+    ''' <summary> GetResampledProfileData on a pool thread, so that the profiles of a batch are read side by side. </summary>
+    Private Function GetProfileDataAsync(forecast As DatabaseRun, entityName As String) As Task(Of ProfileData)
+        Return Task.Run(Function() GetResampledProfileData(forecast, entityName))
+    End Function
+
 #End Region
 
 

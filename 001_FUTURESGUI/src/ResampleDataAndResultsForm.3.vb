@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports FUTURES.Core
+Imports FUTURES.GUI.ResampleDataAndResultsForm.ProfileData
 
 Partial Public Class ResampleDataAndResultsForm
   Inherits FutureBaseModalForm
@@ -32,7 +33,7 @@ Partial Public Class ResampleDataAndResultsForm
     ' Output that is not transposed and is resampled "for output" keeps each profile on its own
     ' dates. Every other mode puts all profiles on the shared resampling dates so their columns
     ' line up.
-    If (m_formValues.resamplingOption = ResamplingOption.ResampleForOutput) AndAlso (Not m_formValues.isOutputTransposed) Then
+    If (m_formValues.resamplingOption = ResamplingMode.NoResampling) AndAlso (Not m_formValues.isOutputTransposed) Then
       profileData.Dates = sourceProfile.DatesArray
     Else
       profileData.Dates = m_formValues.resamplingDates
@@ -108,30 +109,30 @@ Partial Public Class ResampleDataAndResultsForm
       If includeWellCounts Then
         ' With no data for this date, the included well counts are written as zero.
         If p Is Nothing Then
-          If m_IsIncluded(WellCountIndex.Active) Then profileData.Numbers(WellCountIndex.Active, index1) = 0.0
-          If m_IsIncluded(WellCountIndex.Abandoned) Then profileData.Numbers(WellCountIndex.Abandoned, index1) = 0.0
-          If m_IsIncluded(WellCountIndex.Flowing) Then profileData.Numbers(WellCountIndex.Flowing, index1) = 0.0
-          If m_IsIncluded(WellCountIndex.Producing) Then profileData.Numbers(WellCountIndex.Producing, index1) = 0.0
-          If m_IsIncluded(WellCountIndex.Injecting) Then profileData.Numbers(WellCountIndex.Injecting, index1) = 0.0
-          If m_IsIncluded(WellCountIndex.ShutIn) Then profileData.Numbers(WellCountIndex.ShutIn, index1) = 0.0
+          If m_IsIncluded(ActiveWellsIndex) Then profileData.Numbers(ActiveWellsIndex, index1) = 0.0
+          If m_IsIncluded(AbandonedWellsIndex) Then profileData.Numbers(AbandonedWellsIndex, index1) = 0.0
+          If m_IsIncluded(FlowingWellsIndex) Then profileData.Numbers(FlowingWellsIndex, index1) = 0.0
+          If m_IsIncluded(ProducingWellsIndex) Then profileData.Numbers(ProducingWellsIndex, index1) = 0.0
+          If m_IsIncluded(InjectingWellsIndex) Then profileData.Numbers(InjectingWellsIndex, index1) = 0.0
+          If m_IsIncluded(ShutInWellsIndex) Then profileData.Numbers(ShutInWellsIndex, index1) = 0.0
         Else
           Dim cumulativesFns As SetOfCumulativesOrRatesAsXYFns = p.CumulativesAsXYfnsOfTime
           ' Past the last date of the source's own date axis, well counts are written as zero
           ' instead of being interpolated.
           If d1 <= cumulativesFns.OADate.xUpperBound Then
-            If m_IsIncluded(WellCountIndex.Active) Then profileData.Numbers(WellCountIndex.Active, index1) = cumulativesFns.ActiveWells.f_Linear(d1, True, True, 0.0)
-            If m_IsIncluded(WellCountIndex.Abandoned) Then profileData.Numbers(WellCountIndex.Abandoned, index1) = cumulativesFns.AbandonedWells.f_Linear(d1, True, True, 0.0)
-            If m_IsIncluded(WellCountIndex.Flowing) Then profileData.Numbers(WellCountIndex.Flowing, index1) = cumulativesFns.FlowingWells.f_Linear(d1, True, True, 0.0)
-            If m_IsIncluded(WellCountIndex.Producing) Then profileData.Numbers(WellCountIndex.Producing, index1) = cumulativesFns.ProducingWells.f_Linear(d1, True, True, 0.0)
-            If m_IsIncluded(WellCountIndex.Injecting) Then profileData.Numbers(WellCountIndex.Injecting, index1) = cumulativesFns.InjectingWells.f_Linear(d1, True, True, 0.0)
-            If m_IsIncluded(WellCountIndex.ShutIn) Then profileData.Numbers(WellCountIndex.ShutIn, index1) = cumulativesFns.ShutInWells.f_Linear(d1, True, True, 0.0)
+            If m_IsIncluded(ActiveWellsIndex) Then profileData.Numbers(ActiveWellsIndex, index1) = cumulativesFns.ActiveWells.f_Linear(d1, True, True, 0.0)
+            If m_IsIncluded(AbandonedWellsIndex) Then profileData.Numbers(AbandonedWellsIndex, index1) = cumulativesFns.AbandonedWells.f_Linear(d1, True, True, 0.0)
+            If m_IsIncluded(FlowingWellsIndex) Then profileData.Numbers(FlowingWellsIndex, index1) = cumulativesFns.FlowingWells.f_Linear(d1, True, True, 0.0)
+            If m_IsIncluded(ProducingWellsIndex) Then profileData.Numbers(ProducingWellsIndex, index1) = cumulativesFns.ProducingWells.f_Linear(d1, True, True, 0.0)
+            If m_IsIncluded(InjectingWellsIndex) Then profileData.Numbers(InjectingWellsIndex, index1) = cumulativesFns.InjectingWells.f_Linear(d1, True, True, 0.0)
+            If m_IsIncluded(ShutInWellsIndex) Then profileData.Numbers(ShutInWellsIndex, index1) = cumulativesFns.ShutInWells.f_Linear(d1, True, True, 0.0)
           Else
-            If m_IsIncluded(WellCountIndex.Active) Then profileData.Numbers(WellCountIndex.Active, index1) = 0.0
-            If m_IsIncluded(WellCountIndex.Abandoned) Then profileData.Numbers(WellCountIndex.Abandoned, index1) = 0.0
-            If m_IsIncluded(WellCountIndex.Flowing) Then profileData.Numbers(WellCountIndex.Flowing, index1) = 0.0
-            If m_IsIncluded(WellCountIndex.Producing) Then profileData.Numbers(WellCountIndex.Producing, index1) = 0.0
-            If m_IsIncluded(WellCountIndex.Injecting) Then profileData.Numbers(WellCountIndex.Injecting, index1) = 0.0
-            If m_IsIncluded(WellCountIndex.ShutIn) Then profileData.Numbers(WellCountIndex.ShutIn, index1) = 0.0
+            If m_IsIncluded(ActiveWellsIndex) Then profileData.Numbers(ActiveWellsIndex, index1) = 0.0
+            If m_IsIncluded(AbandonedWellsIndex) Then profileData.Numbers(AbandonedWellsIndex, index1) = 0.0
+            If m_IsIncluded(FlowingWellsIndex) Then profileData.Numbers(FlowingWellsIndex, index1) = 0.0
+            If m_IsIncluded(ProducingWellsIndex) Then profileData.Numbers(ProducingWellsIndex, index1) = 0.0
+            If m_IsIncluded(InjectingWellsIndex) Then profileData.Numbers(InjectingWellsIndex, index1) = 0.0
+            If m_IsIncluded(ShutInWellsIndex) Then profileData.Numbers(ShutInWellsIndex, index1) = 0.0
           End If
           cumulativesFns = Nothing
         End If
@@ -142,64 +143,64 @@ Partial Public Class ResampleDataAndResultsForm
         ' Dates with no data get zero cumulatives. index2 records this column so that the rate
         ' step can tell that the previous cumulative is a placeholder and not a real value.
         If p Is Nothing Then
-          If m_IsIncluded(CumulativeOilIndex) Or m_IsIncluded(RateOilIndex) Then profileData.Numbers(CumulativeOilIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeCondensateIndex) Or m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(CumulativeCondensateIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeTotalGasIndex) Or m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(CumulativeTotalGasIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeProdGasIndex) Or m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(CumulativeProdGasIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeSolutionGasIndex) Or m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(CumulativeSolutionGasIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeWaterIndex) Or m_IsIncluded(RateWaterIndex) Then profileData.Numbers(CumulativeWaterIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeLiftGasIndex) Or m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(CumulativeLiftGasIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeInjGasIndex) Or m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(CumulativeInjGasIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeInjWaterIndex) Or m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(CumulativeInjWaterIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeUptimeIndex) Or m_IsIncluded(RateUptimeFractionIndex) Then profileData.Numbers(CumulativeUptimeIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeUdfIndex) Or m_IsIncluded(RateUdfIndex) Then profileData.Numbers(CumulativeUdfIndex, index1) = 0.0
+          If m_IsIncluded(OilCumulativeIndex) Or m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(CondensateCumulativeIndex) Or m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(TotalGasCumulativeIndex) Or m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(ProducedGasCumulativeIndex) Or m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(SolutionGasCumulativeIndex) Or m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(WaterCumulativeIndex) Or m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(LiftGasCumulativeIndex) Or m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(GasInjectionCumulativeIndex) Or m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(WaterInjectionCumulativeIndex) Or m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(ProductionDaysCumulativeIndex) Or m_IsIncluded(UptimeFractionIndex) Then profileData.Numbers(ProductionDaysCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(UdfCumulativeIndex) Or m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfCumulativeIndex, index1) = 0.0
           'Powers and GHG
-          If m_IsIncluded(CumulativePowerSuppliedIndex) Or m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(CumulativePowerSuppliedIndex, index1) = 0.0
-          If m_IsIncluded(CumulativePowerUsedIndex) Or m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(CumulativePowerUsedIndex, index1) = 0.0
-          If m_IsIncluded(CumulativePowerGeneratedIndex) Or m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(CumulativePowerGeneratedIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeGHGIndex) Or m_IsIncluded(RateGHGIndex) Then profileData.Numbers(CumulativeGHGIndex, index1) = 0.0
+          If m_IsIncluded(PowerSuppliedCumulativeIndex) Or m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(PowerUsedCumulativeIndex) Or m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(PowerGeneratedCumulativeIndex) Or m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(GHGCumulativeIndex) Or m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGCumulativeIndex, index1) = 0.0
           'Calculated quantities
-          If m_IsIncluded(CumulativeVoidageIndex) Or m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(CumulativeVoidageIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeReplacementIndex) Or m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(CumulativeReplacementIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeLiftGasUsedIndex) Or m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(CumulativeLiftGasUsedIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeFlareIndex) Or m_IsIncluded(RateFlareIndex) Then profileData.Numbers(CumulativeFlareIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeFuelGasIndex) Or m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(CumulativeFuelGasIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeFuelOilIndex) Or m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(CumulativeFuelOilIndex, index1) = 0.0
-          If m_IsIncluded(CumulativeLiquidIndex) Or m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(CumulativeLiquidIndex, index1) = 0.0
+          If m_IsIncluded(VoidageCumulativeIndex) Or m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(ReplacementCumulativeIndex) Or m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(LiftGasUsedCumulativeIndex) Or m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(FlareCumulativeIndex) Or m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(FuelGasCumulativeIndex) Or m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(FuelOilCumulativeIndex) Or m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilCumulativeIndex, index1) = 0.0
+          If m_IsIncluded(LiquidCumulativeIndex) Or m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidCumulativeIndex, index1) = 0.0
           index2 = index1
         Else
           Dim cumulativesFns As SetOfCumulativesOrRatesAsXYFns = p.CumulativesAsXYfnsOfTime
           ' A cumulative row is filled when either the cumulative or the matching rate is
           ' included, because rates derived from cumulatives are differences of these rows. This
           ' block must therefore run before the rate block in the same pass.
-          If m_IsIncluded(CumulativeOilIndex) Or m_IsIncluded(RateOilIndex) Then profileData.Numbers(CumulativeOilIndex, index1) = m_liquidConvFactor * cumulativesFns.Oil.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeCondensateIndex) Or m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(CumulativeCondensateIndex, index1) = m_liquidConvFactor * cumulativesFns.Condensate.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeTotalGasIndex) Or m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(CumulativeTotalGasIndex, index1) = m_gasConvFactor * cumulativesFns.TotalGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeProdGasIndex) Or m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(CumulativeProdGasIndex, index1) = m_gasConvFactor * cumulativesFns.ProducedGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeSolutionGasIndex) Or m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(CumulativeSolutionGasIndex, index1) = m_gasConvFactor * cumulativesFns.SolutionGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeWaterIndex) Or m_IsIncluded(RateWaterIndex) Then profileData.Numbers(CumulativeWaterIndex, index1) = m_liquidConvFactor * cumulativesFns.Water.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeLiftGasIndex) Or m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(CumulativeLiftGasIndex, index1) = m_gasConvFactor * cumulativesFns.LiftGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeInjGasIndex) Or m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(CumulativeInjGasIndex, index1) = m_gasConvFactor * cumulativesFns.InjectionGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeInjWaterIndex) Or m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(CumulativeInjWaterIndex, index1) = m_liquidConvFactor * cumulativesFns.InjectionWater.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(OilCumulativeIndex) Or m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.Oil.f_Linear(d1, False, True)
+          If m_IsIncluded(CondensateCumulativeIndex) Or m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.Condensate.f_Linear(d1, False, True)
+          If m_IsIncluded(TotalGasCumulativeIndex) Or m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.TotalGas.f_Linear(d1, False, True)
+          If m_IsIncluded(ProducedGasCumulativeIndex) Or m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.ProducedGas.f_Linear(d1, False, True)
+          If m_IsIncluded(SolutionGasCumulativeIndex) Or m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.SolutionGas.f_Linear(d1, False, True)
+          If m_IsIncluded(WaterCumulativeIndex) Or m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.Water.f_Linear(d1, False, True)
+          If m_IsIncluded(LiftGasCumulativeIndex) Or m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.LiftGas.f_Linear(d1, False, True)
+          If m_IsIncluded(GasInjectionCumulativeIndex) Or m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.InjectionGas.f_Linear(d1, False, True)
+          If m_IsIncluded(WaterInjectionCumulativeIndex) Or m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.InjectionWater.f_Linear(d1, False, True)
           ' Operating days carry no unit factor, so the uptime fraction derived from them stays
           ' a fraction of calendar days.
-          If m_IsIncluded(CumulativeUptimeIndex) Or m_IsIncluded(RateUptimeFractionIndex) Then profileData.Numbers(CumulativeUptimeIndex, index1) = cumulativesFns.OperatingDays.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(ProductionDaysCumulativeIndex) Or m_IsIncluded(UptimeFractionIndex) Then profileData.Numbers(ProductionDaysCumulativeIndex, index1) = cumulativesFns.OperatingDays.f_Linear(d1, False, True)
           ' The user-defined fluid has its own conversion factor, separate from the liquid and
           ' gas factors.
-          If m_IsIncluded(CumulativeUdfIndex) Or m_IsIncluded(RateUdfIndex) Then profileData.Numbers(CumulativeUdfIndex, index1) = m_UdfConvFactor * cumulativesFns.UserDefinedFluid.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(UdfCumulativeIndex) Or m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfCumulativeIndex, index1) = m_UdfConvFactor * cumulativesFns.UserDefinedFluid.f_Linear(d1, False, True)
           'Powers and GHG
-          If m_IsIncluded(CumulativePowerSuppliedIndex) Or m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(CumulativePowerSuppliedIndex, index1) = m_powerConvFactor * cumulativesFns.PowerSupplied.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativePowerUsedIndex) Or m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(CumulativePowerUsedIndex, index1) = m_powerConvFactor * cumulativesFns.PowerUsed.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativePowerGeneratedIndex) Or m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(CumulativePowerGeneratedIndex, index1) = m_powerConvFactor * cumulativesFns.PowerGenerated.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeGHGIndex) Or m_IsIncluded(RateGHGIndex) Then profileData.Numbers(CumulativeGHGIndex, index1) = m_GHGConvFactor * cumulativesFns.GHG.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(PowerSuppliedCumulativeIndex) Or m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedCumulativeIndex, index1) = m_powerConvFactor * cumulativesFns.PowerSupplied.f_Linear(d1, False, True)
+          If m_IsIncluded(PowerUsedCumulativeIndex) Or m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedCumulativeIndex, index1) = m_powerConvFactor * cumulativesFns.PowerUsed.f_Linear(d1, False, True)
+          If m_IsIncluded(PowerGeneratedCumulativeIndex) Or m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedCumulativeIndex, index1) = m_powerConvFactor * cumulativesFns.PowerGenerated.f_Linear(d1, False, True)
+          If m_IsIncluded(GHGCumulativeIndex) Or m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGCumulativeIndex, index1) = m_GHGConvFactor * cumulativesFns.GHG.f_Linear(d1, False, True)
           'Calculated quantities
-          If m_IsIncluded(CumulativeVoidageIndex) Or m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(CumulativeVoidageIndex, index1) = m_liquidConvFactor * cumulativesFns.Voidage.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeReplacementIndex) Or m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(CumulativeReplacementIndex, index1) = m_liquidConvFactor * cumulativesFns.Replacement.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeLiftGasUsedIndex) Or m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(CumulativeLiftGasUsedIndex, index1) = m_gasConvFactor * cumulativesFns.LiftGasUsed.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeFlareIndex) Or m_IsIncluded(RateFlareIndex) Then profileData.Numbers(CumulativeFlareIndex, index1) = m_gasConvFactor * cumulativesFns.Flare.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeFuelGasIndex) Or m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(CumulativeFuelGasIndex, index1) = m_gasConvFactor * cumulativesFns.FuelGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeFuelOilIndex) Or m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(CumulativeFuelOilIndex, index1) = m_liquidConvFactor * cumulativesFns.FuelOil.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(CumulativeLiquidIndex) Or m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(CumulativeLiquidIndex, index1) = m_liquidConvFactor * cumulativesFns.Liquid.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(VoidageCumulativeIndex) Or m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.Voidage.f_Linear(d1, False, True)
+          If m_IsIncluded(ReplacementCumulativeIndex) Or m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.Replacement.f_Linear(d1, False, True)
+          If m_IsIncluded(LiftGasUsedCumulativeIndex) Or m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.LiftGasUsed.f_Linear(d1, False, True)
+          If m_IsIncluded(FlareCumulativeIndex) Or m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.Flare.f_Linear(d1, False, True)
+          If m_IsIncluded(FuelGasCumulativeIndex) Or m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasCumulativeIndex, index1) = m_gasConvFactor * cumulativesFns.FuelGas.f_Linear(d1, False, True)
+          If m_IsIncluded(FuelOilCumulativeIndex) Or m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.FuelOil.f_Linear(d1, False, True)
+          If m_IsIncluded(LiquidCumulativeIndex) Or m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidCumulativeIndex, index1) = m_liquidConvFactor * cumulativesFns.Liquid.f_Linear(d1, False, True)
           cumulativesFns = Nothing
         End If
       End If
@@ -226,31 +227,31 @@ Partial Public Class ResampleDataAndResultsForm
             ' Jan.
             If index1 - 1 > index2 Then
               'Simple interval-average calculation between this and the previous data point
-              If m_IsIncluded(RateOilIndex) Then profileData.Numbers(RateOilIndex, index1 - 1) = (profileData.Numbers(CumulativeOilIndex, index1) - profileData.Numbers(CumulativeOilIndex, index1 - 1)) / d
-              If m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(RateCondensateIndex, index1 - 1) = (profileData.Numbers(CumulativeCondensateIndex, index1) - profileData.Numbers(CumulativeCondensateIndex, index1 - 1)) / d
-              If m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(RateTotalGasIndex, index1 - 1) = (profileData.Numbers(CumulativeTotalGasIndex, index1) - profileData.Numbers(CumulativeTotalGasIndex, index1 - 1)) / d
-              If m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(RateProdGasIndex, index1 - 1) = (profileData.Numbers(CumulativeProdGasIndex, index1) - profileData.Numbers(CumulativeProdGasIndex, index1 - 1)) / d
-              If m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(RateSolutionGasIndex, index1 - 1) = (profileData.Numbers(CumulativeSolutionGasIndex, index1) - profileData.Numbers(CumulativeSolutionGasIndex, index1 - 1)) / d
-              If m_IsIncluded(RateWaterIndex) Then profileData.Numbers(RateWaterIndex, index1 - 1) = (profileData.Numbers(CumulativeWaterIndex, index1) - profileData.Numbers(CumulativeWaterIndex, index1 - 1)) / d
-              If m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(RateLiftGasIndex, index1 - 1) = (profileData.Numbers(CumulativeLiftGasIndex, index1) - profileData.Numbers(CumulativeLiftGasIndex, index1 - 1)) / d
-              If m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(RateInjGasIndex, index1 - 1) = (profileData.Numbers(CumulativeInjGasIndex, index1) - profileData.Numbers(CumulativeInjGasIndex, index1 - 1)) / d
-              If m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(RateInjWaterIndex, index1 - 1) = (profileData.Numbers(CumulativeInjWaterIndex, index1) - profileData.Numbers(CumulativeInjWaterIndex, index1 - 1)) / d
-              If m_IsIncluded(RateUdfIndex) Then profileData.Numbers(RateUdfIndex, index1 - 1) = (profileData.Numbers(CumulativeUdfIndex, index1) - profileData.Numbers(CumulativeUdfIndex, index1 - 1)) / d
+              If m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilRateIndex, index1 - 1) = (profileData.Numbers(OilCumulativeIndex, index1) - profileData.Numbers(OilCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateRateIndex, index1 - 1) = (profileData.Numbers(CondensateCumulativeIndex, index1) - profileData.Numbers(CondensateCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasRateIndex, index1 - 1) = (profileData.Numbers(TotalGasCumulativeIndex, index1) - profileData.Numbers(TotalGasCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasRateIndex, index1 - 1) = (profileData.Numbers(ProducedGasCumulativeIndex, index1) - profileData.Numbers(ProducedGasCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasRateIndex, index1 - 1) = (profileData.Numbers(SolutionGasCumulativeIndex, index1) - profileData.Numbers(SolutionGasCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterRateIndex, index1 - 1) = (profileData.Numbers(WaterCumulativeIndex, index1) - profileData.Numbers(WaterCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasRateIndex, index1 - 1) = (profileData.Numbers(LiftGasCumulativeIndex, index1) - profileData.Numbers(LiftGasCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionRateIndex, index1 - 1) = (profileData.Numbers(GasInjectionCumulativeIndex, index1) - profileData.Numbers(GasInjectionCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionRateIndex, index1 - 1) = (profileData.Numbers(WaterInjectionCumulativeIndex, index1) - profileData.Numbers(WaterInjectionCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfRateIndex, index1 - 1) = (profileData.Numbers(UdfCumulativeIndex, index1) - profileData.Numbers(UdfCumulativeIndex, index1 - 1)) / d
               '        -> Power and GHG: The UI currently allows rates values to be selected for powers and GHG
-              If m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(RatePowerSuppliedIndex, index1 - 1) = (profileData.Numbers(CumulativePowerSuppliedIndex, index1) - profileData.Numbers(CumulativePowerSuppliedIndex, index1 - 1)) / d
-              If m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(RatePowerUsedIndex, index1 - 1) = (profileData.Numbers(CumulativePowerUsedIndex, index1) - profileData.Numbers(CumulativePowerUsedIndex, index1 - 1)) / d
-              If m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(RatePowerGeneratedIndex, index1 - 1) = (profileData.Numbers(CumulativePowerGeneratedIndex, index1) - profileData.Numbers(CumulativePowerGeneratedIndex, index1 - 1)) / d
-              If m_IsIncluded(RateGHGIndex) Then profileData.Numbers(RateGHGIndex, index1 - 1) = (profileData.Numbers(CumulativeGHGIndex, index1) - profileData.Numbers(CumulativeGHGIndex, index1 - 1)) / d
+              If m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedRateIndex, index1 - 1) = (profileData.Numbers(PowerSuppliedCumulativeIndex, index1) - profileData.Numbers(PowerSuppliedCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedRateIndex, index1 - 1) = (profileData.Numbers(PowerUsedCumulativeIndex, index1) - profileData.Numbers(PowerUsedCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedRateIndex, index1 - 1) = (profileData.Numbers(PowerGeneratedCumulativeIndex, index1) - profileData.Numbers(PowerGeneratedCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGRateIndex, index1 - 1) = (profileData.Numbers(GHGCumulativeIndex, index1) - profileData.Numbers(GHGCumulativeIndex, index1 - 1)) / d
               '        -> Calculated quantities
-              If m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(RateVoidageIndex, index1 - 1) = (profileData.Numbers(CumulativeVoidageIndex, index1) - profileData.Numbers(CumulativeVoidageIndex, index1 - 1)) / d
-              If m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(RateReplacementInjectionIndex, index1 - 1) = (profileData.Numbers(CumulativeReplacementIndex, index1) - profileData.Numbers(CumulativeReplacementIndex, index1 - 1)) / d
-              If m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(RateLiftGasUsedIndex, index1 - 1) = (profileData.Numbers(CumulativeLiftGasUsedIndex, index1) - profileData.Numbers(CumulativeLiftGasUsedIndex, index1 - 1)) / d
-              If m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(RateLiquidIndex, index1 - 1) = (profileData.Numbers(CumulativeLiquidIndex, index1) - profileData.Numbers(CumulativeLiquidIndex, index1 - 1)) / d
-              If m_IsIncluded(RateFlareIndex) Then profileData.Numbers(RateFlareIndex, index1 - 1) = (profileData.Numbers(CumulativeFlareIndex, index1) - profileData.Numbers(CumulativeFlareIndex, index1 - 1)) / d
-              If m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(RateFuelGasIndex, index1 - 1) = (profileData.Numbers(CumulativeFuelGasIndex, index1) - profileData.Numbers(CumulativeFuelGasIndex, index1 - 1)) / d
-              If m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(RateFuelOilIndex, index1 - 1) = (profileData.Numbers(CumulativeFuelOilIndex, index1) - profileData.Numbers(CumulativeFuelOilIndex, index1 - 1)) / d
+              If m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageRateIndex, index1 - 1) = (profileData.Numbers(VoidageCumulativeIndex, index1) - profileData.Numbers(VoidageCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementRateIndex, index1 - 1) = (profileData.Numbers(ReplacementCumulativeIndex, index1) - profileData.Numbers(ReplacementCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedRateIndex, index1 - 1) = (profileData.Numbers(LiftGasUsedCumulativeIndex, index1) - profileData.Numbers(LiftGasUsedCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidRateIndex, index1 - 1) = (profileData.Numbers(LiquidCumulativeIndex, index1) - profileData.Numbers(LiquidCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareRateIndex, index1 - 1) = (profileData.Numbers(FlareCumulativeIndex, index1) - profileData.Numbers(FlareCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasRateIndex, index1 - 1) = (profileData.Numbers(FuelGasCumulativeIndex, index1) - profileData.Numbers(FuelGasCumulativeIndex, index1 - 1)) / d
+              If m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilRateIndex, index1 - 1) = (profileData.Numbers(FuelOilCumulativeIndex, index1) - profileData.Numbers(FuelOilCumulativeIndex, index1 - 1)) / d
 
-              If m_IsIncluded(RateUptimeFractionIndex) Then
+              If m_IsIncluded(UptimeFractionIndex) Then
                 'Uptime fraction: special case of the interval in which the source changes from historical to current data
                 Dim dDownPrevious, dUpCurrent, uptimeFraction As Double
                 ' This case covers the interval from the last historical date to the first
@@ -258,8 +259,8 @@ Partial Public Class ResampleDataAndResultsForm
                 ' operating days are split at the source start d2 instead of being subtracted
                 ' across profiles. In this branch, only uptime gets this split.
                 If (index1 = index3 + 1) And (historicalProfile IsNot Nothing) Then
-                  dDownPrevious = historicalProfile.CumulativesAsXYfnsOfTime.OperatingDays.f_Linear(d2, allowExtrapolation:=False) - profileData.Numbers(CumulativeUptimeIndex, index1 - 1)
-                  dUpCurrent = profileData.Numbers(CumulativeUptimeIndex, index1) - sourceProfile.CumulativesAsXYfnsOfTime.OperatingDays.f_Linear(d2, allowExtrapolation:=False)
+                  dDownPrevious = historicalProfile.CumulativesAsXYfnsOfTime.OperatingDays.f_Linear(d2, False, True) - profileData.Numbers(ProductionDaysCumulativeIndex, index1 - 1)
+                  dUpCurrent = profileData.Numbers(ProductionDaysCumulativeIndex, index1) - sourceProfile.CumulativesAsXYfnsOfTime.OperatingDays.f_Linear(d2, False, True)
                   ' Example: previous date 1 Jan, source start 11 Jan, current date 31 Jan. 8
                   ' historical operating days up to 11 Jan plus 20 source operating days after
                   ' it give (8 + 20) / 30, about 0.93.
@@ -267,9 +268,9 @@ Partial Public Class ResampleDataAndResultsForm
                 Else
                   ' Operating days are already in days, so their difference divided by calendar
                   ' days is the uptime fraction for the interval.
-                  uptimeFraction = (profileData.Numbers(CumulativeUptimeIndex, index1) - profileData.Numbers(CumulativeUptimeIndex, index1 - 1)) / d
+                  uptimeFraction = (profileData.Numbers(ProductionDaysCumulativeIndex, index1) - profileData.Numbers(ProductionDaysCumulativeIndex, index1 - 1)) / d
                 End If
-                profileData.Numbers(RateUptimeFractionIndex, index1 - 1) = uptimeFraction
+                profileData.Numbers(UptimeFractionIndex, index1 - 1) = uptimeFraction
               End If
 
             ElseIf index1 - 1 = index2 Then
@@ -280,59 +281,59 @@ Partial Public Class ResampleDataAndResultsForm
               ' first date d2 is subtracted instead. The increment after the source start is
               ' still divided by the whole interval d. Example: 50 at the source start and 350
               ' at the current date over d = 30 give 10 per day.
-              If m_IsIncluded(RateOilIndex) Then profileData.Numbers(RateOilIndex, index1 - 1) = (profileData.Numbers(CumulativeOilIndex, index1) - m_liquidConvFactor * cumulativesFns.Oil.f_Linear(d2)) / d
-              If m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(RateCondensateIndex, index1 - 1) = (profileData.Numbers(CumulativeCondensateIndex, index1) - m_liquidConvFactor * cumulativesFns.Condensate.f_Linear(d2)) / d
-              If m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(RateTotalGasIndex, index1 - 1) = (profileData.Numbers(CumulativeTotalGasIndex, index1) - m_gasConvFactor * cumulativesFns.TotalGas.f_Linear(d2)) / d
-              If m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(RateProdGasIndex, index1 - 1) = (profileData.Numbers(CumulativeProdGasIndex, index1) - m_gasConvFactor * cumulativesFns.ProducedGas.f_Linear(d2)) / d
-              If m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(RateSolutionGasIndex, index1 - 1) = (profileData.Numbers(CumulativeSolutionGasIndex, index1) - m_gasConvFactor * cumulativesFns.SolutionGas.f_Linear(d2)) / d
-              If m_IsIncluded(RateWaterIndex) Then profileData.Numbers(RateWaterIndex, index1 - 1) = (profileData.Numbers(CumulativeWaterIndex, index1) - m_liquidConvFactor * cumulativesFns.Water.f_Linear(d2)) / d
-              If m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(RateLiftGasIndex, index1 - 1) = (profileData.Numbers(CumulativeLiftGasIndex, index1) - m_gasConvFactor * cumulativesFns.LiftGas.f_Linear(d2)) / d
-              If m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(RateInjGasIndex, index1 - 1) = (profileData.Numbers(CumulativeInjGasIndex, index1) - m_gasConvFactor * cumulativesFns.InjectionGas.f_Linear(d2)) / d
-              If m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(RateInjWaterIndex, index1 - 1) = (profileData.Numbers(CumulativeInjWaterIndex, index1) - m_liquidConvFactor * cumulativesFns.InjectionWater.f_Linear(d2)) / d
-              If m_IsIncluded(RateUdfIndex) Then profileData.Numbers(RateUdfIndex, index1 - 1) = (profileData.Numbers(CumulativeUdfIndex, index1) - m_UdfConvFactor * cumulativesFns.UserDefinedFluid.f_Linear(d2)) / d
+              If m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilRateIndex, index1 - 1) = (profileData.Numbers(OilCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.Oil.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateRateIndex, index1 - 1) = (profileData.Numbers(CondensateCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.Condensate.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasRateIndex, index1 - 1) = (profileData.Numbers(TotalGasCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.TotalGas.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasRateIndex, index1 - 1) = (profileData.Numbers(ProducedGasCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.ProducedGas.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasRateIndex, index1 - 1) = (profileData.Numbers(SolutionGasCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.SolutionGas.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterRateIndex, index1 - 1) = (profileData.Numbers(WaterCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.Water.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasRateIndex, index1 - 1) = (profileData.Numbers(LiftGasCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.LiftGas.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionRateIndex, index1 - 1) = (profileData.Numbers(GasInjectionCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.InjectionGas.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionRateIndex, index1 - 1) = (profileData.Numbers(WaterInjectionCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.InjectionWater.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfRateIndex, index1 - 1) = (profileData.Numbers(UdfCumulativeIndex, index1) - m_UdfConvFactor * cumulativesFns.UserDefinedFluid.f_Linear(d2, False, False)) / d
               '        -> Uptime fraction
-              If m_IsIncluded(RateUptimeFractionIndex) Then profileData.Numbers(RateUptimeFractionIndex, index1 - 1) = (profileData.Numbers(CumulativeUptimeIndex, index1) - cumulativesFns.OperatingDays.f_Linear(d2)) / d
+              If m_IsIncluded(UptimeFractionIndex) Then profileData.Numbers(UptimeFractionIndex, index1 - 1) = (profileData.Numbers(ProductionDaysCumulativeIndex, index1) - cumulativesFns.OperatingDays.f_Linear(d2, False, False)) / d
               '        -> Power and GHG: The UI currently allows rates values to be selected for powers and GHG
-              If m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(RatePowerSuppliedIndex, index1 - 1) = (profileData.Numbers(CumulativePowerSuppliedIndex, index1) - m_powerConvFactor * cumulativesFns.PowerSupplied.f_Linear(d2)) / d
-              If m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(RatePowerUsedIndex, index1 - 1) = (profileData.Numbers(CumulativePowerUsedIndex, index1) - m_powerConvFactor * cumulativesFns.PowerUsed.f_Linear(d2)) / d
-              If m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(RatePowerGeneratedIndex, index1 - 1) = (profileData.Numbers(CumulativePowerGeneratedIndex, index1) - m_powerConvFactor * cumulativesFns.PowerGenerated.f_Linear(d2)) / d
-              If m_IsIncluded(RateGHGIndex) Then profileData.Numbers(RateGHGIndex, index1 - 1) = (profileData.Numbers(CumulativeGHGIndex, index1) - m_GHGConvFactor * cumulativesFns.GHG.f_Linear(d2)) / d
+              If m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedRateIndex, index1 - 1) = (profileData.Numbers(PowerSuppliedCumulativeIndex, index1) - m_powerConvFactor * cumulativesFns.PowerSupplied.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedRateIndex, index1 - 1) = (profileData.Numbers(PowerUsedCumulativeIndex, index1) - m_powerConvFactor * cumulativesFns.PowerUsed.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedRateIndex, index1 - 1) = (profileData.Numbers(PowerGeneratedCumulativeIndex, index1) - m_powerConvFactor * cumulativesFns.PowerGenerated.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGRateIndex, index1 - 1) = (profileData.Numbers(GHGCumulativeIndex, index1) - m_GHGConvFactor * cumulativesFns.GHG.f_Linear(d2, False, False)) / d
               '        -> Calculated quantities
-              If m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(RateVoidageIndex, index1 - 1) = (profileData.Numbers(CumulativeVoidageIndex, index1) - m_liquidConvFactor * cumulativesFns.Voidage.f_Linear(d2)) / d
-              If m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(RateReplacementInjectionIndex, index1 - 1) = (profileData.Numbers(CumulativeReplacementIndex, index1) - m_liquidConvFactor * cumulativesFns.Replacement.f_Linear(d2)) / d
-              If m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(RateLiftGasUsedIndex, index1 - 1) = (profileData.Numbers(CumulativeLiftGasUsedIndex, index1) - m_gasConvFactor * cumulativesFns.LiftGasUsed.f_Linear(d2)) / d
-              If m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(RateLiquidIndex, index1 - 1) = (profileData.Numbers(CumulativeLiquidIndex, index1) - m_liquidConvFactor * cumulativesFns.Liquid.f_Linear(d2)) / d
-              If m_IsIncluded(RateFlareIndex) Then profileData.Numbers(RateFlareIndex, index1 - 1) = (profileData.Numbers(CumulativeFlareIndex, index1) - m_gasConvFactor * cumulativesFns.Flare.f_Linear(d2)) / d
-              If m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(RateFuelGasIndex, index1 - 1) = (profileData.Numbers(CumulativeFuelGasIndex, index1) - m_gasConvFactor * cumulativesFns.FuelGas.f_Linear(d2)) / d
-              If m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(RateFuelOilIndex, index1 - 1) = (profileData.Numbers(CumulativeFuelOilIndex, index1) - m_liquidConvFactor * cumulativesFns.FuelOil.f_Linear(d2)) / d
+              If m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageRateIndex, index1 - 1) = (profileData.Numbers(VoidageCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.Voidage.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementRateIndex, index1 - 1) = (profileData.Numbers(ReplacementCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.Replacement.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedRateIndex, index1 - 1) = (profileData.Numbers(LiftGasUsedCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.LiftGasUsed.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidRateIndex, index1 - 1) = (profileData.Numbers(LiquidCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.Liquid.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareRateIndex, index1 - 1) = (profileData.Numbers(FlareCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.Flare.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasRateIndex, index1 - 1) = (profileData.Numbers(FuelGasCumulativeIndex, index1) - m_gasConvFactor * cumulativesFns.FuelGas.f_Linear(d2, False, False)) / d
+              If m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilRateIndex, index1 - 1) = (profileData.Numbers(FuelOilCumulativeIndex, index1) - m_liquidConvFactor * cumulativesFns.FuelOil.f_Linear(d2, False, False)) / d
               cumulativesFns = Nothing
 
             Else
               'Previous interval was before any actual data - set rates to zero
-              If m_IsIncluded(RateOilIndex) Then profileData.Numbers(RateOilIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(RateCondensateIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(RateTotalGasIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(RateProdGasIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(RateSolutionGasIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateWaterIndex) Then profileData.Numbers(RateWaterIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(RateLiftGasIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(RateInjGasIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(RateInjWaterIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateUdfIndex) Then profileData.Numbers(RateUdfIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateUptimeFractionIndex) Then profileData.Numbers(RateUptimeFractionIndex, index1 - 1) = 0.0
+              If m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(UptimeFractionIndex) Then profileData.Numbers(UptimeFractionIndex, index1 - 1) = 0.0
               '      -> Power and GHG: The UI currently allows rates values to be selected for powers and GHG
-              If m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(RatePowerSuppliedIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(RatePowerUsedIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(RatePowerGeneratedIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateGHGIndex) Then profileData.Numbers(RateGHGIndex, index1 - 1) = 0.0
+              If m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGRateIndex, index1 - 1) = 0.0
               '      -> Calculated quantities
-              If m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(RateVoidageIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(RateReplacementInjectionIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(RateLiftGasUsedIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(RateLiquidIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateFlareIndex) Then profileData.Numbers(RateFlareIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(RateFuelGasIndex, index1 - 1) = 0.0
-              If m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(RateFuelOilIndex, index1 - 1) = 0.0
+              If m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasRateIndex, index1 - 1) = 0.0
+              If m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilRateIndex, index1 - 1) = 0.0
             End If
           End If
 
@@ -352,31 +353,31 @@ Partial Public Class ResampleDataAndResultsForm
               Dim p1 As DatabaseProductionProfile = p
               ' p1 is p for the current date, so the average is taken over [date1, date2] from
               ' that single profile.
-              If m_IsIncluded(RateOilIndex) Then profileData.Numbers(RateOilIndex, index1 - 1) = m_liquidConvFactor * p1.Oil.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(RateCondensateIndex, index1 - 1) = m_liquidConvFactor * p1.Condensate.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(RateTotalGasIndex, index1 - 1) = m_gasConvFactor * p1.TotalGas.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(RateProdGasIndex, index1 - 1) = m_gasConvFactor * p1.ProdGas.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(RateSolutionGasIndex, index1 - 1) = m_gasConvFactor * p1.SolutionGas.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateWaterIndex) Then profileData.Numbers(RateWaterIndex, index1 - 1) = m_liquidConvFactor * p1.Water.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(RateLiftGasIndex, index1 - 1) = m_gasConvFactor * p1.LiftGas.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(RateInjGasIndex, index1 - 1) = m_gasConvFactor * p1.InjectionGas.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(RateInjWaterIndex, index1 - 1) = m_liquidConvFactor * p1.InjectionWater.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateUdfIndex) Then profileData.Numbers(RateUdfIndex, index1 - 1) = m_UdfConvFactor * p1.UserDefinedFluid.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilRateIndex, index1 - 1) = m_liquidConvFactor * p1.Oil.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateRateIndex, index1 - 1) = m_liquidConvFactor * p1.Condensate.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasRateIndex, index1 - 1) = m_gasConvFactor * p1.TotalGas.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasRateIndex, index1 - 1) = m_gasConvFactor * p1.ProdGas.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasRateIndex, index1 - 1) = m_gasConvFactor * p1.SolutionGas.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterRateIndex, index1 - 1) = m_liquidConvFactor * p1.Water.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasRateIndex, index1 - 1) = m_gasConvFactor * p1.LiftGas.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionRateIndex, index1 - 1) = m_gasConvFactor * p1.InjectionGas.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionRateIndex, index1 - 1) = m_liquidConvFactor * p1.InjectionWater.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfRateIndex, index1 - 1) = m_UdfConvFactor * p1.UserDefinedFluid.AverageCalDayRateInDateRange(date1, date2, False)
               ' Uptime is averaged as a fraction and has no unit factor.
-              If m_IsIncluded(RateUptimeFractionIndex) Then profileData.Numbers(RateUptimeFractionIndex, index1 - 1) = p1.AverageUptimeFractionInDateRange(date1, date2)
+              If m_IsIncluded(UptimeFractionIndex) Then profileData.Numbers(UptimeFractionIndex, index1 - 1) = p1.AverageUptimeFractionInDateRange(date1, date2)
               '      -> Power and GHG: The UI currently allows rates values to be selected for powers and GHG
-              If m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(RatePowerSuppliedIndex, index1 - 1) = m_powerConvFactor * p1.PowerSupplied.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(RatePowerUsedIndex, index1 - 1) = m_powerConvFactor * p1.PowerUsed.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(RatePowerGeneratedIndex, index1 - 1) = m_powerConvFactor * p1.PowerGenerated.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateGHGIndex) Then profileData.Numbers(RateGHGIndex, index1 - 1) = m_GHGConvFactor * p1.GHG.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedRateIndex, index1 - 1) = m_powerConvFactor * p1.PowerSupplied.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedRateIndex, index1 - 1) = m_powerConvFactor * p1.PowerUsed.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedRateIndex, index1 - 1) = m_powerConvFactor * p1.PowerGenerated.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGRateIndex, index1 - 1) = m_GHGConvFactor * p1.GHG.AverageCalDayRateInDateRange(date1, date2, False)
               '      -> Calculated quantities
-              If m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(RateVoidageIndex, index1 - 1) = m_liquidConvFactor * p1.Voidage.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(RateReplacementInjectionIndex, index1 - 1) = m_liquidConvFactor * p1.Replacement.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(RateLiftGasUsedIndex, index1 - 1) = m_gasConvFactor * p1.LiftGasUsed.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(RateLiquidIndex, index1 - 1) = m_liquidConvFactor * p1.Liquid.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateFlareIndex) Then profileData.Numbers(RateFlareIndex, index1 - 1) = m_gasConvFactor * p1.Flare.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(RateFuelGasIndex, index1 - 1) = m_gasConvFactor * p1.FuelGas.AverageCalDayRateInDateRange(date1, date2, False)
-              If m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(RateFuelOilIndex, index1 - 1) = m_liquidConvFactor * p1.FuelOil.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageRateIndex, index1 - 1) = m_liquidConvFactor * p1.Voidage.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementRateIndex, index1 - 1) = m_liquidConvFactor * p1.Replacement.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedRateIndex, index1 - 1) = m_gasConvFactor * p1.LiftGasUsed.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidRateIndex, index1 - 1) = m_liquidConvFactor * p1.Liquid.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareRateIndex, index1 - 1) = m_gasConvFactor * p1.Flare.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasRateIndex, index1 - 1) = m_gasConvFactor * p1.FuelGas.AverageCalDayRateInDateRange(date1, date2, False)
+              If m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilRateIndex, index1 - 1) = m_liquidConvFactor * p1.FuelOil.AverageCalDayRateInDateRange(date1, date2, False)
               p1 = Nothing
             Else
               '      Combine the historical increment up to the end date with the average rates of actual data from the start of actual data to the end date,
@@ -389,125 +390,125 @@ Partial Public Class ResampleDataAndResultsForm
               If tD < 0 Then tD = 0
               ' dD is the full interval length. The combined volume is spread over all of it.
               Dim dD As Double = (date2 - date1).TotalDays
-              If m_IsIncluded(RateOilIndex) Then
+              If m_IsIncluded(OilRateIndex) Then
                 ' old is the historical cumulative at the end date minus the stored cumulative
                 ' at the start date. Extrapolation is allowed because the end date may lie past
                 ' the historical data. Example: date1 = 1 Jan, source start 11 Jan, date2 = 31
                 ' Jan give tD = 20 and dD = 30, so rate = (old + 20 × source average rate) / 30.
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Oil.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeOilIndex, index1 - 1)
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Oil.f_Linear(d1, False, False) - profileData.Numbers(OilCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.Oil.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateOilIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(OilRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateCondensateIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Condensate.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeCondensateIndex, index1 - 1)
+              If m_IsIncluded(CondensateRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Condensate.f_Linear(d1, False, False) - profileData.Numbers(CondensateCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.Condensate.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateCondensateIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(CondensateRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateTotalGasIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.TotalGas.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeTotalGasIndex, index1 - 1)
+              If m_IsIncluded(TotalGasRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.TotalGas.f_Linear(d1, False, False) - profileData.Numbers(TotalGasCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.TotalGas.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateTotalGasIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(TotalGasRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateProdGasIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.ProducedGas.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeProdGasIndex, index1 - 1)
+              If m_IsIncluded(ProducedGasRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.ProducedGas.f_Linear(d1, False, False) - profileData.Numbers(ProducedGasCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.ProdGas.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateProdGasIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(ProducedGasRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateSolutionGasIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.SolutionGas.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeSolutionGasIndex, index1 - 1)
+              If m_IsIncluded(SolutionGasRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.SolutionGas.f_Linear(d1, False, False) - profileData.Numbers(SolutionGasCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.SolutionGas.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateSolutionGasIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(SolutionGasRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateWaterIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Water.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeWaterIndex, index1 - 1)
+              If m_IsIncluded(WaterRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Water.f_Linear(d1, False, False) - profileData.Numbers(WaterCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.Water.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateWaterIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(WaterRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateLiftGasIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.LiftGas.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeLiftGasIndex, index1 - 1)
+              If m_IsIncluded(LiftGasRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.LiftGas.f_Linear(d1, False, False) - profileData.Numbers(LiftGasCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.LiftGas.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateLiftGasIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(LiftGasRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateInjGasIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.InjectionGas.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeInjGasIndex, index1 - 1)
+              If m_IsIncluded(GasInjectionRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.InjectionGas.f_Linear(d1, False, False) - profileData.Numbers(GasInjectionCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.InjectionGas.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateInjGasIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(GasInjectionRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateInjWaterIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.InjectionWater.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeInjWaterIndex, index1 - 1)
+              If m_IsIncluded(WaterInjectionRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.InjectionWater.f_Linear(d1, False, False) - profileData.Numbers(WaterInjectionCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.InjectionWater.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateInjWaterIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(WaterInjectionRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateUdfIndex) Then
+              If m_IsIncluded(UdfRateIndex) Then
                 ' For the user-defined fluid the historical part is taken as zero, so only the
                 ' source volume after its start contributes.
                 Dim old As Double = 0.0
                 Dim d As Double = m_UdfConvFactor * tD * p.UserDefinedFluid.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateUdfIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(UdfRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateUptimeFractionIndex) Then
-                Dim old As Double = historicalProfile.CumulativesAsXYfnsOfTime.OperatingDays.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeUptimeIndex, index1 - 1)
+              If m_IsIncluded(UptimeFractionIndex) Then
+                Dim old As Double = historicalProfile.CumulativesAsXYfnsOfTime.OperatingDays.f_Linear(d1, False, False) - profileData.Numbers(ProductionDaysCumulativeIndex, index1 - 1)
                 ' tD × average uptime fraction is the number of source operating days. It is
                 ' added to the historical operating days before dividing by the interval length.
                 Dim d As Double = tD * p.AverageUptimeFractionInDateRange(dateStart, date2)
-                profileData.Numbers(RateUptimeFractionIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(UptimeFractionIndex, index1 - 1) = (old + d) / dD
               End If
               '      -> Power and GHG: The UI currently allows rates values to be selected for powers and GHG
-              If m_IsIncluded(RatePowerSuppliedIndex) Then
-                Dim old As Double = m_powerConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.PowerSupplied.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativePowerSuppliedIndex, index1 - 1)
+              If m_IsIncluded(PowerSuppliedRateIndex) Then
+                Dim old As Double = m_powerConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.PowerSupplied.f_Linear(d1, False, False) - profileData.Numbers(PowerSuppliedCumulativeIndex, index1 - 1)
                 Dim d As Double = m_powerConvFactor * tD * p.PowerSupplied.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RatePowerSuppliedIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(PowerSuppliedRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RatePowerUsedIndex) Then
-                Dim old As Double = m_powerConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.PowerUsed.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativePowerUsedIndex, index1 - 1)
+              If m_IsIncluded(PowerUsedRateIndex) Then
+                Dim old As Double = m_powerConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.PowerUsed.f_Linear(d1, False, False) - profileData.Numbers(PowerUsedCumulativeIndex, index1 - 1)
                 Dim d As Double = m_powerConvFactor * tD * p.PowerUsed.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RatePowerUsedIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(PowerUsedRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RatePowerGeneratedIndex) Then
-                Dim old As Double = m_powerConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.PowerGenerated.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativePowerGeneratedIndex, index1 - 1)
+              If m_IsIncluded(PowerGeneratedRateIndex) Then
+                Dim old As Double = m_powerConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.PowerGenerated.f_Linear(d1, False, False) - profileData.Numbers(PowerGeneratedCumulativeIndex, index1 - 1)
                 Dim d As Double = m_powerConvFactor * tD * p.PowerGenerated.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RatePowerGeneratedIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(PowerGeneratedRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateGHGIndex) Then
-                Dim old As Double = m_GHGConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.GHG.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeGHGIndex, index1 - 1)
+              If m_IsIncluded(GHGRateIndex) Then
+                Dim old As Double = m_GHGConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.GHG.f_Linear(d1, False, False) - profileData.Numbers(GHGCumulativeIndex, index1 - 1)
                 Dim d As Double = m_GHGConvFactor * tD * p.GHG.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateGHGIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(GHGRateIndex, index1 - 1) = (old + d) / dD
               End If
               '      -> Calculated quantities
-              If m_IsIncluded(RateVoidageIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Voidage.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeVoidageIndex, index1 - 1)
+              If m_IsIncluded(VoidageRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Voidage.f_Linear(d1, False, False) - profileData.Numbers(VoidageCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.Voidage.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateVoidageIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(VoidageRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateReplacementInjectionIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Replacement.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeReplacementIndex, index1 - 1)
+              If m_IsIncluded(ReplacementRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Replacement.f_Linear(d1, False, False) - profileData.Numbers(ReplacementCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.Replacement.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateReplacementInjectionIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(ReplacementRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateLiftGasUsedIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.LiftGasUsed.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeLiftGasUsedIndex, index1 - 1)
+              If m_IsIncluded(LiftGasUsedRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.LiftGasUsed.f_Linear(d1, False, False) - profileData.Numbers(LiftGasUsedCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.LiftGasUsed.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateLiftGasUsedIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(LiftGasUsedRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateLiquidIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Liquid.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeLiquidIndex, index1 - 1)
+              If m_IsIncluded(LiquidRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Liquid.f_Linear(d1, False, False) - profileData.Numbers(LiquidCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.Liquid.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateLiquidIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(LiquidRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateFlareIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Flare.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeFlareIndex, index1 - 1)
+              If m_IsIncluded(FlareRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.Flare.f_Linear(d1, False, False) - profileData.Numbers(FlareCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.Flare.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateFlareIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(FlareRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateFuelGasIndex) Then
-                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.FuelGas.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeFuelGasIndex, index1 - 1)
+              If m_IsIncluded(FuelGasRateIndex) Then
+                Dim old As Double = m_gasConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.FuelGas.f_Linear(d1, False, False) - profileData.Numbers(FuelGasCumulativeIndex, index1 - 1)
                 Dim d As Double = m_gasConvFactor * tD * p.FuelGas.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateFuelGasIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(FuelGasRateIndex, index1 - 1) = (old + d) / dD
               End If
-              If m_IsIncluded(RateFuelOilIndex) Then
-                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.FuelOil.f_Linear(d1, allowExtrapolation:=True) - profileData.Numbers(CumulativeFuelOilIndex, index1 - 1)
+              If m_IsIncluded(FuelOilRateIndex) Then
+                Dim old As Double = m_liquidConvFactor * historicalProfile.CumulativesAsXYfnsOfTime.FuelOil.f_Linear(d1, False, False) - profileData.Numbers(FuelOilCumulativeIndex, index1 - 1)
                 Dim d As Double = m_liquidConvFactor * tD * p.FuelOil.AverageCalDayRateInDateRange(dateStart, date2, False)
-                profileData.Numbers(RateFuelOilIndex, index1 - 1) = (old + d) / dD
+                profileData.Numbers(FuelOilRateIndex, index1 - 1) = (old + d) / dD
               End If
             End If
           End If
@@ -518,30 +519,30 @@ Partial Public Class ResampleDataAndResultsForm
           ' The last date starts no interval, so its rates are set to zero. This runs after the
           ' interval step above, which wrote the previous column, so nothing is overwritten.
           ' With a single date, every included rate is zero.
-          If m_IsIncluded(RateOilIndex) Then profileData.Numbers(RateOilIndex, index1) = 0.0
-          If m_IsIncluded(RateCondensateIndex) Then profileData.Numbers(RateCondensateIndex, index1) = 0.0
-          If m_IsIncluded(RateTotalGasIndex) Then profileData.Numbers(RateTotalGasIndex, index1) = 0.0
-          If m_IsIncluded(RateProdGasIndex) Then profileData.Numbers(RateProdGasIndex, index1) = 0.0
-          If m_IsIncluded(RateSolutionGasIndex) Then profileData.Numbers(RateSolutionGasIndex, index1) = 0.0
-          If m_IsIncluded(RateWaterIndex) Then profileData.Numbers(RateWaterIndex, index1) = 0.0
-          If m_IsIncluded(RateLiftGasIndex) Then profileData.Numbers(RateLiftGasIndex, index1) = 0.0
-          If m_IsIncluded(RateInjGasIndex) Then profileData.Numbers(RateInjGasIndex, index1) = 0.0
-          If m_IsIncluded(RateInjWaterIndex) Then profileData.Numbers(RateInjWaterIndex, index1) = 0.0
-          If m_IsIncluded(RateUdfIndex) Then profileData.Numbers(RateUdfIndex, index1) = 0.0
-          If m_IsIncluded(RateUptimeFractionIndex) Then profileData.Numbers(RateUptimeFractionIndex, index1) = 0.0
+          If m_IsIncluded(OilRateIndex) Then profileData.Numbers(OilRateIndex, index1) = 0.0
+          If m_IsIncluded(CondensateRateIndex) Then profileData.Numbers(CondensateRateIndex, index1) = 0.0
+          If m_IsIncluded(TotalGasRateIndex) Then profileData.Numbers(TotalGasRateIndex, index1) = 0.0
+          If m_IsIncluded(ProducedGasRateIndex) Then profileData.Numbers(ProducedGasRateIndex, index1) = 0.0
+          If m_IsIncluded(SolutionGasRateIndex) Then profileData.Numbers(SolutionGasRateIndex, index1) = 0.0
+          If m_IsIncluded(WaterRateIndex) Then profileData.Numbers(WaterRateIndex, index1) = 0.0
+          If m_IsIncluded(LiftGasRateIndex) Then profileData.Numbers(LiftGasRateIndex, index1) = 0.0
+          If m_IsIncluded(GasInjectionRateIndex) Then profileData.Numbers(GasInjectionRateIndex, index1) = 0.0
+          If m_IsIncluded(WaterInjectionRateIndex) Then profileData.Numbers(WaterInjectionRateIndex, index1) = 0.0
+          If m_IsIncluded(UdfRateIndex) Then profileData.Numbers(UdfRateIndex, index1) = 0.0
+          If m_IsIncluded(UptimeFractionIndex) Then profileData.Numbers(UptimeFractionIndex, index1) = 0.0
           ' -> Power and GHG: The UI currently allows rates values to be selected for powers and GHG
-          If m_IsIncluded(RatePowerSuppliedIndex) Then profileData.Numbers(RatePowerSuppliedIndex, index1) = 0.0
-          If m_IsIncluded(RatePowerUsedIndex) Then profileData.Numbers(RatePowerUsedIndex, index1) = 0.0
-          If m_IsIncluded(RatePowerGeneratedIndex) Then profileData.Numbers(RatePowerGeneratedIndex, index1) = 0.0
-          If m_IsIncluded(RateGHGIndex) Then profileData.Numbers(RateGHGIndex, index1) = 0.0
+          If m_IsIncluded(PowerSuppliedRateIndex) Then profileData.Numbers(PowerSuppliedRateIndex, index1) = 0.0
+          If m_IsIncluded(PowerUsedRateIndex) Then profileData.Numbers(PowerUsedRateIndex, index1) = 0.0
+          If m_IsIncluded(PowerGeneratedRateIndex) Then profileData.Numbers(PowerGeneratedRateIndex, index1) = 0.0
+          If m_IsIncluded(GHGRateIndex) Then profileData.Numbers(GHGRateIndex, index1) = 0.0
           '  -> Calculated quantities
-          If m_IsIncluded(RateVoidageIndex) Then profileData.Numbers(RateVoidageIndex, index1) = 0.0
-          If m_IsIncluded(RateReplacementInjectionIndex) Then profileData.Numbers(RateReplacementInjectionIndex, index1) = 0.0
-          If m_IsIncluded(RateLiftGasUsedIndex) Then profileData.Numbers(RateLiftGasUsedIndex, index1) = 0.0
-          If m_IsIncluded(RateLiquidIndex) Then profileData.Numbers(RateLiquidIndex, index1) = 0.0
-          If m_IsIncluded(RateFlareIndex) Then profileData.Numbers(RateFlareIndex, index1) = 0.0
-          If m_IsIncluded(RateFuelGasIndex) Then profileData.Numbers(RateFuelGasIndex, index1) = 0.0
-          If m_IsIncluded(RateFuelOilIndex) Then profileData.Numbers(RateFuelOilIndex, index1) = 0.0
+          If m_IsIncluded(VoidageRateIndex) Then profileData.Numbers(VoidageRateIndex, index1) = 0.0
+          If m_IsIncluded(ReplacementRateIndex) Then profileData.Numbers(ReplacementRateIndex, index1) = 0.0
+          If m_IsIncluded(LiftGasUsedRateIndex) Then profileData.Numbers(LiftGasUsedRateIndex, index1) = 0.0
+          If m_IsIncluded(LiquidRateIndex) Then profileData.Numbers(LiquidRateIndex, index1) = 0.0
+          If m_IsIncluded(FlareRateIndex) Then profileData.Numbers(FlareRateIndex, index1) = 0.0
+          If m_IsIncluded(FuelGasRateIndex) Then profileData.Numbers(FuelGasRateIndex, index1) = 0.0
+          If m_IsIncluded(FuelOilRateIndex) Then profileData.Numbers(FuelOilRateIndex, index1) = 0.0
         End If
       End If
 
@@ -550,14 +551,14 @@ Partial Public Class ResampleDataAndResultsForm
         ' Pressures are interpolated without extrapolation and are zero for dates with no data.
         If p IsNot Nothing Then
           Dim cumulativesFns As SetOfCumulativesOrRatesAsXYFns = p.CumulativesAsXYfnsOfTime
-          If m_IsIncluded(ReservoirPressureIndex) Then profileData.Numbers(ReservoirPressureIndex, index1) = m_pressConvFactor * cumulativesFns.ReservoirOrInPressure.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(BottomHolePressureIndex) Then profileData.Numbers(BottomHolePressureIndex, index1) = m_pressConvFactor * cumulativesFns.OutPressure.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(VoidageReplLocalReservoirPressureIndex) Then profileData.Numbers(VoidageReplLocalReservoirPressureIndex, index1) = m_pressConvFactor * cumulativesFns.LocalReservoirPressure.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(ManifoldPressureIndex) Then profileData.Numbers(ManifoldPressureIndex, index1) = m_pressConvFactor * cumulativesFns.ReservoirOrInPressure.f_Linear(d1, False, True)
+          If m_IsIncluded(PipeEndPressureIndex) Then profileData.Numbers(PipeEndPressureIndex, index1) = m_pressConvFactor * cumulativesFns.OutPressure.f_Linear(d1, False, True)
+          If m_IsIncluded(LocalReservoirPressureIndex) Then profileData.Numbers(LocalReservoirPressureIndex, index1) = m_pressConvFactor * cumulativesFns.LocalReservoirPressure.f_Linear(d1, False, True)
           cumulativesFns = Nothing
         Else
-          If m_IsIncluded(ReservoirPressureIndex) Then profileData.Numbers(ReservoirPressureIndex, index1) = 0.0
-          If m_IsIncluded(BottomHolePressureIndex) Then profileData.Numbers(BottomHolePressureIndex, index1) = 0.0
-          If m_IsIncluded(VoidageReplLocalReservoirPressureIndex) Then profileData.Numbers(VoidageReplLocalReservoirPressureIndex, index1) = 0.0
+          If m_IsIncluded(ManifoldPressureIndex) Then profileData.Numbers(ManifoldPressureIndex, index1) = 0.0
+          If m_IsIncluded(PipeEndPressureIndex) Then profileData.Numbers(PipeEndPressureIndex, index1) = 0.0
+          If m_IsIncluded(LocalReservoirPressureIndex) Then profileData.Numbers(LocalReservoirPressureIndex, index1) = 0.0
         End If
       End If
 
@@ -567,37 +568,37 @@ Partial Public Class ResampleDataAndResultsForm
           ' Capacities come from the capacity functions, not from the cumulative functions, but
           ' they use the same unit factors as the matching volumes.
           Dim capacitiesFns As SetOfCumulativesOrRatesAsXYFns = p.CapacitiesAsXYfnsOfTime
-          If m_IsIncluded(OilCapacityIndex) Then profileData.Numbers(OilCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Oil.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(GasCapacityIndex) Then profileData.Numbers(GasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.TotalGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(SalesGasCapacityIndex) Then profileData.Numbers(SalesGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.ProducedGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(WaterCapacityIndex) Then profileData.Numbers(WaterCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Water.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(LiquidCapacityIndex) Then profileData.Numbers(LiquidCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Liquid.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(LiftGasCapacityIndex) Then profileData.Numbers(LiftGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.LiftGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(InjectionGasCapacityIndex) Then profileData.Numbers(InjectionGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.InjectionGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(InjectionWaterCapacityIndex) Then profileData.Numbers(InjectionWaterCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.InjectionWater.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(UdfCapacityIndex) Then profileData.Numbers(UdfCapacityIndex, index1) = m_UdfConvFactor * capacitiesFns.UserDefinedFluid.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(OilCapacityIndex) Then profileData.Numbers(OilCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Oil.f_Linear(d1, False, True)
+          If m_IsIncluded(TotalGasCapacityIndex) Then profileData.Numbers(TotalGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.TotalGas.f_Linear(d1, False, True)
+          If m_IsIncluded(ProducedGasCapacityIndex) Then profileData.Numbers(ProducedGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.ProducedGas.f_Linear(d1, False, True)
+          If m_IsIncluded(WaterCapacityIndex) Then profileData.Numbers(WaterCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Water.f_Linear(d1, False, True)
+          If m_IsIncluded(LiquidCapacityIndex) Then profileData.Numbers(LiquidCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Liquid.f_Linear(d1, False, True)
+          If m_IsIncluded(LiftGasCapacityIndex) Then profileData.Numbers(LiftGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.LiftGas.f_Linear(d1, False, True)
+          If m_IsIncluded(GasInjectionCapacityIndex) Then profileData.Numbers(GasInjectionCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.InjectionGas.f_Linear(d1, False, True)
+          If m_IsIncluded(WaterInjectionCapacityIndex) Then profileData.Numbers(WaterInjectionCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.InjectionWater.f_Linear(d1, False, True)
+          If m_IsIncluded(UdfCapacityIndex) Then profileData.Numbers(UdfCapacityIndex, index1) = m_UdfConvFactor * capacitiesFns.UserDefinedFluid.f_Linear(d1, False, True)
           ' Power and GHG capacities
-          If m_IsIncluded(PowerSuppliedCapacityIndex) Then profileData.Numbers(PowerSuppliedCapacityIndex, index1) = m_powerConvFactor * capacitiesFns.PowerSupplied.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(PowerUsedCapacityIndex) Then profileData.Numbers(PowerUsedCapacityIndex, index1) = m_powerConvFactor * capacitiesFns.PowerUsed.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(PowerGeneratedCapacityIndex) Then profileData.Numbers(PowerGeneratedCapacityIndex, index1) = m_powerConvFactor * capacitiesFns.PowerGenerated.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(GHGCapacityIndex) Then profileData.Numbers(GHGCapacityIndex, index1) = m_GHGConvFactor * capacitiesFns.GHG.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(PowerSuppliedCapacityIndex) Then profileData.Numbers(PowerSuppliedCapacityIndex, index1) = m_powerConvFactor * capacitiesFns.PowerSupplied.f_Linear(d1, False, True)
+          If m_IsIncluded(PowerUsedCapacityIndex) Then profileData.Numbers(PowerUsedCapacityIndex, index1) = m_powerConvFactor * capacitiesFns.PowerUsed.f_Linear(d1, False, True)
+          If m_IsIncluded(PowerGeneratedCapacityIndex) Then profileData.Numbers(PowerGeneratedCapacityIndex, index1) = m_powerConvFactor * capacitiesFns.PowerGenerated.f_Linear(d1, False, True)
+          If m_IsIncluded(GHGCapacityIndex) Then profileData.Numbers(GHGCapacityIndex, index1) = m_GHGConvFactor * capacitiesFns.GHG.f_Linear(d1, False, True)
           ' Calculated quantities
-          If m_IsIncluded(VoidageCapacityIndex) Then profileData.Numbers(VoidageCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Voidage.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(ReplacementCapacityIndex) Then profileData.Numbers(ReplacementCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Replacement.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(LiftGasUsedCapacityIndex) Then profileData.Numbers(LiftGasUsedCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.LiftGasUsed.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(FlareCapacityIndex) Then profileData.Numbers(FlareCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.Flare.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(FuelGasCapacityIndex) Then profileData.Numbers(FuelGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.FuelGas.f_Linear(d1, allowExtrapolation:=False)
-          If m_IsIncluded(FuelOilCapacityIndex) Then profileData.Numbers(FuelOilCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.FuelOil.f_Linear(d1, allowExtrapolation:=False)
+          If m_IsIncluded(VoidageCapacityIndex) Then profileData.Numbers(VoidageCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Voidage.f_Linear(d1, False, True)
+          If m_IsIncluded(ReplacementCapacityIndex) Then profileData.Numbers(ReplacementCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.Replacement.f_Linear(d1, False, True)
+          If m_IsIncluded(LiftGasUsedCapacityIndex) Then profileData.Numbers(LiftGasUsedCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.LiftGasUsed.f_Linear(d1, False, True)
+          If m_IsIncluded(FlareCapacityIndex) Then profileData.Numbers(FlareCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.Flare.f_Linear(d1, False, True)
+          If m_IsIncluded(FuelGasCapacityIndex) Then profileData.Numbers(FuelGasCapacityIndex, index1) = m_gasConvFactor * capacitiesFns.FuelGas.f_Linear(d1, False, True)
+          If m_IsIncluded(FuelOilCapacityIndex) Then profileData.Numbers(FuelOilCapacityIndex, index1) = m_liquidConvFactor * capacitiesFns.FuelOil.f_Linear(d1, False, True)
           capacitiesFns = Nothing
         Else
           If m_IsIncluded(OilCapacityIndex) Then profileData.Numbers(OilCapacityIndex, index1) = 0.0
-          If m_IsIncluded(GasCapacityIndex) Then profileData.Numbers(GasCapacityIndex, index1) = 0.0
-          If m_IsIncluded(SalesGasCapacityIndex) Then profileData.Numbers(SalesGasCapacityIndex, index1) = 0.0
+          If m_IsIncluded(TotalGasCapacityIndex) Then profileData.Numbers(TotalGasCapacityIndex, index1) = 0.0
+          If m_IsIncluded(ProducedGasCapacityIndex) Then profileData.Numbers(ProducedGasCapacityIndex, index1) = 0.0
           If m_IsIncluded(WaterCapacityIndex) Then profileData.Numbers(WaterCapacityIndex, index1) = 0.0
           If m_IsIncluded(LiquidCapacityIndex) Then profileData.Numbers(LiquidCapacityIndex, index1) = 0.0
           If m_IsIncluded(LiftGasCapacityIndex) Then profileData.Numbers(LiftGasCapacityIndex, index1) = 0.0
-          If m_IsIncluded(InjectionGasCapacityIndex) Then profileData.Numbers(InjectionGasCapacityIndex, index1) = 0.0
-          If m_IsIncluded(InjectionWaterCapacityIndex) Then profileData.Numbers(InjectionWaterCapacityIndex, index1) = 0.0
+          If m_IsIncluded(GasInjectionCapacityIndex) Then profileData.Numbers(GasInjectionCapacityIndex, index1) = 0.0
+          If m_IsIncluded(WaterInjectionCapacityIndex) Then profileData.Numbers(WaterInjectionCapacityIndex, index1) = 0.0
           If m_IsIncluded(UdfCapacityIndex) Then profileData.Numbers(UdfCapacityIndex, index1) = 0.0
           ' Power and GHG capacities
           If m_IsIncluded(PowerSuppliedCapacityIndex) Then profileData.Numbers(PowerSuppliedCapacityIndex, index1) = 0.0
@@ -620,53 +621,53 @@ Partial Public Class ResampleDataAndResultsForm
           ' A profile without a composition, or with an empty one, gives zeros for every
           ' included composition row.
           If p.Composition Is Nothing OrElse p.Composition.NoDataFound Then
-            If m_IsIncluded(CompositionIndex_Gas_SpecificGravity) Then profileData.Numbers(CompositionIndex_Gas_SpecificGravity, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C1) Then profileData.Numbers(CompositionIndex_Gas_C1, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C2) Then profileData.Numbers(CompositionIndex_Gas_C2, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C3) Then profileData.Numbers(CompositionIndex_Gas_C3, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C4) Then profileData.Numbers(CompositionIndex_Gas_C4, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C5) Then profileData.Numbers(CompositionIndex_Gas_C5, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C6) Then profileData.Numbers(CompositionIndex_Gas_C6, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_C7) Then profileData.Numbers(CompositionIndex_Gas_C7, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_CO2) Then profileData.Numbers(CompositionIndex_Gas_CO2, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_N2) Then profileData.Numbers(CompositionIndex_Gas_N2, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_H2Sppm) Then profileData.Numbers(CompositionIndex_Gas_H2Sppm, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Gas_Other) Then profileData.Numbers(CompositionIndex_Gas_Other, index1) = 0.0
-            If m_IsIncluded(CompositionIndex_Oil_SpecificGravity) Then profileData.Numbers(CompositionIndex_Oil_SpecificGravity, index1) = 0.0
+            If m_IsIncluded(GasSpecificGravityIndex) Then profileData.Numbers(GasSpecificGravityIndex, index1) = 0.0
+            If m_IsIncluded(C1Index) Then profileData.Numbers(C1Index, index1) = 0.0
+            If m_IsIncluded(C2Index) Then profileData.Numbers(C2Index, index1) = 0.0
+            If m_IsIncluded(C3Index) Then profileData.Numbers(C3Index, index1) = 0.0
+            If m_IsIncluded(C4Index) Then profileData.Numbers(C4Index, index1) = 0.0
+            If m_IsIncluded(C5Index) Then profileData.Numbers(C5Index, index1) = 0.0
+            If m_IsIncluded(C6Index) Then profileData.Numbers(C6Index, index1) = 0.0
+            If m_IsIncluded(C7Index) Then profileData.Numbers(C7Index, index1) = 0.0
+            If m_IsIncluded(CO2Index) Then profileData.Numbers(CO2Index, index1) = 0.0
+            If m_IsIncluded(N2Index) Then profileData.Numbers(N2Index, index1) = 0.0
+            If m_IsIncluded(H2SIndex) Then profileData.Numbers(H2SIndex, index1) = 0.0
+            If m_IsIncluded(OtherIndex) Then profileData.Numbers(OtherIndex, index1) = 0.0
+            If m_IsIncluded(OilSpecificGravityIndex) Then profileData.Numbers(OilSpecificGravityIndex, index1) = 0.0
           Else
             Dim compositionFns As CompositionAsXYFns = p.Composition.CumulativesAsXYfnsOfTime
             ' Unlike volumes and pressures, composition values are interpolated with
             ' extrapolation allowed.
-            If m_IsIncluded(CompositionIndex_Gas_SpecificGravity) Then profileData.Numbers(CompositionIndex_Gas_SpecificGravity, index1) = compositionFns.Gas_SpecificGravity.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C1) Then profileData.Numbers(CompositionIndex_Gas_C1, index1) = compositionFns.Gas_C1.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C2) Then profileData.Numbers(CompositionIndex_Gas_C2, index1) = compositionFns.Gas_C2.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C3) Then profileData.Numbers(CompositionIndex_Gas_C3, index1) = compositionFns.Gas_C3.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C4) Then profileData.Numbers(CompositionIndex_Gas_C4, index1) = compositionFns.Gas_C4.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C5) Then profileData.Numbers(CompositionIndex_Gas_C5, index1) = compositionFns.Gas_C5.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C6) Then profileData.Numbers(CompositionIndex_Gas_C6, index1) = compositionFns.Gas_C6.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_C7) Then profileData.Numbers(CompositionIndex_Gas_C7, index1) = compositionFns.Gas_C7.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_CO2) Then profileData.Numbers(CompositionIndex_Gas_CO2, index1) = compositionFns.Gas_CO2.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_N2) Then profileData.Numbers(CompositionIndex_Gas_N2, index1) = compositionFns.Gas_N2.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_H2Sppm) Then profileData.Numbers(CompositionIndex_Gas_H2Sppm, index1) = compositionFns.Gas_H2Sppm.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Gas_Other) Then profileData.Numbers(CompositionIndex_Gas_Other, index1) = compositionFns.Gas_Other.f_Linear(d1, allowExtrapolation:=True)
-            If m_IsIncluded(CompositionIndex_Oil_SpecificGravity) Then profileData.Numbers(CompositionIndex_Oil_SpecificGravity, index1) = compositionFns.Oil_SpecificGravity.f_Linear(d1, allowExtrapolation:=True)
+            If m_IsIncluded(GasSpecificGravityIndex) Then profileData.Numbers(GasSpecificGravityIndex, index1) = compositionFns.Gas_SpecificGravity.f_Linear(d1, False, False)
+            If m_IsIncluded(C1Index) Then profileData.Numbers(C1Index, index1) = compositionFns.Gas_C1.f_Linear(d1, False, False)
+            If m_IsIncluded(C2Index) Then profileData.Numbers(C2Index, index1) = compositionFns.Gas_C2.f_Linear(d1, False, False)
+            If m_IsIncluded(C3Index) Then profileData.Numbers(C3Index, index1) = compositionFns.Gas_C3.f_Linear(d1, False, False)
+            If m_IsIncluded(C4Index) Then profileData.Numbers(C4Index, index1) = compositionFns.Gas_C4.f_Linear(d1, False, False)
+            If m_IsIncluded(C5Index) Then profileData.Numbers(C5Index, index1) = compositionFns.Gas_C5.f_Linear(d1, False, False)
+            If m_IsIncluded(C6Index) Then profileData.Numbers(C6Index, index1) = compositionFns.Gas_C6.f_Linear(d1, False, False)
+            If m_IsIncluded(C7Index) Then profileData.Numbers(C7Index, index1) = compositionFns.Gas_C7.f_Linear(d1, False, False)
+            If m_IsIncluded(CO2Index) Then profileData.Numbers(CO2Index, index1) = compositionFns.Gas_CO2.f_Linear(d1, False, False)
+            If m_IsIncluded(N2Index) Then profileData.Numbers(N2Index, index1) = compositionFns.Gas_N2.f_Linear(d1, False, False)
+            If m_IsIncluded(H2SIndex) Then profileData.Numbers(H2SIndex, index1) = compositionFns.Gas_H2Sppm.f_Linear(d1, False, False)
+            If m_IsIncluded(OtherIndex) Then profileData.Numbers(OtherIndex, index1) = compositionFns.Gas_Other.f_Linear(d1, False, False)
+            If m_IsIncluded(OilSpecificGravityIndex) Then profileData.Numbers(OilSpecificGravityIndex, index1) = compositionFns.Oil_SpecificGravity.f_Linear(d1, False, False)
             compositionFns = Nothing
           End If
         Else
           ' Dates with no data get zero compositions, just like every other group.
-          If m_IsIncluded(CompositionIndex_Gas_SpecificGravity) Then profileData.Numbers(CompositionIndex_Gas_SpecificGravity, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C1) Then profileData.Numbers(CompositionIndex_Gas_C1, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C2) Then profileData.Numbers(CompositionIndex_Gas_C2, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C3) Then profileData.Numbers(CompositionIndex_Gas_C3, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C4) Then profileData.Numbers(CompositionIndex_Gas_C4, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C5) Then profileData.Numbers(CompositionIndex_Gas_C5, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C6) Then profileData.Numbers(CompositionIndex_Gas_C6, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_C7) Then profileData.Numbers(CompositionIndex_Gas_C7, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_CO2) Then profileData.Numbers(CompositionIndex_Gas_CO2, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_N2) Then profileData.Numbers(CompositionIndex_Gas_N2, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_H2Sppm) Then profileData.Numbers(CompositionIndex_Gas_H2Sppm, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Gas_Other) Then profileData.Numbers(CompositionIndex_Gas_Other, index1) = 0.0
-          If m_IsIncluded(CompositionIndex_Oil_SpecificGravity) Then profileData.Numbers(CompositionIndex_Oil_SpecificGravity, index1) = 0.0
+          If m_IsIncluded(GasSpecificGravityIndex) Then profileData.Numbers(GasSpecificGravityIndex, index1) = 0.0
+          If m_IsIncluded(C1Index) Then profileData.Numbers(C1Index, index1) = 0.0
+          If m_IsIncluded(C2Index) Then profileData.Numbers(C2Index, index1) = 0.0
+          If m_IsIncluded(C3Index) Then profileData.Numbers(C3Index, index1) = 0.0
+          If m_IsIncluded(C4Index) Then profileData.Numbers(C4Index, index1) = 0.0
+          If m_IsIncluded(C5Index) Then profileData.Numbers(C5Index, index1) = 0.0
+          If m_IsIncluded(C6Index) Then profileData.Numbers(C6Index, index1) = 0.0
+          If m_IsIncluded(C7Index) Then profileData.Numbers(C7Index, index1) = 0.0
+          If m_IsIncluded(CO2Index) Then profileData.Numbers(CO2Index, index1) = 0.0
+          If m_IsIncluded(N2Index) Then profileData.Numbers(N2Index, index1) = 0.0
+          If m_IsIncluded(H2SIndex) Then profileData.Numbers(H2SIndex, index1) = 0.0
+          If m_IsIncluded(OtherIndex) Then profileData.Numbers(OtherIndex, index1) = 0.0
+          If m_IsIncluded(OilSpecificGravityIndex) Then profileData.Numbers(OilSpecificGravityIndex, index1) = 0.0
         End If
       End If
 

@@ -131,28 +131,28 @@ Partial Public Class ResampleDataAndResultsForm
     Private Function GetDataHeaders() As List(Of String)
         Dim dataHeaderList As New List(Of String)
 
-        dataHeaderList.Add(Utilities.EscapeCSV("Forecast Name"))
-        dataHeaderList.Add(Utilities.EscapeCSV("Entity Name"))
+        dataHeaderList.Add(Core.Utilities.EscapeCSV("Forecast Name"))
+        dataHeaderList.Add(Core.Utilities.EscapeCSV("Entity Name"))
 
         ' Transposed output has one column per resampling date; otherwise there is one column per
         ' flow parameter.
         If m_formValues.isOutputTransposed Then
-            dataHeaderList.Add(Utilities.EscapeCSV("Flow Parameters"))
-            dataHeaderList.AddRange(m_formValues.resamplingDates.Select(Function(d As Date) Utilities.EscapeCSV(d)))
+            dataHeaderList.Add(Core.Utilities.EscapeCSV("Flow Parameters"))
+            dataHeaderList.AddRange(m_formValues.resamplingDates.Select(Function(d As Date) Core.Utilities.EscapeCSV(d)))
 
         Else
             dataHeaderList.Add("Date")
             'Column Names for Flow Rates & Umbrella Applicabilities
-            dataHeaderList.AddRange(m_includedFlowParameters.Select(Function(s) Utilities.EscapeCSV(s)))
+            dataHeaderList.AddRange(m_includedFlowParameters.Select(Function(s) Core.Utilities.EscapeCSV(s)))
 
         End If
 
         If m_formValues.isWellInfoNeeded Then
             ' Setting-up: Column Names for wellInformation
             Dim knownWellInfoColumns() As String = {"Field", "Reservoir", "Node", "Project", "Project Group", "Start Date"}
-            dataHeaderList.AddRange(knownWellInfoColumns.Select(Function(s) Utilities.EscapeCSV(s)))
+            dataHeaderList.AddRange(knownWellInfoColumns.Select(Function(s) Core.Utilities.EscapeCSV(s)))
             ' Setting-up: Column Names for categorisations (user-defined wellInformation)
-            dataHeaderList.AddRange(ModelForWellInfo.Categorisations.Select(Function(s) Utilities.EscapeCSV(s)))
+            dataHeaderList.AddRange(ModelForWellInfo.Categorisations.Select(Function(s) Core.Utilities.EscapeCSV(s)))
         End If
 
         Return dataHeaderList
@@ -255,7 +255,7 @@ Partial Public Class ResampleDataAndResultsForm
         m_formValues.selectedEntityNames.Names = New HashSet(Of String)(EntitiesListTable.GetChosenItemNames)
 
         m_formValues.firstProfile = GetFirstProfile()
-        m_formValues.resamplingDates = Me.Item(m_formValues.firstProfile)
+        m_formValues.resamplingDates = Me.DatesToBeUsedForResampling(m_formValues.firstProfile)
 
         ' In UserSelected mode the indices the user chose are kept; the other modes overwrite them
         ' with a preset.

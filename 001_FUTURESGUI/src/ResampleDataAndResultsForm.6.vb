@@ -510,7 +510,7 @@ Partial Public Class ResampleDataAndResultsForm
         ''' Integer constant added here is therefore treated as a column and parsed for its group.
         ''' </summary>
         Shared Sub New()
-            ConstNameIndexDictionary = Extensions.GetConstantsDictionary(Of Integer)(GetType(ProfileData))
+            ConstNameIndexDictionary = Core.Extensions.GetConstantsDictionary(Of Integer)(GetType(ProfileData))
             ' NumbersColumnCount is a size, not a column, so it must not appear among the
             ' per-column entries.
             ConstNameIndexDictionary.Remove(NameOf(NumbersColumnCount))

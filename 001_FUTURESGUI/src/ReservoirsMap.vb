@@ -20,7 +20,7 @@ Partial Friend Class ReservoirsMap
         ' This runs InitializeComponent, so m_MapGUI exists before it is initialised below.
         Me.New
 
-        Me.InitializeViewControl(hostModelGUI, frmMainV2.ActivityLevels.iReservoirsDiagramInUse)
+        Me.InitializeViewControl(hostModelGUI, -1)
 
         ' A missing container, or one from a model other than the host's, throws before anything
         ' is stored or bound to the map.

@@ -224,6 +224,10 @@ Partial Public Class TableEditFormDataBound
         AddColumn("ID", "Id", ColumnTypes.Text, remarksIdGroup)
     End Sub
 
+    ''' <summary> Fills the lists of the combo-box columns once they exist; derived tables override it. </summary>
+    Protected Overridable Sub InitializeColumns()
+    End Sub
+
     Protected Sub TableEditForm_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         'this handles form load
 
@@ -339,7 +343,7 @@ Partial Public Class TableEditFormDataBound
     ''' <summary>
     ''' This is a convenience method to make this class also implement the AcceptAllChanges of the interface
     ''' </summary>
-    Private Sub InterfaceAcceptAllChanges() Implements ITableEditForm.AcceptAllChanges
+    Private Sub AcceptAllChangesAndSendNotifications() Implements ITableEditForm.AcceptAllChanges
         ' A pending cell edit is committed first, so the bound entity property holds the new value
         ' before notification.
         If DGVEditTable.IsCurrentCellDirty() Then

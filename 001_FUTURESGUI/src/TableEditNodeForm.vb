@@ -250,7 +250,7 @@ Public Class TableEditNodeForm
             Select Case .ManifoldPressureConstraintType
                 Case Constraint.ConstraintTypes.MoreThanOrEquals
                     xRow.Cells("Manifold Pressure Constraint Type").Value = "Minimum"
-                Case Constraint.ConstraintTypes.Equals
+                Case Constraint.ConstraintTypes.Equality
                     xRow.Cells("Manifold Pressure Constraint Type").Value = "Equals"
                 Case Constraint.ConstraintTypes.LessThanOrEquals
                     xRow.Cells("Manifold Pressure Constraint Type").Value = "Maximum"
@@ -259,7 +259,7 @@ Public Class TableEditNodeForm
             Select Case .ThpLimitType
                 Case Constraint.ConstraintTypes.MoreThanOrEquals
                     xRow.Cells("Line-end Pressure Constraint Type").Value = "Minimum"
-                Case Constraint.ConstraintTypes.Equals
+                Case Constraint.ConstraintTypes.Equality
                     xRow.Cells("Line-end Pressure Constraint Type").Value = "Equals"
                 Case Constraint.ConstraintTypes.LessThanOrEquals
                     xRow.Cells("Line-end Pressure Constraint Type").Value = "Maximum"
@@ -281,8 +281,8 @@ Public Class TableEditNodeForm
             xRow.Cells("X-coordinate").Value = ConvertFromFieldToGuiUnitsString(.Node.XCoordinate, PhysicalQuantityList.ftOther)
             xRow.Cells("Y-coordinate").Value = ConvertFromFieldToGuiUnitsString(.Node.YCoordinate, PhysicalQuantityList.ftOther)
             'Diagram coordinates
-            xRow.Cells("Diagram Left").Value = .Node.PictureBoxLeft
-            xRow.Cells("Diagram Top").Value = .Node.PictureBoxTop
+            xRow.Cells("Diagram Left").Value = .Node.PictogramProps.PictureBoxLeft
+            xRow.Cells("Diagram Top").Value = .Node.PictogramProps.PictureBoxTop
             'Pictures
             With .Node.PictogramProps
                 If .textColor.HasValue Then
@@ -325,7 +325,7 @@ Public Class TableEditNodeForm
             Select Case .TopChoke.ConstraintType
                 Case Constraint.ConstraintTypes.MoreThanOrEquals
                     xRow.Cells("Type of Rate Constraint").Value = "Minimum"
-                Case Constraint.ConstraintTypes.Equals
+                Case Constraint.ConstraintTypes.Equality
                     xRow.Cells("Type of Rate Constraint").Value = "Equals"
                 Case Constraint.ConstraintTypes.LessThanOrEquals
                     xRow.Cells("Type of Rate Constraint").Value = "Maximum"
@@ -757,8 +757,8 @@ Public Class TableEditNodeForm
             End Select
             ' Enum.Parse throws if the cell text is not a member name. SetupComboBoxes fills these
             ' lists from the same enums.
-            .TwoParentUptimeOption = [Enum].Parse(Of NodeProperties.TwoParentUptimeOptions)(CStr(xRow.Cells("Two-Parent Uptime Option").Value))
-            .PressureCalcType = [Enum].Parse(Of NodeProperties.PressureCalcTypes)(CStr(xRow.Cells("Pressure Calculation").Value))
+            .TwoParentUptimeOption = CType([Enum].Parse(GetType(NodeProperties.TwoParentUptimeOptions), CStr(xRow.Cells("Two-Parent Uptime Option").Value)), NodeProperties.TwoParentUptimeOptions)
+            .PressureCalcType = CType([Enum].Parse(GetType(NodeProperties.PressureCalcTypes), CStr(xRow.Cells("Pressure Calculation").Value)), NodeProperties.PressureCalcTypes)
             .MaxPressureResidual = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells("Maximum Pressure Convergence Error").Value), PhysicalQuantityList.ftPressure)
             ' Rebuilds the pipeline from the long name shown by the read through
             ' TopPipeline.DatabaseLongName.
@@ -771,7 +771,7 @@ Public Class TableEditNodeForm
                 Case "Minimum"
                     .ManifoldPressureConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
                 Case "Equals"
-                    .ManifoldPressureConstraintType = Constraint.ConstraintTypes.Equals
+                    .ManifoldPressureConstraintType = Constraint.ConstraintTypes.Equality
                 Case "Maximum"
                     .ManifoldPressureConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
                 Case Else
@@ -783,7 +783,7 @@ Public Class TableEditNodeForm
                 Case "Minimum"
                     .ThpLimitType = Constraint.ConstraintTypes.MoreThanOrEquals
                 Case "Equals"
-                    .ThpLimitType = Constraint.ConstraintTypes.Equals
+                    .ThpLimitType = Constraint.ConstraintTypes.Equality
                 Case "Maximum"
                     .ThpLimitType = Constraint.ConstraintTypes.LessThanOrEquals
                 Case Else
@@ -805,7 +805,7 @@ Public Class TableEditNodeForm
             'Write coordinates to picture
             With .Node.PictogramProps
                 ' Left and top are converted with CSng and passed together to UpdateCoordinates.
-                .UpdateCoordinates(CSng(xRow.Cells("Diagram Left").Value), CSng(xRow.Cells("Diagram Top").Value))
+                .UpdateCoordinates(CSng(xRow.Cells("Diagram Left").Value), CSng(xRow.Cells("Diagram Top").Value), True)
                 ' Colour, size and width cells go through the nullable parsers, matching the ""
                 ' the read shows for an unset value.
                 .textColor = FUTURES.Core.Utilities.GetNullableColorFromString(CStr(xRow.Cells("Text Color").Value))
@@ -823,7 +823,7 @@ Public Class TableEditNodeForm
                 Case "Minimum"
                     .TopChoke.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
                 Case "Equals"
-                    .TopChoke.ConstraintType = Constraint.ConstraintTypes.Equals
+                    .TopChoke.ConstraintType = Constraint.ConstraintTypes.Equality
                 Case "Maximum"
                     .TopChoke.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
                 Case Else

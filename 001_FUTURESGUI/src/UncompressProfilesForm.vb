@@ -26,7 +26,7 @@ Public Class UncompressProfilesForm
         m_ProfilesCollection = New List(Of DatabaseProductionProfile)
         DatabaseBrowseControl.Initialize("Databases")
 
-        DBItemBrowseControl.Initialize()
+        DBItemBrowseControl.Initialize(ftrBrowserMode.Open, "Open")
         Dim m As Model = frmMainV2.Instance.GetActiveModel()
 
         'Pensate a run in history mode:

@@ -160,7 +160,7 @@ Public Module Utilities
         xComboBox.Items.Clear()
 
         For Each xPrChange As PlannedChange In currentWorkSequenceProps.ParentScenario.ParentModel.PlannedChanges
-            Dim xPrChangeProps As PlannedChangeProperties = CType(xPrChange.EntityInSpecifiedScenario(currentWorkSequenceProps.ParentScenario), PlannedChangeProperties)
+            Dim xPrChangeProps As PlannedChangeProperties = CType(xPrChange.ScenarioEntity(currentWorkSequenceProps.ParentScenario), PlannedChangeProperties)
 
             Dim shouldBeEnabled As Boolean = False
             'rule 1 - must be unused
@@ -249,7 +249,7 @@ Public Module Utilities
         xComboBox.Items.Clear()
 
         For Each xCurb As Curb In currentWorkSequenceProps.ParentScenario.ParentModel.Curbs
-            Dim xCurbProps As CurbProperties = CType(xCurb.EntityInSpecifiedScenario(currentWorkSequenceProps.ParentScenario), CurbProperties)
+            Dim xCurbProps As CurbProperties = CType(xCurb.ScenarioEntity(currentWorkSequenceProps.ParentScenario), CurbProperties)
 
             Dim shouldBeEnabled As Boolean = False
             'rule 1 - must be unused
@@ -324,12 +324,12 @@ Public Module Utilities
 
         For Each xReservoir As Reservoir In currentWorkSeqProps.ModelEntity.ParentModel.Reservoirs
             For Each xWell As Well In xReservoir.WellSegments
-                Dim xWellProps As WellProperties = CType(xWell.EntityInSpecifiedScenario(currentWorkSeqProps.ParentScenario), WellProperties)
+                Dim xWellProps As WellProperties = CType(xWell.ScenarioEntity(currentWorkSeqProps.ParentScenario), WellProperties)
 
                 Dim shouldBeEnabled As Boolean
                 ' A well is excluded if it already has implementation work, has history at run
                 ' start, or has a status at or below Suspended in enum order.
-                If Not xWellProps.ImplementationWork Is Nothing Or xWell.HistoricalProductionExistsAtRunStart Or xWellProps.Status <= WellStatusReviewLevel.Suspended Then
+                If Not xWellProps.ImplementationWork Is Nothing Or xWell.HistoricalProductionExistsAtRunStart Or xWellProps.Status < NodeStates.ShutInForCurrentTimestep Then
                     shouldBeEnabled = False
                 Else
                     shouldBeEnabled = True

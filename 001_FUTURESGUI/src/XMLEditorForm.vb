@@ -92,7 +92,7 @@ Public Class XMLEditorForm
         Try
 
 
-            Dim FD As FUTUREDatabase = frmMainV2.Instance.GetActiveDatabase(False)
+            Dim FD As FUTUREDatabase = frmMainV2.Instance.GetActiveDatabase()
 
             ' With no active database the user picks one by address; if that still gives Nothing,
             ' nothing is loaded.
@@ -166,7 +166,7 @@ Public Class XMLEditorForm
 
         Try
 
-            Dim FD As FUTUREDatabase = frmMainV2.Instance.GetActiveDatabase(False)
+            Dim FD As FUTUREDatabase = frmMainV2.Instance.GetActiveDatabase()
 
             If FD Is Nothing Then
                 Dim databaseAddress As String = FileUtilities.ShowOpenFileDialog("Open Database", "", frmMainV2.Instance.MyFutureUserSettings.GetMRU("Databases"), True, True)

@@ -397,7 +397,7 @@ Friend Class frmFutureFPRChart
         End With
     End Sub
 
-    Private Function AddFastLineToChart( _
+    Private Overloads Function AddFastLineToChart( _
                             ByVal chartToAddTo As EvvezoTeeChart, _
                             ByVal xValuesArray() As Double, _
                             ByVal Yvalues_Array() As Double, _

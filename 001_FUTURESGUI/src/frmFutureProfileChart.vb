@@ -477,20 +477,20 @@ Friend Class frmFutureProfileChart
     ''' Date x values go on a "Date" axis. A curve is stepped only when the caller asks for it and
     ''' the shared step flag is on.
     ''' </summary>
-    Private Function AddFastLineToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal datesArray() As Date, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal lineWidth As Integer, ByVal useStairs As Boolean, ByVal profile As Core.DatabaseProductionProfile) As Styles.FastLine
+    Private Overloads Function AddFastLineToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal datesArray() As Date, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal lineWidth As Integer, ByVal useStairs As Boolean, ByVal profile As Core.DatabaseProductionProfile) As Styles.FastLine
         Return AddFastLineToChart(chartToAddTo, "Date", datesArray, Yvalues_Array, curveTitle, curveColor, lineWidth, Nothing, useStairs And m_UseStairs, profile)
     End Function
     ''' <summary>
     ''' Same as above, for cumulative x values on a "Cumulative" axis.
     ''' </summary>
-    Private Function AddFastLineToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal xValuesArray() As Double, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal lineWidth As Integer, ByVal useStairs As Boolean, ByVal profile As Core.DatabaseProductionProfile) As Styles.FastLine
+    Private Overloads Function AddFastLineToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal xValuesArray() As Double, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal lineWidth As Integer, ByVal useStairs As Boolean, ByVal profile As Core.DatabaseProductionProfile) As Styles.FastLine
         Return AddFastLineToChart(chartToAddTo, "Cumulative", xValuesArray, Yvalues_Array, curveTitle, curveColor, lineWidth, Nothing, useStairs And m_UseStairs, profile)
     End Function
 
-    Private Function AddPointsToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal datesArray() As Date, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal pointWidth As Integer, ByVal profile As Core.DatabaseProductionProfile) As Styles.Points
+    Private Overloads Function AddPointsToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal datesArray() As Date, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal pointWidth As Integer, ByVal profile As Core.DatabaseProductionProfile) As Styles.Points
         Return AddPointsToChart(chartToAddTo, "Date", datesArray, Yvalues_Array, curveTitle, curveColor, pointWidth, profile)
     End Function
-    Private Function AddPointsToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal xValuesArray() As Double, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal pointWidth As Integer, ByVal useStairs As Boolean, ByVal profile As Core.DatabaseProductionProfile) As Styles.Points
+    Private Overloads Function AddPointsToChart(ByVal chartToAddTo As EvvezoTeeChart, ByVal xValuesArray() As Double, ByVal Yvalues_Array() As Double, ByVal curveTitle As String, ByVal curveColor As Color, ByVal pointWidth As Integer, ByVal useStairs As Boolean, ByVal profile As Core.DatabaseProductionProfile) As Styles.Points
         Return AddPointsToChart(chartToAddTo, "Cumulative", xValuesArray, Yvalues_Array, curveTitle, curveColor, pointWidth, profile)
     End Function
     ''' <summary>

@@ -291,7 +291,7 @@ Partial Public Class frmMainV2
 
     Private Sub LoadAutoImportToDatabaseToolStripMenuItem_CLick(sender As Object, e As EventArgs) Handles LoadAutoImportToDatabaseToolStripMenuItem.Click
         Try
-            Using importItemToDatabaseForm = New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.AutoImportFile)
+            Using importItemToDatabaseForm = New ImportItemToDatabaseForm(Global.FUTURES.GUI.ImportItemToDatabaseForm.ImportFileType.AutoImportFile)
                 Dim activeModel = GetActiveModel(False)
                 ' The target database is prefilled only for a model that was opened from a
                 ' database; otherwise the user picks it.
@@ -313,7 +313,7 @@ Partial Public Class frmMainV2
             ' saved to a database. All three end in the message below.
             If modelGUI?.ModelRepresented?.DatabaseRunOpenedFrom(False) IsNot Nothing Then
                 modelGUI.IsGUIRefreshSuspended = True
-                Dim autoImportItemLongName As String = FileUtilities.ShowOpenDBItemDialog(modelGUI.ModelRepresented.Database, FUTUREDatabase.RecentFolderTypes.OpenAutoImport, EvvezoBrowser.TypesToOpen.AutoImports, "", "", False)
+                Dim autoImportItemLongName As String = FileUtilities.ShowOpenDBItemDialog(modelGUI.ModelRepresented.Database, FUTUREDatabase.RecentFolderTypes.OpenAutoImport, EvvezoBrowser.TypesToOpen.AutoImports, "", "", False)?.LongName
 
                 If Not String.IsNullOrWhiteSpace(autoImportItemLongName) Then
                     Dim autoImportRun = modelGUI.ModelRepresented.Database.DatabaseAutoImportFromLongName(autoImportItemLongName, True)

@@ -212,7 +212,7 @@ Partial Public Class frmMainV2
 
     End Function
 
-    Public Function GetActiveModel(IsHiddenTabAllowed As Boolean) As Core.Model
+    Public Function GetActiveModel(Optional IsHiddenTabAllowed As Boolean = True) As Core.Model
         Dim MyReturnVal = GetActiveModelGUI(IsHiddenTabAllowed)
 
         If MyReturnVal Is Nothing = False Then
@@ -755,7 +755,7 @@ Partial Public Class frmMainV2
             If activeMap?.ParentModel().DatabaseRunOpenedFrom Is Nothing = False Then
                 Dim ChosenNetworkName As String = FileUtilities.ShowOpenDBItemDialog(activeMap.EntityRepresented.ParentModel.Database,
                                                                                      Core.FUTUREDatabase.RecentFolderTypes.OpenImage,
-                                                                                     EvvezoBrowser.TypesToOpen.Images, "", "", False)
+                                                                                     EvvezoBrowser.TypesToOpen.Images, "", "", False)?.LongName
                 If String.IsNullOrWhiteSpace(ChosenNetworkName) = False Then
                     ' Import the image file to the active database
                     Dim importedImage As Core.DatabaseImage = activeMap.EntityRepresented.ParentModel.Database.DatabaseImageFromLongName(ChosenNetworkName, True)

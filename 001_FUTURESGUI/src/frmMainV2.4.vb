@@ -122,7 +122,7 @@ Partial Public Class frmMainV2
 
         Me.CreateTabsAndDocksMap()
 
-        For Each dock In m_TabsAndDocksMap.Values
+        For Each dock As FutureGUIDock In m_TabsAndDocksMap.Values
             dock.DockingManager1.ThemeStyle.ShowCaptionDottedLines = False
         Next
 

@@ -403,7 +403,7 @@ Partial Public Class frmMainV2
             End If
 
             ' Access DBs under the FUTUREMessages folder so that they are processed
-            Call FUTUREApplication.Instance.DBForUndoChanges()
+            Dim undoDatabase = FUTUREApplication.Instance.DBForUndoChanges
             Call RefreshMenuItemsAndToolstrips()
 
             ' The user is warned when the process is not running with server garbage collection (Mono has none).

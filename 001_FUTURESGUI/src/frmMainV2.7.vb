@@ -758,7 +758,7 @@ Partial Public Class frmMainV2
                     Exit Sub
                 End If
                 Dim ln As String = FileUtilities.ShowOpenDBItemDialog(db, FUTUREDatabase.RecentFolderTypes.OpenRun,
-                                                                      EvvezoBrowser.TypesToOpen.Models, "", "", False)
+                                                                      EvvezoBrowser.TypesToOpen.Models, "", "", False)?.LongName
                 If Not String.IsNullOrWhiteSpace(ln) Then
                     dbrunForReport = db.DatabaseRunFromLongName(ln)
                 End If

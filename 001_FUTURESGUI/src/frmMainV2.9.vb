@@ -195,7 +195,7 @@ Partial Public Class frmMainV2
     ''' the dialog never returns a value, for example after an exception or when the cached form is
     ''' already disposed, userChoice keeps its default of DialogResult.None.
     ''' </summary>
-    Public Function GUIEditEntities(entitiesCollection As List(Of EntityInModel), useTableEdit As Boolean, newEntityFlag As Boolean) _
+    Public Function GUIEditEntities(entitiesCollection As List(Of EntityInModel), Optional useTableEdit As Boolean = False, Optional newEntityFlag As Boolean = False) _
                        As System.Windows.Forms.DialogResult
 
         Dim userChoice As DialogResult

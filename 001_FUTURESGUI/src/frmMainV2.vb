@@ -64,7 +64,7 @@ Partial Public Class frmMainV2
     ''' Private, so only code inside frmMainV2 can add handlers or raise it. Other classes cannot
     ''' subscribe even from the same assembly.
     ''' </summary>
-    Private Event ModelChanged As ModelChangedEventHandler
+    Friend Event ModelChanged As ModelChangedEventHandler
 
     ''' <summary>
     ''' Starts False. It reads True only after some code sets it.

@@ -81,7 +81,7 @@ Public Class frmSaveAsExplorer
             ' Combo entries are enum names with underscores shown as spaces, so the spaces are
             ' turned back into underscores before parsing. Text that matches no member throws and
             ' is reported through ErrorsFromGUI.
-            Me.SaveAsEvvezoBrowser.DisplayType(True) = System.Enum.Parse(GetType(EvvezoBrowser.TypesToOpen), TypeComboBox.Text.Replace(" ", "_"))
+            Me.SaveAsEvvezoBrowser.TypeToOpen(True) = System.Enum.Parse(GetType(EvvezoBrowser.TypesToOpen), TypeComboBox.Text.Replace(" ", "_"))
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try
@@ -147,7 +147,7 @@ Public Class frmSaveAsExplorer
             Next
             ' Setting Text selects the matching entry and can raise SelectedIndexChanged, which
             ' writes the same type back to the browser.
-            TypeComboBox.Text = SaveAsEvvezoBrowser.DisplayType(True).ToString.Replace("_", " ")
+            TypeComboBox.Text = SaveAsEvvezoBrowser.TypeToOpen(True).ToString.Replace("_", " ")
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try

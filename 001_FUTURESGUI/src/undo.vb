@@ -59,6 +59,14 @@ Inherits FutureBaseModalForm
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
     End Sub
+    ''' <summary> Selecting with the keyboard extends the selection as a click does. </summary>
+    Private Sub List1_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs)
+        Try
+            SelectOtherItemsInList()
+        Catch ex As Exception
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        End Try
+    End Sub
     ''' <summary>
     ''' Finds the highest selected index, the oldest chosen change, and selects every newer one
     ''' above it. The selection is always a run starting at index 0. Picking index 2 selects 0, 1

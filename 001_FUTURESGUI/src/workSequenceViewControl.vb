@@ -228,7 +228,7 @@ Public Class workSequenceViewControl
                     ' stays contiguous and matches the left label index.
                     If Not ActiveSequence.ScenarioEntities Is Nothing Then
                         SeriesFinishDate = Date.MinValue
-                        Dim SeqProperties As Core.WorkSequenceProperties = ActiveSequence.EntityInSpecifiedScenario(ParentModel.ActiveScenario)
+                        Dim SeqProperties As Core.WorkSequenceProperties = ActiveSequence.ScenarioEntity(ParentModel.ActiveScenario)
 
                         GanttChart.Axes.Left.Labels.Items.Add(SequenceNumber, ActiveSequence.Name)
 

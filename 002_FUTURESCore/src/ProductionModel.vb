@@ -322,6 +322,24 @@ Public Class ProductionModel
             End Select
         End Get
     End Property
+    ''' <summary>Water rate per operating day the model gives at prediction start (liquid less oil; gas models by WGR).</summary>
+    Public ReadOnly Property PotentialWaterRateAtPredictionStart As Double
+        Get
+            Select Case m_ProductionModelType
+                Case ProductionModelTypes.Decline
+                    OilWaterDeclineModel.MoveToPointOnCurves_CumHC(ParentAsSource.CumOilAtPredStart)
+                    Return OilWaterDeclineModel.LiquidRate - OilWaterDeclineModel.HydrocarbonRate
+                Case ProductionModelTypes.GasOnly
+                    GasDeclineModel.MoveToPointOnCurves_CumHC(ParentAsSource.CumProdGasAtPredStart)
+                    Return GasDeclineModel.HydrocarbonRate * GasDeclineModel.Wgr
+                Case ProductionModelTypes.Table
+                    If Table.NoDataAvailable Then Return 0.0
+                    Return Table.LiquidRateFromCumulativeOil(ParentAsSource.CumOilAtPredStart) - Table.OilRateFromOilCumulative(ParentAsSource.CumOilAtPredStart)
+                Case ProductionModelTypes.Reservoir : Return AncestorReservoirProperties.ProductionModel.PotentialWaterRateAtPredictionStart
+                Case Else : Return Double.NaN
+            End Select
+        End Get
+    End Property
     Public ReadOnly Property PotentialInjectionWaterRateAtPredictionStart As Double
         Get
             If m_ProductionModelType <> ProductionModelTypes.Table OrElse Table.NoDataAvailable Then Return Double.NaN

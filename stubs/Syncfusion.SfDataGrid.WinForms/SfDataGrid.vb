@@ -61,31 +61,33 @@ End Namespace
 
 Namespace Syncfusion.WinForms.DataGrid
 
-    ''' <summary>A grid column; Format is the cell display format.</summary>
+    ''' <summary>A grid column by its mapping name; Format is the display format of its values.</summary>
     Public Class GridColumn
-        Private ReadOnly m_Column As DataGridViewColumn
-        Friend Sub New(column As DataGridViewColumn)
-            m_Column = column
+        Private ReadOnly m_Formats As Dictionary(Of String, String)
+        Private ReadOnly m_Name As String
+        Friend Sub New(formats As Dictionary(Of String, String), name As String)
+            m_Formats = formats
+            m_Name = name
         End Sub
         Public Property Format As String
             Get
-                Return m_Column.DefaultCellStyle.Format
+                Dim f As String = Nothing
+                Return If(m_Formats.TryGetValue(m_Name, f), f, Nothing)
             End Get
             Set(value As String)
-                m_Column.DefaultCellStyle.Format = value
+                m_Formats(m_Name) = value
             End Set
         End Property
     End Class
 
     Public Class GridColumns
-        Private ReadOnly m_Grid As DataGridView
-        Friend Sub New(grid As DataGridView)
+        Private ReadOnly m_Grid As SfDataGrid
+        Friend Sub New(grid As SfDataGrid)
             m_Grid = grid
         End Sub
         Default Public ReadOnly Property Item(mappingName As String) As GridColumn
             Get
-                Dim c = m_Grid.Columns(mappingName)
-                Return If(c Is Nothing, Nothing, New GridColumn(c))
+                Return New GridColumn(m_Grid.Formats, mappingName)
             End Get
         End Property
     End Class
@@ -101,12 +103,23 @@ Namespace Syncfusion.WinForms.DataGrid
         Public Property ShowGroupDropArea As Boolean
         Public Property ShowSortNumbers As Boolean
         Private m_Unit As SelectionUnit = SelectionUnit.Row
+        Friend ReadOnly Formats As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
         Public Sub New()
             Columns = New GridColumns(Me)
             ClipboardController = New DataGridClipboardController(Me)
             AllowUserToAddRows = False
             AllowUserToDeleteRows = False
+        End Sub
+
+        ' Formats are kept by column name, so they outlive columns made again on rebinding.
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            Dim f As String = Nothing
+            If e.ColumnIndex >= 0 AndAlso TypeOf e.Value Is IFormattable AndAlso Formats.TryGetValue(MyBase.Columns(e.ColumnIndex).DataPropertyName, f) Then
+                e.Value = DirectCast(e.Value, IFormattable).ToString(f, Nothing)
+                e.FormattingApplied = True
+            End If
+            MyBase.OnCellFormatting(e)
         End Sub
 
         Public Property RecordContextMenu As ContextMenuStrip

@@ -112,7 +112,7 @@ Namespace Syncfusion.WinForms.ListView
 
         Public Event DropDownClosed(sender As Object, e As DropDownClosedEventArgs)
         Public ReadOnly Property DropDownListView As New SfListView With {.BorderStyle = BorderStyle.None, .IntegralHeight = False}
-        Public ReadOnly Property DropDownControl As New PopupControl With {.Padding = Padding.Empty}
+        Public ReadOnly Property DropDownControl As New PopupControl With {.Padding = Padding.Empty, .AutoSize = False}
         Public ReadOnly Property CheckedItems As New ObservableCollection(Of Object)
         Public ReadOnly Property Style As New ComboBoxStyleInfo
         Public Property ComboBoxMode As ComboBoxMode
@@ -164,9 +164,12 @@ Namespace Syncfusion.WinForms.ListView
         End Sub
 
         Private Sub ShowDropDown()
-            Dim host = DropDownControl.Items(0)
-            host.Size = New Size(Width, Math.Min(300, Math.Max(1, DropDownListView.Items.Count) * DropDownListView.ItemHeight + 6))
+            DropDownListView.Font = Font
+            Dim size As New Size(Width, Math.Min(300, Math.Max(1, DropDownListView.Items.Count) * DropDownListView.ItemHeight + 6))
+            DropDownControl.Items(0).Size = size
             DropDownControl.Show(Me, New Point(0, Height))
+            DropDownControl.Size = size ' set again and the list placed after showing: Mono resizes and offsets them
+            DropDownListView.Bounds = New Rectangle(Point.Empty, size)
         End Sub
 
         Private Sub List_ItemCheck(sender As Object, e As ItemCheckEventArgs)

@@ -143,6 +143,12 @@ Namespace Syncfusion.Windows.Forms.Tools
             If ShowsGlyph(e.Index) Then TextRenderer.DrawText(e.Graphics, "×", Font, CloseGlyph(e.Index), ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
         End Sub
 
+        ' Mono leaves the page that moves into the selected place hidden.
+        Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
+            MyBase.OnControlRemoved(e)
+            If SelectedTab IsNot e.Control Then SelectedTab?.Show()
+        End Sub
+
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
             MyBase.OnMouseUp(e)
             For i = 0 To TabCount - 1
@@ -227,7 +233,7 @@ Namespace Syncfusion.Windows.Forms.Tools
             End If
             If m_Tabs Is Nothing Then
                 m_Tabs = New DockTabControl With {.Dock = DockStyle.Fill, .ShowToolTips = True}
-                AddHandler m_Tabs.SelectedIndexChanged, Sub() SetActive(HostOf(m_Tabs.SelectedTab)?.DockedControl)
+                AddHandler m_Tabs.SelectedIndexChanged, Sub() SetActive(TryCast(m_Tabs.SelectedTab, DockHost)?.DockedControl)
                 AddHandler m_Tabs.MouseDoubleClick, Sub() RaiseEvent OnCaptionDoubleClick(Me, New DockControlMouseSelection(m_Active))
                 AddHandler m_Tabs.MouseUp, AddressOf Tabs_MouseUp
                 AddHandler m_Tabs.CloseClicked, AddressOf CloseRequested
@@ -282,7 +288,7 @@ Namespace Syncfusion.Windows.Forms.Tools
             m_Tabs.TabPages.Remove(page)
             page.Dispose()
             m_Tabs.Visible = m_Docked.Count > 0
-            SetActive(HostOf(m_Tabs.SelectedTab)?.DockedControl)
+            SetActive(TryCast(m_Tabs.SelectedTab, DockHost)?.DockedControl)
         End Sub
 
         Private Sub CloseRequested(page As DockHost)

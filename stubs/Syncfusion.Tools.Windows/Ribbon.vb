@@ -226,6 +226,15 @@ Namespace Syncfusion.Windows.Forms.Tools
             MyBase.New()
         End Sub
 
+        ''' <summary>Tall enough for its tallest item (a ToolStripPanelItem stacks several).</summary>
+        Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
+            Dim s = MyBase.GetPreferredSize(proposedSize)
+            For Each it As ToolStripItem In Items
+                If it.Available Then s.Height = Math.Max(s.Height, it.GetPreferredSize(Size.Empty).Height + it.Margin.Vertical + Padding.Vertical)
+            Next
+            Return s
+        End Function
+
         Public Property ShowLauncher As Boolean
             Get
                 Return m_Launcher IsNot Nothing
@@ -250,7 +259,9 @@ Namespace Syncfusion.Windows.Forms.Tools
         Public Property UseStandardLayout As Boolean
 
         Public Sub New()
-            MyBase.New(New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden, .LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow, .AutoSize = True, .Dock = DockStyle.None, .BackColor = Color.Transparent})
+            MyBase.New(New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None, .LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow, .BackColor = Color.Transparent})
+            AutoSize = False
+            AddHandler DirectCast(Control, ToolStrip).ItemAdded, Sub() Size = GetPreferredSize(Size.Empty)
         End Sub
 
         Public ReadOnly Property Items As ToolStripItemCollection
@@ -258,6 +269,18 @@ Namespace Syncfusion.Windows.Forms.Tools
                 Return DirectCast(Control, ToolStrip).Items
             End Get
         End Property
+
+        ''' <summary>Tall enough for the stacked items, as wide as the widest.</summary>
+        Public Overrides Function GetPreferredSize(constrainingSize As Size) As Size
+            Dim w = 0, h = 0
+            For Each it As ToolStripItem In Items
+                If Not it.Available Then Continue For
+                Dim s = it.GetPreferredSize(Size.Empty)
+                w = Math.Max(w, s.Width + it.Margin.Horizontal)
+                h += s.Height + it.Margin.Vertical
+            Next
+            Return New Size(w + 4, h + 4)
+        End Function
 
         Public Property LayoutStyle As ToolStripLayoutStyle
             Get
@@ -269,19 +292,25 @@ Namespace Syncfusion.Windows.Forms.Tools
         End Property
     End Class
 
+    ''' <summary>A check box on a ribbon: a button that toggles Checked on click and shows a check box glyph.</summary>
     Public Class ToolStripCheckBox
-        Inherits ToolStripControlHost
+        Inherits ToolStripButton
         Public Sub New()
-            MyBase.New(New CheckBox With {.AutoSize = True, .BackColor = Color.Transparent})
+            CheckOnClick = True
+            DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
+            UpdateGlyph()
         End Sub
-        Public Property Checked As Boolean
-            Get
-                Return DirectCast(Control, CheckBox).Checked
-            End Get
-            Set(value As Boolean)
-                DirectCast(Control, CheckBox).Checked = value
-            End Set
-        End Property
+        Protected Overrides Sub OnCheckedChanged(e As EventArgs)
+            UpdateGlyph()
+            MyBase.OnCheckedChanged(e)
+        End Sub
+        Private Sub UpdateGlyph()
+            Dim bmp As New Bitmap(13, 13)
+            Using g = Graphics.FromImage(bmp)
+                ControlPaint.DrawCheckBox(g, 0, 0, 13, 13, If(Checked, ButtonState.Checked, ButtonState.Normal) Or ButtonState.Flat)
+            End Using
+            Image = bmp
+        End Sub
     End Class
 
     Public Class StatusStripEx

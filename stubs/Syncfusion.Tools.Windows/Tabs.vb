@@ -53,6 +53,12 @@ Namespace Syncfusion.Windows.Forms.Tools
             End Set
         End Property
 
+        ' Mono leaves the page that moves into the selected place hidden.
+        Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
+            MyBase.OnControlRemoved(e)
+            If SelectedTab IsNot e.Control Then SelectedTab?.Show()
+        End Sub
+
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit

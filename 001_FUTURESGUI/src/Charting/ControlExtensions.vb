@@ -15,20 +15,20 @@ Public Module ControlExtensions
 
     Private Const WM_SETREDRAW As Integer = 11
 
-    Public Sub ResumeDrawing(ByVal target As Control, ByVal redraw As Boolean)
+    <System.Runtime.CompilerServices.Extension> Public Sub ResumeDrawing(ByVal target As Control, ByVal redraw As Boolean)
         ' Have to do this before calling redraw, or redraw will refresh partially.
         SendMessage(CInt(target.Handle), WM_SETREDRAW, 1, 0)
         If redraw Then target.Refresh()
     End Sub
 
-    Public Sub SuspendDrawing(ByVal target As Control)
+    <System.Runtime.CompilerServices.Extension> Public Sub SuspendDrawing(ByVal target As Control)
         SendMessage(CInt(target.Handle), WM_SETREDRAW, 0, 0)
     End Sub
 
     ''' <summary>
     ''' Defaults to refreshing, repainting whatever changed while drawing was off.
     ''' </summary>
-    Public Sub ResumeDrawing(ByVal target As Control)
+    <System.Runtime.CompilerServices.Extension> Public Sub ResumeDrawing(ByVal target As Control)
         ResumeDrawing(target, True)
     End Sub
 End Module
