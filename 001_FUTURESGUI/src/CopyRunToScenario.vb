@@ -231,7 +231,7 @@ Partial Public Class CopyRunToScenario
             Dim foundEntity = ScenarioToCopyTo.ParentModel.EntityFoundFromNameAndType(aName, DBentityInfo.entityType, False)
             If foundEntity IsNot Nothing Then
                 ' We have the same named entity in the model and database. Only do anything for this if the model item retained the scenario properties.
-                If foundEntity.ApprovalStatus = Core.EntityApprovalStatuses.retainedScenarioProperties Then
+                If foundEntity.ApprovalStatus = Core.EntityInModel.ApprovalStates.Working Then
                     ' Get the current properties from the database and apply these to the model item
                     Dim sqlStatement As String = GetSQLStatement(DBentityInfo, DBRunToOpen.ID, aName)
                     Dim rsDB As Core.FutureRecordSet = DBRunToOpen.Database.OpenReadOnlyRecordSet(sqlStatement)
@@ -239,7 +239,7 @@ Partial Public Class CopyRunToScenario
                     ' read.
                     If Not rsDB.EOF Then
                         rsDB.MoveFirst()
-                        If Not foundEntity.EntityInSpecifiedScenario(ScenarioToCopyTo).ReadPropertiesFromRecordSet_ExceptionsHandled(rsDB, DBRunToOpen.ID,
+                        If Not foundEntity.ScenarioEntity(ScenarioToCopyTo).ReadPropertiesFromRecordSet_ExceptionsHandled(rsDB, DBRunToOpen.ID,
                                                                                                                                      DBRunToOpen.Database) Then
                             AddToConflictCollection(ScenarioToCopyTo, conflictTypes.Error_Reading_Scenario_Property, aName, anEntityTypeName)
                         End If
@@ -288,8 +288,8 @@ Partial Public Class CopyRunToScenario
                 If foundEntity IsNot Nothing Then
                     ' got it. remove from collection of all entities in model so we can pick up unfound ones after reading DB
                     entitiesInModelNotFound.Remove(foundEntity)
-                    If foundEntity.ApprovalStatus = Core.EntityApprovalStatuses.retainedScenarioProperties Then
-                        If Not foundEntity.EntityInSpecifiedScenario(ScenarioToCopyTo).ReadPropertiesFromRecordSet_ExceptionsHandled(rsDB, DBRunToOpen.ID,
+                    If foundEntity.ApprovalStatus = Core.EntityInModel.ApprovalStates.Working Then
+                        If Not foundEntity.ScenarioEntity(ScenarioToCopyTo).ReadPropertiesFromRecordSet_ExceptionsHandled(rsDB, DBRunToOpen.ID,
                                                                                                                                      DBRunToOpen.Database) Then
                             ' Got a read error of some kind
                             AddToConflictCollection(ScenarioToCopyTo, conflictTypes.Error_Reading_Scenario_Property, nameFromDB, entityTypeName)

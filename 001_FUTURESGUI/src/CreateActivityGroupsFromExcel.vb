@@ -94,13 +94,13 @@ Partial Friend Class CreateActivityGroupsFromExcel
                         Dim thisScenario As Scenario
                         For Each thisScenario In activeModel.Scenarios
                             'if new dates are not used then the completion date is after the dependent activities is started, this allows checking of errors
-                            groupProperties = thisActivityGroup.EntityInSpecifiedScenario(thisScenario)
+                            groupProperties = thisActivityGroup.ScenarioEntity(thisScenario)
                             ' The completion date is computed only for scenarios that use default
                             ' dates: the activity's TerminationDate minus the lag. For example, 10
                             ' March with a lag of 3 gives 7 March, and a lag of 0.5 gives noon on
                             ' 9 March.
                             If groupProperties.IsUsingDefaultDates Then
-                                Dim actualAcitivityStartDate As Date = thisActivity.EntityInSpecifiedScenario(thisScenario).TerminationDate
+                                Dim actualAcitivityStartDate As Date = CType(thisActivity.ScenarioEntity(thisScenario), ActivityBaseProperties).TerminationDate
                                 Dim calculatedActivityGroupCompletionDate As Date = actualAcitivityStartDate.AddDays(-lagFromExcel)
                                 existingCompletionDatesOfActivityGroup.Add(groupProperties, calculatedActivityGroupCompletionDate)
                             End If

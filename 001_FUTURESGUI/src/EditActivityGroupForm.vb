@@ -176,7 +176,7 @@ Friend Class EditActivityGroupForm
         Dim row As Integer = 0
 
         For Each Activity As FUTURES.Core.Activity In MyActivityGroup.Activities
-            Dim _ActivityProperties As FUTURES.Core.ActivityProperties = CType(Activity.EntityInSpecifiedScenario(ActiveScenario), FUTURES.Core.ActivityProperties)
+            Dim _ActivityProperties As FUTURES.Core.ActivityProperties = CType(Activity.ScenarioEntity(ActiveScenario), FUTURES.Core.ActivityProperties)
             Dim dataGridViewRow As DataGridViewRow = Me.ActivitiesDataGridView.Rows(row)
             ' The row Tag carries the activity's scenario properties. CellValueChanged and Delete
             ' read them back from here.
@@ -209,7 +209,7 @@ Friend Class EditActivityGroupForm
                     .Value = _ActivityProperties.StartLag
                     .ReadOnly = False
                 End With
-                dataGridViewRow.Cells(StartDateColumn.Index).Value = _ActivityProperties.ImplementationDate.ToFUTUREStoredDateAndTimeFormat
+                dataGridViewRow.Cells(StartDateColumn.Index).Value = Core.Extensions.ToFUTUREStoredDateAndTimeFormat(_ActivityProperties.ImplementationDate)
             Else
                 ' Non-curb rows have blank, read-only start cells, so no start edit ever reaches
                 ' their properties.
@@ -227,7 +227,7 @@ Friend Class EditActivityGroupForm
 
             dataGridViewRow.Cells(CompletionLinkColumn.Index).Value = _ActivityProperties.CompletionLinkage.ToString
             dataGridViewRow.Cells(CompletionLagColumn.Index).Value = _ActivityProperties.CompletionLag
-            dataGridViewRow.Cells(CompletionDateColumn.Index).Value = _ActivityProperties.TerminationDate.ToFUTUREStoredDateAndTimeFormat
+            dataGridViewRow.Cells(CompletionDateColumn.Index).Value = Core.Extensions.ToFUTUREStoredDateAndTimeFormat(_ActivityProperties.TerminationDate)
             row = row + 1
         Next
 
@@ -243,7 +243,7 @@ Friend Class EditActivityGroupForm
     Private Sub UpdateFormEnabledControls()
 
         'Set form controls' status to reflect approval/lock status:
-        If MyModelEntity.ApprovalStatus = Core.EntityApprovalStatusEnum.Unapproved Then
+        If MyModelEntity.ApprovalStatus = Core.EntityInModel.ApprovalStates.Working Then
             NameOfChangeBox.BackColor = commonPropertiesColor
             For Each TabPage As TabPage In TabControl1.TabPages
                 TabPage.Enabled = True
@@ -389,7 +389,7 @@ Friend Class EditActivityGroupForm
                     ' copied to the new activity.
                     If _ActivityProperties.Name <> DataGridViewCellValue.ToString Then
                         newActivity = Me.ParentModel.ActivityFoundFromName(DataGridViewCellValue.ToString, True)
-                        newActivityProperties = CType(newActivity.EntityInSpecifiedScenario(ActiveScenario), Core.ActivityProperties)
+                        newActivityProperties = CType(newActivity.ScenarioEntity(ActiveScenario), Core.ActivityProperties)
                         _ActivityProperties.Activity.ActivityGroup = Nothing
                         newActivity.ActivityGroup = MyActivityGroup
                         _ActivityProperties.CopyActivityGroupRelatedSettingsTo(newActivityProperties)

@@ -248,7 +248,7 @@ Partial Friend Class EditModificationForm
             If MyCurb.NodeForModification IsNot Nothing Then
                 ' A value of 0 means operating-day constraints. With no node, or any other value,
                 ' the note says "calendar".
-                If CType(MyCurb.NodeForModification.EntityInSpecifiedScenario(Me.ActiveScenario), NodeProperties).IsCalendarDayConstraint = 0 Then
+                If CType(MyCurb.NodeForModification.ScenarioEntity(Me.ActiveScenario), NodeProperties).IsCalendarDayConstraint = 0 Then
                     Calendar = "operating"
                 End If
             End If

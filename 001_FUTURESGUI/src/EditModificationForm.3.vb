@@ -18,7 +18,7 @@ Partial Friend Class EditModificationForm
     Private Sub UpdateFormEnabledControls()
         ' Purpose: update the enabled status of controls depending on the data on the form
 
-        If Me.MyModelEntity.ApprovalStatus = ApprovalStatus.InApproval Then
+        If Me.MyModelEntity.ApprovalStatus = EntityInModel.ApprovalStates.Working Then
             NameOfChangeBox.BackColor = commonPropertiesColor
             For Each it As TabPage In Me.TabControl1.TabPages
                 it.Enabled = True

@@ -13,7 +13,7 @@ Partial Friend Class EditNodeForm
         ' Only unapproved entities can be edited. Any other approval state disables every control
         ' on every tab and returns early, so none of the status-based enabling below can unlock
         ' the form.
-        If MyModelEntity.ApprovalStatus = NodeProperties.ApprovalStatusOptions.UnapprovedEntity Then
+        If MyModelEntity.ApprovalStatus = EntityInModel.ApprovalStates.Working Then
             pf1_name.BackColor = commonPropertiesColor
             For Each tp As TabPage In TabControl1.TabPages
                 For Each c As Control In tp.Controls

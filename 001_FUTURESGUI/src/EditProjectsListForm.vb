@@ -33,7 +33,7 @@ Public Class EditProjectsListForm
             ProjectGroupsOverridingCheckBox.Checked = False
         End If
 
-        frmMainV2.Instance.SetHelpTopicID(Me, MDIParentForm.enumHelpTopicIDs.Projects)
+        frmMainV2.Instance.SetHelpTopicID(Me, Utilities.HelpTopicIDs.Projects)
         ' Combo cells look like plain text until they are edited.
         ProjectGroupsColumn.DisplayStyle = DataGridViewComboBoxDisplayStyle.[Nothing]
         ProjectColorColumn.BrowseButtonType = DataGridViewTextBoxBrowseColumn.BrowseButtonTypes.BrowseColor

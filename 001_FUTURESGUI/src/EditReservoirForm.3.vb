@@ -462,4 +462,49 @@ Partial Friend Class EditReservoirForm
         End Try
     End Sub
 
+    Private ReadOnly Property DataReservoir As ReservoirProperties
+        Get
+            Return CType(MyScenarioEntity, ReservoirProperties)
+        End Get
+    End Property
+
+    Private ReadOnly Property GUIReservoir As Reservoir
+        Get
+            Return CType(MyModelEntity, Reservoir)
+        End Get
+    End Property
+
+    Friend Overrides Sub SetModelEntity_EntitySpecificPortion()
+        ' The field list must be filled before the form is read, which selects the reservoir's field in it.
+        SetupHCFieldsComboBox()
+    End Sub
+
+    ''' <summary>Lists the model's fields after a blank entry, which leaves the reservoir in no field.</summary>
+    Private Sub SetupHCFieldsComboBox()
+        HCFieldComboBox.Items.Clear()
+        HCFieldComboBox.Items.Add("")
+        For Each field As HCField In MyModelEntity.ParentModel.HCFields
+            HCFieldComboBox.Items.Add(field.Name)
+        Next
+    End Sub
+
+    ''' <summary>Empties the boxes that only the table or the decline production model fills.</summary>
+    Private Sub ClearTextboxes()
+        For Each box As Control In New Control() {tableRunNameBox, resEntityNameCombo, JoinTableCumText, JoinHistoryCumText, res_plateau, res_bsw, res_techres, res_a, res_b, res_c, res_area}
+            box.Text = ""
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows in OtherGasLabel the mole fraction left after C1 to C7+, CO2, N2 and H2S (shown in
+    ''' ppm). Text that is not a number counts as 0.
+    ''' </summary>
+    Private Sub CalculateOtherGasMoleFraction()
+        Dim total As Double = Core.Utilities.TextToNumericVar(H2S_Text.Text, 0.000001, 0)
+        For Each box As TextBox In GasC_Text.Concat({CO2_Text, N2_Text})
+            total += Core.Utilities.TextToNumericVar(box.Text, 1, 0)
+        Next
+        OtherGasLabel.Text = Format(1 - total, "0.00####")
+    End Sub
+
 End Class

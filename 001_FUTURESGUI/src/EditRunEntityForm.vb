@@ -133,7 +133,7 @@ Friend Class EditRunEntityForm
                     'i.e. not yet marked for review or accepted.
                     'NOTE that, in the case where the user selects to Undo all or current edits (which is carried out above) the
                     'code wouldn't get this far.
-                    If Me.MyModelEntity.ApprovalStatus = FUTURES.Core.Entity.ApprovalStatuses.Open Then
+                    If Me.MyModelEntity.ApprovalStatus = FUTURES.Core.EntityInModel.ApprovalStates.Working Then
                         ' Moving focus away raises Validating on the control that had it, so a
                         ' value still pending there is written to the entity before the save
                         ' prompt.
@@ -488,7 +488,7 @@ Friend Class EditRunEntityForm
 
     Friend Sub CommitGUIEntityChanges()
         ' Items marked for review or accepted are never written back from the form.
-        If Me.MyModelEntity.ApprovalStatus > FUTURES.Core.Entity.ApprovalStatuses.Open Then
+        If Me.MyModelEntity.ApprovalStatus > FUTURES.Core.EntityInModel.ApprovalStates.Working Then
             'Yes - form now has an existing parent entity marked as review or accepted
             Exit Sub
         End If
@@ -640,7 +640,7 @@ Friend Class EditRunEntityForm
         ' Example: for an entity of type T the title becomes "Edit T Properties - " followed by
         ' the base title, with "  (status)" appended past Open.
         Me.Text = "Edit " & entityType.Name & " Properties - " & Me.Text
-        If Me.MyModelEntity.ApprovalStatus > Entity.ApprovalStatuses.Open Then
+        If Me.MyModelEntity.ApprovalStatus > EntityInModel.ApprovalStates.Working Then
             Me.Text = Me.Text & "  (" & CStr(Me.MyModelEntity.ApprovalStatus.ToString) & ")"
         End If
 

@@ -119,9 +119,9 @@ Partial Friend Class EditWellForm
             ValueMultiplierTextBox.Text = ConvertFromFieldToGuiUnitsString(.ValueMultiplier, PhysicalQuantityList.ftOther)
 
             If UnitsLabel.IsMetric Then OilDensityGroupBox.Text = "Oil density at surface conditions (leave blank to use reservoir value, " &
-              .ParentReservoirProperties.OilComposition.OilDensityAtSurface_Metric().ToString & " kg/m3)" _
+              .ParentReservoirProperties.OilComposition.OilDensityAtSurface_Metric(0).ToString & " kg/m3)" _
               Else OilDensityGroupBox.Text = "Oil density at surface conditions (leave blank to use reservoir value, " &
-                       .ParentReservoirProperties.OilComposition.OilDensityAtSurface_API().ToString & " deg API)"
+                       .ParentReservoirProperties.OilComposition.OilDensityAtSurface_API(0).ToString & " deg API)"
 
             ' NaN means no value, and the box is left blank. The density slope is shown only
             ' when the base density is set; otherwise it is blank too.

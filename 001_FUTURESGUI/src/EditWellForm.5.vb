@@ -22,7 +22,7 @@ Partial Friend Class EditWellForm
 			uiControl.Enabled = True
 		Next
 
-		If MyModelEntity.ApprovalStatus <> Core.CurrentYearDescendantRun.UserApprovalStatusOptions.None Then
+		If MyModelEntity.ApprovalStatus <> Core.EntityInModel.ApprovalStates.Working Then
 			wf1_name.BackColor = MyModelEntity.ApprovalColor
 
 			ToggleControls(Me, False)

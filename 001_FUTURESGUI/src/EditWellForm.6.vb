@@ -228,6 +228,167 @@ Partial Class EditWellForm
 
     End Sub
 
+    ''' <summary>Set once the user has been asked whether to switch this well to a decline model.</summary>
+    Private needToSetDeclineModelWarningGiven As Boolean
+
+    ''' <summary>Scenario whose properties WellPropertiesForOtherDeclines holds; Nothing makes it rebuild.</summary>
+    Private m_ScenarioOfWellPropertiesForOtherDeclines As Scenario
+
+    ''' <summary>
+    ''' Fills every decline control from the well's production model: the oil-rate, oil-cut and
+    ''' gas-rate curves, the liquid-rate, GOR and OGR/WGR trends and the FGLR parameters. The
+    ''' cut-off options are the form's own: URs and the trends' end values are shown to the
+    ''' cut-offs or to the technical URs as they choose, the way the boxes are read back.
+    ''' </summary>
+    Private Sub FillBoxesEtcFromFormDeclineModel()
+        Dim chartFactor As Double = DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate
+        Dim mm As String = If(UnitsLabel.IsMetric, " MM sm³", " MM stb")
+        With DataWellSegment.ProductionModel.OilWaterDeclineModel
+            CheckOption(.LiquidCalculationType, cutDeclineWithLiquidTrendRadioButton, rateDeclineWithLiquidTrendRadioButton, twoDeclineCurvesRadioButton)
+
+            Dim startValue As Double = FillDeclineCurveControls(.RateModel, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001, a_rateTextBox, b_rateTextBox, cumOilAtRateStartTextBox, plateauEnd_RateTextBox,
+                {optionCcurveRate, optionExponentialRate, optionHyperbolicRate, optionHarmonicRate}, {OilRateStartUserSpecified, OilRateStartHonorLastHistorical, OilRateStartHonorLastWellTest})
+            OilRateAtDeclineStartTextBox.Text = ConvertFromFieldToGuiUnitsString(startValue * chartFactor, PhysicalQuantityList.ftLiquidRate)
+            FillInDeclineURandD_Rate()
+
+            ' The start box shows the water cut, one minus the curve's oil cut.
+            startValue = FillDeclineCurveControls(.CutModel, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001, a_cutTextBox, b_cutTextBox, cumOilAtCutStartTextBox, plateauEnd_CutTextBox,
+                {optionCcurveCut, optionExponentialCut, optionHyperbolicCut, optionHarmonicCut}, {WcStartUserSpecified, WcStartHonorLastHistorical, WcStartHonorLastWellTest})
+            WcAtStartTextBox.Text = ConvertFromFieldToGuiUnitsString(1 - startValue, PhysicalQuantityList.ftOther)
+            With .CutModel
+                ' As for the oil rate, but the nominal decline is per million of cumulative oil.
+                Dim UR As Double = If(NoCutOffsOption_Cut.Checked, .TechnicalUR, .URwithCutOff(.CutOff))
+                Dim declineCum As Double = .CumHydrocarbonForInputOfDeclineRate
+                .MoveToPointOnCurves_CumHC(declineCum)
+                If ParentModel.UserInputsDeclineRateNotUR Then
+                    urOrDeclineCutTextBox.Text = ConvertFromFieldToGuiUnitsString(.d_Nominal, PhysicalQuantityList.ftInverseLiquid, 1000000.0, 1000000.0)
+                    OilUrOrDeclineCutLabel.Text = "Oil-cut nominal Decline Rate (d) at " & If(declineCum = .CumHydrocarbonAtPlateauEnd, "plateau end", "prediction start") & " (fraction per" & mm & ")"
+                    reservesEtcCutLabel.Text = "UR = " & ConvertFromFieldToGuiUnitsDbl(UR, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001).ToString("G3") & mm
+                Else
+                    urOrDeclineCutTextBox.Text = ConvertFromFieldToGuiUnitsString(UR, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+                    OilUrOrDeclineCutLabel.Text = "Oil ultimate recovery (UR) to " & If(NoCutOffsOption_Cut.Checked, "100% WC", "water-cut cut-off") & " (" & mm.Trim & ")"
+                    reservesEtcCutLabel.Text = "Nominal Decline, d = " & ConvertFromFieldToGuiUnitsDbl(.d_Nominal, PhysicalQuantityList.ftInverseLiquid, 1000000.0, 1000000.0).ToString("G3") & " per" & mm
+                End If
+                reservesEtcCutLabel.Text &= vbLf & "Reserves = " & ConvertFromFieldToGuiUnitsDbl(Math.Max(0, UR - .CumHydrocarbonAtPredictionStart), PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001).ToString("G3") & mm
+            End With
+
+            CheckOption(.LiquidRateStartOption(), LiquidRateAtStartUserSpecifiedRadioButton, LiquidRateAtStartLastHistoricalRadioButton, LiquidRateAtStartLastWelltestRadioButton)
+            LiquidRateAtStartTextBox.Text = ConvertFromFieldToGuiUnitsString(.LiquidRate_AtChosenStart * chartFactor, PhysicalQuantityList.ftLiquidRate)
+            CheckOption(.GorStartOption(Core.DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR), gorAtStartUserSpecifiedOption, gorAtStartLastHistoricalOption, gorAtStartLastWellTestOption)
+            gorAtStartTextBox.Text = ConvertFromFieldToGuiUnitsString(.Gor_AtChosenStart, PhysicalQuantityList.ftGOR)
+            ' The end values are those at the UR that the trend boxes are read against.
+            .MoveToPointOnCurves_CumHC(If(CutOffOption_RelevantForLiquidAndGorTrends.Checked, .PrimaryDeclineModel.URwithCutOff(.PrimaryDeclineModel.CutOff), .PrimaryDeclineModel.TechnicalUR))
+            LiquidRateAtEndTextBox.Text = ConvertFromFieldToGuiUnitsString(.LiquidRate * chartFactor, PhysicalQuantityList.ftLiquidRate)
+            gorAtEndTextBox.Text = ConvertFromFieldToGuiUnitsString(.Gor, PhysicalQuantityList.ftGOR)
+        End With
+
+        With DataWellSegment.ProductionModel.FGLRmodel
+            wf1_freeglr.Text = ConvertFromFieldToGuiUnitsString(.InitialFGLR, PhysicalQuantityList.ftGOR)
+            equilFGLRbox.Text = ConvertFromFieldToGuiUnitsString(.EquilibriumFGLR, PhysicalQuantityList.ftGOR)
+            gasBreakStartTextBox.Text = ConvertFromFieldToGuiUnitsString(.GasBreakThroughStart, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+            wf1_gasbreakthrough.Text = ConvertFromFieldToGuiUnitsString(.GasBreakThroughHalfLife, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001)
+        End With
+
+        With DataWellSegment.ProductionModel.GasDeclineModel
+            Dim gasRate As Double = FillDeclineCurveControls(DataWellSegment.ProductionModel.GasDeclineModel, PhysicalQuantityList.ftGasCumulative, 0.000000001, 0.000001, a_GasRateTextBox, b_GasRateTextBox, cumGasAtRateStartTextBox, plateauEnd_GasRateTextBox,
+                {optionGasCcurveRate, optionGasExponentialRate, optionGasHyperbolicRate, optionGasHarmonicRate}, {GasRateStartUserSpecified, GasRateStartHonorLastHistorical, GasRateStartHonorLastWellTest})
+            GasRateAtDeclineStartTextBox.Text = ConvertFromFieldToGuiUnitsString(gasRate * chartFactor, PhysicalQuantityList.ftGasRate, 0.001, 1)
+            FillInDeclineURandD_GasRate()
+
+            CheckOption(.CgrWgrStartOption(), CgrWgrStartUserSpecifiedRadioButton, CgrWgrStartOptionHistoricalsRadioButton, CgrWgrStartOptionWellTestRadioButton)
+            CgrChangingInPlateauCheckBox.Checked = .IsCgrChangingInPlateau
+            CgrAtStartTextBox.Text = ConvertFromFieldToGuiUnitsString(.Cgr_AtChosenStart, PhysicalQuantityList.ftCGR, 1000.0, 1000.0)
+            WgrAtStartTextBox.Text = ConvertFromFieldToGuiUnitsString(.Wgr_AtChosenStart, PhysicalQuantityList.ftCGR, 1000.0, 1000.0)
+            ' The end values are those at the UR that the OGR and WGR boxes are read against.
+            .MoveToPointOnCurves_CumHC(If(NoCutOffsOption_GasRate.Checked, .TechnicalUR, .URwithCutOff(.CutOff)))
+            CgrAtEndTextBox.Text = ConvertFromFieldToGuiUnitsString(.Cgr, PhysicalQuantityList.ftCGR, 1000.0, 1000.0)
+            WgrAtEndTextBox.Text = ConvertFromFieldToGuiUnitsString(.Wgr, PhysicalQuantityList.ftCGR, 1000.0, 1000.0)
+        End With
+    End Sub
+
+    ''' <summary>Checks the option button at Index, the value of the enumeration whose members the buttons follow.</summary>
+    Private Shared Sub CheckOption(Index As Integer, ParamArray Options As RadioButton())
+        Options(Index).Checked = True
+    End Sub
+
+    ''' <summary>
+    ''' Fills one curve's equation and start options, a, b (bc for a C-curve, else bh) and its
+    ''' plateau cumulatives (the start blank when it has no plateau), and returns its rate or cut
+    ''' where start values are entered.
+    ''' </summary>
+    Private Function FillDeclineCurveControls(Curve As DeclineModel, CumQuantity As PhysicalQuantityList, CumMetricMultiplier As Double, CumFieldMultiplier As Double,
+            aBox As TextBox, bBox As TextBox, PlateauStartBox As TextBox, PlateauEndBox As TextBox, EquationOptions As RadioButton(), StartOptions As RadioButton()) As Double
+        With Curve
+            EquationOptions(.Equation).Checked = True
+            StartOptions(.PredictionStartOption).Checked = True
+            aBox.Text = ConvertFromFieldToGuiUnitsString(.ac, PhysicalQuantityList.ftOther)
+            bBox.Text = ConvertFromFieldToGuiUnitsString(If(.Equation = Core.DeclineModel.DeclineEquation.ftCcurve, .bc, .bh), PhysicalQuantityList.ftOther)
+            PlateauStartBox.Text = If(.UsePlateau, ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart, CumQuantity, CumMetricMultiplier, CumFieldMultiplier), "")
+            PlateauEndBox.Text = ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauEnd, CumQuantity, CumMetricMultiplier, CumFieldMultiplier)
+            .MoveToPointOnCurves_CumHC(.CumHydrocarbonForInputOfRate)
+            Return .dQ_dX
+        End With
+    End Function
+
+    Private Sub WriteOilRateURandPredictionStartToDeclineModel()
+        WriteURandPredictionStartToDeclineModel(DataWellSegment.ProductionModel.OilWaterDeclineModel.RateModel, urOrDeclineRateTextBox.Text, PhysicalQuantityList.ftLiquidCumulative, 1000000.0, 1000000.0,
+            ConvertFromGuiStringToFieldUnits(OilRateAtDeclineStartTextBox.Text, PhysicalQuantityList.ftLiquidRate) / DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate, NoCutOffsOption_Rate)
+    End Sub
+
+    Private Sub WriteCutURandPredictionStartToDeclineModel()
+        WriteURandPredictionStartToDeclineModel(DataWellSegment.ProductionModel.OilWaterDeclineModel.CutModel, urOrDeclineCutTextBox.Text, PhysicalQuantityList.ftLiquidCumulative, 1000000.0, 1000000.0,
+            1 - ConvertFromGuiStringToFieldUnits(WcAtStartTextBox.Text, PhysicalQuantityList.ftOther), NoCutOffsOption_Cut)
+    End Sub
+
+    Private Sub WriteGasRateURandPredictionStartToDeclineModel()
+        WriteURandPredictionStartToDeclineModel(DataWellSegment.ProductionModel.GasDeclineModel, urOrDeclineGasRateTextBox.Text, PhysicalQuantityList.ftGasCumulative, 1000000000.0, 1000000.0,
+            ConvertFromGuiStringToFieldUnits(GasRateAtDeclineStartTextBox.Text, PhysicalQuantityList.ftGasRate, 1000.0, 1.0) / DataWellSegment.ProductionModel.FactorToConvertFromOperatingDayRateToChartRate, NoCutOffsOption_GasRate)
+    End Sub
+
+    ''' <summary>
+    ''' Writes a curve's UR-or-decline box and its start value, both in the units shown. The box
+    ''' holds the nominal decline when the model says the user enters decline rates (per year for
+    ''' rates, per million of cumulative oil for the cut), else the UR, to the cut-off unless
+    ''' "without cut-offs" is chosen. The start value, on plateau or at prediction start as the
+    ''' user setting says, is used only while the start option is user specified. The UR goes in
+    ''' before the start value and the decline after it, so each stays as entered. Text that is not
+    ''' a number is refused.
+    ''' </summary>
+    Private Sub WriteURandPredictionStartToDeclineModel(Curve As DeclineModel, URorDeclineText As String, URquantity As PhysicalQuantityList, URmetricMultiplier As Double, URfieldMultiplier As Double,
+            StartValue As Double, NoCutOffsOption As RadioButton)
+        With Curve
+            If Not ParentModel.UserInputsDeclineRateNotUR Then
+                Dim UR As Double = NumberEntered(ConvertFromGuiStringToFieldUnits(URorDeclineText, URquantity, URmetricMultiplier, URfieldMultiplier))
+                If NoCutOffsOption.Checked Then .TechnicalUR = UR Else .SetURwithCutOff(UR, .CutOff)
+            End If
+            If .PredictionStartOption = ParameterSpecification.UserSpecified Then
+                If FUTUREApplication.Instance.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
+                    .dQ_dX_OnPlateau = NumberEntered(StartValue)
+                Else
+                    .SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(NumberEntered(StartValue), .CumHydrocarbonAtPredictionStart)
+                End If
+            End If
+            If ParentModel.UserInputsDeclineRateNotUR Then
+                Dim decline As Double = NumberEntered(If(TypeOf Curve Is DeclineModel_Cut,
+                    ConvertFromGuiStringToFieldUnits(URorDeclineText, PhysicalQuantityList.ftInverseLiquid, 0.000001, 0.000001),
+                    ConvertFromGuiStringToFieldUnits(URorDeclineText, PhysicalQuantityList.ftOther) / 365.25))
+                ' The decline is set where it is shown, keeping the rate there, or else the rate honoured.
+                Dim declineCum As Double = .CumHydrocarbonForInputOfDeclineRate
+                .MoveToPointOnCurves_CumHC(declineCum)
+                If .PredictionStartOption = ParameterSpecification.UserSpecified Then
+                    .SetParametersFrom_D_and_dQ_dX(decline, declineCum, .dQ_dX, declineCum)
+                Else
+                    .SetParametersFrom_D_and_dQ_dX(decline, declineCum, .dQ_dXatPointThatPredictionStartHonours, .CumHydrocarbonAtPointThatPredictionStartHonours)
+                End If
+            End If
+        End With
+    End Sub
+
+    Private Shared Function NumberEntered(Value As Double) As Double
+        If Double.IsNaN(Value) Then Throw New ApplicationException("Please enter a number.")
+        Return Value
+    End Function
+
     Friend ReadOnly Property WellPropertiesForOtherDeclines As List(Of WellProperties)
         Get
             ' The cache is keyed on the scenario object by reference, so a different active
@@ -244,7 +405,7 @@ Partial Class EditWellForm
         For Each otherWell In WellsForOtherDeclines
             ' Properties are taken for the scenario recorded above, one per entry in
             ' WellsForOtherDeclines and in the same order.
-            Dim wellProperty As WellProperties = otherWell.EntityInSpecifiedScenario(m_ScenarioOfWellPropertiesForOtherDeclines)
+            Dim wellProperty As WellProperties = otherWell.ScenarioEntity(m_ScenarioOfWellPropertiesForOtherDeclines)
             m_WellPropertiesForOtherDeclines.Add(wellProperty)
         Next
     End Sub

@@ -416,12 +416,12 @@ Partial Friend Class EditWellForm
         Try
             With DataWellSegment
                 If Trim(wf1_pi.Text) <> "" Then
-                    ' Production-well PI units, with factor 1000, apply when the network type is
-                    ' undefined or the model is a decline model. Any other case uses
-                    ' injection-well PI units with factor 1. Or evaluates both sides, so
+                    ' Gas PI units, with factor 1000, apply to a gas-injection network or a
+                    ' gas-only model, as when the box is filled. Any other case uses liquid PI
+                    ' units with factor 1. Or evaluates both sides, so
                     ' .Well.ParentNetwork and .ProductionModel must both be set.
                     If .Well.ParentNetwork.NetworkType = NetworkTypeList.ftGasInjection _
-                        Or .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Then
+                        Or .ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
                         .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.ftGasProdIndex, 1000, 1)
                     Else
                         .InitialLiquidPI = ConvertFromGuiStringToFieldUnits(wf1_pi.Text, PhysicalQuantityList.ftLiquidProdIndex, 1, 1)

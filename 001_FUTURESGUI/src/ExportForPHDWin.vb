@@ -338,7 +338,7 @@ Friend Class ExportForPHDWin
             ' History comes from the parent run's historical spectre, looked up by the source well
             ' name.
             If ParentRun.HistoricalSpectre IsNot Nothing Then
-                PHDHistoricalProfile = ParentRun.HistoricalSpectre.GetDatabaseProfile(ResWellName)
+                PHDHistoricalProfile = ParentRun.HistoricalSpectre.GetProductionProfile(ResWellName)
                 If Not PHDHistoricalProfile.NoDataFound Then AddHistoricalProduction = True
             End If
             If AddHistoricalProduction Then
@@ -360,7 +360,7 @@ Friend Class ExportForPHDWin
                     endDate = ParentRun.StartDate
                 End With
             End If
-            Dim PHDWinProfile As DatabaseProductionProfile = CaseToWrite.GetDatabaseProfile(ResWellName)
+            Dim PHDWinProfile As DatabaseProductionProfile = CaseToWrite.GetProductionProfile(ResWellName)
 
             'Extract Prediction Profile
             If Not PHDWinProfile.NoDataFound Then

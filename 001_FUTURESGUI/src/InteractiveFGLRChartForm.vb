@@ -100,7 +100,7 @@ Friend Class InteractiveFGLRChartForm
 
         ' Well-test points appear only for wells, when the model enables them and test data
         ' exists.
-        If TypeOf MyModelEntity Is FUTURES.Core.Well And CType(MyModelEntity.ParentModel, FUTURES.Core.ClsModel).ShowWellTestsInDeclineCharts AndAlso Not MyModelEntity.AsWellSegment.WellTestProfile.NoDataFound Then
+        If TypeOf MyModelEntity Is FUTURES.Core.Well And CType(MyModelEntity.ParentModel, FUTURES.Core.Model).ShowWellTestsInDeclineCharts AndAlso Not MyModelEntity.AsWellSegment.WellTestProfile.NoDataFound Then
             Dim MySeries As New TeeChart.Styles.Points(Chart1.Chart) With {
                 .Title = "FGLR_Test",
                 .Color = FUTUREApplicationInGui.ChartColorForProductionGas

@@ -529,7 +529,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
 
             ' Parent is assigned to activity
             activity.ActivityGroup = scenarioActivityGroup.ActivityGroup
-            Dim scenarioActivity = CType(activity.EntityInSpecifiedScenario(scenarioActivityGroup.ParentScenario), ActivityProperties)
+            Dim scenarioActivity = CType(activity.ScenarioEntity(scenarioActivityGroup.ParentScenario), ActivityProperties)
 
             For Each aColumn As DataColumn In activitiesForImport.Columns
                 Dim columnName As String = aColumn.ColumnName
@@ -984,7 +984,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             ' is reported at 921.
             destScenario = m_DestinationModel.FindOrCreateScenario(scenarioNames(i))
 
-            scenarioProp = entTuple.entityInModel.EntityInSpecifiedScenario(destScenario)
+            scenarioProp = entTuple.entityInModel.ScenarioEntity(destScenario)
             ' Several rows with one name and one scenario are normal for work sequences, since
             ' they are the work items of one sequence. The sequence is listed once. For any other
             ' type a repeat throws.
@@ -1017,7 +1017,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             entTuple = m_DestinationModel.FindOrCreateEntityInModel(entityNames(i), SelectedEntityType, groupEdit)
             If entTuple.IsCreated Then AllEntitiesList.Add(entTuple.entityInModel)
 
-            scenarioProp = entTuple.entityInModel.EntityInSpecifiedScenario(destinationScenario)
+            scenarioProp = entTuple.entityInModel.ScenarioEntity(destinationScenario)
             If EntitiesInScenarioList.Contains(scenarioProp) Then
                 ' Since WorkSequence can co-exists, even if they are bearing the same name, this case does not warrant exception handling
                 ' Though soon we may have to allow duplicate worksequences when being imported via excel file into the same parent scenario
@@ -1215,7 +1215,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                 For Each columnGroup As DataGridViewColumnGroup In .ColumnGroups
                     AddSeparatorLine()
                     For propertyIndex As Integer = 0 To columnGroup.ColumnCount - 1
-                        With columnGroup.Item(propertyIndex)
+                        With columnGroup.ColumnItem(propertyIndex)
                             Dim columnName As String = .Name
                             Dim parts = Split(.HeaderText, Environment.NewLine)
                             Dim displayName As String = parts(0) 'parts is a zero based array, so 0 and 1 are the first two items

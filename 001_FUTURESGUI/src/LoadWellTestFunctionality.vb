@@ -106,7 +106,7 @@ Friend NotInheritable Class LoadWellTestFunctionality
             Return Nothing
         End If
 
-        Return historicalSource.GetDatabaseProfile(wellName)
+        Return historicalSource.GetProductionProfile(wellName)
     End Function
 
     '''<summary>

@@ -603,7 +603,7 @@ Partial Friend Class MACTableForm
             ' 5th to [4th+2*Nscenarios]: details for each scenario. For all cols in [5+Nscen,4+2*Nscen], iScen:=col-Nscen-4.
             For iScen As Integer = 0 To m_NumberOfRunScenarios - 1
 
-                Dim currentNodeProperty As NodeProperties = CType(currentNode.EntityInSpecifiedScenario(ParentModel.Scenarios(iScen)), NodeProperties)
+                Dim currentNodeProperty As NodeProperties = CType(currentNode.ScenarioEntity(ParentModel.Scenarios(iScen)), NodeProperties)
 
                 .Cells(m_N_EnabledWellsClms(iScen).Index).Value = currentNodeProperty.EnabledWellCount
                 .Cells(m_N_TotalWellsClms(iScen).Index).Value = currentNodeProperty.TotalWellCount
@@ -702,7 +702,7 @@ Partial Friend Class MACTableForm
             ' 6th to 6+2Nscen: details for each scenario. For all cols in [7+Nscen,6+2Nscen], iScen:=col-Nscen-6.
             For iScen As Integer = 0 To m_NumberOfRunScenarios - 1
 
-                Dim currentModProperty As ModificationProperties = CType(currentMod.EntityInSpecifiedScenario(ParentModel.Scenarios(iScen)), ModificationProperties)
+                Dim currentModProperty As ModificationProperties = CType(currentMod.ScenarioEntity(ParentModel.Scenarios(iScen)), ModificationProperties)
 
                 'Implemenation and Termination dates
                 Dim implementationCell As DataGridViewCell = .Cells(m_M_ImplementationDate(iScen).Index)

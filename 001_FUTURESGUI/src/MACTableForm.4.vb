@@ -100,7 +100,7 @@ Partial Friend Class MACTableForm
         ' the columns were built. This count must not exceed the length of the scenario column
         ' arrays, or the indexing throws.
         For i As Integer = 0 To m_NumberOfRunScenarios - 1
-          PropertiesForUnits = W.EntityInSpecifiedScenario(ParentModel.Scenarios(i))
+          PropertiesForUnits = W.ScenarioEntity(ParentModel.Scenarios(i))
           'Colour and tooltip
           Dim col As Color
           Dim tt As String
@@ -138,7 +138,7 @@ Partial Friend Class MACTableForm
           End With
         Next i
         For i As Integer = 0 To m_NumberOfRunScenarios - 1
-          PropertiesForUnits = W.EntityInSpecifiedScenario(ParentModel.Scenarios(i))
+          PropertiesForUnits = W.ScenarioEntity(ParentModel.Scenarios(i))
           'Colour and tooltip
           Dim col As Color
           Dim tt As String
@@ -170,7 +170,7 @@ Partial Friend Class MACTableForm
           End With
         Next i
         For i As Integer = 0 To m_NumberOfRunScenarios - 1
-          PropertiesForUnits = W.EntityInSpecifiedScenario(ParentModel.Scenarios(i))
+          PropertiesForUnits = W.ScenarioEntity(ParentModel.Scenarios(i))
           'Colour and tooltip
           Dim col As Color
           Dim tt As String
@@ -202,7 +202,7 @@ Partial Friend Class MACTableForm
           End With
         Next i
         For i As Integer = 0 To m_NumberOfRunScenarios - 1
-          PropertiesForUnits = W.EntityInSpecifiedScenario(ParentModel.Scenarios(i))
+          PropertiesForUnits = W.ScenarioEntity(ParentModel.Scenarios(i))
           'Colour and tooltip
           Dim col As Color
           Dim tt As String
@@ -237,7 +237,7 @@ Partial Friend Class MACTableForm
         Dim dtNewDate As Date
         ' Dates are compared before writing, the same way as the numeric cells.
         For i As Integer = 0 To m_NumberOfRunScenarios - 1
-          PropertiesForUnits = W.EntityInSpecifiedScenario(ParentModel.Scenarios(i))
+          PropertiesForUnits = W.ScenarioEntity(ParentModel.Scenarios(i))
           dtNewDate = PropertiesForUnits.TerminationDate
           With .Cells(m_StartDateClms(i).Index)
             If .Value Is Nothing OrElse CDate(.Value) <> dtNewDate Then .Value = dtNewDate
@@ -247,7 +247,7 @@ Partial Friend Class MACTableForm
         Dim strDecline As String
         Dim cell As DataGridViewCell
         For i As Integer = 0 To m_NumberOfRunScenarios - 1
-          PropertiesForUnits = W.EntityInSpecifiedScenario(ParentModel.Scenarios(i))
+          PropertiesForUnits = W.ScenarioEntity(ParentModel.Scenarios(i))
           ' Decline status is "N/A" when no decline is used, "NO" when a decline is used without
           ' autofit, and "FAILED" or "YES" from the autofit result.
           If PropertiesForUnits.ProductionModel.UsingDecline Then

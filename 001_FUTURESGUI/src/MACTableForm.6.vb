@@ -59,9 +59,9 @@ Partial Friend Class MACTableForm
                 ' The DirectCast only succeeds if the scenario entity matches the checkbox mode:
                 ' HcFieldProperties for a field, ReservoirProperties for a reservoir.
                 ' m_NumberOfRunScenarios must not exceed the count of ParentModel.Scenarios.
-                FieldPropertiesRunScenario = DirectCast(CurrentEntity.EntityInSpecifiedScenario(ParentModel.Scenarios(i - 1)), HcFieldProperties)
+                FieldPropertiesRunScenario = DirectCast(CurrentEntity.ScenarioEntity(ParentModel.Scenarios(i - 1)), HcFieldProperties)
             Else
-                ReservoirPropertiesRunScenario = DirectCast(CurrentEntity.EntityInSpecifiedScenario(ParentModel.Scenarios(i - 1)), ReservoirProperties)
+                ReservoirPropertiesRunScenario = DirectCast(CurrentEntity.ScenarioEntity(ParentModel.Scenarios(i - 1)), ReservoirProperties)
             End If
 
             'Calculates the figures for an item.
@@ -402,7 +402,7 @@ Partial Friend Class MACTableForm
         sc = EvvezoDataGridView.FilterAndScenarioForThisColumn(dgvTable.Columns(columnIndex)).Scenario
 
         ' Get the Entity in that scenario
-        Return Row.EntityInSpecifiedScenario(sc)
+        Return Row.ScenarioEntity(sc)
 
     End Function
 

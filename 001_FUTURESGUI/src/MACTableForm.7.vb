@@ -119,10 +119,10 @@ Partial Friend Class MACTableForm
                         SetToSubmittedToolStripMenuItem.Enabled = True
 
                     Case EntityInModel.ApprovalStates.Submitted
-                        SetToApprovedToolStripMenuItem.Enabled = ParentModel.CurrentUser.Approver
+                        SetToApprovedToolStripMenuItem.Enabled = ParentModel.Database.Approver
 
                     Case EntityInModel.ApprovalStates.Approved
-                        SetToEndorsedToolStripMenuItem.Enabled = ParentModel.CurrentUser.Endorser
+                        SetToEndorsedToolStripMenuItem.Enabled = ParentModel.Database.Endorser
 
 
                 End Select

@@ -203,7 +203,7 @@ End Function
 
 Protected Overrides Function GetDynamicFillColor() As Color
 'In scenarios where the node does not exist, the color will be clear
-If NodeRepresented.EntityInActiveScenario.Status = NodeStates.Disabled Then
+If CType(NodeRepresented.EntityInActiveScenario, NodeProperties).Status = NodeStates.Disabled Then
   Return Color.Transparent
 Else
   Return MyBase.GetDynamicFillColor
@@ -216,9 +216,9 @@ Dim EnabledNumOfWells As Double = 0
 Dim theNodeToCheck As Node = NodeRepresented
 
 ' Without an active scenario the well count stays 0 and the caption is only the name.
-If theNodeToCheck.ParentModel.ActiveScenario IsNot Nothing Then numOfWells = theNodeToCheck.EntityInActiveScenario.TotalWellCount
+If theNodeToCheck.ParentModel.ActiveScenario IsNot Nothing Then numOfWells = CType(theNodeToCheck.EntityInActiveScenario, NodeProperties).TotalWellCount
 If numOfWells > 0 Then
-  EnabledNumOfWells = theNodeToCheck.EntityInActiveScenario.EnabledWellCount
+  EnabledNumOfWells = CType(theNodeToCheck.EntityInActiveScenario, NodeProperties).EnabledWellCount
   ' Index 3 is the line break, so the counts appear under the name, for example "[3 / 5
   ' wells]".
   Return String.Format("{0}{3}[{1} / {2} wells]", theNodeToCheck.Name, EnabledNumOfWells, numOfWells, Environment.NewLine)

@@ -324,7 +324,7 @@ Friend MustInherit Class PrimaryEntityBasePictogram
 
   Private Sub UpdateLocation()
 
-    Dim wellCoordinatePoint As System.Drawing.PointF = New System.Drawing.PointF(EntityRepresented.LeftCoordinate, EntityRepresented.TopCoordinate)
+    Dim wellCoordinatePoint As System.Drawing.PointF = New System.Drawing.PointF(PrimaryEntityRepresented.PictogramProps.PictureBoxLeft, PrimaryEntityRepresented.PictogramProps.PictureBoxTop)
 
     If Me.Bounds.Location <> wellCoordinatePoint Then
       Me.Move(wellCoordinatePoint.X, wellCoordinatePoint.Y)

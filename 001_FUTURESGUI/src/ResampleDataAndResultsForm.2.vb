@@ -55,7 +55,7 @@ Partial Public Class ResampleDataAndResultsForm
             Dim selected As IEnumerable(Of String) = (From str As String In DateEntityListTable.GetSelectedEntities() Select str)
             If selected.Any Then
                 ' Only the first selected entity's profile supplies the dates.
-                Dim dataProfile As DatabaseProductionProfile = dbRun.GetDatabaseProfile(selected.First)
+                Dim dataProfile As DatabaseProductionProfile = dbRun.GetProductionProfile(selected.First)
                 ' With no run, no selection or no data, m_DatesArray keeps its previous value,
                 ' which may still be Nothing.
                 If Not dataProfile.NoDataFound Then

@@ -88,7 +88,7 @@ Public Class SpectreViewer
             Return
         End If
         Dim ProfilesForEntity As DatabaseProductionProfile
-        ProfilesForEntity = Me.SpectreToView.GetDatabaseProfile(entity)
+        ProfilesForEntity = Me.SpectreToView.GetProductionProfile(entity)
         Dim DV As New DataView(ProfilesForEntity.CreateDataTableForProfiles())
         SpectreDataGridView.DataSource = DV
         ' The grid is set read-only again after every rebind.

@@ -798,7 +798,7 @@ Partial Public Class TableEditFormDataBound
                 EntitiesCollection.Add(NewEntity)
                 For Each MyScenario In ScenariosCollection
                     'update or create the EntityInScenario to store the Approval status change
-                    Dim entityInSpecifiedScenario = NewEntity.EntityInSpecifiedScenario(MyScenario)
+                    Dim entityInSpecifiedScenario = NewEntity.ScenarioEntity(MyScenario)
                     ScenarioEntitiesCollection.Add(entityInSpecifiedScenario)
                     Dim indexOfentityInSpecifiedScenario = PMSourceList.AddScenarioEntityPM(entityInSpecifiedScenario)
                     DGVEditTable.Rows(indexOfentityInSpecifiedScenario).Selected = True
@@ -836,7 +836,7 @@ Partial Public Class TableEditFormDataBound
                 ' All model scenarios are checked, not only those shown. Only pairs actually in
                 ' this table are removed from the list and the grid.
                 For Each MyScenario As Scenario In ParentModel.Scenarios
-                    MyEntityInScenario = MyEntity.EntityInSpecifiedScenario(MyScenario)
+                    MyEntityInScenario = MyEntity.ScenarioEntity(MyScenario)
                     If ScenarioEntitiesCollection.Contains(MyEntityInScenario) Then
                         ScenarioEntitiesCollection.Remove(MyEntityInScenario)
                         PMSourceList.RemoveScenarioEntityPM(MyEntityInScenario)
@@ -898,13 +898,13 @@ Partial Public Class TableEditFormDataBound
         With e.CellStyle
             ' The row's presentation model sets the colour of every cell in that row.
             Select Case MyPresentationModel.ApprovalStatus
-                Case Entity.ObjectApprovalLevels.Submitted
+                Case EntityInModel.ApprovalStates.Submitted
                     .BackColor = EntityInModel.ApprovalColors.Submitted
                     .SelectionBackColor = FUTUREApplicationInGui.ShadeColor(EntityInModel.ApprovalColors.Submitted, -0.3!)
-                Case Entity.ObjectApprovalLevels.Approved
+                Case EntityInModel.ApprovalStates.Approved
                     .BackColor = EntityInModel.ApprovalColors.Approved
                     .SelectionBackColor = FUTUREApplicationInGui.ShadeColor(EntityInModel.ApprovalColors.Approved, -0.3!)
-                Case Entity.ObjectApprovalLevels.Endorsed
+                Case EntityInModel.ApprovalStates.Endorsed
                     .BackColor = EntityInModel.ApprovalColors.Endorsed
                     .SelectionBackColor = FUTUREApplicationInGui.ShadeColor(EntityInModel.ApprovalColors.Endorsed, -0.3!)
                 ' Status -1, and any status not listed, keeps the default or read-only colours.
@@ -927,7 +927,7 @@ Partial Public Class TableEditFormDataBound
         ScenarioEntitiesCollection.Clear()
         For Each MyEntity In EntitiesCollection
             For Each MyScenario In ScenariosCollection
-                ScenarioEntitiesCollection.Add(MyEntity.EntityInSpecifiedScenario(MyScenario))
+                ScenarioEntitiesCollection.Add(MyEntity.ScenarioEntity(MyScenario))
             Next
         Next
     End Sub

@@ -195,7 +195,7 @@ Public Class TableEditFormUnbound
 
         For Each EntityInModel In Me.EntitiesCollection
             For Each xScenario As Scenario In Me.ScenariosCollection
-                Me.ScenarioEntitiesCollection.Add(EntityInModel.EntityInSpecifiedScenario(xScenario))
+                Me.ScenarioEntitiesCollection.Add(EntityInModel.ScenarioEntity(xScenario))
             Next
         Next
     End Sub
@@ -340,7 +340,7 @@ Public Class TableEditFormUnbound
                 Dim xEntity As EntityInModel = EntityInScenario.ModelEntity
                 ' Rows marked for deletion are hidden, so Visible also excludes them. Deleted
                 ' entities, or ones whose ApprovalStatus is not Unchanged, are left alone.
-                If xRow.Visible And xEntity IsNot Nothing AndAlso (Not xEntity.IsDeleted And xEntity.ApprovalStatus = ApprovalStates.Working) Then
+                If xRow.Visible And xEntity IsNot Nothing AndAlso (Not xEntity.IsDeleted And xEntity.ApprovalStatus = EntityInModel.ApprovalStates.Working) Then
                     ' The HashSet notifies each entity once, although it has one row per scenario.
                     ModelEntitiesToNotifyOfChange.Add(xEntity)
                     WriteRowDataToEntity(xRow)
@@ -935,13 +935,13 @@ Public Class TableEditFormUnbound
     Private Sub AddItemToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddItemToolStripMenuItem.Click
         'will add a new default item object with associate property objects added to the editable table in normal fashion
         Try
-            Dim ModelEntity As EntityInModel = frmMainV2.Instance.GUIAddNewEntity(Me.m_EntityType, Me.ParentModel, 1, False)
+            Dim ModelEntity As EntityInModel = frmMainV2.Instance.GUIAddNewEntity(Me.m_EntityType, Me.ParentModel, False)
             If ModelEntity IsNot Nothing AndAlso Not ModelEntity.IsDeleted Then
                 Me.DGVEditTable.ClearSelection()
                 Dim CurrentIndex As Integer
                 Dim CurrentEntityInScenario As EntityInScenario
                 For Each xUnsavedScenario As Scenario In Me.ScenariosCollection
-                    CurrentEntityInScenario = ModelEntity.EntityInSpecifiedScenario(xUnsavedScenario)
+                    CurrentEntityInScenario = ModelEntity.ScenarioEntity(xUnsavedScenario)
 
                     'New objects always added at end of datagrid view, even if change sort by user. 
                     CurrentIndex = Me.DGVEditTable.Rows.Add()

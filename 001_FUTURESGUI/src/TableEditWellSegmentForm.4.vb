@@ -162,7 +162,7 @@ Partial Public Class TableEditWellSegmentForm
         Dim indexEnableColumn As Integer = DGVEditTable.Columns("Enabled").Index
         ' Only wells marked DeletedInGUI change style when Enabled toggles. Setting the style
         ' to Nothing returns the row to the grid default.
-        If wp.Well.ApprovalStatus = EntityInModel.ApprovalStatuses.DeletedInGUI Then
+        If wp.Well.ApprovalStatus = EntityInModel.ApprovalStates.Working Then
             If DGVEditTable.Item(indexEnableColumn, RowIndex).Value Then
                 DGVEditTable.Rows(RowIndex).DefaultCellStyle = Nothing
             Else

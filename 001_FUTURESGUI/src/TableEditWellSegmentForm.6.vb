@@ -497,7 +497,7 @@ Partial Public Class TableEditWellSegmentForm
                                         .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorWellTest
                                     Case Else
                                         .PredictionStartOption = Core.ParameterSpecification.UserSpecified
-                                        If .ParentModel.DeclineFitOption() = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
+                                        If .ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
 
                                             If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                                                 .HydrocarbonRateOnPlateau(False) = ConvertFromGuiStringToFieldUnits(CStr(xRow.Cells(m_DeclineInitialOilRateText).Value),
@@ -574,7 +574,7 @@ Partial Public Class TableEditWellSegmentForm
                                         .PredictionStartOption = Core.ParameterSpecification.HonorLastPriorWellTest
                                     Case Else
                                         .PredictionStartOption = Core.ParameterSpecification.UserSpecified
-                                        If .ParentModel.DeclineFitOption() = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
+                                        If .ParentModel.DeclineFitOption = ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                                             If frmMainV2.Instance.MyFutureUserSettings.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                                                 .HydrocarbonCutOnPlateau = 1 - Val(xRow.Cells(m_DeclineInitialWcText).Value)
                                             Else

@@ -2,6 +2,11 @@ Imports FUTURES.Core
 
 Public Module Utilities
 
+    ''' <summary> Topic IDs in FUTUREHelp.chm. The VFP loader and the projects list have no topic of their own, so they open the general topic (2000, the main window's). </summary>
+    Public Enum HelpTopicIDs
+        LoadVFPTabletoDatabase = 2000
+        Projects = 2000
+    End Enum
 
     Public Sub ErrorsFromGUI(Optional ShowMessageBoxWithError As Boolean = True, Optional ex As Exception = Nothing, Optional AdditionalMessage As String = "", Optional EntityConcerned As EntityInModel = Nothing)
         'MAIN ERROR MESSAGE IS DEFINED BY ex.Message (or Err object if ex is not present), AND ALL INNER EXCEPTIONS (LAYERED AFTER A BLANK LINE)

@@ -291,7 +291,7 @@ Friend Class frmFutureProfileChart
             'Composition
             If Profile.Composition IsNot Nothing Then
                 If Not Profile.Composition.NoDataFound Then
-                    Dim comp As Core.GasComposition = Profile.Composition
+                    Dim comp As Core.DatabaseCompositionProfile = Profile.Composition
                     AddFastLineToChart(GasCompTChart, Profile.DatesArray, comp.CompositionArrays.Gas_C1, "C1" & nameSuffix, ChartColorForProductionGas, pw, False, Profile)
                     AddFastLineToChart(GasCompTChart, Profile.DatesArray, comp.CompositionArrays.Gas_C2, "C2" & nameSuffix, ChartColorForTotalGas, pw, False, Profile)
                     AddFastLineToChart(GasCompTChart, Profile.DatesArray, comp.CompositionArrays.Gas_C3, "C3" & nameSuffix, Color.Brown, pw, False, Profile)

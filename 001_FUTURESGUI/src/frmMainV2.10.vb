@@ -196,7 +196,7 @@ Partial Public Class frmMainV2
             ' Each network is told its map contents changed, so that views bound to the network
             ' pick up the layouts just read.
             For Each aNetwork As Network In myModel.Networks
-                aNetwork.NotifyPropertyChanged(NameOf(aNetwork.MapContents))
+                aNetwork.NotifyPropertyChanged("MapContents")
             Next
             Dim modelGUI As ModelMainGUIControl = GetModelGUI(myModel)
 

@@ -18,7 +18,7 @@ Imports OpenAI
 Partial Public Class frmMainV2
     Inherits Syncfusion.Windows.Forms.Tools.RibbonForm
 
-    Private m_sharedOpenAIClient As OpenAIClient = Nothing
+    Private m_sharedOpenAIClient As Assistants.AssistantClient = Nothing
 
     Friend FUTUREDataFormat As DataFormats.Format = DataFormats.GetFormat("FUTUREObjectClipboardFormat")
     Friend QATBackColor As Color = SystemColors.Control

@@ -25,8 +25,8 @@ Partial Public Class frmMainV2
             New Microsoft.Data.SqlClient.ActiveDirectoryAuthenticationProvider()
             ' Interactive directory sign-in prompts are parented to this window rather than
             ' appearing as ownerless dialogs.
-            activeDirectoryAuthProvider.SetParentActivityOrWindowFunc(
-                Function() parentWindowHandle)
+            activeDirectoryAuthProvider.SetIWin32WindowFunc(
+                Function() NativeWindow.FromHandle(parentWindowHandle))
             Microsoft.Data.SqlClient.SqlAuthenticationProvider.SetProvider(
                 Microsoft.Data.SqlClient.SqlAuthenticationMethod.ActiveDirectoryInteractive,
                 activeDirectoryAuthProvider)

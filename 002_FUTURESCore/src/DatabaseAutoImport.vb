@@ -107,7 +107,7 @@ Public Class DatabaseAutoImport
         End Get
     End Property
 
-    Friend Sub WritePropertiesToDatabase() Implements IDBItemFromFile.WritePropertiesToDatabase
+    Public Sub WritePropertiesToDatabase() Implements IDBItemFromFile.WritePropertiesToDatabase
         Dim sqlInsert As New SqlInsertion(Database) With {
             .TableName = MainTableSpecification.Name
        }

@@ -193,6 +193,15 @@ Public Class DeclineModel_Cut
         End Try
     End Sub
 
+    ''' <summary>The same for points dragged on an oil cut against cumulative oil chart.</summary>
+    Public Sub MovePointsOnOilCutCumChart(CumVals() As Double, OilCutVals() As Double, IndexOfPointBeingDragged As Integer)
+        MovePointsOnBSWCumChart(CumVals, Array.ConvertAll(OilCutVals, Function(Cut) 1.0 - Cut), IndexOfPointBeingDragged)
+    End Sub
+    ''' <summary>The same for points dragged on a WOR against cumulative oil chart (BSW = WOR / (WOR + 1)).</summary>
+    Public Sub MovePointsOnWorCumChart(CumVals() As Double, WorVals() As Double, IndexOfPointBeingDragged As Integer)
+        MovePointsOnBSWCumChart(CumVals, Array.ConvertAll(WorVals, Function(Wor) Wor / (Wor + 1.0)), IndexOfPointBeingDragged)
+    End Sub
+
     ''' <summary>
     ''' The same for points dragged on an oil cut against cumulative liquid (from the plateau start) chart.
     ''' </summary>

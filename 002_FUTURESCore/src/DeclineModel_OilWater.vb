@@ -147,6 +147,8 @@ Public Class DeclineModel_OilWater
     Private WithEvents m_RateModel As DeclineModel_Rate
     Private WithEvents m_CutModel As DeclineModel_Cut
     Private m_ParentModel As ProductionModel
+    ''' <summary>What callers keep fixed when a start option is honoured and they name nothing else.</summary>
+    Public m_DefaultOptionWhenSettingRatesToHonourPredStartOption As OptionsWhenSettingRatesToHonourPredStartOption = OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR
 #End Region
 
 #Region "Gor trend"

@@ -159,6 +159,11 @@ Public MustInherit Class EntityInModel
         End Get
     End Property
 
+    ''' <summary>This entity's properties in each editable scenario, in the model's order of scenarios.</summary>
+    Public Function GetEditableScenarioEntities() As List(Of EntityInScenario)
+        Return ParentModel.GetEditableScenarios.ConvertAll(Function(S) ScenarioEntity(S))
+    End Function
+
     Public Overridable ReadOnly Property HasScenarioProperties As Boolean
         Get
             Return True
@@ -315,6 +320,24 @@ Public MustInherit Class EntityInModel
         ReadPropertiesFromRecordSet(RS, ParentModel.ID, ParentModel.Database)
     End Sub
 
+    ''' <summary>
+    ''' Reads the entity's properties back from a back-up of its model, VersionNumber indexing
+    ''' DatabaseRun.GetPreviousVersions; its scenario properties come from the back-up's scenario
+    ''' of the same name. Returns what was done, for the user.
+    ''' </summary>
+    Public Function RestorePropertiesFromPreviousVersion(VersionNumber As Integer) As String
+        Dim Versions As List(Of DatabaseRun) = ParentModel.DatabaseRunOpenedFrom.GetPreviousVersions
+        If VersionNumber >= Versions.Count Then Return "There is no earlier version of the model to restore '" & Name & "' from."
+        Dim DBrun As DatabaseRun = Versions(VersionNumber)
+        If Not RestorePropertiesFromDatabaseRun(DBrun) Then Return "'" & Name & "' is not in the version saved on " & DBrun.DateLastModified.ToFUTUREStoredDateAndTimeFormat & "."
+        For Each SubRun In DBrun.GetSubRuns
+            For Each ScEntity In m_ScenarioEntities
+                If SubRun.RunType = DatabaseRun.RunTypes.Scenario AndAlso SubRun.ScenarioName = ScEntity.ParentScenario.ScenarioName Then ScEntity.RestorePropertiesFromDatabaseRun(SubRun)
+            Next
+        Next
+        Return "The properties of '" & Name & "' have been restored from the version saved on " & DBrun.DateLastModified.ToFUTUREStoredDateAndTimeFormat & "."
+    End Function
+
 #Region "Deletion"
     ''' <summary>
     ''' Removes the entity, its scenario entities and what hangs on it from the model. With a
@@ -322,6 +345,7 @@ Public MustInherit Class EntityInModel
     ''' </summary>
     Public Sub Delete(Optional ParentEdit As UserEdit = Nothing)
         If m_IsDeleted Then Return
+        m_IsBeingDeleted = True
         If ParentEdit IsNot Nothing AndAlso Not OmitUndoWhenDeleting AndAlso Not ParentModel.IsUndoingUserEdits Then
             m_UserEditSpecificallyForDeletingThisEntity = New UserEdit(Me, ParentEdit)
             m_UserEditSpecificallyForDeletingThisEntity.ItemDeleted = True
@@ -335,8 +359,17 @@ Public MustInherit Class EntityInModel
         If ParentModel.Entities.Contains(Me) Then ParentModel.Entities.Remove(Me)
         ParentModel.EntitiesByLowerCaseIds.Remove(m_Id.ToLower)
         m_IsDeleted = True
+        m_IsBeingDeleted = False
         m_UserEditSpecificallyForDeletingThisEntity = Nothing
     End Sub
+
+    Private m_IsBeingDeleted As Boolean
+    ''' <summary>True while Delete runs, until the entity is marked deleted.</summary>
+    Public ReadOnly Property IsBeingDeleted As Boolean
+        Get
+            Return m_IsBeingDeleted
+        End Get
+    End Property
 
     ''' <summary>
     ''' What a type must undo when deleted, before it leaves the model's collections.
@@ -346,6 +379,17 @@ Public MustInherit Class EntityInModel
 #End Region
 
 #Region "Copy and paste"
+    ''' <summary>Puts this entity in the clipboard, to be moved by the next paste.</summary>
+    Public Sub Cut()
+        FUTUREApplication.Instance.EntitiesInClipboard.Add(Me)
+        FUTUREApplication.Instance.CutCopyStatus = CutCopyStates.ftCut
+    End Sub
+
+    ''' <summary>Adds this entity to the clipboard; the caller sets the cut or copy status.</summary>
+    Public Sub AddToClipboard()
+        FUTUREApplication.Instance.EntitiesInClipboard.Add(Me)
+    End Sub
+
     Public Overridable Function IsValidForPaste(Destination As EntityInModel) As Boolean
         Return False
     End Function
@@ -393,6 +437,24 @@ Public MustInherit Class EntityInModel
         End Get
     End Property
 
+    ''' <summary>The colour of the entity's approval level (see ApprovalColors).</summary>
+    Public ReadOnly Property ApprovalColor As Color
+        Get
+            Return {ApprovalColors.Working, ApprovalColors.Submitted, ApprovalColors.Approved, ApprovalColors.Endorsed}(ApprovalStatus)
+        End Get
+    End Property
+
+    ''' <summary>The approval level, then who reached each level and when, one per line.</summary>
+    Public ReadOnly Property ApprovalDetailsText As String
+        Get
+            Dim Text As String = ApprovalStatus.ToString
+            If SubmittedDate <> Nothing Then Text &= vbCrLf & "Submitted by " & SubmittedBy & " on " & SubmittedDate.ToFUTUREStoredDateAndTimeFormat
+            If ApprovedDate <> Nothing Then Text &= vbCrLf & "Approved by " & ApprovedBy & " on " & ApprovedDate.ToFUTUREStoredDateAndTimeFormat
+            If EndorsedDate <> Nothing Then Text &= vbCrLf & "Endorsed by " & EndorsedBy & " on " & EndorsedDate.ToFUTUREStoredDateAndTimeFormat
+            Return Text
+        End Get
+    End Property
+
     ''' <summary>
     ''' Moves the entity to a new approval level, stamping the current user and time on it and
     ''' clearing the levels above. Approving and endorsing need the database's Approver and
@@ -422,6 +484,18 @@ Public MustInherit Class EntityInModel
     Protected Overridable Function ApprovedMeOrDependentEntity() As EntityInModel
         If ApprovalStatus <> ApprovalStates.Working Then Return Me
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' As ApprovedMeOrDependentEntity, looking also at the entities this one holds (SubEntities).
+    ''' </summary>
+    Public Function ApprovedMeOrDependentOrLowerEntity() As EntityInModel
+        Dim Found As EntityInModel = ApprovedMeOrDependentEntity()
+        For Each SubEntity In SubEntities
+            If Found IsNot Nothing Then Exit For
+            Found = SubEntity.ApprovedMeOrDependentEntity()
+        Next
+        Return Found
     End Function
 
     Friend Shared Sub AddApprovalInfoToSqlInsertion(Sql As SqlInsertion)

@@ -21,6 +21,7 @@ Public Module EnumDescriptorUtilities
     ''' <typeparam name="TEnum">The type of the enum</typeparam>
     ''' <param name="enumVal">The value of the enumeration member to look up</param>
     ''' <returns>The description of the enumeration value</returns>
+    <Runtime.CompilerServices.Extension>
     Public Function GetEnumDescription(Of TEnum As Structure)(enumVal As TEnum) As String
         Return New EnumDescriptor(Of TEnum)(enumVal).Description
     End Function

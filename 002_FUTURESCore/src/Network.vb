@@ -96,7 +96,7 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
         ' above ftBelowMinTHP are limited.
         For i = EnabledNonbaseNodesWithAncestorsPreceeding.Count - 1 To 0 Step -1
             Dim NNode As Node = EnabledNonbaseNodesWithAncestorsPreceeding(i)
-            If NNode.ForecastProperties.Status >= NodeStates.ShutInForCurrentTimestep Then NNode.ApplyMaxWellCount(NNode.ForecastProperties.MaxWellCount)
+            If NNode.ForecastProperties.Status >= NodeStates.ShutInForCurrentTimestep AndAlso Not Double.IsNaN(NNode.ForecastProperties.MaxWellCount) Then NNode.ApplyMaxWellCount(NNode.ForecastProperties.MaxWellCount)
         Next
     End Sub
     Friend Sub ReopenShutinNodes()

@@ -54,6 +54,9 @@ Public Class ProductionModel
         m_FGLRmodel = New FGLRmodel(Me)
         m_TableFromProfile = New TableFromDbProfile(Me)
         m_AdjTable = New AdjustableTable(Me)
+        ' The FGLR gas table (see ChartGasRateFromCumulative) is rebuilt after a change to the declines or the trend.
+        AddHandler m_OilWaterDeclineModel.ParametersChanged, Sub(s, e) m_FGLRmodel.SetOldProdGasXyFnToNothing()
+        AddHandler m_FGLRmodel.ParametersChanged, Sub(s, e) m_FGLRmodel.SetOldProdGasXyFnToNothing()
     End Sub
 
 #Region "Parents"
@@ -246,16 +249,12 @@ Public Class ProductionModel
             End Select
         End Get
     End Property
-    Public ReadOnly Property CumulativeOilAtPredictionEnd As Double
-        Get
-            Return ModelCumOilUpperBound
-        End Get
-    End Property
-    Public ReadOnly Property CumulativeProdGasAtPredictionEnd As Double
-        Get
-            Return ModelCumProdGasUpperBound
-        End Get
-    End Property
+    Public Function CumulativeOilAtPredictionEnd() As Double
+        Return ModelCumOilUpperBound
+    End Function
+    Public Function CumulativeProdGasAtPredictionEnd() As Double
+        Return ModelCumProdGasUpperBound
+    End Function
     ''' <summary>Cumulative oil at the model's present point in the calculation.</summary>
     Public ReadOnly Property CumulativeOilForCurrentValueOfIndexVariable As Double
         Get
@@ -358,6 +357,251 @@ Public Class ProductionModel
             Return PotentialOilRateAtPredictionStart + ParentMsEntity.ParentModel.BoePerKscfProdGas * PotentialGasRateAtPredictionStart
         End Get
     End Property
+#End Region
+
+#Region "Chart functions"
+    ' The interactive decline charts plot these against a cumulative or a date. Rates are per
+    ' chart day (see FactorToConvertFromOperatingDayRateToChartRate), ratios as the model holds
+    ' them; NaN where the model gives none.
+
+    ''' <summary>Smallest cumulative oil the model covers (the start of its declines or table).</summary>
+    Public ReadOnly Property ModelCumOilLowerBound As Double
+        Get
+            Select Case m_ProductionModelType
+                Case ProductionModelTypes.Decline : Return OilWaterDeclineModel.CumHydrocarbonAtStartOfFullyDefinedRange
+                Case ProductionModelTypes.GasOnly
+                    GasDeclineModel.MoveToPointOnCurves_CumHC(GasDeclineModel.CumHydrocarbonAtPlateauStart)
+                    Return GasDeclineModel.CumOil
+                Case ProductionModelTypes.Table : Return Table.CumOilLowerBound
+                Case ProductionModelTypes.Reservoir : Return AncestorReservoirProperties.ProductionModel.ModelCumOilLowerBound
+                Case Else : Return ParentAsSource.CumOilAtPredStart
+            End Select
+        End Get
+    End Property
+    ''' <summary>Smallest cumulative produced gas the model covers (an FGLR trend is tabulated from prediction start).</summary>
+    Public ReadOnly Property ModelCumProdGasLowerBound As Double
+        Get
+            Select Case m_ProductionModelType
+                Case ProductionModelTypes.Decline
+                    If UsingGasDecline Then Return GasDeclineModel.CumHydrocarbonAtPlateauStart
+                    If GasOptionWithDecline = GasOptionsWithDecline.FglrTrend Then Return ParentAsSource.CumProdGasAtPredStart
+                    OilWaterDeclineModel.MoveToPointOnCurves_CumHC(ModelCumOilLowerBound)
+                    Return OilWaterDeclineModel.CumProdGasFromGorTrend
+                Case ProductionModelTypes.GasOnly : Return GasDeclineModel.CumHydrocarbonAtPlateauStart
+                Case ProductionModelTypes.Table : Return Table.CumProdGasLowerBound
+                Case ProductionModelTypes.Reservoir : Return AncestorReservoirProperties.ProductionModel.ModelCumProdGasLowerBound
+                Case Else : Return ParentAsSource.CumProdGasAtPredStart
+            End Select
+        End Get
+    End Property
+    ''' <summary>Cumulative liquid where the model ends (at CumulativeOilAtPredictionEnd).</summary>
+    Public Function CumulativeLiquidAtPredictionEnd() As Double
+        Select Case m_ProductionModelType
+            Case ProductionModelTypes.Decline
+                OilWaterDeclineModel.MoveToPointOnCurves_CumHC(CumulativeOilAtPredictionEnd)
+                Return OilWaterDeclineModel.PrimaryDeclineModel.CumulativeLiquid
+            Case ProductionModelTypes.GasOnly
+                GasDeclineModel.MoveToPointOnCurves_CumHC(GasDeclineModel.URwithCutOff(GasDeclineModel.CutOff))
+                Return GasDeclineModel.CumulativeLiquid
+            Case ProductionModelTypes.Table : Return Table.CumLiquidUpperBound
+            Case ProductionModelTypes.Reservoir : Return AncestorReservoirProperties.ProductionModel.CumulativeLiquidAtPredictionEnd
+            Case Else : Return ParentAsSource.CumLiquidAtPredStart
+        End Select
+    End Function
+    ''' <summary>Earliest date the model's declines (or table) are defined from; prediction start for other models.</summary>
+    Public ReadOnly Property EarliestDateForDeclineStart As Date
+        Get
+            Dim D As Date = PredictionStartDate
+            If m_ProductionModelType = ProductionModelTypes.Decline Then D = OilWaterDeclineModel.DateOfStartOfFullyDefinedRange
+            If UsingGasDecline Then
+                GasDeclineModel.MoveToPointOnCurves_CumHC(GasDeclineModel.CumHydrocarbonAtPlateauStart)
+                If m_ProductionModelType = ProductionModelTypes.GasOnly OrElse GasDeclineModel.DateOfCurrentPointOnCurve < D Then D = GasDeclineModel.DateOfCurrentPointOnCurve
+            End If
+            If m_ProductionModelType = ProductionModelTypes.Table AndAlso Not Table.NoDataAvailable Then D = Date.FromOADate(Table.OADateLowerBound)
+            If m_ProductionModelType = ProductionModelTypes.Reservoir Then D = AncestorReservoirProperties.ProductionModel.EarliestDateForDeclineStart
+            Return D
+        End Get
+    End Property
+    ''' <summary>The settings that decide which adjustable points a chart line gets; a change makes the charts rebuild them.</summary>
+    Public ReadOnly Property ProductionModelSettingsSummary As String
+        Get
+            Return String.Join(";", m_ProductionModelType, m_TableIsAdjustable, DeclineFitOption, GasOptionWithDecline, OilWaterDeclineModel.LiquidCalculationType)
+        End Get
+    End Property
+    Public ReadOnly Property OilParameterSummaryDisplayString As String
+        Get
+            Select Case m_ProductionModelType
+                Case ProductionModelTypes.Decline : Return OilWaterDeclineModel.ParameterSummaryDisplayString
+                Case ProductionModelTypes.GasOnly : Return GasDeclineModel.CondensateParameterSummaryDisplayString
+                Case ProductionModelTypes.Reservoir : If m_Parent IsNot AncestorReservoirProperties Then Return AncestorReservoirProperties.ProductionModel.OilParameterSummaryDisplayString
+            End Select
+            Return ""
+        End Get
+    End Property
+    Public ReadOnly Property GasParameterSummaryDisplayString As String
+        Get
+            If UsingGasDecline Then Return GasDeclineModel.ParameterSummaryDisplayString
+            Select Case m_ProductionModelType
+                Case ProductionModelTypes.Decline
+                    If GasOptionWithDecline = GasOptionsWithDecline.GorTrend Then Return OilWaterDeclineModel.GasFromGorTrendParameterSummaryDisplayString
+                    Return FGLRmodel.ParameterSummaryDisplayString(ParentMsEntity.ParentModel.Units = "Metric")
+                Case ProductionModelTypes.Reservoir : If m_Parent IsNot AncestorReservoirProperties Then Return AncestorReservoirProperties.ProductionModel.GasParameterSummaryDisplayString
+            End Select
+            Return ""
+        End Get
+    End Property
+
+    Public Function ChartOilRateFromCumulative(CumOil As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.OilRateFromOilCumulative(CumOil), Function(R) R.ChartOilRateFromCumulative(CumOil), Function() MoveToCumOil(CumOil), AddressOf OilRateHere)
+    End Function
+    Public Function ChartLiquidRateFromCumulativeOil(CumOil As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.LiquidRateFromCumulativeOil(CumOil), Function(R) R.ChartLiquidRateFromCumulativeOil(CumOil), Function() MoveToCumOil(CumOil), Function() OilRateHere() + WaterRateHere())
+    End Function
+    Public Function ChartGasRateFromCumulative(CumProdGas As Double) As Double
+        If m_ProductionModelType = ProductionModelTypes.Decline AndAlso GasOptionWithDecline = GasOptionsWithDecline.FglrTrend Then Return FactorToConvertFromOperatingDayRateToChartRate * FGLRmodel.ProdGasRateAsFnOfProdGasCum.f(CumProdGas)
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.ProdGasRateFromProdGasCumulative(CumProdGas), Function(R) R.ChartGasRateFromCumulative(CumProdGas), Function() MoveToCumProdGas(CumProdGas), AddressOf GasRateHere)
+    End Function
+    Public Function ChartInjectionWaterRateFromCumulative(CumInjWater As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.InjWaterRateFromInjWaterCumulative(CumInjWater), Function(R) R.ChartInjectionWaterRateFromCumulative(CumInjWater), Nothing, Nothing)
+    End Function
+    Public Function ChartInjectionGasRateFromCumulative(CumInjGas As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.InjGasRateFromInjGasCumulative(CumInjGas), Function(R) R.ChartInjectionGasRateFromCumulative(CumInjGas), Nothing, Nothing)
+    End Function
+
+    Public Function OilCutFromCumulative(CumOil As Double) As Double
+        Return ChartValue(Function() 1.0 - Table.WaterCutFromCumulative(CumOil), Function(R) R.OilCutFromCumulative(CumOil), Function() MoveToCumOil(CumOil), Function() OilRateHere() / (OilRateHere() + WaterRateHere()))
+    End Function
+    Public Function WaterCutFromCumulative(CumOil As Double) As Double
+        Return 1.0 - OilCutFromCumulative(CumOil)
+    End Function
+    Public Function WaterOilRatioFromCumulative(CumOil As Double) As Double
+        Dim OilCut As Double = OilCutFromCumulative(CumOil)
+        Return (1.0 - OilCut) / OilCut
+    End Function
+    Public Function PGORFromCumulativeOil(CumOil As Double) As Double
+        Return ChartValue(Function() Table.PGORFromCumulativeOil(CumOil), Function(R) R.PGORFromCumulativeOil(CumOil), Function() MoveToCumOil(CumOil), Function() GasRateHere() / OilRateHere())
+    End Function
+    Public Function CGRFromCumulativeProdGas(CumProdGas As Double) As Double
+        Return ChartValue(Function() Table.CgrFromCumulativeProdGas(CumProdGas), Function(R) R.CGRFromCumulativeProdGas(CumProdGas), Function() MoveToCumProdGas(CumProdGas), Function() OilRateHere() / GasRateHere())
+    End Function
+    Public Function WGRFromCumulativeProdGas(CumProdGas As Double) As Double
+        Return ChartValue(Function() Table.WgrFromCumulativeProdGas(CumProdGas), Function(R) R.WGRFromCumulativeProdGas(CumProdGas), Function() MoveToCumProdGas(CumProdGas), Function() WaterRateHere() / GasRateHere())
+    End Function
+    ''' <summary>Free gas-liquid ratio at a cumulative liquid: the FGLR trend, or else (gas less solution gas) per liquid.</summary>
+    Public Function FGLRfromCumLiquid(CumulativeLiquid As Double) As Double
+        If m_ProductionModelType = ProductionModelTypes.Decline AndAlso GasOptionWithDecline = GasOptionsWithDecline.FglrTrend Then Return FglrTrendAt(CumulativeLiquid)
+        Return ChartValue(Function() Table.FGLRfromCumLiquid(CumulativeLiquid), Function(R) R.FGLRfromCumLiquid(CumulativeLiquid), Function() MoveToCumLiquid(CumulativeLiquid),
+                          Function() (GasRateHere() - ParentAsSource.CurrentSolutionGOR * OilRateHere()) / (OilRateHere() + WaterRateHere()))
+    End Function
+
+    Public Function ChartOilRateFromOADate(OADate As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.OilRateFromOADate(OADate), Function(R) R.ChartOilRateFromOADate(OADate), Function() MoveToDate(OADate), AddressOf OilRateHere)
+    End Function
+    Public Function ChartGasRateFromOADate(OADate As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.GasRateFromOADate(OADate), Function(R) R.ChartGasRateFromOADate(OADate), Function() MoveToDate(OADate), AddressOf GasRateHere)
+    End Function
+    Public Function ChartWaterRateFromOADate(OADate As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.WaterRateFromOADate(OADate), Function(R) R.ChartWaterRateFromOADate(OADate), Function() MoveToDate(OADate), AddressOf WaterRateHere)
+    End Function
+    Public Function ChartLiquidRateFromOADate(OADate As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.LiquidRateFromOADate(OADate), Function(R) R.ChartLiquidRateFromOADate(OADate), Function() MoveToDate(OADate), Function() OilRateHere() + WaterRateHere())
+    End Function
+    Public Function ChartInjectionWaterRateFromOADate(OADate As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.InjectionWaterRateFromOADate(OADate), Function(R) R.ChartInjectionWaterRateFromOADate(OADate), Nothing, Nothing)
+    End Function
+    Public Function ChartInjectionGasRateFromOADate(OADate As Double) As Double
+        Return FactorToConvertFromOperatingDayRateToChartRate * ChartValue(Function() Table.InjectionGasRateFromOADate(OADate), Function(R) R.ChartInjectionGasRateFromOADate(OADate), Nothing, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Sets the FGLR trend from its three points on the FGLR chart (breakthrough start, middle,
+    ''' end). Where no trend passes through all three, only the dragged point's parameter is set.
+    ''' </summary>
+    Public Sub AdjustFGLR(CumLiquidVals() As Double, FGLRVals() As Double, IndexOfPointBeingDragged As Integer)
+        With FGLRmodel
+            If .SetParametersFromThreePoints(FGLRVals(0), FGLRVals(1), FGLRVals(2), CumLiquidVals(0), CumLiquidVals(1), CumLiquidVals(2)) Then Return
+            Try
+                Select Case IndexOfPointBeingDragged
+                    Case 0 : .GasBreakThroughStart = CumLiquidVals(0) : .InitialFGLR = FGLRVals(0)
+                    Case 1 : .SetHalfLifeFromPoint(FGLRVals(1), CumLiquidVals(1))
+                    Case 2 : .SetEquilFGLRFromPoint(FGLRVals(2), CumLiquidVals(2))
+                End Select
+            Catch ex As ApplicationException
+            End Try
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' One chart value: from the table, from the reservoir's model, or from the declines once
+    ''' MoveTo has put them at the point (MoveTo False or Nothing: the declines give none).
+    ''' </summary>
+    Private Function ChartValue(FromTable As Func(Of Double), FromReservoir As Func(Of ProductionModel, Double), MoveTo As Func(Of Boolean), FromDeclines As Func(Of Double)) As Double
+        Select Case m_ProductionModelType
+            Case ProductionModelTypes.Table : If Not Table.NoDataAvailable Then Return FromTable()
+            Case ProductionModelTypes.Reservoir : If m_Parent IsNot AncestorReservoirProperties Then Return FromReservoir(AncestorReservoirProperties.ProductionModel)
+            Case ProductionModelTypes.Decline, ProductionModelTypes.GasOnly : If MoveTo IsNot Nothing AndAlso MoveTo() Then Return FromDeclines()
+        End Select
+        Return Double.NaN
+    End Function
+    ''' <summary>Puts the declines in use at a cumulative oil, a gas decline beside an oil decline at the same date.</summary>
+    Private Function MoveToCumOil(CumOil As Double) As Boolean
+        If m_ProductionModelType = ProductionModelTypes.GasOnly Then
+            GasDeclineModel.MoveToPointOnCurves_CumOil(CumOil)
+        Else
+            OilWaterDeclineModel.MoveToPointOnCurves_CumHC(CumOil)
+            If UsingGasDecline Then GasDeclineModel.MoveToPointOnCurves_Date(OilWaterDeclineModel.DateOfCurrentPointOnCurve)
+        End If
+        Return True
+    End Function
+    ''' <summary>The same at a cumulative produced gas; False for an FGLR trend, which gives no position from the gas.</summary>
+    Private Function MoveToCumProdGas(CumProdGas As Double) As Boolean
+        If UsingGasDecline Then
+            GasDeclineModel.MoveToPointOnCurves_CumHC(CumProdGas)
+            If m_ProductionModelType = ProductionModelTypes.Decline Then OilWaterDeclineModel.MoveToPointOnCurves_Date(GasDeclineModel.DateOfCurrentPointOnCurve)
+            Return True
+        End If
+        If GasOptionWithDecline = GasOptionsWithDecline.FglrTrend Then Return False
+        OilWaterDeclineModel.MoveToPointOnCurves_CumGasUsingGorTrend(CumProdGas)
+        Return True
+    End Function
+    Private Function MoveToCumLiquid(CumLiquid As Double) As Boolean
+        If m_ProductionModelType = ProductionModelTypes.GasOnly Then
+            GasDeclineModel.MoveToPointOnCurves_CumLiquid(CumLiquid)
+            Return True
+        End If
+        OilWaterDeclineModel.PrimaryDeclineModel.MoveToPointOnCurves_CumLiquid(CumLiquid)
+        Return MoveToCumOil(OilWaterDeclineModel.PrimaryDeclineModel.CumHydrocarbon)
+    End Function
+    Private Function MoveToDate(OADate As Double) As Boolean
+        If m_ProductionModelType = ProductionModelTypes.Decline Then OilWaterDeclineModel.MoveToPointOnCurves_Date(Date.FromOADate(OADate))
+        If UsingGasDecline Then GasDeclineModel.MoveToPointOnCurves_Date(Date.FromOADate(OADate))
+        Return True
+    End Function
+    ''' <summary>Rates per operating day at the declines' present point.</summary>
+    Private Function OilRateHere() As Double
+        If m_ProductionModelType = ProductionModelTypes.GasOnly Then Return GasDeclineModel.HydrocarbonRate * GasDeclineModel.Cgr
+        Return OilWaterDeclineModel.HydrocarbonRate
+    End Function
+    Private Function WaterRateHere() As Double
+        If m_ProductionModelType = ProductionModelTypes.GasOnly Then Return GasDeclineModel.HydrocarbonRate * GasDeclineModel.Wgr
+        Return OilWaterDeclineModel.LiquidRate - OilWaterDeclineModel.HydrocarbonRate
+    End Function
+    Private Function GasRateHere() As Double
+        If UsingGasDecline Then Return GasDeclineModel.HydrocarbonRate
+        With OilWaterDeclineModel
+            If GasOptionWithDecline = GasOptionsWithDecline.GorTrend Then Return .HydrocarbonRate * .Gor
+            Return FglrTrendAt(.PrimaryDeclineModel.CumulativeLiquid) * .LiquidRate + ParentAsSource.CurrentSolutionGOR * .HydrocarbonRate
+        End With
+    End Function
+    ''' <summary>The FGLR trend's ratio at a cumulative liquid: initial up to breakthrough, then halving its gap to equilibrium every half-life.</summary>
+    Private Function FglrTrendAt(CumulativeLiquid As Double) As Double
+        With FGLRmodel
+            If CumulativeLiquid <= .GasBreakThroughStart Then Return .InitialFGLR
+            Dim Equilibrium As Double = .GetActualEquilFGLR
+            If .GasBreakThroughHalfLife <= 0 Then Return Equilibrium
+            Return Equilibrium + (.InitialFGLR - Equilibrium) * 0.5 ^ ((CumulativeLiquid - .GasBreakThroughStart) / .GasBreakThroughHalfLife)
+        End With
+    End Function
 #End Region
 
 #Region "Calculation"

@@ -722,6 +722,22 @@ Public Class WellProperties : Inherits NodeProperties
             End If
         End Get
     End Property
+    ''' <summary>
+    ''' Injection left from prediction start: the table's largest cumulative less that at prediction
+    ''' start, scaled like produced reserves by the reserves multiplier; 0 for a disabled well.
+    ''' </summary>
+    Public ReadOnly Property InjectionWaterTechnicalReservesAtPredictionStart(Optional ApplyReserveMultiplier As Boolean = True) As Double
+        Get
+            If Status <= NodeStates.AncestorDisabled Then Return 0.0
+            Return If(ApplyReserveMultiplier, ReservesMultiplier, 1.0) * (ProductionModel.Table.CumInjWaterUpperBound - CumWaterInjAtPredStart())
+        End Get
+    End Property
+    Public ReadOnly Property InjectionGasTechnicalReservesAtPredictionStart(Optional ApplyReserveMultiplier As Boolean = True) As Double
+        Get
+            If Status <= NodeStates.AncestorDisabled Then Return 0.0
+            Return If(ApplyReserveMultiplier, ReservesMultiplier, 1.0) * (ProductionModel.Table.CumInjGasUpperBound - CumGasInjAtPredStart())
+        End Get
+    End Property
 
     Friend Sub ReadProducedGasUR_Limit(ByVal ProdGasUR As Double)
         m_ProducedGasUR_Limit = ProdGasUR

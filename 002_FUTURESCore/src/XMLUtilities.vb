@@ -69,4 +69,11 @@ Public Module XMLUtilities
         End Using
     End Function
 
+    Public Sub WriteStringToFile(text As String, filePath As String)
+        ' An existing file is overwritten.
+        Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(filePath)
+            sw.Write(text)
+        End Using
+    End Sub
+
 End Module

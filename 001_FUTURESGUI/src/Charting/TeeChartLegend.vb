@@ -120,7 +120,7 @@ Public Class TeeChartLegend
       End If
       If (nsHidden > 0) Then Call EvvezoTaskDialog.EvvezoMsgBox(
          "Curves that have been filtered out (by the buttons on the right-hand base of the chart) will not be " &
-         "shown until the filter criteria is changed.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Evvezo FUTURES")
+         "shown until the filter criteria is changed.", MsgBoxStyle.Exclamation, "Evvezo FUTURES")
    End Sub
 
    '====================================================================
