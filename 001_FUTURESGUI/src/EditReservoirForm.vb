@@ -39,9 +39,12 @@ Partial Class EditReservoirForm
     Public GasC_Text As List(Of TextBox)
 
     Public Sub New()
+        ' The designer checks option buttons, whose handlers must not act before there is a reservoir.
+        m_initialising = True
         InitializeComponent()
         ' Box i-1 shows component C(i); the list is made once the designer has made the boxes.
         GasC_Text = New List(Of TextBox) From {_GasC_Text_0, _GasC_Text_1, _GasC_Text_2, _GasC_Text_3, _GasC_Text_4, _GasC_Text_5, _GasC_Text_6}
+        m_initialising = False
     End Sub
 
 End Class

@@ -39,6 +39,13 @@ Partial Public Class EvvezoDataGridView
         InitializeComponent()
     End Sub
 
+    ' A default cell style set without a font (as the designer writes it) takes the grid's font, as .NET gives it;
+    ' under Mono it stays without one and the cells cannot be drawn.
+    Protected Overrides Sub OnDefaultCellStyleChanged(e As EventArgs)
+        If DefaultCellStyle.Font Is Nothing Then DefaultCellStyle.Font = Font
+        MyBase.OnDefaultCellStyleChanged(e)
+    End Sub
+
     Public Property IsBuiltInContextMenuEnabled As Boolean
         Get
             Return ContextMenuStrip Is DGVContextMenuStrip

@@ -27,4 +27,10 @@ Public Class FutureBaseModalForm
         StartPosition = FormStartPosition.CenterParent ' Centered Within The Mdi Parent Form By Default.
     End Sub
 
+    ' Hiding a modal form ends ShowDialog in .NET but not under Mono, where only a dialog result ends it.
+    Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        If Not Visible AndAlso Modal AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
+    End Sub
+
 End Class

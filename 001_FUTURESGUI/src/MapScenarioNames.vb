@@ -21,9 +21,9 @@ Public Class MapScenarioNames
         dgvScenarioMatch.Columns("TargetModelColumn").HeaderText = "Target:" & Environment.NewLine & target_Model.Name
 
         ' Rows and combo items must exist before SetInitialMatch assigns values, so that each
-        ' value is one of the combo's items.
-        FillTargetColumn()
+        ' value is one of the combo's items. The items go first: under Mono, adding them to rows with no value throws.
         FillSourceComboBoxColumn()
+        FillTargetColumn()
         SetInitialMatch()
 
     End Sub

@@ -93,7 +93,11 @@ Partial Public Class ModelViewControl
             'Change context menu when the model view window becomes visible.
             If Me.Visible Then
                 ' Remove the ModelTabControl ContextMenuStrip that was previously loaded by the call to ActivateModelView
-                ToolStripManager.RevertMerge(Me.ParentModelGUI.BaseModelContextMenuStrip)
+                Try
+                    ToolStripManager.RevertMerge(Me.ParentModelGUI.BaseModelContextMenuStrip)
+                Catch ex2 As ArgumentNullException When Me.ParentModelGUI.BaseModelContextMenuStrip IsNot Nothing
+                    ' Mono throws here when nothing is merged yet, where .NET returns False.
+                End Try
                 ' Load the ViewSpecific ContextMenuStrip - Merge the filter combo box from the ModelTabControl ContextMenuStrip into the ViewSpecific ContextMenuStrip
                 ToolStripManager.Merge(Me.ViewSpecificContextMenu, Me.ParentModelGUI.BaseModelContextMenuStrip)
             End If

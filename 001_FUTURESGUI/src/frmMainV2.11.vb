@@ -686,7 +686,7 @@ Partial Public Class frmMainV2
         End If
     End Sub
 
-    Private Sub frmMainV2_DpiChanged(sender As Object, e As System.Windows.Forms.DpiChangedEventArgs)
+    Private Sub frmMainV2_DpiChanged(sender As Object, e As EventArgs)
         Try
         Catch ex As Exception
             Call Utilities.ErrorsFromGUI(False, ex, "", Nothing)

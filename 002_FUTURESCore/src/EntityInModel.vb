@@ -379,6 +379,34 @@ Public MustInherit Class EntityInModel
 #End Region
 
 #Region "Copy and paste"
+    ''' <summary>
+    ''' Copies the settings, then the properties in each scenario to the other entity's properties in
+    ''' the matching scenario: in a forecast run of this model, the one scenario from the scenario the
+    ''' forecast uses; in this model, the same scenario; in another model, the scenarios this one is
+    ''' mapped to (UseScenarioMappingForGUICopy) or else the scenario of the same name.
+    ''' </summary>
+    Public Overrides Sub CopySettingsTo(AnotherEntity As Entity)
+        MyBase.CopySettingsTo(AnotherEntity)
+        Dim Other = TryCast(AnotherEntity, EntityInModel)
+        If Other Is Nothing OrElse Not HasScenarioProperties Then Return
+        Dim Fc As ForecastRun = Other.ParentModel.MeAsForecastRun
+        For Each ScEntity In m_ScenarioEntities.ToArray
+            Dim Sc As Scenario = ScEntity.ParentScenario, Targets As IEnumerable(Of Scenario)
+            If Fc IsNot Nothing AndAlso Fc.ParentModel Is ParentModel Then
+                Targets = If(Sc Is Fc.ForecastDefinition.ScenarioRun, {Other.ParentModel.Scenarios(0)}, {})
+            ElseIf Other.ParentModel Is ParentModel Then
+                Targets = {Sc}
+            ElseIf ParentModel.UseScenarioMappingForGUICopy Then
+                Targets = Sc.ScenariosToMapTo.Select(Function(N) Other.ParentModel.ScenarioFoundFromName(N))
+            Else
+                Targets = {Other.ParentModel.ScenarioFoundFromName(Sc.ScenarioName)}
+            End If
+            For Each Target In Targets.Where(Function(T) T IsNot Nothing)
+                ScEntity.CopySettingsTo(Other(Target))
+            Next
+        Next
+    End Sub
+
     ''' <summary>Puts this entity in the clipboard, to be moved by the next paste.</summary>
     Public Sub Cut()
         FUTUREApplication.Instance.EntitiesInClipboard.Add(Me)

@@ -190,6 +190,18 @@ Partial Public Class Node
     End Property
 
     ''' <summary>
+    ''' Deletes the branch below (child nodes and wells) and the planned changes, curbs, payments and links on this
+    ''' node, then takes it out of its parent's branch and so out of its network.
+    ''' </summary>
+    Protected Overrides Sub Delete_EntitySpecific()
+        For Each E As EntityInModel In ChildNodes.Cast(Of EntityInModel).Concat(PlannedChanges).Concat(Curbs).Concat(RecurrentPayments).Concat(Connectors).ToArray
+            E.Delete(m_UserEditSpecificallyForDeletingThisEntity)
+        Next
+        MyBase.Delete_EntitySpecific()
+        If m_Parent IsNot Nothing Then ParentNode = Nothing
+    End Sub
+
+    ''' <summary>
     ''' The step-parent is cleared first, so the old step-parent is never parent and step-parent at
     ''' the same moment. It also leaves the ParentNode setter nothing to clear.
     ''' </summary>

@@ -738,7 +738,7 @@ Public Class PlannedChangeProperties
 
         'Set the repeat dates
         If IsDBNull(RS.Fields("RepeatEveryNTimeSteps").Value) Then
-            Me.RepeatInterval = RemoveDBNulls(RS.Fields("RepeatInterval").Value, ConstraintDefaultValue)
+            Me.RepeatInterval = RemoveDBNulls(RS.Fields("RepeatInterval").Value, Double.NaN)
             [Enum].TryParse(Of DateInterval)(RemoveDBNullsFromString(RS.Fields("RepeatTimeUnit").Value, "Month"), Me.RepeatTimeUnit)
         Else
             Dim NRepeatEveryNTimeSteps As Integer

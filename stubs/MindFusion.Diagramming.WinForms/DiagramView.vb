@@ -354,6 +354,13 @@ Namespace MindFusion.Diagramming.WinForms
         Public Property MaxTabSize As Integer
         Public Property TabAlignment As System.Windows.Forms.TabAlignment
 
+        ''' <summary>A new view shows a document of one page until it is given another.</summary>
+        Public Sub New()
+            Dim doc As New DiagramDocument
+            doc.Pages.Add(New DiagramPage)
+            Document = doc
+        End Sub
+
         Public Property Document As DiagramDocument
             Get
                 Return m_doc

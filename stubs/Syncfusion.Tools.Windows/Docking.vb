@@ -143,10 +143,10 @@ Namespace Syncfusion.Windows.Forms.Tools
             If ShowsGlyph(e.Index) Then TextRenderer.DrawText(e.Graphics, "×", Font, CloseGlyph(e.Index), ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
         End Sub
 
-        ' Mono leaves the page that moves into the selected place hidden.
+        ' Mono leaves the page that moves into the selected place hidden (its selected index is not yet updated here).
         Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
             MyBase.OnControlRemoved(e)
-            If SelectedTab IsNot e.Control Then SelectedTab?.Show()
+            If SelectedIndex < TabCount AndAlso SelectedTab IsNot e.Control Then SelectedTab?.Show()
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)

@@ -264,6 +264,11 @@ Namespace Syncfusion.Windows.Forms.Tools
             AddHandler DirectCast(Control, ToolStrip).ItemAdded, Sub() Size = GetPreferredSize(Size.Empty)
         End Sub
 
+        ' Mono's host disposes its strip from the finalizer too, which fails once the display is closed at exit.
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then MyBase.Dispose(disposing)
+        End Sub
+
         Public ReadOnly Property Items As ToolStripItemCollection
             Get
                 Return DirectCast(Control, ToolStrip).Items

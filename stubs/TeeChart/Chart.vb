@@ -665,7 +665,7 @@ Namespace Steema.TeeChart
         Private m_Down As Point, m_Mouse As Point, m_Zooming, m_Panning As Boolean, m_Hover As Series, m_Tip As System.Windows.Forms.ToolTip
 
         Public Sub New()
-            SetStyle(System.Windows.Forms.ControlStyles.AllPaintingInWmPaint Or System.Windows.Forms.ControlStyles.UserPaint Or System.Windows.Forms.ControlStyles.OptimizedDoubleBuffer Or System.Windows.Forms.ControlStyles.ResizeRedraw, True)
+            SetStyle(System.Windows.Forms.ControlStyles.AllPaintingInWmPaint Or System.Windows.Forms.ControlStyles.UserPaint Or System.Windows.Forms.ControlStyles.OptimizedDoubleBuffer Or System.Windows.Forms.ControlStyles.ResizeRedraw Or System.Windows.Forms.ControlStyles.SupportsTransparentBackColor, True)
             BackColor = Color.White
             With Chart
                 .Parent = Me : Axes = .Axes : Series = .Series : Tools = .Tools : Legend = .Legend : Header = .Header : SubHeader = .SubHeader

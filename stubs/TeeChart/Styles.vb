@@ -456,7 +456,7 @@ Namespace Steema.TeeChart.Styles
         Public Sub New()
         End Sub
         Public Sub New(c As Chart)
-            MyBase.New(c)
+            Chart = c
         End Sub
         Public Overrides Property Color As Color
             Get
@@ -523,7 +523,7 @@ Namespace Steema.TeeChart.Styles
         Public Sub New()
         End Sub
         Public Sub New(c As Chart)
-            MyBase.New(c)
+            Chart = c
         End Sub
         Public Overrides Property Color As Color
             Get

@@ -1,3 +1,6 @@
+' The tests (tests/FUTURESTests) reach the GUI's Friend forms (the build makes no AssemblyInfo, so InternalsVisibleTo items are not applied).
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("FUTURESTests")>
+
 Namespace My
 
     ' Starts the program: frmMainV2 is the main window, and SplashPage shows the start-up status while it is built.
