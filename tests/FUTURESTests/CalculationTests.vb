@@ -1,36 +1,98 @@
 ' Calculation of a model by the call that the GUI's "Calculate and Save" makes (finalform.CalculateModelWithCancelGUIAsync):
-' Model.Calculate on a pool thread with a progress reporter and a cancellation token, after the model is saved.
+' the model is saved, then Model.Calculate runs on a pool thread with a progress reporter and a cancellation token.
 Public Class CalculationTests
+
+    ''' <summary>
+    ''' A new model in a new .ftrs database, its well given an oil-rate decline (as the well's edit form sets it) in
+    ''' each scenario with the plateau rate given, then saved and calculated over five years; returns the oil
+    ''' rates (per calendar day) of the well's forecast profile, one a report step while the well is open.
+    ''' </summary>
+    Private Shared Function CalculatedWellOilRates(FileName As String, Setup As Action(Of Model), ParamArray PlateauRates As Double()) As Double()
+        Dim App = API.GetFUTURESApp("")
+        Dim M = API.CreateNewModel("Calc", CreateFtrsDatabase(App, FileName))
+        Setup?.Invoke(M)
+        M.TimeSteps.EndDate = M.TimeSteps.StartDate.AddYears(5)
+        For i = 0 To PlateauRates.Length - 1
+            Dim Decline = DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios(i)), WellProperties).ProductionModel.OilWaterDeclineModel
+            Decline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
+            Decline.RateModel.TechnicalUR = 2000000
+            Decline.RateModel.SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(PlateauRates(i), Decline.RateModel.CumHydrocarbonAtPredictionStart)
+        Next
+        M.SaveRunToFile()
+        Dim Progress As New Progress(Of (Integer, String))(Sub(t) Return)
+        Assert.True(Task.Factory.StartNew(Function() M.Calculate(Now, Progress, False, New Threading.CancellationTokenSource().Token)).Result)
+        Assert.False(M.ErrorEncounteredDuringCalculation)
+        Dim Profile = M.ForecastDefinitions.First.ForecastRun.GetProductionProfile(M.Reservoirs.First.WellSegments.First.Name)
+        Dim Rates = Profile.Oil.GetArray_RatePerCalendarDay()
+        M.Delete()
+        Return Rates
+    End Function
+
+    Private Shared Sub InTempDatabase(Test As Action(Of String))
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Calculation_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Try
+            Test(FileName)
+        Finally
+            FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+            File.Delete(FileName)
+        End Try
+    End Sub
 
     <Fact>
     Public Sub CalculatesAForecastProfileForAModelWithAReservoirAndAWell()
-        Dim App = API.GetFUTURESApp("")
-        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Calculation_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        ' The forecast run takes the well's decline from the model, and a head node without a maximum well count
+        ' (NaN) does not abandon it.
+        InTempDatabase(Sub(F)
+                           Dim Rates = CalculatedWellOilRates(F, Nothing, 1000)
+                           Assert.Equal(61, Rates.Length)
+                           Assert.Equal(1000.0, Rates(0), 6)
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AMaximumWellCountOfZeroAbandonsTheWell()
+        InTempDatabase(Sub(F) Assert.All(CalculatedWellOilRates(F, Sub(M) DirectCast(M.Networks.First.HeadNode.ForecastProperties, NodeProperties).MaxWellCount = 0, 1000), Sub(R) Assert.Equal(0.0, R)))
+    End Sub
+
+    <Fact>
+    Public Sub TheForecastUsesThePropertiesOfItsScenario()
+        InTempDatabase(Sub(F) Assert.Equal(2500.0, CalculatedWellOilRates(F, Sub(M) M.ForecastDefinitions.First.ScenarioRun = M.AddNewScenario("High"), 1000, 2500)(0), 6))
+    End Sub
+
+    ''' <summary>
+    ''' A spreadsheet export (as EditSpreadsheetExportForm defines it) runs at the end of a calculation with "spreadsheet
+    ''' exports" ticked: the well's oil rate, averaged between the dates in the workbook's date range, is written from
+    ''' the destination cell down and the workbook saved.
+    ''' </summary>
+    <Fact>
+    Public Sub WritesTheWellsOilRateToASpreadsheetExport()
+        Dim Book = Path.Combine(Path.GetTempPath, "FUTURES_Export_" & Guid.NewGuid.ToString("N") & ".xlsx")
         Try
-            App.CreateFtrsDatabase(FileName)
-            Dim M = API.CreateNewModel("Calc", App.FutureDatabaseFromAddress(FileName))
-            ' As the dialog does: start and end dates, then save.
-            M.TimeSteps.StartDate = #1/1/2025#
-            M.TimeSteps.EndDate = #1/1/2030#
-            ' As the well's edit form does: an oil-rate decline with an ultimate recovery and a plateau rate.
-            With DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios.First), WellProperties).ProductionModel.OilWaterDeclineModel.RateModel
-                .TechnicalUR = 2000000
-                .SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(1000, .CumHydrocarbonAtPredictionStart)
-            End With
-            M.SaveRunToFile()
-            Dim Progress As New Progress(Of (Integer, String))(Sub(t) Return)
-            Dim Ok = Task.Factory.StartNew(Function() M.Calculate(Now, Progress, False, New Threading.CancellationTokenSource().Token)).Result
-            Assert.True(Ok)
-            Assert.False(M.ErrorEncounteredDuringCalculation)
-            Dim Fc = M.ForecastDefinitions.First.ForecastRun
-            Dim Profile = Fc.GetProductionProfile(M.Reservoirs.First.WellSegments.First.Name)
-            Assert.NotNull(Profile)
-            Dim WP = DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios.First), WellProperties)
-            File.WriteAllText("/tmp/calc_dbg.txt", $"type={WP.ProductionModel.ProductionModelType} pot={WP.ProductionModel.PotentialOilRateAtPredictionStart} dq={WP.ProductionModel.OilWaterDeclineModel.RateModel.dQ_dX_OnPlateau} oc={WP.OilConstraint} up={WP.ProductionModel.Uptime} plat={WP.ProductionModel.OilWaterDeclineModel.RateModel.UsePlateau} pso={WP.ProductionModel.OilWaterDeclineModel.RateModel.PredictionStartOption} UB={Profile.UpperBound} P={M.ProblemsEncounteredDuringCalculation} mP={M.MinorProblemsEncounteredDuringCalculations} cum={String.Join(",", Profile.Oil.GetCumArray(False))} rate={String.Join(",", Profile.Oil.GetArray_RatePerCalendarDay())} cummetric={String.Join(",", Profile.Oil.GetCumArray(True).Take(3))} ncs={Fc.NumberOfCalculationSteps} nrs={Fc.NumberOfReportingSteps} fe={Fc.ErrorEncounteredDuringCalculation} last={Fc.LastCompletedTimeStepIndex} ts={M.TimeSteps.EndDate}")
-            M.Delete()
+            InTempDatabase(
+                Sub(F)
+                    CalculatedWellOilRates(F,
+                        Sub(M)
+                            Dim Wb = ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book)
+                            Dim Dates = ADONETUtilities.GetRangeSSG(ADONETUtilities.FindOrCreateExcelSheetSSG(Wb, "Forecast", True), 1, 1, 3, 1)
+                            Utilities.FillRangeWithArray_1_DimDates(Dates, True, {M.TimeSteps.StartDate, M.TimeSteps.StartDate.AddYears(1), M.TimeSteps.StartDate.AddYears(2)})
+                            Wb.Save()
+                            Wb.Close()
+                            M.ExecuteSpreadsheetExportsFlag = True
+                            With New SpreadsheetExport(M.ForecastDefinitions.First, "Oil export")
+                                .Enabled = True
+                                .SourceEntity = M.Reservoirs.First.WellSegments.First
+                                .InputType = SpreadsheetInputOrExport.InputTypes.OilPerCalendarDay
+                                .SpreadsheetAddress = Book
+                                .DateRange = "Forecast!A1:A3"
+                                .ExcelRange = "Forecast!B1"
+                            End With
+                        End Sub, 1000)
+                End Sub)
+            Dim Sheet = ADONETUtilities.GetSpreadsheetGearWorkbook(Book).Worksheets("Forecast")
+            Assert.Equal(1000.0, CDbl(Sheet.Cells(0, 1).Value), 3)
+            Assert.Equal(1000.0, CDbl(Sheet.Cells(1, 1).Value), 3)
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            File.Delete(Book)
         End Try
     End Sub
 
