@@ -33,14 +33,13 @@ Partial Friend Class EditReservoirForm
         Try
             If m_initialising Or m_ReadingFormDataFromEntity Then Exit Sub
             ' The list texts are the descriptions of the decline equations. The inputs that
-            ' apply to the chosen equation are then enabled.
+            ' apply to the chosen equation are then enabled. The form is not read again, so
+            ' values typed in other boxes stay until the form is written.
             Dim equation As DeclineModel.DeclineEquation
             If EnumDescriptorUtilities.TryParseEnumDescription(equationCombo.Text, equation) Then DataReservoir.ProductionModel.OilWaterDeclineModel.CutModel.Equation = equation
             SetEnablingAndCaptions()
-            MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
-            MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
         End Try
     End Sub
     Private Sub H2S_Text_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles H2S_Text.TextChanged

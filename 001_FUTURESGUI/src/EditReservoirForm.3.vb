@@ -116,10 +116,10 @@ Partial Friend Class EditReservoirForm
                     DeclineModelGroupBox.Visible = True
 
                     Dim declineEquation As DeclineModel.DeclineEquation = DataReservoir.ProductionModel.OilWaterDeclineModel.CutModel.Equation
-                    ' FieldRate enables every decline input. Exponential enables only b. Any other
+                    ' A C-curve enables every decline input. Hyperbolic enables only b (bh). Any other
                     ' equation leaves them all disabled.
                     Dim rateCapEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.ftCcurve
-                    Dim cumAtRateEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.ftExponential
+                    Dim cumAtRateEnabled As Boolean = declineEquation = DeclineModel.DeclineEquation.ftHyperbolic
 
                     Label_area.Enabled = rateCapEnabled
                     Label_a.Enabled = rateCapEnabled

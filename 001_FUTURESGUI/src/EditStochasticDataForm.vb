@@ -248,6 +248,7 @@ Friend Class EditStochasticDataForm
                     If String.IsNullOrWhiteSpace(aDGV.Item(e.ColumnIndex, e.RowIndex).Value) Then Exit Sub
                     ' Assigning Value raises this event again. The second pass turns 0.5 into 0.5,
                     ' so the loop settles after one repeat.
+                    If TypeOf aDGV.Item(e.ColumnIndex, e.RowIndex).Value Is Double Then Exit Sub ' Mono raises it even for an unchanged value
                     aDGV.Item(e.ColumnIndex, e.RowIndex).Value = Val(aDGV.Item(e.ColumnIndex, e.RowIndex).Value)
             End Select
 

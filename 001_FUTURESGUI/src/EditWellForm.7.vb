@@ -545,6 +545,8 @@ Partial Friend Class EditWellForm
             If DataWellSegment.ProductionModel.ProductionModelType = modelType Then Exit Sub
 
             DataWellSegment.ProductionModel.ProductionModelType = modelType
+            ' As in the table edit: a gas-only well takes its gas from the gas-rate decline.
+            If modelType = ProductionModel.ProductionModelTypes.GasOnly Then DataWellSegment.ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.DeclineModel
 
             ' The form is read again on completion, which switches the table and decline pages.
             Call MyModelEntity.RaiseUserActionCompletionEvents(Me)

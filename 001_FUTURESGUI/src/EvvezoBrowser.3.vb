@@ -153,7 +153,9 @@ Partial Public Class EvvezoBrowser
 
         ' The node's Tag must hold a DatabaseFolder; CType throws for any other object.
         ParentFolder = CType(node.Tag, DatabaseFolder)
+        m_ClearingList = True ' Mono ends a label edit in progress from Clear, raising AfterLabelEdit
         Me.ListView.Items.Clear()
+        m_ClearingList = False
 
         Dim items As New List(Of ListViewItem)
 
@@ -585,6 +587,7 @@ Partial Public Class EvvezoBrowser
         End Try
     End Sub
 
+    Private m_ClearingList As Boolean
     Private Sub ListView_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles ListView.AfterLabelEdit
         'Renames name of dbItem and its ID (name) on the folder.
         Dim newListItem As ListViewItem
@@ -594,8 +597,8 @@ Partial Public Class EvvezoBrowser
             ' Cancelled so the list keeps its old text; the renamed item appears after ReloadData.
             e.CancelEdit = True
             NewItemName = e.Label
-            ' In VB a Nothing string equals "", so a cancelled edit also exits here.
-            If NewItemName = "" Then Exit Sub
+            ' In VB a Nothing string equals "", so a cancelled edit also exits here; so does an edit ended by clearing the list.
+            If NewItemName = "" OrElse m_ClearingList Then Exit Sub
 
             Dim SelectedDbItem As DatabaseItem = Me.SelectedDatabaseItem.GetCurrentDbItemWithMyLongName()
             SelectedDbItem.Rename(NewItemName, True)

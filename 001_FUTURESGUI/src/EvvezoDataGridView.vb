@@ -890,13 +890,18 @@ Partial Public Class EvvezoDataGridView
         Return count
     End Function
 
+    ''' <summary>The next visible column in display order (Mono's Columns.GetNextColumn with a state filter gives Nothing).</summary>
+    Private Function NextVisibleColumn(column As DataGridViewColumn) As DataGridViewColumn
+        Return Columns.Cast(Of DataGridViewColumn).Where(Function(col) col.Visible AndAlso col.DisplayIndex > column.DisplayIndex).OrderBy(Function(col) col.DisplayIndex).FirstOrDefault
+    End Function
+
     Private Function CountVisibleColumns(startColumn As DataGridViewColumn, endColumn As DataGridViewColumn) As Integer
         Dim count As Integer = 0
         Dim column As DataGridViewColumn = startColumn
         ' Columns are walked in display order. endColumn must not be Nothing.
         Do While column IsNot Nothing AndAlso column.DisplayIndex <= endColumn.DisplayIndex
             count += 1
-            column = Columns.GetNextColumn(column, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+            column = NextVisibleColumn(column)
         Loop
         Return count
     End Function
@@ -1012,7 +1017,7 @@ Partial Public Class EvvezoDataGridView
     Private Function CheckAvailableCells(ByRef topLeftCell As DataGridViewCell, requiredColumns As Integer, requiredRows As Integer) As String
         ' Columns are counted from the target column to the last visible column. Hidden columns
         ' are skipped and do not count as paste room.
-        If CountVisibleColumns(topLeftCell.OwningColumn, Columns.GetLastColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None)) < requiredColumns Then
+        If CountVisibleColumns(topLeftCell.OwningColumn, Columns.Cast(Of DataGridViewColumn).Where(Function(col) col.Visible).OrderBy(Function(col) col.DisplayIndex).LastOrDefault) < requiredColumns Then
             Return "There are not enough columns to paste the data."
         End If
 
@@ -1178,7 +1183,7 @@ Partial Public Class EvvezoDataGridView
                 targetRow = Rows(targetRowIndex)
                 For colOffset = 0 To numColumns - 1
                     If colOffset > 0 Then
-                        targetColumn = Columns.GetNextColumn(targetColumn, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                        targetColumn = NextVisibleColumn(targetColumn)
                     Else
                         targetColumn = topLeftCell.OwningColumn
                     End If
@@ -1242,7 +1247,7 @@ Partial Public Class EvvezoDataGridView
                 targetRow = Rows(targetRowIndex)
                 For colOffset = 0 To numColumns - 1
                     If colOffset > 0 Then
-                        targetColumn = Columns.GetNextColumn(targetColumn, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                        targetColumn = NextVisibleColumn(targetColumn)
                     Else
                         targetColumn = topLeftCell.OwningColumn
                     End If
@@ -1353,7 +1358,7 @@ Partial Public Class EvvezoDataGridView
                     Item(column.Index, rowIndex).Selected = True
                     rowIndex = Rows.GetNextRow(rowIndex, DataGridViewElementStates.Visible)
                 Loop
-                column = Columns.GetNextColumn(column, DataGridViewElementStates.Visible, DataGridViewElementStates.None)
+                column = NextVisibleColumn(column)
             Loop
             AutoSizeColumnsMode = originalAutoSizeMode
         End If

@@ -146,12 +146,18 @@ Partial Public MustInherit Class EvvezoDropDownBrowseButtonControl
     ''' fixed height and the combo/button widths. Select(0, 0) clears any text selection left in the
     ''' combo box.
     ''' </summary>
+    ' Mono lays a docked parent out again inside this handler's resize, which resizes this control again.
+    Private m_Resizing As Boolean
     Private Sub EvvezoDropDownBrowseButtonControl_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
+        If m_Resizing Then Exit Sub
         Try
+            m_Resizing = True
             Me.Size = Me.Size
             Me.ComboBoxControl.Select(0, 0)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(False, ex, "", Nothing)
+        Finally
+            m_Resizing = False
         End Try
     End Sub
 

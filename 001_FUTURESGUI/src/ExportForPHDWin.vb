@@ -211,7 +211,7 @@ Friend Class ExportForPHDWin
                     Next subRun
                 Case FUTURES.Core.DatabaseRun.RunTypes.Model
                     'Run is a standalone model
-                    WriteCaseProfiles(futureRun, futureRun.ParentRun)
+                    For Each subRun As Core.DatabaseRun In futureRun.GetProfileRuns : WriteCaseProfiles(subRun, futureRun) : Next
             End Select
 
             ' Encoding.ASCII writes any non-ASCII character in names or paths as '?'.

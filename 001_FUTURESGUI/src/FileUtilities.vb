@@ -301,7 +301,7 @@ Module FileUtilities
     Public Function ftDirectory(ByRef FileAddress As String) As String
         ' Returns the directory address of a file or DB Item
         Dim slashPos As Integer
-        slashPos = InStrRev(FileAddress, "\")
+        slashPos = Math.Max(InStrRev(FileAddress, "\"), InStrRev(FileAddress, "/")) ' a chosen file's path has "/" under Mono
         ftDirectory = Left(FileAddress, slashPos - 1)
     End Function
 

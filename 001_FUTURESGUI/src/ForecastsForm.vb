@@ -485,6 +485,7 @@ Public Class ForecastsForm
                     If String.IsNullOrWhiteSpace(dgv.Item(e.ColumnIndex, e.RowIndex).Value) Then Exit Sub
                     ' The text is rewritten as a Double, so "0.50" is stored as 0.5. Blank cells
                     ' are left as they are.
+                    If TypeOf dgv.Item(e.ColumnIndex, e.RowIndex).Value Is Double Then Exit Sub ' Mono raises this event even for an unchanged value
                     dgv.Item(e.ColumnIndex, e.RowIndex).Value = Val(dgv.Item(e.ColumnIndex, e.RowIndex).Value)
             End Select
         Catch ex As Exception

@@ -303,6 +303,11 @@ Public Class JobServerForm
         End Try
     End Sub
 
+    ' The timer is no component of the form, so it would go on refreshing the closed (disposed) form.
+    Private Sub JobServerForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        refreshTimer.Dispose()
+    End Sub
+
     Private Sub JobsEvvezoDataGridView_SelectionChanged(sender As Object, e As EventArgs) Handles JobsEvvezoDataGridView.SelectionChanged
         Try
             If m_suppressSelectionChangedEvent Then Return

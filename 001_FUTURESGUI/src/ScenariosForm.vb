@@ -174,8 +174,8 @@ Public Class ScenariosForm
             Dim dgv As EvvezoDataGridView = CType(sender, EvvezoDataGridView)
             Select Case e.ColumnIndex
                 Case columnIndices.ReservesProbability, columnIndices.RatesProbability, columnIndices.DurationsProbability
-                    If String.IsNullOrWhiteSpace(CStr(dgv(e.ColumnIndex, e.RowIndex).Value)) Then
-                        Exit Sub
+                    If String.IsNullOrWhiteSpace(CStr(dgv(e.ColumnIndex, e.RowIndex).Value)) OrElse TypeOf dgv(e.ColumnIndex, e.RowIndex).Value Is Double Then
+                        Exit Sub ' a Double is already parsed (Mono raises this event even for an unchanged value)
                     Else
                         ' Replaces the typed text with the parsed Double, so "0.50" is stored as
                         ' 0.5.

@@ -966,8 +966,9 @@ Partial Public Class TableEditFormDataBound
     Private Sub TableEditFormDataBound_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Closing through OK or Cancel has already accepted or undone the edits, so no
-            ' question is asked.
-            If m_IsClosingFromButton Then Exit Sub
+            ' question is asked. Under Mono the OK button's DialogResult closes the form before
+            ' its Click handler (which accepts the edits) runs.
+            If m_IsClosingFromButton OrElse DialogResult = DialogResult.OK Then Exit Sub
             Dim userAction As DialogResult =
                 EvvezoTaskDialog.EvvezoMessageBox.Show($"Do you want to save the current edits on {Me.Text}?", Me.Text, MessageBoxButtons.YesNoCancel)
             Select Case userAction

@@ -573,18 +573,17 @@ Public Class TableEditNodeForm
         AddColumn("Extrapolate VFP Table", ColumnTypes.Check, ThisGroup)
         AddColumn("Manifold Pressure Constraint Type", ColumnTypes.ComboBox, ThisGroup)
         AddColumn("Pressure Constraint at Manifold", ColumnTypes.Text, ThisGroup, m_UnitLabel.PressureAbs)
-        ' This name differs in letter case from the "Line-end" texts used in the read and write.
-        ' DataGridView looks up columns by name without regard to case, so the lookups still
-        ' match. The same holds for the "To"/"to" and "Of"/"of" names below.
-        AddColumn("Line-End Pressure Constraint Type", ColumnTypes.ComboBox, ThisGroup)
-        AddColumn("Pressure Constraint at Line-End", ColumnTypes.Text, ThisGroup, m_UnitLabel.PressureAbs)
+        ' Names are spelt as the read and write look them up: Mono's DataGridView matches column
+        ' names with regard to letter case. The same holds for the "to" and "of" names below.
+        AddColumn("Line-end Pressure Constraint Type", ColumnTypes.ComboBox, ThisGroup)
+        AddColumn("Pressure Constraint at Line-end", ColumnTypes.Text, ThisGroup, m_UnitLabel.PressureAbs)
         AddColumn("Controllable Pressure Drop", ColumnTypes.Check, ThisGroup)
         AddColumn("Bhp Constant", ColumnTypes.Number, ThisGroup, m_UnitLabel.PressureAbs)
         AddColumn("dBhp/dThp", ColumnTypes.Number, ThisGroup, m_UnitLabel.PressureToPressureRatio)
         AddColumn("dBhp/dOil", ColumnTypes.Number, ThisGroup, m_UnitLabel.PressurePerLiquidRate)
         AddColumn("dBhp/dWater", ColumnTypes.Number, ThisGroup, m_UnitLabel.PressurePerLiquidRate)
         AddColumn("dBhp/dGas", ColumnTypes.Number, ThisGroup, m_UnitLabel.PressurePerGasRate)
-        AddColumn("Scale rate constraints To pressure", ColumnTypes.Check, ThisGroup)
+        AddColumn("Scale rate constraints to pressure", ColumnTypes.Check, ThisGroup)
         AddColumn("Scaling Reference Pressure", ColumnTypes.Number, ThisGroup, m_UnitLabel.PressureAbs)
         AddColumn("Scaling Fraction at Zero Pressure", ColumnTypes.Number, ThisGroup)
 
@@ -605,17 +604,17 @@ Public Class TableEditNodeForm
         AddColumn("Apply Fluid Conversion", ColumnTypes.Check, ThisGroup)
         ' The read and write use "Gas to Gas" and similar names. These match because DataGridView
         ' column lookup ignores case.
-        AddColumn("Gas To Gas", ColumnTypes.Number, ThisGroup, "V/V")
-        AddColumn("Gas To Oil", ColumnTypes.Number, ThisGroup, m_UnitLabel.LiqToGasRatio)
-        AddColumn("Gas To Water", ColumnTypes.Number, ThisGroup, m_UnitLabel.LiqToGasRatio)
+        AddColumn("Gas to Gas", ColumnTypes.Number, ThisGroup, "V/V")
+        AddColumn("Gas to Oil", ColumnTypes.Number, ThisGroup, m_UnitLabel.LiqToGasRatio)
+        AddColumn("Gas to Water", ColumnTypes.Number, ThisGroup, m_UnitLabel.LiqToGasRatio)
         AddColumn(TransFactorColumnName("Gas", "Udf"), ColumnTypes.Number, ThisGroup, ParentModel.UdfGasWeightUnitsString)
-        AddColumn("Oil To Gas", ColumnTypes.Number, ThisGroup, m_UnitLabel.GasToLiqRatio)
-        AddColumn("Oil To Oil", ColumnTypes.Number, ThisGroup, "V/V")
-        AddColumn("Oil To Water", ColumnTypes.Number, ThisGroup, "V/V")
+        AddColumn("Oil to Gas", ColumnTypes.Number, ThisGroup, m_UnitLabel.GasToLiqRatio)
+        AddColumn("Oil to Oil", ColumnTypes.Number, ThisGroup, "V/V")
+        AddColumn("Oil to Water", ColumnTypes.Number, ThisGroup, "V/V")
         AddColumn(TransFactorColumnName("Oil", "Udf"), ColumnTypes.Number, ThisGroup, ParentModel.UdfLiquidWeightUnitsString)
-        AddColumn("Water To Gas", ColumnTypes.Number, ThisGroup, m_UnitLabel.GasToLiqRatio)
-        AddColumn("Water To Oil", ColumnTypes.Number, ThisGroup, "V/V")
-        AddColumn("Water To Water", ColumnTypes.Number, ThisGroup, "V/V")
+        AddColumn("Water to Gas", ColumnTypes.Number, ThisGroup, m_UnitLabel.GasToLiqRatio)
+        AddColumn("Water to Oil", ColumnTypes.Number, ThisGroup, "V/V")
+        AddColumn("Water to Water", ColumnTypes.Number, ThisGroup, "V/V")
         AddColumn(TransFactorColumnName("Water", "Udf"), ColumnTypes.Number, ThisGroup, ParentModel.UdfLiquidWeightUnitsString)
         AddColumn(TransFactorColumnName("Udf", "Gas"), ColumnTypes.Number, ThisGroup, ParentModel.UdfTransformationToGasUnitsString)
         AddColumn(TransFactorColumnName("Udf", "Oil"), ColumnTypes.Number, ThisGroup, ParentModel.UdfTransformationToLiquidUnitsString)
@@ -627,7 +626,7 @@ Public Class TableEditNodeForm
         AddColumn("Supplies lift-gas from production", ColumnTypes.Check, ThisGroup)
         AddColumn("Lift-gas supply method", ColumnTypes.ComboBox, ThisGroup)
 
-        AddColumn("Source Of Greenhouse Gases (GHG)", ColumnTypes.Check, ThisGroup)
+        AddColumn("Source of Greenhouse Gases (GHG)", ColumnTypes.Check, ThisGroup)
         AddColumn("Calculate from composition", ColumnTypes.Check, ThisGroup)
         AddColumn("GHG from Gas", ColumnTypes.Number, ThisGroup, m_UnitLabel.GhgPerGasVol)
         AddColumn("GHG from Oil", ColumnTypes.Number, ThisGroup, m_UnitLabel.GhgPerLiquidVol)
@@ -641,10 +640,10 @@ Public Class TableEditNodeForm
         AddColumn("Shape", ColumnTypes.ShapeList, ThisGroup)
         AddColumn("Fill Color", ColumnTypes.ColorList, ThisGroup)
         AddColumn("Size", ColumnTypes.Number, ThisGroup)
-        AddColumn("Line To Parent - Color", ColumnTypes.ColorList, ThisGroup)
-        AddColumn("Line To Parent - Width", ColumnTypes.Number, ThisGroup)
-        AddColumn("Line To Step-Parent - Color", ColumnTypes.ColorList, ThisGroup)
-        AddColumn("Line To Step-Parent - Width", ColumnTypes.Number, ThisGroup)
+        AddColumn("Line to Parent - Color", ColumnTypes.ColorList, ThisGroup)
+        AddColumn("Line to Parent - Width", ColumnTypes.Number, ThisGroup)
+        AddColumn("Line to Step-Parent - Color", ColumnTypes.ColorList, ThisGroup)
+        AddColumn("Line to Step-Parent - Width", ColumnTypes.Number, ThisGroup)
         ' The base class adds its columns after the node-specific ones.
         MyBase.CreateTableSpecificColumns()
     End Sub

@@ -24,7 +24,7 @@ Public Class UncompressProfilesForm
 
 
         m_ProfilesCollection = New List(Of DatabaseProductionProfile)
-        DatabaseBrowseControl.Initialize("Databases")
+        DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open)
 
         DBItemBrowseControl.Initialize(ftrBrowserMode.Open, "Open")
         Dim m As Model = frmMainV2.Instance.GetActiveModel()

@@ -616,8 +616,10 @@ Partial Public Class frmMainV2
         Catch ex As Exception
 
         Finally
-            FuturesCoreApp = Nothing
-            FuturesAppInGUI = Nothing
+            If Not e.Cancel Then ' a cancelled exit keeps the program running
+                FuturesCoreApp = Nothing
+                FuturesAppInGUI = Nothing
+            End If
         End Try
 
     End Sub

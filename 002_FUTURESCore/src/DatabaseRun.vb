@@ -1116,7 +1116,7 @@ Public Class DatabaseRun
                             For Each R As DataRow In OldDatatable.Rows
                                 For i = 0 To OldDatatable.Columns.Count - 1
                                     NameOfOldColumn = OldDatatable.Columns.Item(i).ColumnName
-                                    If PreviousMemberOriginalDatabaseColumns(i) <> -1 AndAlso (LCase(NameOfOldColumn) <> "folderid" And LCase(NameOfOldColumn) <> "parentid" And LCase(NameOfOldColumn) <> "assetparent") And (LCase(NameOfOldColumn) <> "run" Or Not CopyingAcrossDatabases) Then
+                                    If PreviousMemberOriginalDatabaseColumns(i) <> -1 AndAlso (LCase(NameOfOldColumn) <> "folderid" And LCase(NameOfOldColumn) <> "parentid" And LCase(NameOfOldColumn) <> "assetparent") And (LCase(NameOfOldColumn) <> "run" Or CopyingAcrossDatabases) Then
                                         newsqlInsertion.ChangeValue(PreviousMemberOriginalDatabaseColumns(i), R.Item(i))
                                     End If
                                 Next
@@ -1179,7 +1179,7 @@ Public Class DatabaseRun
                             For i = 0 To OldDatatable.Columns.Count - 1
                                 NameOfOldColumn = OldDatatable.Columns.Item(i).ColumnName
                                 If PreviousMemberOriginalDatabaseColumns(i) <> -1 AndAlso (LCase(NameOfOldColumn) <> "folderid" And LCase(NameOfOldColumn) <> "parentid" And LCase(NameOfOldColumn) <> "assetparent") _
-                                    And (LCase(NameOfOldColumn) <> "run" Or Not CopyingAcrossDatabases) Then
+                                    And (LCase(NameOfOldColumn) <> "run" Or CopyingAcrossDatabases) Then
                                     newsqlInsertion.ChangeValue(PreviousMemberOriginalDatabaseColumns(i), R.Item(i))
                                 End If
                             Next

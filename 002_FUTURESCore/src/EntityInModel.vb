@@ -452,6 +452,8 @@ Public MustInherit Class EntityInModel
 
     Public Overridable Sub NotifyPropertyChanged(<CallerMemberName> Optional propertyName As String = "")
         RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+        ' The model passes the change on to its views (maps, tables), as Category and QuickView notify it.
+        m_ParentModel?.RaiseEntityChanged(New FUTURESEventArgs(Me, propertyName))
     End Sub
 #End Region
 

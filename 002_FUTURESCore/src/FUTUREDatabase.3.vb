@@ -174,12 +174,11 @@ Partial Public Class FUTUREDatabase
             ' The format is written as one above MinDBformatToOpen. If that minimum were 5, the
             ' row would get 6, and m_PriorDbFormat below gets the same value.
             TheInserter.AddField("DBformat", MinDBformatToOpen + 1, FutureDataType.ftInteger)
-            ' Set the date of last maintenance way back
-            TheInserter.AddField("DateOfLastMaintenance", #1/1/1900#, FutureDataType.ftDate)
+            ' Set the date of last maintenance way back (a database made now: the time it was made)
+            TheInserter.AddField("DateOfLastMaintenance", m_DateOfLastMaintenance, FutureDataType.ftDate)
             TheInserter.SubmitSingleRecordImmediately()
             m_PriorDbFormat = MinDBformatToOpen + 1
             m_BackupFolderID = ""
-            m_DateOfLastMaintenance = #1/1/1900#
         End If
         ' The flag is only ever set to True here and never cleared, so it stays True on later
         ' calls.
@@ -267,6 +266,8 @@ Partial Public Class FUTUREDatabase
         Dim LicenseCodeCol = New ColumnSpecification(m_DbPropertiesTable, FutureDataType.ftInteger, "LicenseCode")
 
         m_DbPropertiesTable.UpdateDatabase()
+        ' A database made just now is not due for maintenance (see GetDataBaseProperties).
+        m_DateOfLastMaintenance = If(m_DbPropertiesTable.NewlyCreated, Now, #1/1/1900#)
     End Sub
 
     ''' <summary>

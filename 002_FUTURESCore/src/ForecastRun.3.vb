@@ -582,5 +582,44 @@ Me.ForecastDefinition.DurationsSumProbability.ToString("G3") &
 
     End Sub
 
+    Private Sub ApplyStandardForecast(clearCoreOnly As Boolean)
+
+        ' The core forecast runs first, because current rates and rate increase factors are then
+        ' worked out for the scenarios.
+        ApplyStandardCoreForecast(clearCoreOnly)
+
+        'Now do current rates and rate increase factors
+        ApplyCalculationOfCurrentRatesAndReservesForScenarios()
+    End Sub
+
+    ''' <summary>
+    ''' The standard (not stochastic) forecast: each well's forecast properties take back the rate and
+    ''' reserves multipliers of its scenario in the model, undoing any stochastic scaling; with
+    ''' clearCoreOnly only the UR limits worked out from them are cleared.
+    ''' </summary>
+    Private Sub ApplyStandardCoreForecast(clearCoreOnly As Boolean)
+        For Each Well In WellElements()
+            With Well.ForecastProperties
+                If Not clearCoreOnly Then
+                    Dim InModel = DirectCast(Well.PropertiesInScenarioInModel, WellProperties)
+                    .RateMultiplier = InModel.RateMultiplier
+                    .ReservesMultiplier = InModel.ReservesMultiplier
+                End If
+                .RequireReCalculationOfOilAndGasUrLimits()
+            End With
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Works out afresh, from each scenario's properties, the current (prediction-start) rates and the
+    ''' reserves of the wells that take part in stochastic rates or reserves: their distributions.
+    ''' </summary>
+    Private Sub ApplyCalculationOfCurrentRatesAndReservesForScenarios()
+        For Each Well In WellElements()
+            If Well.IsSuitableForStochasticRatesCalculation Then Well.SetUpRatesDistribution()
+            If Well.IsSuitableForStochasticReservesCalculation Then Well.SetUpReservesDistribution()
+        Next
+    End Sub
+
 
 End Class

@@ -456,6 +456,7 @@ Partial Public Class ForecastRun
 
             Dim reservoir As New Reservoir(DirectCast(Me, Model), SourceReservoir.Name)
             SourceReservoir.CopySettingsTo(reservoir)
+            If SourceReservoir.HCField IsNot Nothing Then reservoir.HCField = HCFieldFoundFromName(SourceReservoir.HCField.Name, False)
         Next
 
         For Each SourceNetwork As Network In Me.ParentModel.GetNetworksWithProductionFirst

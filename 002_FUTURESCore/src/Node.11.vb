@@ -503,6 +503,11 @@ Partial Public Class Node
 		End Get
 	End Property
 
+	''' <summary>A change of the pictogram's look is a change of the node, so that its map picture follows.</summary>
+	Private Sub m_PictogramProps_PictogramPropertyChanged(propertyName As String) Handles m_PictogramProps.PictogramPropertyChanged
+		NotifyPropertyChanged(propertyName)
+	End Sub
+
 	Private ReadOnly Property Name1 As String Implements IEntityWithPrimaryDiagram.Name
 		Get
 			Return MyBase.Name

@@ -129,6 +129,8 @@ Partial Public Class Node
                 ResultsProfile.Flare.Cumulative(TimeIndex) += RatesCD.Flare * FactorForEachStreamInTimestep
             End If
         End If
+        ' The well's production model moves on by the step's production.
+        If TypeOf Me Is Well Then AsWellSegment.ForecastProperties.ProductionModel.UpdateIndexVariables(TimeIndex, AsWellSegment.ReservesMultiplierAfterPlannedChangesAndInfillWellsAndReservoirEffects)
 
         UpdateResultsProfileCapacities(TimeIndex)
 

@@ -612,6 +612,37 @@ Public Class ProductionModel
             GasDeclineModel.MoveToPointOnCurves_CumHC(.CumProdGasAtPredStart)
         End With
         If m_ProductionModelType = ProductionModelTypes.Table AndAlso Not Table.NoDataAvailable Then Table.ValueOfIndexVariable = Table.StartValue
+        If m_ProductionModelType = ProductionModelTypes.Decline AndAlso GasOptionWithDecline = GasOptionsWithDecline.FglrTrend Then FGLRmodel.UpdateFGLR(OilWaterDeclineModel.PrimaryDeclineModel.CumulativeLiquidFromStartOfPlateau)
+    End Sub
+
+    ''' <summary>
+    ''' Moves the models on over the time step ending at TimeIndex: the cumulative each follows
+    ''' advances by the parent's production in the step over ReservesMultiplier (the models'
+    ''' cumulatives are those without it, as Well.AllocateInfillAcceleratedUR reads them).
+    ''' </summary>
+    Friend Sub UpdateIndexVariables(TimeIndex As Integer, ReservesMultiplier As Double)
+        With ParentMsEntity.ResultsProfile
+            Dim Inc = Function(A As DatabaseProductionProfile.RateAndCumulativeArray()) A.Sum(Function(C) C.Cumulative(TimeIndex) - C.Cumulative(TimeIndex - 1)) / ReservesMultiplier
+            Select Case m_ProductionModelType
+                Case ProductionModelTypes.Decline
+                    OilWaterDeclineModel.MoveToPointOnCurves_CumHC(CumulativeOilForCurrentValueOfIndexVariable + Inc({ .Oil}))
+                    If UsingGasDecline Then GasDeclineModel.MoveToPointOnCurves_CumHC(GasDeclineModel.CumHydrocarbon + Inc({ .ProdGas}))
+                    If GasOptionWithDecline = GasOptionsWithDecline.FglrTrend Then FGLRmodel.UpdateFGLR(OilWaterDeclineModel.PrimaryDeclineModel.CumulativeLiquidFromStartOfPlateau)
+                Case ProductionModelTypes.GasOnly : GasDeclineModel.MoveToPointOnCurves_CumHC(GasDeclineModel.CumHydrocarbon + Inc({ .ProdGas}))
+                Case ProductionModelTypes.Table
+                    If Table.NoDataAvailable Then Return
+                    Select Case Table.IndexVariable
+                        Case TableIndexVariables.ftOperatingDays : Table.ValueOfIndexVariable += .CumulativeOperatingDays(TimeIndex) - .CumulativeOperatingDays(TimeIndex - 1)
+                        Case TableIndexVariables.ftOil : Table.ValueOfIndexVariable += Inc({ .Oil})
+                        Case TableIndexVariables.ftProdGas : Table.ValueOfIndexVariable += Inc({ .ProdGas})
+                        Case TableIndexVariables.ftWater : Table.ValueOfIndexVariable += Inc({ .Water})
+                        Case TableIndexVariables.ftLiquid : Table.ValueOfIndexVariable += Inc({ .Oil, .Water})
+                        Case TableIndexVariables.ftFluid : Table.ValueOfIndexVariable += Inc({ .Oil, .Water, .ProdGas})
+                        Case TableIndexVariables.ftInjectionWater : Table.ValueOfIndexVariable += Inc({ .InjectionWater})
+                        Case TableIndexVariables.ftInjectionGas : Table.ValueOfIndexVariable += Inc({ .InjectionGas})
+                    End Select
+            End Select
+        End With
     End Sub
 
     ''' <summary>An injection well cannot use production declines: it is given a constant PI.</summary>

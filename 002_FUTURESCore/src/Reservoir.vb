@@ -617,11 +617,22 @@ Partial Public Class Reservoir
     End Sub
 
     ''' <summary>
+    ''' A reservoir goes with its wells (as the GUI's delete prompt, a field's deletion and a cut reservoir's paste expect).
+    ''' </summary>
+    Protected Overrides Sub Delete_EntitySpecific()
+        For Each WellSegment In WellSegments.ToArray
+            WellSegment.Delete(m_UserEditSpecificallyForDeletingThisEntity)
+        Next
+        MyBase.Delete_EntitySpecific()
+    End Sub
+
+    ''' <summary>
     ''' Results at TimeIndex - 1 hold the pressure. Out pressure is written only when the pressure
     ''' exceeds 1, and is otherwise left as it was.
     ''' </summary>
     Protected Overrides Sub UpdateCumulatives_EntitySpecificPortion(ByVal TimeIndex As Integer)
         MyBase.UpdateCumulatives_EntitySpecificPortion(TimeIndex)
+        Me.ForecastProperties.ProductionModel.UpdateIndexVariables(TimeIndex, 1.0)
         Dim Pressure = Me.ForecastProperties.Pressure
         Me.ResultsProfile.ReservoirOrInPressure(TimeIndex - 1) = Pressure
         If Pressure > 1 Then Me.ResultsProfile.OutPressure(TimeIndex - 1) = (Pressure / Me.ForecastProperties.MaterialBalance.Zfact(Pressure))
@@ -833,7 +844,12 @@ Partial Public Class Reservoir
             Return m_PictogramProps
         End Get
     End Property
-    Private m_PictogramProps As PictogramModel
+    Private WithEvents m_PictogramProps As PictogramModel
+
+    ''' <summary>A change of the pictogram's look is a change of the reservoir, so that its map picture follows (as Node).</summary>
+    Private Sub m_PictogramProps_PictogramPropertyChanged(propertyName As String) Handles m_PictogramProps.PictogramPropertyChanged
+        NotifyPropertyChanged(propertyName)
+    End Sub
 
     Private ReadOnly Property NameForPrimaryDiagram As String Implements IEntityWithPrimaryDiagram.Name
         Get

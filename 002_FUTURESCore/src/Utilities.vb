@@ -970,6 +970,8 @@ CheckBounds:
             DateResult = CType(Expression, Date)
             ' Dates are returned as their OLE Automation serial number, e.g. 1 Jan 1900 gives 2.
             Return DateResult.ToOADate  ' is numeric value because that is how dates are stored internally
+        ElseIf Not IsNumeric(Expression) AndAlso IsDate(stringExpression) Then
+            Return CDate(stringExpression).ToOADate ' a date read back as text (SQLite stores dates as TEXT)
         ElseIf Not IsNumeric(Expression) Then
             ' reverse substitution of double in case this is needed
             Expression = ConvertFromGlobalDecimalSeparatorInString(stringExpression)

@@ -34,7 +34,7 @@ Namespace LargeXlsx
             Return Put(If(value Is Nothing, CType(Blank.Value, XLCellValue), value))
         End Function
         Public Function Write(value As Double) As XlsxWriter
-            Return Put(value)
+            Return Put(If(Double.IsNaN(value) OrElse Double.IsInfinity(value), CType(XLError.NumberInvalid, XLCellValue), value)) ' #NUM! in the cell
         End Function
         Public Function Write(value As Date) As XlsxWriter
             Return Put(value)

@@ -110,11 +110,10 @@ Namespace Syncfusion.Windows.Forms.Tools
 
     ''' <summary>The tabs of the docked controls; with ShowTabCloseButton each tab draws a close glyph.</summary>
     Public Class DockTabControl
-        Inherits TabControl
+        Inherits TabControlAdv
         Private m_ShowClose As Boolean
         Friend Event CloseClicked(page As DockHost)
         Public Property ShowCloseButtonForActiveTabOnly As Boolean
-        Public Property ShowSeparator As Boolean
 
         Public Property ShowTabCloseButton As Boolean
             Get
@@ -141,12 +140,6 @@ Namespace Syncfusion.Windows.Forms.Tools
             Dim r = GetTabRect(e.Index)
             TextRenderer.DrawText(e.Graphics, TabPages(e.Index).Text, Font, New Rectangle(r.X + 4, r.Y, r.Width - 20, r.Height), ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left)
             If ShowsGlyph(e.Index) Then TextRenderer.DrawText(e.Graphics, "×", Font, CloseGlyph(e.Index), ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
-        End Sub
-
-        ' Mono leaves the page that moves into the selected place hidden (its selected index is not yet updated here).
-        Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
-            MyBase.OnControlRemoved(e)
-            If SelectedIndex < TabCount AndAlso SelectedTab IsNot e.Control Then SelectedTab?.Show()
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)

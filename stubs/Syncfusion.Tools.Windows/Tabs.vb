@@ -53,10 +53,10 @@ Namespace Syncfusion.Windows.Forms.Tools
             End Set
         End Property
 
-        ' Mono leaves the page that moves into the selected place hidden.
+        ' Mono leaves the page that moves into the selected place hidden (its selected index is not yet updated here).
         Protected Overrides Sub OnControlRemoved(e As ControlEventArgs)
             MyBase.OnControlRemoved(e)
-            If SelectedTab IsNot e.Control Then SelectedTab?.Show()
+            If SelectedIndex < TabCount AndAlso SelectedTab IsNot e.Control Then SelectedTab?.Show()
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -241,7 +241,16 @@ Namespace Syncfusion.XlsIO
                 Next
                 dt.Rows.Add(row)
             Next
-            Return dt
+            ' A column whose non-blank values are all of one type (text, number, date) takes that type.
+            Dim typed = dt.Clone
+            For j = 0 To dt.Columns.Count - 1
+                Dim ts = dt.Rows.Cast(Of DataRow).Where(Function(x) Not x.IsNull(j)).Select(Function(x) x(j).GetType).Distinct.ToList
+                If ts.Count = 1 Then typed.Columns(j).DataType = ts(0)
+            Next
+            For Each dr As DataRow In dt.Rows
+                typed.ImportRow(dr)
+            Next
+            Return typed
         End Function
 
         ''' <summary>Writes the table (with its column names first when includeHeader) from the one-based

@@ -711,6 +711,12 @@ Namespace Steema.TeeChart
             m_Zooming = Not taken AndAlso e.Button = System.Windows.Forms.MouseButtons.Left AndAlso Zoom.Direction <> ZoomDirections.None AndAlso Chart.PlotRect.Contains(e.Location)
             m_Panning = Not taken AndAlso e.Button = System.Windows.Forms.MouseButtons.Right AndAlso Panning.Allow <> ScrollModes.None
             MyBase.OnMouseDown(e)
+            ' A series is clicked on the press (after MouseDown), as TeeChart does: a context menu it opens takes the release.
+            Dim idx As Integer, s = Chart.SeriesAt(e.X, e.Y, idx)
+            If s Is Nothing Then Return
+            Dim te As New Drawing.MouseEventArgs(e)
+            s.RaiseClick(te)
+            RaiseEvent ClickSeries(Me, s, idx, te)
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As System.Windows.Forms.MouseEventArgs)
@@ -749,15 +755,6 @@ Namespace Steema.TeeChart
             End If
             m_Panning = False
             MyBase.OnMouseUp(e)
-        End Sub
-
-        Protected Overrides Sub OnMouseClick(e As System.Windows.Forms.MouseEventArgs)
-            MyBase.OnMouseClick(e)
-            Dim idx As Integer, s = Chart.SeriesAt(e.X, e.Y, idx)
-            If s Is Nothing Then Return
-            Dim te As New Drawing.MouseEventArgs(e)
-            s.RaiseClick(te)
-            RaiseEvent ClickSeries(Me, s, idx, te)
         End Sub
 
         Protected Overrides Sub Dispose(disposing As Boolean)

@@ -67,10 +67,11 @@ Public Class CalculationTests
     <Fact>
     Public Sub WritesTheWellsOilRateToASpreadsheetExport()
         Dim Book = Path.Combine(Path.GetTempPath, "FUTURES_Export_" & Guid.NewGuid.ToString("N") & ".xlsx")
+        Dim Rates As Double() = Nothing
         Try
             InTempDatabase(
                 Sub(F)
-                    CalculatedWellOilRates(F,
+                    Rates = CalculatedWellOilRates(F,
                         Sub(M)
                             Dim Wb = ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book)
                             Dim Dates = ADONETUtilities.GetRangeSSG(ADONETUtilities.FindOrCreateExcelSheetSSG(Wb, "Forecast", True), 1, 1, 3, 1)
@@ -89,8 +90,11 @@ Public Class CalculationTests
                         End Sub, 1000)
                 End Sub)
             Dim Sheet = ADONETUtilities.GetSpreadsheetGearWorkbook(Book).Worksheets("Forecast")
-            Assert.Equal(1000.0, CDbl(Sheet.Cells(0, 1).Value), 3)
-            Assert.Equal(1000.0, CDbl(Sheet.Cells(1, 1).Value), 3)
+            ' The declining monthly rates, averaged over each year (months differ by a few days: within 0.1 %)
+            For YearIndex = 0 To 1
+                Dim Mean = Rates.Skip(12 * YearIndex).Take(12).Average
+                Assert.InRange(CDbl(Sheet.Cells(YearIndex, 1).Value), Mean * 0.999, Mean * 1.001)
+            Next
         Finally
             File.Delete(Book)
         End Try

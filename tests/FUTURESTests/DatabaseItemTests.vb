@@ -225,20 +225,3 @@ Public Class DatabaseItemTests
     End Sub
 
 End Class
-
-Friend Module TestDatabases
-    ''' <summary>
-    ''' Creates a new .ftrs database (FUTUREApplication.CreateFtrsDatabase) with batch writing switched off meanwhile
-    ''' (the Options setting), so that the maintenance a new database gets when first opened has ended before a model is
-    ''' saved in it: run in the background, it can take a model's rows, written before its Runs row, for orphans.
-    ''' </summary>
-    Function CreateFtrsDatabase(App As FUTUREApplication, FileName As String) As FUTUREDatabase
-        App.DisableBatchWritingToAllDatabases = True
-        Try
-            App.CreateFtrsDatabase(FileName)
-        Finally
-            App.DisableBatchWritingToAllDatabases = False
-        End Try
-        Return App.FutureDatabaseFromAddress(FileName)
-    End Function
-End Module

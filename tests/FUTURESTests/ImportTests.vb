@@ -1,0 +1,377 @@
+' Import-tab jobs (48-57), through the forms the ribbon handlers open: shown non-modally, their controls set and
+' their import button clicked as a user would; the program's message boxes are closed as they come up and kept.
+' The result is read back from the database or the model.
+Imports System.Windows.Forms
+Imports FUTURES.GUI
+Imports Syncfusion.XlsIO
+
+Public Class ImportTests
+
+    ''' <summary>The texts of the message boxes the program showed during the last Dismissing call.</summary>
+    Private ReadOnly Messages As New List(Of String)
+
+    ''' <summary>Runs Act (on this thread) while a timer answers every modal form that comes up (its button named Answer,
+    ''' else closed), keeping its text.</summary>
+    Private Sub Dismissing(Act As Action, Optional Answer As String = "")
+        Messages.Clear()
+        Using T As New Timer With {.Interval = 200}
+            AddHandler T.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                       Dim Fi = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       Messages.Add(f.Text & ": " & If(Fi Is Nothing, String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)), CStr(Fi.GetValue(f))))
+                                       Dim B = Descendants(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = Answer)
+                                       If B Is Nothing Then f.Close() Else B.PerformClick()
+                                   Next
+                               End Sub
+            T.Start()
+            Act()
+            Application.DoEvents()
+        End Using
+    End Sub
+
+    Private Const W1 = "NewWell_1"
+
+    Private Shared Function Descendants(C As Control) As IEnumerable(Of Control)
+        Return C.Controls.Cast(Of Control).SelectMany(Function(x) Descendants(x).Prepend(x))
+    End Function
+
+    ''' <summary>A new .ftrs database with a saved model (a new model's one well, W1) open in the main window, which is made
+    ''' once per process (the forms and the error reporter read it); handed to Test. Files named after the database go too.</summary>
+    Private Sub WithModel(Test As Action(Of Model, FUTUREDatabase))
+        If frmMainV2.Instance Is Nothing Then
+            ' Not shown (its Shown handler asks for the licence PIN): the status reporter that handler makes is set here.
+            GetType(frmMainV2).GetField("m_ProgressReporter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(New frmMainV2, New Progress(Of (Integer, String)))
+        End If
+        Dim App = API.GetFUTURESApp("")
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Import_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Dim M As Model = Nothing
+        Try
+            Dim Db = CreateFtrsDatabase(App, FileName)
+            M = API.CreateNewModel("Imports", Db)
+            M.SaveRunToFile()
+            Db.PauseUntilBackgroundTransactionsExecuted("")
+            frmMainV2.Instance.AddModelGUI(M)
+            Test(M, Db)
+        Finally
+            If M IsNot Nothing Then M.ChangesMadeButNotSaved = False : frmMainV2.Instance.CloseModel(M, False)
+            App.DisposeOfAllDatabasesInUse()
+            For Each F In Directory.GetFiles(Path.GetTempPath, Path.GetFileNameWithoutExtension(FileName) & ".*")
+                File.Delete(F)
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>Writes the rows, from A1 of the first sheet, to a new .xlsx by the XlsIO stand-in; returns its path.</summary>
+    Private Shared Function Xlsx(ParamArray Rows As Object()()) As String
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Import_" & Guid.NewGuid.ToString("N") & ".xlsx")
+        Using E As New ExcelEngine
+            Dim Book = E.Excel.Workbooks.Create({"Sheet1"})
+            For i = 0 To Rows.Length - 1
+                Book.Worksheets("Sheet1").ImportArray(Rows(i), i + 1, 1, False)
+            Next
+            Book.SaveAs(FileName)
+        End Using
+        Return FileName
+    End Function
+
+    Private Shared Function Count(Db As FUTUREDatabase, Sql As String) As Integer
+        Return CInt(Db.OpenDataTable(Sql).Rows(0)(0))
+    End Function
+
+    ''' <summary>Job 49: well tests from Excel (9 columns) into a new WellTest spectre, the open model as history.</summary>
+    <Fact>
+    Public Sub LoadsWellTestsFromExcel()
+        WithModel(
+            Sub(M, Db)
+                Dim Sheet = Xlsx({W1, #2020-01-01#, 100.0, 10.0, 50.0, 5.0, 2000.0, 300.0, 32.0},
+                                 {W1, #2020-02-01#, 90.0, 12.0, 45.0, 5.0, 1900.0, 290.0, 32.0})
+                Using F As New LoadWellTestFromExcelForm(M)
+                    F.Show()
+                    F.ExcelBrowseControl.Text = Sheet
+                    F.ExcelRangeTextBox.Text = "A1:I2"
+                    F.WelltestBrowseControl.Text = "Tests"
+                    F.HistoricalSpectreBrowseControl.Text = M.LongName
+                    Dismissing(Sub() F.OK_Button.PerformClick())
+                End Using
+                Dim Run = Db.DatabaseRunFromLongName("Tests")
+                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+                Assert.Equal(DatabaseRun.RunTypes.WellTestSpectre, Run.RunType)
+                Assert.Equal(2, Count(Db, "SELECT COUNT(*) FROM CumulativesandPressures WHERE Run = '" & Run.ID & "' AND Name = '" & W1 & "'"))
+                Assert.Equal(40.0, CDbl(Db.OpenDataTable("SELECT ProducedGasPerCalendarDay FROM CumulativesandPressures WHERE Run = '" & Run.ID & "' ORDER BY DatePoint").Rows(1)(0)))
+            End Sub)
+    End Sub
+
+    ''' <summary>Imports through a LoadProductionTable form (shown, Source set, the spectre "History" chosen as historical,
+    ''' negative rates set to zero) and returns W1's profile read back from the database.</summary>
+    Private Function ImportHistory(F As LoadProductionTable, Db As FUTUREDatabase, Source As Action) As DatabaseProductionProfile
+        F.Show()
+        F.DatabaseTextBox.Text = Db.Address
+        F.RunNameTextBox.Text = "History"
+        F.HistoricalCheckBox.Checked = True
+        Source()
+        Dismissing(Sub() F.ImportButton.PerformClick(), "No")
+        Dim Run = Db.DatabaseRunFromLongName("History")
+        Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+        Assert.Equal(DatabaseRun.RunTypes.HistoricalSpectre, Run.RunType)
+        Return Run.GetProductionProfile(W1)
+    End Function
+
+    ''' <summary>A production database made by the Sql ({0} and {1} the first days of 2020's first two months, {2} W1): an
+    ''' SQLite file, which GenericDatabaseFromAddress takes as a generic source (no Access or ODBC here).</summary>
+    Private Shared Function SourceDb(Db As FUTUREDatabase, ParamArray Sql As String()) As String
+        Dim Source = Path.ChangeExtension(Db.Address, ".src.ftrs")
+        File.WriteAllBytes(Source, {})
+        Dim Src = FUTUREApplication.Instance.GenericDatabaseFromAddress(Source)
+        Using C = Src.CreateADONETConnection
+            For Each S In Sql
+                Src.Execute(String.Format(S, Src.FormatDateForSQL(#2020-01-01#), Src.FormatDateForSQL(#2020-02-01#), W1), C, True)
+            Next
+        End Using
+        Return Source
+    End Function
+
+    ''' <summary>Job 52: monthly production (time-period volumes) from Excel into a new historical spectre.</summary>
+    <Fact>
+    Public Sub LoadsProductionHistoryFromExcel()
+        WithModel(
+            Sub(M, Db)
+                Dim Sheet = Xlsx({W1, #2020-01-01#, 100.0, 50.0, 10.0, 0.0, 0.0, 0.0, 31.0},
+                                 {W1, #2020-02-01#, 200.0, 60.0, 20.0, 0.0, 0.0, 0.0, 29.0})
+                Using F As New LoadProductionTableFromExcel
+                    Dim P = ImportHistory(F, Db, Sub()
+                                                     F.ExcelFileTextBox.Text = Sheet
+                                                     F.ExcelRangeTextBox.Text = "A1:I2"
+                                                     F.optionTimePeriod.Checked = True
+                                                 End Sub)
+                    Assert.Equal(300.0, P.Oil.Cumulative(UBound(P.DatesArray)))
+                End Using
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 51: the same from a production database's table (an SQLite file as the generic source).</summary>
+    <Fact>
+    Public Sub LoadsProductionHistoryFromADatabase()
+        WithModel(
+            Sub(M, Db)
+                Dim Source = SourceDb(Db, "CREATE TABLE OFM (Well TEXT, OFMdate DATETIME, Oil REAL, TotalGas REAL, Water REAL, GasLift REAL, GasInj REAL, WaterInj REAL, Days REAL)",
+                                      "INSERT INTO OFM VALUES ('{2}', {0}, 100, 50, 10, 0, 0, 0, 31), ('{2}', {1}, 200, 60, 20, 0, 0, 0, 29)")
+                Using F As New LoadProductionTableFromDatabase
+                    Dim P = ImportHistory(F, Db, Sub()
+                                                     F.SourceDBTextBox.Text = Source
+                                                     F.SourceDBQueryTextBox.Text = "OFM"
+                                                 End Sub)
+                    Assert.Equal(300.0, P.Oil.Cumulative(UBound(P.DatesArray)))
+                End Using
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 48: well tests from a production database's table into a new WellTest spectre.</summary>
+    <Fact>
+    Public Sub LoadsWellTestsFromADatabase()
+        WithModel(
+            Sub(M, Db)
+                Dim Source = SourceDb(Db, "CREATE TABLE Tests (Well TEXT, DateOfTest DATETIME, OilRate REAL, WaterRate REAL, TotalGasRate REAL, LiftGasRate REAL, FBHP REAL, FTHP REAL, Choke REAL)",
+                                      "INSERT INTO Tests VALUES ('{2}', {0}, 100, 10, 50, 5, 2000, 300, 32), ('{2}', {1}, 90, 12, 45, 5, 1900, 290, 32)")
+                Using F As New LoadWellTestData
+                    F.Show()
+                    F.OFMDatabaseBrowseControl.Text = Source
+                    F.QueryNameTextBox.Text = "Tests"
+                    F.FuturesDBBrowseControl.Text = Db.Address
+                    F.WelltestSpectreBrowseControl.Text = "Tests"
+                    F.HistoricalSpectreBrowseControl.Text = M.LongName
+                    Dismissing(Sub() F.CommandButtonOK.PerformClick())
+                End Using
+                Dim Run = Db.DatabaseRunFromLongName("Tests")
+                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+                Assert.Equal(2, Count(Db, "SELECT COUNT(*) FROM CumulativesandPressures WHERE Run = '" & Run.ID & "' AND Name = '" & W1 & "'"))
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 50: a simulator summary (RSM, tab-separated as written for Excel) of W1's cumulatives into a spectre
+    ''' named after the file, the file's fields validated as a user leaving them.</summary>
+    <Fact>
+    Public Sub LoadsProductionHistoryFromAnRsmFile()
+        WithModel(
+            Sub(M, Db)
+                Dim Rsm = Path.ChangeExtension(Db.Address, ".RSM")
+                File.WriteAllText(Rsm, String.Join(vbCrLf, "", "TIME" & vbTab & "DATE" & vbTab & "WOPT" & vbTab & "WWPT", "DAYS" & vbTab & vbTab & "SM3" & vbTab & "SM3", vbTab & vbTab & vbTab,
+                                                   vbTab & vbTab & W1 & vbTab & W1, "0" & vbTab & "2020-01-01" & vbTab & "0" & vbTab & "0",
+                                                   "31" & vbTab & "2020-02-01" & vbTab & "100" & vbTab & "10", "60" & vbTab & "2020-03-01" & vbTab & "300" & vbTab & "30") & vbCrLf)
+                Using F As New LoadRSMData
+                    F.Show()
+                    F.DatabaseTextBox.Text = Db.Address
+                    F.RSMTextBox.Text = Rsm
+                    F.ValidateChildren()
+                    F.SelectAllButton.PerformClick()
+                    Dismissing(Sub() F.ImportButton.PerformClick(), "No")
+                End Using
+                Dim Run = Db.DatabaseRunFromLongName(Path.GetFileNameWithoutExtension(Rsm))
+                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+                Dim P = Run.GetProductionProfile(W1)
+                Assert.Equal({300.0, 30.0}, {P.Oil.Cumulative(2), P.Water.Cumulative(2)})
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 56: an image and (ImportSpreadsheetForCalculationsForm) a spreadsheet stored in the database.</summary>
+    <Fact>
+    Public Sub StoresAnImageAndASpreadsheetInTheDatabase()
+        WithModel(
+            Sub(M, Db)
+                Dim Png = Path.ChangeExtension(Db.Address, ".png")
+                Using B As New Drawing.Bitmap(4, 4)
+                    B.Save(Png, Drawing.Imaging.ImageFormat.Png)
+                End Using
+                Using F As New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.ImageFile)
+                    F.Show()
+                    F.DatabaseBrowseControl.Text = Db.Address
+                    F.FileBrowseControl.Text = Png
+                    F.DBItemBrowseControl.Text = "Logo"
+                    Dismissing(Sub() F.OKButton.PerformClick())
+                End Using
+                Dim Image = TryCast(Db.DatabaseItemFromLongName("Logo"), DatabaseImage)
+                Assert.True(Image IsNot Nothing, String.Join("|", Messages))
+                Assert.Equal(File.ReadAllBytes(Png), Image.ImageFile)
+                Dim Sheet = Xlsx({"Rate", 100.0})
+                Using F As New ImportSpreadsheetForCalculationsForm
+                    F.Show()
+                    F.DatabaseBrowseControl.Text = Db.Address
+                    F.ExcelFileBrowseControl.Text = Sheet
+                    F.DBItemBrowseControl.Text = "Calc"
+                    Dismissing(Sub() F.OkButton.PerformClick())
+                End Using
+                Assert.True(Db.DatabaseItemFromLongName("Calc") IsNot Nothing, String.Join("|", Messages))
+                Assert.Equal(File.ReadAllBytes(Sheet), CType(Db.OpenDataTable("SELECT ExcelFile FROM Spreadsheets WHERE Name = 'Calc'").Rows(0)(0), Byte()))
+            End Sub)
+    End Sub
+
+    ''' <summary>An AutoImport file setting W1's oil constraint (a well property, by its presentation model's name) from a
+    ''' production database's table; returns its path.</summary>
+    Private Shared Function AutoImportFile(Db As FUTUREDatabase) As String
+        Dim Import As New AutoImport
+        Import.ImportList.Add(New AutoImportEntitiesInModel With {.Name = "Constraints", .SelectedEntityTypeName = "Well", .EntityNameZeroIndex = 0,
+                              .SourceFileAddress = SourceDb(Db, "CREATE TABLE C (Well TEXT, Oil REAL)", "INSERT INTO C VALUES ('{2}', 1234)"),
+                              .SourceQueryOrRange = "SELECT Well, Oil FROM C", .MappedPropertyNames = New List(Of String) From {"<Ignore>", "OilRateConstraint"}})
+        Dim Xml = Path.ChangeExtension(Db.Address, ".xml")
+        Import.SaveToXMLFile(Xml)
+        Return Xml
+    End Function
+
+    Private Shared Function OilConstraint(M As Model) As Double
+        Return DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios.First), WellProperties).OilConstraint
+    End Function
+
+    ''' <summary>Job 55, from a file: the Core calls of "Run AutoImport from File…" (its file dialog aside).</summary>
+    <Fact>
+    Public Sub RunsAnAutoImportFromAFile()
+        WithModel(
+            Sub(M, Db)
+                Dim Loaded = AutoImport.LoadFromXMLFile(AutoImportFile(Db))
+                Loaded.ModelToApplyTo = M
+                Loaded.RunAll(frmMainV2.Instance.ProgressReporter, Threading.CancellationToken.None)
+                Assert.Equal(1234.0, OilConstraint(M))
+            End Sub)
+    End Sub
+
+    ''' <summary>Jobs 56 and 55: "Load AutoImport To Database…" (ImportItemToDatabaseForm), then the Core calls of "Run
+    ''' AutoImport from Database…" on the item stored.</summary>
+    <Fact>
+    Public Sub StoresAnAutoImportAndRunsItFromTheDatabase()
+        WithModel(
+            Sub(M, Db)
+                Using F As New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.AutoImportFile)
+                    F.Show()
+                    F.DatabaseBrowseControl.Text = Db.Address
+                    F.FileBrowseControl.Text = AutoImportFile(Db)
+                    F.DBItemBrowseControl.Text = "Constraints"
+                    Dismissing(Sub() F.OKButton.PerformClick())
+                End Using
+                Dim Loaded = AutoImport.CreateFromXMLString(Db.DatabaseAutoImportFromLongName("Constraints", True).XMLString)
+                Loaded.ModelToApplyTo = M
+                Loaded.RunAll(frmMainV2.Instance.ProgressReporter, Threading.CancellationToken.None)
+                Assert.Equal(1234.0, OilConstraint(M))
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 57: an Eclipse VFPPROD table (2 rates by 2 tubing-head pressures, field units) into a new pipeline.</summary>
+    <Fact>
+    Public Sub LoadsAVfpTable()
+        WithModel(
+            Sub(M, Db)
+                Dim Vfp = Path.ChangeExtension(Db.Address, ".vfp")
+                File.WriteAllLines(Vfp, {"VFPPROD", "-- table datum FLO WFR GFR THP ALQ UNITS", "1 2000.0 'OIL' 'WCT' 'GOR' 'THP' '' 'FIELD' 'BHP' /",
+                                         "100 200 /", "10 20 /", "0 /", "100 /", "0 /", "1 1 1 1 150 160 /", "2 1 1 1 170 180 /"})
+                Using F As New LoadVFPTables
+                    F.Show()
+                    F.DatabaseBrowseControl.Text = Db.Address
+                    F.VFPFileNameTextBox.Text = Vfp
+                    F.PipelineBrowseControl.Text = "Tubing"
+                    Dismissing(Sub() F.OKButton.PerformClick())
+                End Using
+                Dim Pipe = Db.DatabasePipelineFromLongName("Tubing", False)
+                Assert.True(Pipe IsNot Nothing, String.Join("|", Messages))
+                Assert.Equal({100.0, 200.0}, Pipe.FLO_values)
+                Assert.Equal({150.0, 160.0, 170.0, 180.0}, Pipe.BHP_values)
+            End Sub)
+    End Sub
+
+    ''' <summary>Runs one of the "Create from Excel" forms on a one-row range; the form closes itself with OK on success.</summary>
+    Private Sub CreateFromExcel(F As CreateEntitiesFromExcel, ParamArray Row As Object())
+        Using F
+            F.Show()
+            F.TextWorkbook.Text = Xlsx(Row)
+            F.DataBox.Text = "A1:" & ChrW(64 + Row.Length) & "1"
+            Dismissing(Sub() F.CommandButtonOK.PerformClick())
+            Assert.True(F.DialogResult = DialogResult.OK, String.Join("|", Messages))
+        End Using
+    End Sub
+
+    ''' <summary>Job 54: a well (with a new reservoir and node), a field, a planned change and a curb on the well, an activity
+    ''' group holding it, and (CategoryMembershipFromExcel) its category, created from Excel in the active model.</summary>
+    <Fact>
+    Public Sub CreatesEntitiesFromExcel()
+        WithModel(
+            Sub(M, Db)
+                CreateFromExcel(New CreateWellsFromExcel, "W2", "Res2", "Node2", #2021-01-01#, 1.0)
+                Dim Fields As New CreateOtherEntitiesFromExcel
+                Fields.EntityTypeComboBox.SelectedItem = "Field"
+                CreateFromExcel(Fields, "Field2")
+                CreateFromExcel(New CreatePlannedChangesFromExcel, "Change2", "W2", #2022-01-01#, "choke back")
+                CreateFromExcel(New CreateCurbsFromExcel, "Curb2", "W2", #2022-01-01#, #2023-01-01#, "curb")
+                CreateFromExcel(New CreateActivityGroupsFromExcel, "Drill2", "W2", 30.0)
+                Using F As New CategoryMembershipFromExcel
+                    F.Show()
+                    F.TextWorkbook.Text = Xlsx({"Well", "Area"}, {"W2", "North"})
+                    F.DataBox.Text = "A1:B2"
+                    Dismissing(Sub() F.CommandButtonOK.PerformClick())
+                End Using
+                Dim W2 = Assert.IsType(Of Well)(M.EntityFoundFromName("W2"))
+                Assert.Equal({"Res2", "Node2"}, {W2.ParentReservoir.Name, W2.ParentNode.Name})
+                Assert.IsType(Of HCField)(M.EntityFoundFromName("Field2"))
+                Assert.Same(W2, DirectCast(M.EntityFoundFromName("Change2"), PlannedChange).EntityForModification)
+                Assert.Same(W2, DirectCast(M.EntityFoundFromName("Curb2"), Curb).EntityForModification)
+                Assert.Same(M.EntityFoundFromName("Drill2"), W2.ActivityGroup)
+                Assert.Equal("North", W2.GetCategory(M.CategorisationFoundFromName("Area", False))?.Name)
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 53: "Load properties from Excel" on the active model: wells chosen, a headed range whose columns the
+    ''' form maps by their display names (well name, oil constraint), applied to the first scenario.</summary>
+    <Fact>
+    Public Sub LoadsEntityPropertiesFromExcel()
+        WithModel(
+            Sub(M, Db)
+                Using F As New LoadEntityPropsFromExcel
+                    F.Show()
+                    F.ApplyToEntityComboBox.SelectedIndex = F.ApplyToEntityComboBox.Items.IndexOf(GetType(Well))
+                    F.HasDataHeadersCheckBox.Checked = True
+                    F.FileNameTextBox.Text = Xlsx({"Well Name", "Max Oil Rate"}, {W1, 1234.0})
+                    F.RangeTextBox.Text = "A1:B2"
+                    F.ValidateChildren()
+                    Dismissing(Sub() F.OK_Button.PerformClick(), "OK") ' and accepted in the table of wells that comes up
+                    Assert.True(F.DialogResult = DialogResult.OK, String.Join("|", Messages))
+                End Using
+                Assert.Equal(1234.0, OilConstraint(M))
+            End Sub)
+    End Sub
+
+End Class

@@ -1,0 +1,292 @@
+' Results-tab and Tools-tab jobs (58, 60, 61, 64-68, 70, 71, 73, 77) on a model saved to a new .ftrs and calculated, through
+' the forms and ribbon buttons of the handlers (frmMainV2.5/6/7/9/10.vb), with the model open in the main window as after
+' "Open Model". The main window is built but not shown (its Shown handler runs the licence prompt); a message box met
+' on the way is closed and its text kept in Dialogs.
+Imports System.Windows.Forms
+Imports FUTURES.GUI
+
+Public Class ResultsTests
+
+    Private Shared ReadOnly Dialogs As New List(Of String)
+    Private Shared OnDialog As Action(Of Form)
+
+    ''' <summary> A model (reservoir in a field, well, node) saved to a new .ftrs, its well given a 1000 stb/d plateau,
+    ''' calculated over five years as finalform does (after Setup), and opened in the main window (AddModelGUI). </summary>
+    Private Shared Sub WithCalculatedModel(Test As Action(Of Model, DatabaseRun, String), Optional Setup As Action(Of Model) = Nothing)
+        Dim App = API.GetFUTURESApp("")
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Results_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Dim Dir = Path.ChangeExtension(FileName, Nothing)
+        Dim Closer As New Threading.Timer(Sub()
+                                             Try
+                                                 For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                                     f.BeginInvoke(Sub()
+                                                                       SyncLock Dialogs
+                                                                           Dialogs.Add(f.GetType.Name & ": " & CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                                                       End SyncLock
+                                                                       OnDialog?.Invoke(f)
+                                                                       f.Close()
+                                                                   End Sub)
+                                                 Next
+                                             Catch
+                                             End Try
+                                         End Sub, Nothing, 300, 300)
+        Try
+            If frmMainV2.Instance Is Nothing Then Dim Main As New frmMainV2
+            ' The progress reporter frmMainV2_Shown makes; status messages from Core go to it.
+            GetType(frmMainV2).GetField("m_ProgressReporter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmMainV2.Instance, New Progress(Of (Integer, String))(Sub(t) Return))
+            Dim M = API.CreateNewModel("Results", CreateFtrsDatabase(App, FileName))
+            M.TimeSteps.EndDate = M.TimeSteps.StartDate.AddYears(5)
+            Dim Decline = DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios(0)), WellProperties).ProductionModel.OilWaterDeclineModel
+            Decline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
+            Decline.RateModel.TechnicalUR = 2000000
+            Decline.RateModel.SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(1000, Decline.RateModel.CumHydrocarbonAtPredictionStart)
+            M.Reservoirs.First.HCField = New HCField(M, "Field A")
+            Setup?.Invoke(M)
+            M.SaveRunToFile()
+            Assert.True(Task.Factory.StartNew(Function() M.Calculate(Now, New Progress(Of (Integer, String))(Sub(t) Return), False, New Threading.CancellationTokenSource().Token)).Result)
+            M.Database.PauseUntilBackgroundTransactionsExecuted("")
+            frmMainV2.Instance.AddModelGUI(M)
+            Directory.CreateDirectory(Dir)
+            Dialogs.Clear()
+            Test(M, M.DatabaseRunOpenedFrom(False), Dir)
+        Finally
+            Closer.Dispose()
+            OnDialog = Nothing
+            App.DisposeOfAllDatabasesInUse()
+            File.Delete(FileName)
+            If Directory.Exists(Dir) Then Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+    Private Shared Function ReportRows(Run As DatabaseRun, Fluid As ReportViewer.DisplayFluids, Type As ReportViewer.ReportTypes) As Data.DataTable
+        Dim f As New ReportViewer(Run, Fluid, Type)
+        Assert.True(f.IsDataPresent)
+        f.UpdateDisplayedReport()
+        f.ShowOnMainForm(frmMainV2.Instance.ReportsDockPage)
+        Return DirectCast(f.ReportDataGridView.DataSource, Data.DataTable)
+    End Function
+
+    <Fact>
+    Public Sub ReservesReportsShowTheWellsAndReservoirsReserves()
+        ' Job 58: the oil reserves by well, by reservoir and by field over the whole run (UR at the end, cum at the start,
+        ' reserves their difference, the plateau rate the peak), docked on the Reports tab as the handler docks them; and
+        ' the reserves of a selection of entities.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim Well = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByWell)
+                Dim Res = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByReservoir)
+                Dim W = Well.Rows.Cast(Of Data.DataRow).Single, R = Res.Rows.Cast(Of Data.DataRow).Single
+                Assert.Equal({M.Reservoirs.First.WellSegments.First.Name, M.Reservoirs.First.Name}, {W(0), W(1)})
+                Assert.InRange(CDbl(W(2)), 1.1, 1.3)
+                Assert.Equal(CDbl(W(2)) - CDbl(W(3)), CDbl(W(4)), 9)
+                Assert.Equal(1000.0, CDbl(W(5)), 6)
+                Assert.Equal({M.Reservoirs.First.Name, W(2)}, {R(0), R(2)})
+                Dim F = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByField).Rows(0)
+                Assert.Equal({"Field A", W(2)}, {F(0), F(2)})
+                ' "Oil Reserves > Select...": the well chosen in ReservesReportSelectionForm, OK.
+                Dim Sel As New ReservesReportSelectionForm
+                Sel.Show() : Application.DoEvents()
+                Sel.EntityListTable1.ChooseListedItems(New SortedSet(Of String)({W(0)})) : Application.DoEvents()
+                Sel.OKbutton.PerformClick() : Application.DoEvents()
+                Dim Rpt = frmMainV2.Instance.ReportsDockPage.GetDockedControls.OfType(Of ReportViewer).Last
+                Assert.Equal(ReportViewer.ReportTypes.ReservesForSelection, Rpt.ReportType)
+                Dim S = DirectCast(Rpt.ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).Single
+                Assert.Equal(W(0), S(0))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PaymentsMadeAreReportedAndPreviewedForExport()
+        ' Jobs 60, 66: a payment of 100 USD a day at the head node; the Payments report lists the payments made, and "Payment
+        ' Profiles" (ExportPaymentsForm on the active model, Preview) shows a table of them.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim Pay = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.Payments)
+                Assert.NotEmpty(Pay.Rows)
+                Assert.All(Pay.Rows.Cast(Of Data.DataRow), Sub(r) Assert.Equal("Lease", r("Payment")))
+                Dim Tables As New List(Of Data.DataTable)
+                OnDialog = Sub(d) If TypeOf d Is DataTableViewer Then Tables.AddRange(DirectCast(d, DataTableViewer).DataTableComboBox.Items.Cast(Of Data.DataTable))
+                Dim f As New ExportPaymentsForm
+                f.Show() : Application.DoEvents()
+                Assert.Equal(Run.LongName, f.RunNameTextBox.Text)
+                f.NoResamplingOption.Checked = True : f.PreviewButton.PerformClick()
+                Assert.True(Tables.Any AndAlso Tables(0).Rows.Count > 0, String.Join(vbLf, Dialogs))
+            End Sub,
+            Sub(M)
+                Dim P As New RecurrentPayment(M, "Lease") With {.ParentNode = M.Networks.First.HeadNode, .CurrencyUnit = "USD"}
+                DirectCast(P(M.Scenarios(0)), RecurrentPaymentProperties).PerDayTerm = 100
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProductionProfileFormChartsTheChosenWellsForecast()
+        ' Job 61: "Production Profile" -> frmProfileOnScreen on the active model, the well chosen, OK: a profile chart of
+        ' its forecast is docked on the Charts tab, the oil rate at the plateau.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim WellName = M.Reservoirs.First.WellSegments.First.Name
+                Dim f As New frmProfileOnScreen With {.PreselectedModel = M, .NamesToBeSelectedAtFormLoad = New SortedSet(Of String)({WellName})}
+                f.Show() : Application.DoEvents()
+                Assert.Equal(Run.LongName, f.ModelBrowseControl.Text)
+                f.OKbutton.PerformClick() : Application.DoEvents()
+                Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureProfileChart).Single
+                Dim Oil = Chart.ChartsInForm.First.ListOfLegendSeries.Select(Function(l) l.ChartSeries).Single(Function(s) s.Title = "Oil")
+                Assert.Equal(1000.0, Oil.YValues(0), 6)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChartsExportedAsPicturesAreJpegsOfEachChosenWell()
+        ' Job 64: "Export as Pictures" -> JPEGDeclinePlots lists the model's wells; the chosen well's log rate-time chart
+        ' is saved per scenario as "<scenario> <well> - LogRatesTime.jpg".
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim f As New JPEGDeclinePlots
+                f.Show() : Application.DoEvents()
+                Assert.Equal({M.Reservoirs.First.WellSegments.First.Name}, f.WellListJPEG.Items.Cast(Of String))
+                f.FolderNameTextBox.Text = Dir
+                f.WellListJPEG.SetSelected(0, True)
+                f.OKbutton.PerformClick() : Application.DoEvents()
+                Dim Jpg = Path.Combine(Dir, M.Scenarios(0).Name_ReadOnly & " " & M.Reservoirs.First.WellSegments.First.Name & " - LogRatesTime.jpg")
+                Using img As New Drawing.Bitmap(Jpg)
+                    Assert.Equal(Drawing.Imaging.ImageFormat.Jpeg.Guid, img.RawFormat.Guid)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProfilesToExcelPreviewsTheChosenWellsResampledProfile()
+        ' Job 65: "Profiles to Excel" -> ResampleDataAndResultsForm on the active model, the well chosen, Preview: the
+        ' profile is written to an .xlsx (read back here while the viewer shows it), a row a date of the forecast.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim Copy = Path.Combine(Dir, "preview.xlsx")
+                OnDialog = Sub(d) If TypeOf d Is ExcelViewer Then File.Copy(Path.Combine(Path.GetTempPath, "tempResampled.xlsx"), Copy)
+                Dim f As New ResampleDataAndResultsForm
+                f.Show() : Application.DoEvents()
+                f.EntitiesListTable.ChooseListedItems(New SortedSet(Of String)({M.Reservoirs.First.WellSegments.First.Name})) : Application.DoEvents()
+                f.PreviewButton.PerformClick()
+                Dim Until = Now.AddSeconds(30)
+                Do Until File.Exists(Copy) OrElse Now > Until : Application.DoEvents() : Threading.Thread.Sleep(100) : Loop
+                Assert.True(File.Exists(Copy), String.Join(vbLf, Dialogs))
+                Dim Sheet = ADONETUtilities.GetSpreadsheetGearWorkbook(Copy).Worksheets("FUTURE_Resampled_Data")
+                Dim H = Enumerable.Range(0, 10).First(Function(r) CStr(Sheet.Cells(r, 0).Value) = "Forecast Name")
+                Assert.Equal({"Entity Name", "Date"}, {Sheet.Cells(H, 1).Value, Sheet.Cells(H, 2).Value})
+                Assert.Equal(M.Reservoirs.First.WellSegments.First.Name, Sheet.Cells(H + 1, 1).Value)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportsToPHDWinAndVOLTSWriteTheWellsMonthlyVolumes()
+        ' Job 68: PHDWin as a simple csv of the model opened (a row a well and month of its forecast, the months' oil adding
+        ' up to the well's UR); job 67: VOLTS for the model's forecast case, into the ExportForVOLTS table of its database.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim WellName = M.Reservoirs.First.WellSegments.First.Name
+                Dim Csv = Path.Combine(Dir, "phd.csv")
+                Dim p As New ExportForPHDWin
+                p.Show() : Application.DoEvents()
+                Assert.Equal(Run.LongName, p.futureRunBox.Text)
+                p.pHDWinRunBox.Text = "P1" : p.SimpleCsvRadioButton.Checked = True : p.outputFileTextBox.Text = Csv
+                p.okbutton.PerformClick() : Application.DoEvents()
+                Dim Rows = File.ReadAllLines(Csv).Skip(2).Select(Function(l) l.Split(","c)).ToList
+                Assert.True(Rows.Count >= 60, String.Join(vbLf, Dialogs))
+                Assert.All(Rows, Sub(r) Assert.Contains(WellName, r(2)))
+                Assert.InRange(Rows.Sum(Function(r) CDbl(r(4))) / 1000000 / CDbl(ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByWell).Rows(0)(2)), 0.999, 1.001)
+                Dim v As New ExportForVOLTS
+                v.Show() : Application.DoEvents()
+                v.futureRunBox.Text = Run.GetProfileRuns.Single.LongName : v.voltsRunBox.Text = "V1"
+                v.okbutton.PerformClick() : Application.DoEvents()
+                M.Database.PauseUntilBackgroundTransactionsExecuted("")
+                Dim dt = M.Database.OpenDataTable("SELECT * FROM ExportForVOLTS", Nothing)
+                Assert.True(dt.Rows.Count >= 60, String.Join(vbLf, Dialogs))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UncompressProfileWritesTheWellsProfileUncompressed()
+        ' Job 71: a model storing its profiles compressed; "Uncompress Profile" opens on its database and run, and with
+        ' the well chosen, Uncompress writes the well's forecast profile to CumulativesandPressures, a row a report step.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim f As New UncompressProfilesForm
+                f.Show() : Application.DoEvents()
+                Assert.Equal(Run.LongName, f.DBItemBrowseControl.Text)
+                f.EvvezoFilteredSelectionEntities1.ChooseListedItems(New SortedSet(Of String)({M.Reservoirs.First.WellSegments.First.Name}))
+                f.UncompressButton.Enabled = True ' as ticking the well in the list does (ChosenItemsChanged)
+                Dim Rows = Function() M.Database.OpenDataTable("SELECT Oil FROM CumulativesandPressures WHERE Run = '" & Run.GetProfileRuns.Single.ID & "' AND Name = '" & M.Reservoirs.First.WellSegments.First.Name & "'", Nothing).Rows.Count
+                Assert.Equal(0, Rows())
+                f.UncompressButton.PerformClick() : Application.DoEvents()
+                M.Database.PauseUntilBackgroundTransactionsExecuted("")
+                Assert.True(Rows() >= 60, String.Join(vbLf, Dialogs))
+            End Sub,
+            Sub(M) M.UseCompressedProfiles = True)
+    End Sub
+
+    ''' <summary> A historical spectre "History" holding the well's forecast profile as its history (written as the
+    ''' Aggregate Profiles handler writes a spectre), made the model's historical spectre. </summary>
+    Private Shared Function WithHistory(M As Model, Run As DatabaseRun) As DatabaseRun
+        Dim H As New DatabaseRun(M.Database, "History")
+        H.SetRunTypetoHistoricalSpectre()
+        Run.GetProfileRuns.Single.GetProductionProfile(M.Reservoirs.First.WellSegments.First.Name).WriteToDatabaseRunWithTimeStepMerging(H, 0)
+        H.SetStartDate(Run.StartDate) : H.SetEndDate(Run.EndDate)
+        H.WriteSpectrePropertiesToDB("", "") : H.UpdateSizeOfSpectreOrForecastToDB(1) : H.SubmitProfilesWriteCompleteCommand()
+        M.Database.PauseUntilBackgroundTransactionsExecuted("")
+        M.HistoricalSpectreID = H.ID
+        Return H
+    End Function
+
+    <Fact>
+    Public Sub AggregateProfilesSavesTheReservoirsHistoryToASpectre()
+        ' Job 70: "Aggregate Profiles" on a model whose historical spectre holds its well: the name offered is accepted, and
+        ' the new spectre holds the reservoir's history, the sum of its well's.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim H = WithHistory(M, Run)
+                OnDialog = Sub(d) If TypeOf d Is frmSaveAsExplorer Then d.DialogResult = DialogResult.OK
+                frmMainV2.Instance.AggregateProfilesToolStripButton.PerformClick()
+                M.Database.PauseUntilBackgroundTransactionsExecuted("")
+                Dim A = M.Database.DatabaseRunFromLongName(M.Database.DatabaseRunFromId(H.ID).LongName & "_Aggregate")
+                Assert.True(A IsNot Nothing, String.Join(vbLf, Dialogs))
+                Assert.Equal(DatabaseRun.RunTypes.HistoricalSpectre, A.RunType)
+                Dim Res = A.GetProductionProfile(M.Reservoirs.First.Name)
+                Assert.False(Res.NoDataFound)
+                Assert.Equal(H.GetProductionProfile(M.Reservoirs.First.WellSegments.First.Name).Oil.GetArray_RatePerCalendarDay()(0), Res.Oil.GetArray_RatePerCalendarDay()(0), 6)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WellNamesAreComparedWithTheHistoricalSpectresNames()
+        ' Job 73: "Well Names with Historicals" lists the model's well beside the same name in the historical spectre.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                WithHistory(M, Run)
+                Dim f As New CheckAgainstHistoricals
+                f.Show() : Application.DoEvents()
+                Dim WellName = M.Reservoirs.First.WellSegments.First.Name
+                Dim Row = f.sdgvMergedData.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = WellName)
+                Assert.Equal(WellName, CStr(Row.Cells(2).Value))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnonymizeRenamesTheEntitiesAndSavesTheModel()
+        ' Job 77: "Anonymize Model", answered Yes: the well and reservoir are renamed and the model saved.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                WithHistory(M, Run)
+                ' Rates taken from the cumulatives, as in a history imported as monthly volumes.
+                M.Reservoirs.First.WellSegments.First.HistoricalProductionProfile.RatesCalculatedFromCumulatives = True
+                Dim WellName = M.Reservoirs.First.WellSegments.First.Name, ResName = M.Reservoirs.First.Name
+                OnDialog = Sub(d) If d.GetType.Name = "MessageBoxForm" Then d.DialogResult = DialogResult.Yes
+                frmMainV2.Instance.AnonymizeModelToolStripButton.PerformClick()
+                Assert.True(WellName <> M.Reservoirs.First.WellSegments.First.Name, String.Join(vbLf, Dialogs))
+                Assert.NotEqual(ResName, M.Reservoirs.First.Name)
+                M.Database.PauseUntilBackgroundTransactionsExecuted("")
+                Dim Wells = M.Database.OpenDataTable("SELECT Well FROM GUIWells WHERE Run = '" & M(False).ID & "'", Nothing)
+                Assert.Equal(M.Reservoirs.First.WellSegments.First.Name, CStr(Wells.Rows(0)(0)))
+            End Sub)
+    End Sub
+
+End Class
