@@ -27,7 +27,7 @@ Public Class CalculateAndSaveTests
         Dim RunID = M(False).ID, WellName = M.Reservoirs.First.WellSegments.First.Name
         M.Database.PauseUntilBackgroundTransactionsExecuted("")
         Close()
-        App.DisposeOfAllDatabasesInUse()
+        DisposeOfDatabasesOnceWritten(App)
         Dim Run = App.FutureDatabaseFromAddress(FileName).DatabaseRunFromId(RunID)
         Dim P = Run.GetProfileRuns.First.GetProductionProfile(WellName)
         Dim Rates = P.Oil.GetArray_RatePerCalendarDay(), Cums = P.Oil.GetCumArray(False)
@@ -50,8 +50,7 @@ Public Class CalculateAndSaveTests
             Assert.False(M.ErrorEncounteredDuringCalculation)
             AssertStoredForecastDeclines(App, M, FileName, AddressOf M.Delete)
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 
@@ -95,8 +94,7 @@ Public Class CalculateAndSaveTests
                 AssertStoredForecastDeclines(App, M, FileName, Sub() frmMainV2.Instance.CloseModel(M, False))
             Finally
                 If M IsNot Nothing AndAlso Not M.IsDeleted Then M.ChangesMadeButNotSaved = False : frmMainV2.Instance.CloseModel(M, False)
-                App.DisposeOfAllDatabasesInUse()
-                File.Delete(FileName)
+                DisposeOfDatabasesOnceWritten(App)
             End Try
         End Using
     End Sub

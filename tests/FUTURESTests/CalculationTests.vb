@@ -33,8 +33,7 @@ Public Class CalculationTests
         Try
             Test(FileName)
         Finally
-            FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
         End Try
     End Sub
 

@@ -16,8 +16,7 @@ Public Class DatabaseItemTests
             Db.PauseUntilBackgroundTransactionsExecuted("") ' the save is written by the database's background writer
             Test(API.OpenModel(Db.DatabaseRunFromId(RunID), False), Db)
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 
@@ -90,7 +89,7 @@ Public Class DatabaseItemTests
                 Dim Run = Db.DatabaseRunFromId(RunID).GetCurrentDbItemWithMyLongName()
                 Run.Rename("Renamed", True)
                 Dim Path = Db.Address
-                FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+                DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
                 Dim Reopened = FUTUREApplication.Instance.FutureDatabaseFromAddress(Path)
                 Assert.NotNull(Reopened.HeadFolder.SubFolderFromName("Wells 2021"))
                 Assert.Null(Reopened.HeadFolder.SubFolderFromName("Wells 2020"))
@@ -216,7 +215,7 @@ Public Class DatabaseItemTests
                 Dim NewID = Guid.NewGuid.ToString
                 Db.DatabaseRunFromLongName("Imported history", True).ChangeGuid(NewID)
                 Dim Path = Db.Address
-                FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+                DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
                 Dim Reopened = FUTUREApplication.Instance.FutureDatabaseFromAddress(Path)
                 Assert.Equal(NewID, Reopened.DatabaseRunFromLongName("Imported history", True).ID)
                 Assert.Null(Reopened.DatabaseRunFromId(OldID))

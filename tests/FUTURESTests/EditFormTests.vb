@@ -102,8 +102,7 @@ Public Class EditFormTests
         Try
             Test(Main.CreateNewModel("Edit", CreateFtrsDatabase(App, FileName)))
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 

@@ -22,7 +22,6 @@ Public Class FileAndExplorerTests
             Test(Db)
         Finally
             CloseAll()
-            File.Delete(FileName)
         End Try
     End Sub
 
@@ -38,7 +37,7 @@ Public Class FileAndExplorerTests
                Main.DatabasesDockPage.CloseAllDockedControls()
                Main.ReportsDockPage.CloseAllDockedControls()
            End Sub)
-        FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+        DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
     End Sub
 
     ''' <summary>The database opened in the Explorer, as File > Open Database does once a file is chosen (OpenDBExplorer).</summary>
@@ -152,7 +151,7 @@ Public Class FileAndExplorerTests
                     End Sub
         Try
             CreateFtrsDatabase(API.GetFUTURESApp(""), Db)
-            FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+            DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
             Start("""" & Db & """")
             Dim Settings As New FuturesUserSettings With {.MainFormStartUpPreference = "MostRecentDatabase", .MostRecentDatabase = Db}
             Using W As New StreamWriter(Path.Combine(Directory.GetDirectories(Cfg, "*", SearchOption.AllDirectories).OrderBy(Function(D) D.Length).Last, "FuturesUserSettings.xml"), False, Text.Encoding.Unicode)
@@ -428,7 +427,7 @@ Public Class FileAndExplorerTests
                        F.okButton.PerformClick()
                    End Sub)
                 Db.PauseUntilBackgroundTransactionsExecuted("")
-                FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+                DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
                 Dim Reopened = FUTUREApplication.Instance.FutureDatabaseFromAddress(Db.Address)
                 Dim Run = Reopened.HeadFolder.DatabaseRunFromName("Saved")
                 Assert.Equal({DatabaseItem.RunPermissionRules.ftPrivate, DatabaseItem.RunPermissionRules.ftPrivate}, {Run.WritePermissionRule, Run.ReadPermissionRule})

@@ -54,8 +54,7 @@ Public Class FormsTests
                     Test(M, frmMainV2.Instance.GetModelGUI(M))
                 Finally
                     For Each M In App.Models.ToList : M.ChangesMadeButNotSaved = False : frmMainV2.Instance.CloseModel(M, False) : Next
-                    App.DisposeOfAllDatabasesInUse()
-                    File.Delete(FileName)
+                    DisposeOfDatabasesOnceWritten(App)
                 End Try
             End Using
         End Sub)

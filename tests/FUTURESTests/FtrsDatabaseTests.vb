@@ -15,15 +15,14 @@ Public Class FtrsDatabaseTests
             Dim Folder As New DatabaseFolder(Db.HeadFolder, "Wells 2020")
             Assert.False(String.IsNullOrEmpty(Folder.ID))
 
-            App.DisposeOfAllDatabasesInUse()
+            DisposeOfDatabasesOnceWritten(App)
             Dim Reopened = App.FutureDatabaseFromAddress(FileName)
             Assert.NotSame(Db, Reopened)
             Dim ReadBack = Reopened.HeadFolder.SubFolderFromName("Wells 2020")
             Assert.NotNull(ReadBack)
             Assert.Equal(Folder.ID, ReadBack.ID)
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 

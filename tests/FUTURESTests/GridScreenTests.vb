@@ -24,8 +24,7 @@ Public Class GridScreenTests
                 Assert.Equal({First, First, "High"}, Rows.Select(Function(r) CStr(r.Cells("SourceModelColumn").Value)))
             End Using
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 

@@ -54,7 +54,7 @@ Public Class ImportTests
             Test(M, Db)
         Finally
             If M IsNot Nothing Then M.ChangesMadeButNotSaved = False : frmMainV2.Instance.CloseModel(M, False)
-            App.DisposeOfAllDatabasesInUse()
+            DisposeOfDatabasesOnceWritten(App)
             For Each F In Directory.GetFiles(Path.GetTempPath, Path.GetFileNameWithoutExtension(FileName) & ".*")
                 File.Delete(F)
             Next

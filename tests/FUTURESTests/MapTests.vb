@@ -35,8 +35,7 @@ Public Class MapTests
             Test(M, Main.GetActiveMap.mapGUI, N(0), N(1))
         Finally
             Answering(Sub() Main.CloseModel(M, False), If(M.ChangesMadeButNotSaved, {ClickOn("Don't Save")}, {}))
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 

@@ -9,8 +9,7 @@ Public Class ModelEditingTests
         Try
             Test(API.CreateNewModel("Editing", CreateFtrsDatabase(App, FileName)), FileName)
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 
@@ -95,7 +94,7 @@ Public Class ModelEditingTests
                 M.SaveRunToFile()
                 Dim RunID = M(False).ID
                 M.Delete()
-                FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+                DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
                 Dim Opened = API.OpenModel(FUTUREApplication.Instance.FutureDatabaseFromAddress(FileName).DatabaseRunFromId(RunID), False)
                 For Each T In Types
                     Assert.NotNull(Opened.EntityFoundFromNameAndType(Added(T), T, False))
@@ -120,7 +119,7 @@ Public Class ModelEditingTests
                 M.SaveRunToFile()
                 Dim RunID = M(False).ID
                 M.Delete()
-                FUTUREApplication.Instance.DisposeOfAllDatabasesInUse()
+                DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
                 Dim Opened = API.OpenModel(FUTUREApplication.Instance.FutureDatabaseFromAddress(FileName).DatabaseRunFromId(RunID), False)
                 Dim Sc = Assert.Single(Opened.Scenarios)
                 Assert.Equal("High", Sc.ScenarioName)

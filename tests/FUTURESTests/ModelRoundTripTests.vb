@@ -23,7 +23,7 @@ Public Class ModelRoundTripTests
             Dim RunID = M(False).ID
             ' The model is closed (Delete takes it out of memory, not out of the database) and the database let go.
             M.Delete()
-            App.DisposeOfAllDatabasesInUse()
+            DisposeOfDatabasesOnceWritten(App)
             Dim Opened = API.OpenModel(App.FutureDatabaseFromAddress(FileName).DatabaseRunFromId(RunID), False)
             Assert.NotSame(M, Opened)
             Assert.Equal("Round trip", Opened.Name)
@@ -37,8 +37,7 @@ Public Class ModelRoundTripTests
             Assert.Equal(65.0, DirectCast(Res2(Sc2), ReservoirProperties).OilValue, 6)
             Assert.Equal(2500.0, DirectCast(Wll2(Sc2), WellProperties).OilConstraint, 6)
         Finally
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
         End Try
     End Sub
 

@@ -52,8 +52,7 @@ Public Class ResultsTests
         Finally
             Closer.Dispose()
             OnDialog = Nothing
-            App.DisposeOfAllDatabasesInUse()
-            File.Delete(FileName)
+            DisposeOfDatabasesOnceWritten(App)
             If Directory.Exists(Dir) Then Directory.Delete(Dir, True)
         End Try
     End Sub
