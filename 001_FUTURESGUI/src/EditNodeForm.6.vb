@@ -61,6 +61,8 @@ Partial Class EditNodeForm
     ''' </summary>
     Private Sub gridConversionFactors_VisibleChanged(sender As Object, e As EventArgs) Handles gridConversionFactors.VisibleChanged
         Try
+            ' While the designer adds the grid, before its columns and rows, Mono works out header sizes of 0 and refuses them.
+            If gridConversionFactors.RowCount = 0 Then Exit Sub
             With gridConversionFactors
                 .AutoResizeColumns()
                 .AutoResizeColumnHeadersHeight()

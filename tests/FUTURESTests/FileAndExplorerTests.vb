@@ -12,7 +12,6 @@ Public Class FileAndExplorerTests
     ''' </summary>
     Private Shared Sub WithDatabase(Test As Action(Of FUTUREDatabase))
         ChooseCommunityLicence()
-        FUTUREApplication.Instance.ErrorEncounteredAndReportedOnlyToLog = False ' not to be reported by the next paste (CheckAndReportErrorsIfAny)
         Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Explorer_" & Guid.NewGuid.ToString("N") & ".ftrs")
         Try
             Dim Db = CreateFtrsDatabase(FUTUREApplication.Instance, FileName)
