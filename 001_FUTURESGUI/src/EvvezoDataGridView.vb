@@ -890,9 +890,13 @@ Partial Public Class EvvezoDataGridView
         Return count
     End Function
 
-    ''' <summary>The next visible column in display order (Mono's Columns.GetNextColumn with a state filter gives Nothing).</summary>
+    ''' <summary>The visible columns in display order (Mono's Columns.GetNextColumn with a state filter gives Nothing).</summary>
+    Private Function VisibleColumnsInDisplayOrder() As IEnumerable(Of DataGridViewColumn)
+        Return Columns.Cast(Of DataGridViewColumn).Where(Function(col) col.Visible).OrderBy(Function(col) col.DisplayIndex)
+    End Function
+
     Private Function NextVisibleColumn(column As DataGridViewColumn) As DataGridViewColumn
-        Return Columns.Cast(Of DataGridViewColumn).Where(Function(col) col.Visible AndAlso col.DisplayIndex > column.DisplayIndex).OrderBy(Function(col) col.DisplayIndex).FirstOrDefault
+        Return VisibleColumnsInDisplayOrder.FirstOrDefault(Function(col) col.DisplayIndex > column.DisplayIndex)
     End Function
 
     Private Function CountVisibleColumns(startColumn As DataGridViewColumn, endColumn As DataGridViewColumn) As Integer
@@ -1017,7 +1021,7 @@ Partial Public Class EvvezoDataGridView
     Private Function CheckAvailableCells(ByRef topLeftCell As DataGridViewCell, requiredColumns As Integer, requiredRows As Integer) As String
         ' Columns are counted from the target column to the last visible column. Hidden columns
         ' are skipped and do not count as paste room.
-        If CountVisibleColumns(topLeftCell.OwningColumn, Columns.Cast(Of DataGridViewColumn).Where(Function(col) col.Visible).OrderBy(Function(col) col.DisplayIndex).LastOrDefault) < requiredColumns Then
+        If CountVisibleColumns(topLeftCell.OwningColumn, VisibleColumnsInDisplayOrder.LastOrDefault) < requiredColumns Then
             Return "There are not enough columns to paste the data."
         End If
 

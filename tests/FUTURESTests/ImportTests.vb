@@ -260,15 +260,20 @@ Public Class ImportTests
         Return DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios.First), WellProperties).OilConstraint
     End Function
 
+    ''' <summary>As both "Run AutoImport" handlers once the item is loaded: it is run on the model, and sets the well's oil constraint.</summary>
+    Private Shared Sub AppliesTheOilConstraint(Loaded As AutoImport, M As Model)
+        Loaded.ModelToApplyTo = M
+        Loaded.RunAll(frmMainV2.Instance.ProgressReporter, Threading.CancellationToken.None)
+        Assert.Equal(1234.0, OilConstraint(M))
+    End Sub
+
     ''' <summary>Job 55, from a file: the Core calls of "Run AutoImport from File…" (its file dialog aside).</summary>
     <Fact>
     Public Sub RunsAnAutoImportFromAFile()
         WithModel(
             Sub(M, Db)
                 Dim Loaded = AutoImport.LoadFromXMLFile(AutoImportFile(Db))
-                Loaded.ModelToApplyTo = M
-                Loaded.RunAll(frmMainV2.Instance.ProgressReporter, Threading.CancellationToken.None)
-                Assert.Equal(1234.0, OilConstraint(M))
+                AppliesTheOilConstraint(Loaded, M)
             End Sub)
     End Sub
 
@@ -286,9 +291,7 @@ Public Class ImportTests
                     Dismissing(Sub() F.OKButton.PerformClick())
                 End Using
                 Dim Loaded = AutoImport.CreateFromXMLString(Db.DatabaseAutoImportFromLongName("Constraints", True).XMLString)
-                Loaded.ModelToApplyTo = M
-                Loaded.RunAll(frmMainV2.Instance.ProgressReporter, Threading.CancellationToken.None)
-                Assert.Equal(1234.0, OilConstraint(M))
+                AppliesTheOilConstraint(Loaded, M)
             End Sub)
     End Sub
 
