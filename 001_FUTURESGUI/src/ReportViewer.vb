@@ -789,8 +789,9 @@ Public Class ReportViewer
         Do While Not rs.EOF
 
             dr = rpt.NewRow()
-            ' A null field name becomes an empty string. Such a row is built but not added.
+            ' A null field name becomes an empty string: reservoirs in no field, whose row is left out.
             Dim fieldName As String = RemoveDBNullsFromString(rs.Fields("HCField").Value, "")
+            If fieldName = "" Then rs.MoveNext() : Continue Do
             dr.Item("Field") = fieldName
             colValue = RemoveDBNulls(rs.Fields("FluidsInPlace").Value, 0.0)
             dr.Item(UserSelectedGasUnits) = colValue
@@ -854,7 +855,7 @@ Public Class ReportViewer
             dr.Item(UnitLabRes) = CDbl(dr.Item(UnitLabUR)) - CDbl(dr.Item(UnitLabCum))
 
 
-            If Len(CStr(dr.Item("Field"))) > 0 Then rpt.Rows.Add(dr)
+            rpt.Rows.Add(dr)
             rs.MoveNext()
         Loop
         rs.Close()

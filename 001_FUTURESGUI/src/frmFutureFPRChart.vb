@@ -609,8 +609,8 @@ Friend Class frmFutureFPRChart
                     UpdateFPRCurve(LiftGasOilRateChart, ChartTitle, XYarray.LiftGasPerOpDays(IsMetricUnits), XYarray.OilPerOpDays(IsMetricUnits), XYarray.ParentDatabaseFPR, xRate, pObstructionToThisDiaDrop)
                 Next
             Next
-            ' Reload the charts
-            ActiveChart.Refresh()
+            ' Reload the chart in view; one docked out of sight (no chart visible yet) draws itself once shown
+            ActiveChart()?.Refresh()
         End With
     End Sub
 

@@ -487,6 +487,9 @@ Partial Public Class Model : Inherits Run : Implements IComparable
             myName = "Reservoir_" & CStr(Reservoirs.Count + 1)
             NameCheck(myName, Nothing, True)
             myEntity = New Reservoir(Me, myName)
+            ' A node raises EntityAdded as it joins a network (Node.vb); a reservoir or an inter-tank flow joins none, so
+            ' its addition is raised here, for the Reservoirs map to draw it.
+            RaiseEntityAdded(New FUTURESEventArgs(myEntity))
         ElseIf EntityType Is GetType(Well) Then
             Dim xReservoir = Reservoirs(0)
             Dim xNode = Networks(0).HeadNode
@@ -539,6 +542,7 @@ Partial Public Class Model : Inherits Run : Implements IComparable
                 Dim myIntertank As New InterTankFlow(Me, myName)
                 myIntertank.SetInitialReservoirs()
                 myEntity = myIntertank
+                RaiseEntityAdded(New FUTURESEventArgs(myEntity))
             End If
         ElseIf EntityType Is GetType(Connector) Then
             ' A link needs at least one production network and at least one network of another

@@ -388,4 +388,30 @@ Public Class MapTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ReservoirsAndAFlowAddedOnTheReservoirsMapAreDrawnThereAtOnce()
+        ' Jobs 29, 47: the Reservoirs map's context menu, "Add new Reservoir" twice and "Add new Inter-Tank Flow", each edit
+        ' form answered OK: the two reservoirs and the flow are drawn on the map at once, and a new reservoir dragged there
+        ' keeps its place.
+        WithNetworkMap(
+            Sub(M, NetMap, N1, N2)
+                Main.GetModelGUI(M).DisplayMapView(M.MyReservoirsContainer)
+                Dim Map = Main.GetActiveMap.mapGUI, OK As Action(Of Form) = Sub(F) DirectCast(F, EditRunEntityForm).OK_Button.PerformClick()
+                For Each Item In {Map.AddNewReservoirToolStripMenuItem, Map.AddNewReservoirToolStripMenuItem, Map.AddNewInterTankFlowToolStripMenuItem}
+                    Map.MapContextMenuStrip.Show(Map.TabbedDiagramView1, New Point(50, 50))
+                    Answering(Sub() Item.PerformClick(), OK)
+                Next
+                Assert.Equal(3, M.Reservoirs.Count)
+                For Each R In M.Reservoirs.Skip(1)
+                    Assert.IsType(Of ReservoirPictogram)(Map.DisplayedMap.FindNode(R))
+                Next
+                Dim Flow = M.InterTankFlows.Single, Link = Map.DisplayedMap.FindLink(Flow)
+                Assert.Same(Map.DisplayedMap.FindNode(Flow.EndReservoir), Link.Destination)
+                Dim R3 = DirectCast(M.Reservoirs.Last, Reservoir), P3 = Map.DisplayedMap.FindNode(R3)
+                Drag(Map.TabbedDiagramView1, Center(P3.Bounds), Center(P3.Bounds) + New SizeF(300, 200))
+                Assert.Equal({P3.Bounds.Left, P3.Bounds.Top}, {R3.PictogramProps.PictureBoxLeft, R3.PictogramProps.PictureBoxTop})
+                Assert.True(P3.Bounds.Left > 250)
+            End Sub)
+    End Sub
+
 End Class

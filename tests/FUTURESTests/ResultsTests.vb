@@ -1,7 +1,7 @@
 ' Results-tab and Tools-tab jobs (58, 60, 61, 64-68, 70, 71, 73, 77) on a model saved to a new .ftrs and calculated, through
 ' the forms and ribbon buttons of the handlers (frmMainV2.5/6/7/9/10.vb), with the model open in the main window as after
-' "Open Model". The main window is built but not shown (its Shown handler runs the licence prompt); a message box met
-' on the way is closed and its text kept in Dialogs.
+' "Open Model", in the tests' main window (MainWindow.Main), on its thread; a message box met on the way is closed and its
+' text kept in Dialogs.
 Imports System.Windows.Forms
 Imports FUTURES.GUI
 
@@ -13,6 +13,11 @@ Public Class ResultsTests
     ''' <summary> A model (reservoir in a field, well, node) saved to a new .ftrs, its well given a 1000 stb/d plateau,
     ''' calculated over five years as finalform does (after Setup), and opened in the main window (AddModelGUI). </summary>
     Private Shared Sub WithCalculatedModel(Test As Action(Of Model, DatabaseRun, String), Optional Setup As Action(Of Model) = Nothing)
+        ChooseCommunityLicence() ' saving needs a licence: the free one, as a user takes it
+        UI(Sub() InMainWindow(Test, Setup))
+    End Sub
+
+    Private Shared Sub InMainWindow(Test As Action(Of Model, DatabaseRun, String), Setup As Action(Of Model))
         Dim App = API.GetFUTURESApp("")
         Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Results_" & Guid.NewGuid.ToString("N") & ".ftrs")
         Dim Dir = Path.ChangeExtension(FileName, Nothing)
@@ -31,9 +36,6 @@ Public Class ResultsTests
                                              End Try
                                          End Sub, Nothing, 300, 300)
         Try
-            If frmMainV2.Instance Is Nothing Then Dim Main As New frmMainV2
-            ' The progress reporter frmMainV2_Shown makes; status messages from Core go to it.
-            GetType(frmMainV2).GetField("m_ProgressReporter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmMainV2.Instance, New Progress(Of (Integer, String))(Sub(t) Return))
             Dim M = API.CreateNewModel("Results", CreateFtrsDatabase(App, FileName))
             M.TimeSteps.EndDate = M.TimeSteps.StartDate.AddYears(5)
             Dim Decline = DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios(0)), WellProperties).ProductionModel.OilWaterDeclineModel
@@ -69,18 +71,21 @@ Public Class ResultsTests
     Public Sub ReservesReportsShowTheWellsAndReservoirsReserves()
         ' Job 58: the oil reserves by well, by reservoir and by field over the whole run (UR at the end, cum at the start,
         ' reserves their difference, the plateau rate the peak), docked on the Reports tab as the handler docks them; and
-        ' the reserves of a selection of entities.
+        ' the reserves of a selection of entities. A second reservoir, with no well, is in no field (as a new model's
+        ' reservoir is): "Oil Reserves > By Field" lists Field A alone.
         WithCalculatedModel(
             Sub(M, Run, Dir)
                 Dim Well = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByWell)
                 Dim Res = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByReservoir)
-                Dim W = Well.Rows.Cast(Of Data.DataRow).Single, R = Res.Rows.Cast(Of Data.DataRow).Single
+                Dim W = Well.Rows.Cast(Of Data.DataRow).Single, R = Res.Rows.Cast(Of Data.DataRow).First(Function(x) x(0).Equals(M.Reservoirs.First.Name))
                 Assert.Equal({M.Reservoirs.First.WellSegments.First.Name, M.Reservoirs.First.Name}, {W(0), W(1)})
                 Assert.InRange(CDbl(W(2)), 1.1, 1.3)
                 Assert.Equal(CDbl(W(2)) - CDbl(W(3)), CDbl(W(4)), 9)
                 Assert.Equal(1000.0, CDbl(W(5)), 6)
                 Assert.Equal({M.Reservoirs.First.Name, W(2)}, {R(0), R(2)})
-                Dim F = ReportRows(Run, ReportViewer.DisplayFluids.Oil, ReportViewer.ReportTypes.ByField).Rows(0)
+                frmMainV2.Instance.OilReservesByFieldToolStripMenuItem.PerformClick()
+                Assert.Empty(Dialogs)
+                Dim F = DirectCast(frmMainV2.Instance.ReportsDockPage.GetDockedControls.OfType(Of ReportViewer).Last.ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).Single
                 Assert.Equal({"Field A", W(2)}, {F(0), F(2)})
                 ' "Oil Reserves > Select...": the well chosen in ReservesReportSelectionForm, OK.
                 Dim Sel As New ReservesReportSelectionForm
@@ -91,6 +96,32 @@ Public Class ResultsTests
                 Assert.Equal(ReportViewer.ReportTypes.ReservesForSelection, Rpt.ReportType)
                 Dim S = DirectCast(Rpt.ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).Single
                 Assert.Equal(W(0), S(0))
+            End Sub,
+            Sub(M) M.AddNewEntity(GetType(Reservoir)))
+    End Sub
+
+    <Fact>
+    Public Sub FlowPressureChartOpensBesideADockedForecastChart()
+        ' Job 62: the well calculating its THP and reporting its FPR (PI 50, reservoir Pi 3000 psia), chosen in the model's
+        ' table. Its forecast chart (F7) docked, and back on the Models tab, "View Flow-Pressure (FPR) Chart" (F9) docks the
+        ' FPR chart beside it, with no error: the well's inflow line from 3000 psi at no flow to 2980 psi at 1000 stb/d.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim G = frmMainV2.Instance.GetModelGUI(M), W = M.Reservoirs.First.WellSegments.First
+                DirectCast(G.ActiveView, MACTableForm).WellsDGV.Rows(0).Selected = True
+                G.ViewForecastMenuItem.PerformClick()
+                frmMainV2.Instance.MainTabControlAdv.SelectedTab = frmMainV2.Instance.ModelsTabPageAdv
+                G.ViewFPRMenuItem.PerformClick()
+                Assert.Empty(Dialogs)
+                Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureFPRChart).Single
+                Dim IPR = Chart.ChartsInForm.First.ListOfLegendSeries.Select(Function(l) l.ChartSeries).Single(Function(x) x.Title = "IPR_" & W.Name)
+                Assert.Equal({0.0, 3000.0, 1000.0, 2980.0}, {IPR.XValues(0), IPR.YValues(0), IPR.XValues(IPR.Count - 1), IPR.YValues(IPR.Count - 1)})
+            End Sub,
+            Sub(M)
+                Dim W = M.Reservoirs.First.WellSegments.First
+                W.ReportFlowPressureRelationFlag = True
+                DirectCast(W(M.Scenarios(0)), WellProperties).PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable
+                DirectCast(EntityPresentationModel.CreateTypeSpecificPM(M.Reservoirs.First()(M.Scenarios(0))), ReservoirPresentationModel).MatBalInitialResPressure = "3000"
             End Sub)
     End Sub
 
