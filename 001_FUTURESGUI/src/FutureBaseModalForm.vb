@@ -27,10 +27,13 @@ Public Class FutureBaseModalForm
         StartPosition = FormStartPosition.CenterParent ' Centered Within The Mdi Parent Form By Default.
     End Sub
 
-    ' Hiding a modal form ends ShowDialog in .NET but not under Mono, where only a dialog result ends it.
+    ' Hiding a modal form ends ShowDialog in .NET but not under Mono, where only a dialog result ends it. A form that
+    ' hides only while it works on, and sets its own result when done, sets KeepsDialogWhileHidden.
+    Protected KeepsDialogWhileHidden As Boolean
+
     Protected Overrides Sub OnVisibleChanged(e As EventArgs)
         MyBase.OnVisibleChanged(e)
-        If Not Visible AndAlso Modal AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
+        If Not Visible AndAlso Modal AndAlso Not KeepsDialogWhileHidden AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
     End Sub
 
 End Class

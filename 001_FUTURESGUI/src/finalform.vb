@@ -358,6 +358,7 @@ Friend Class finalform
 
             ' The dialog is only hidden during the run. The progress dialog is owned by the main
             ' form, and this form is closed in Finally below.
+            KeepsDialogWhileHidden = True
             Me.Hide()
             Dim dateOfLastComputation As Date = Me.m_Run.DateOfLastComputation
             If Me.RunOnThisComputerRadioButton.Checked Then

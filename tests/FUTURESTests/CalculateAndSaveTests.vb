@@ -1,8 +1,10 @@
-' Calculate and Save (job 9: finalform's OK with "This computer", CalculationProgress, Model.Calculate) and the same
-' through FUTURES.Core's API (job 103): a model with a reservoir, a well on an oil-rate decline and a node, in a new
-' .ftrs made and saved at once (the new database is not yet due for its maintenance), calculated, and its well's
-' forecast read back from the file: rates positive and declining over the steps, cumulative = rates x days.
-' Also: deleting a reservoir takes its wells with it.
+' Calculate and Save (job 9) from its ribbon button on the main window (MainWindow.vb): finalform's OK with "This
+' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released) or "Remote Server" (a
+' job in the database's Jobs table, run by the job server and watched to its end); and the same through FUTURES.Core's
+' API (job 103): a model with a reservoir, a well on an oil-rate decline and a node, in a new .ftrs made and saved at once
+' (the new database is not yet due for its maintenance), calculated, and its well's forecast read back from the file:
+' rates positive and declining over the steps, cumulative = rates x days. Also: deleting a reservoir takes its wells
+' with it.
 Imports System.Windows.Forms
 Imports FUTURES.GUI
 
@@ -15,12 +17,16 @@ Public Class CalculateAndSaveTests
         Assert.True((Now - Db.DateOfLastMaintenance).TotalDays < 1) ' a database made now is not due for maintenance
         Dim M = Create("Calc", Db)
         M.TimeSteps.EndDate = M.TimeSteps.StartDate.AddYears(5)
-        Dim Decline = DirectCast(M.Reservoirs.First.WellSegments.First()(M.Scenarios(0)), WellProperties).ProductionModel.OilWaterDeclineModel
-        Decline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
-        Decline.RateModel.TechnicalUR = 2000000
-        Decline.RateModel.SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(1000, Decline.RateModel.CumHydrocarbonAtPredictionStart)
+        SetDecline(M, M.Reservoirs.First.WellSegments.First(), 1000, 2000000)
         Return M
     End Function
+
+    Private Shared Sub SetDecline(M As Model, W As Well, Rate As Double, UR As Double)
+        Dim Decline = DirectCast(W(M.Scenarios(0)), WellProperties).ProductionModel.OilWaterDeclineModel
+        Decline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
+        Decline.RateModel.TechnicalUR = UR
+        Decline.RateModel.SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(Rate, Decline.RateModel.CumHydrocarbonAtPredictionStart)
+    End Sub
 
     ''' <summary>The calculated model closed (by Close) and the file opened again: its forecast of the well, as stored, is checked.</summary>
     Private Shared Sub AssertStoredForecastDeclines(App As FUTUREApplication, M As Model, FileName As String, Close As Action)
@@ -55,48 +61,100 @@ Public Class CalculateAndSaveTests
     End Sub
 
     ''' <summary>
-    ''' As ShowCalculateModelDialog: finalform for the model on the main window, OK with "This computer"; message boxes
-    ''' (the calculation summary) are answered OK and kept, the progress dialog left to close itself.
+    ''' A model with two wells on declines (1000 stb/d to a UR of 2 MMstb; 500 stb/d to 3 MMstb), made in a new .ftrs and
+    ''' saved (Save), on the main window; afterwards its models and reports are closed.
+    ''' </summary>
+    Private Shared Sub WithSavedModel(Test As Action(Of Model))
+        ChooseCommunityLicence()
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_CalcGui_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Try
+            Test(UI(Function()
+                        Dim M = NewDeclineModel(FUTUREApplication.Instance, FileName, Function(N, Db) Main.CreateNewModel(N, Db))
+                        Dim W = M.AddNewEntity(GetType(Well)).AsWellSegment ' as Add Well adds it
+                        W.ParentReservoir = M.ActiveReservoir
+                        W.ParentNode = M.ActiveNetwork.HeadNode
+                        SetDecline(M, W, 500, 3000000)
+                        Main.QuickSaveToolStripButton.PerformClick()
+                        Return M
+                    End Function))
+        Finally
+            UI(Sub()
+                   For Each M In FUTUREApplication.Instance.Models.ToList : M.ChangesMadeButNotSaved = False : Main.CloseModel(M, False) : Next
+                   Main.ReportsDockPage.CloseAllDockedControls()
+               End Sub)
+            DisposeOfDatabasesOnceWritten(FUTUREApplication.Instance)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 9: File > Calculate and Save, "This Computer", OK. The calculation's progress shows (the calculation waits at
+    ''' its first step until it is seen), then the summary; Results > Oil Reserves > By Wells lists both wells with their
+    ''' reserves; the model, closed (File > Close), opens again (Open Model) writable: its lock was released.
     ''' </summary>
     <Fact>
-    Public Sub CalculatesAndSavesThroughFinalform()
-        If frmMainV2.Instance Is Nothing Then Call New frmMainV2().Show()
-        frmMainV2.Instance.MyFutureUserSettings.IsUsingCommunityLicence = True
-        frmMainV2.Instance.ReadLicenceLevelFromSettings()
-        Dim App = API.GetFUTURESApp("")
-        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_CalcGui_" & Guid.NewGuid.ToString("N") & ".ftrs")
-        Dim Dialogs As New List(Of String)
-        Using Closer As New Timer With {.Interval = 200, .Enabled = True}
-            AddHandler Closer.Tick, Sub()
-                                        For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not TypeOf x Is CalculationProgress).ToList
-                                            Dialogs.Add(F.Text)
-                                            Dim B = F.Controls.OfType(Of Button).FirstOrDefault(Function(x) {"OK", "Yes"}.Contains(x.Text.Replace("&", "")))
-                                            If B Is Nothing Then F.Close() Else B.PerformClick()
-                                        Next
-                                    End Sub
-            Dim M As Model = Nothing
-            Try
-                M = NewDeclineModel(App, FileName, Function(N, Db) frmMainV2.Instance.CreateNewModel(N, Db))
-                Dim Final As New finalform(M)
-                Final.Show(frmMainV2.Instance)
-                Application.DoEvents()
-                Final.RunOnThisComputerRadioButton.Checked = True
-                Final.final_ok.PerformClick()
-                Dim Waited = Stopwatch.StartNew
-                Do While Final.DialogResult = DialogResult.None AndAlso Waited.Elapsed.TotalSeconds < 180
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(20)
-                Loop
-                Assert.Equal(DialogResult.OK, Final.DialogResult)
-                Assert.Equal("Evvezo FUTURES", Assert.Single(Dialogs)) ' the calculation summary
+    Public Sub CalculatesAndSavesFromTheRibbon()
+        WithSavedModel(
+            Sub(M)
+                Dim Seen As New Threading.ManualResetEventSlim
+                AddHandler M.ReportTimeStepStarted, Sub() Seen.Wait(60000)
+                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
+                Main.BeginInvoke(Sub() Final.final_ok.PerformClick())
+                Opens(Of CalculationProgress)(Nothing)
+                Seen.Set()
+                Answer("Evvezo FUTURES", "OK") ' Model calculations completed
+                WaitFor(Function() Final.IsDisposed)
                 Assert.False(M.ErrorEncounteredDuringCalculation Or M.ProblemsEncounteredDuringCalculation)
-                M.ChangesMadeButNotSaved = False
-                AssertStoredForecastDeclines(App, M, FileName, Sub() frmMainV2.Instance.CloseModel(M, False))
-            Finally
-                If M IsNot Nothing AndAlso Not M.IsDeleted Then M.ChangesMadeButNotSaved = False : frmMainV2.Instance.CloseModel(M, False)
-                DisposeOfDatabasesOnceWritten(App)
-            End Try
-        End Using
+                UI(Sub() Main.OilReservesByWellToolStripMenuItem.PerformClick())
+                Dim Rows = UI(Function() DirectCast(DirectCast(Main.ActiveDockedControl, ReportViewer).ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).ToList)
+                Assert.Equal(M.WellElements.Select(Function(W) W.Name).OrderBy(Function(N) N), Rows.Select(Function(R) CStr(R(0))).OrderBy(Function(N) N))
+                Assert.All(Rows, Sub(R) Assert.InRange(CDbl(R(4)), 0.1, CDbl(R(2))))
+                Dim LongName = M(False).LongName, Db = M.Database
+                UI(Sub()
+                       Main.ActiveDock = Main.ModelsDockPage ' the Models side tab, back from Reports
+                       Main.CloseToolStripButton.PerformClick()
+                   End Sub)
+                Assert.True(M.IsDeleted)
+                UI(Sub() Main.OpenModelToolStripDropDownButton.DropDownItems.Cast(Of ToolStripItem).First(Function(I) I.Text.EndsWith(LongName & "  [in " & Db.Address & "]")).PerformClick())
+                Dim Opened = WaitFor(Function() FUTUREApplication.Instance.Models.FirstOrDefault(Function(x) x.Database Is Db))
+                Assert.Equal("Calc", Opened.Name)
+                Assert.False(Opened.OpenedReadOnly)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9 with "Remote Server" (Home > Calculate and Save), a job server started on the model's database (Job Server >
+    ''' Server): the job is written to the database's Jobs table, the server runs it, and the model's watch of the job
+    ''' reports its end (the second message, after "submitted").
+    ''' </summary>
+    <Fact>
+    Public Sub CalculateAndSaveSubmitsAJobWatchedToItsEnd()
+        WithSavedModel(
+            Sub(M)
+                Dim Server = Opens(Of JobServerForm)(Sub() Main.ServerPropertiesToolStripButton.PerformClick())
+                UI(Sub()
+                       Server.DatabaseBrowseControl.Text = M.Database.Address
+                       For Each Box In {Server.PollingIntervalTextBox, Server.JobTimeoutTextBox} ' each typed in and left (validated)
+                           Box.Text = If(Box Is Server.PollingIntervalTextBox, "1", "12") ' seconds; a job's heartbeat every 12 / 4
+                           GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {EventArgs.Empty})
+                       Next
+                       Server.StartButton.PerformClick()
+                   End Sub)
+                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnHomeTabToolStripButton.PerformClick())
+                Assert.True(UI(Function() Final.RunOnServerRadioButton.Enabled))
+                Main.BeginInvoke(Sub()
+                                     Final.RunOnServerRadioButton.Checked = True
+                                     Final.final_ok.PerformClick()
+                                 End Sub)
+                Answer("Evvezo FUTURES", "OK") ' Job 'Calculate Calc' was submitted
+                Answer("Evvezo FUTURES", "OK") ' Calculation job completed
+                WaitFor(Function() Final.IsDisposed)
+                Dim Job = M.Database.OpenDataTable("SELECT JobName, Status FROM Jobs", Nothing).Rows.Cast(Of Data.DataRow).Single
+                Assert.Equal({"Calculate Calc", "Completed"}, {CStr(Job(0)), CStr(Job(1))})
+                WaitFor(Function() FUTUREApplication.Server.NumRunningJobs = 0)
+                UI(Sub() Server.StopButton.PerformClick())
+                WaitFor(Function() CStr(M.Database.OpenDataTable("SELECT Status FROM JobServers", Nothing).Rows(0)(0)) = "Stopped")
+                UI(Sub() Server.Close())
+            End Sub)
     End Sub
 
     <Fact>
