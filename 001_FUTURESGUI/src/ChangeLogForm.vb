@@ -19,8 +19,9 @@ Public Class ChangeLogForm
 
     Private Sub ChangeLogForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            ' TrimEnd prevents a doubled backslash when the startup path already ends with one.
-            Dim path As String = Application.StartupPath.TrimEnd("\"c) & "\HelpFiles\ChangeLog.html"
+            ' The program's folder: its application base, also where another process hosts it (as the tests do). TrimEnd
+            ' prevents a doubled separator when the folder already ends with one.
+            Dim path As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("\"c, "/"c) & "\HelpFiles\ChangeLog.html"
             If My.Computer.FileSystem.FileExists(path) Then
                 HTMLviewer.Url = New Uri(path)
             Else

@@ -207,6 +207,7 @@ Partial Public Class EvvezoBrowser
             For Each item In ListView.Items
                 If CType(item, ListViewItem).Text = newFolder.Name Then
                     CType(item, ListViewItem).EnsureVisible()
+                    CType(item, ListViewItem).Selected = True ' AfterLabelEdit renames the selected item; Mono's BeginEdit selects none
                     CType(item, ListViewItem).BeginEdit()
                 End If
             Next

@@ -1731,6 +1731,19 @@ Public Class DatabaseRun
         End If
         Database.Execute("UPDATE Runs SET Run = '" & NewGuid & "' WHERE Run = '" & ID & "'")
         Database.Execute("UPDATE CumulativesandPressures SET Run = '" & NewGuid & "' WHERE Run = '" & ID & "'")
+        ' Compressed profiles and the access rules are kept under the run's GUID too.
+        For Each Table As String In {"ProfileArrays", "RunAccessLists"}
+            Using Connection As IDbConnection = Database.CreateADONETConnection(), Command As IDbCommand = Connection.CreateCommand
+                Command.CommandText = "UPDATE " & Table & " SET Run = " & Database.FormattedParameterName("NewGuid") & " WHERE Run = " & Database.FormattedParameterName("OldGuid")
+                For Each NameAndValue In {("NewGuid", NewGuid), ("OldGuid", ID)}
+                    Dim Parameter As IDbDataParameter = Database.CreateIDbDataParameter(FutureDataType.ftString)
+                    Parameter.ParameterName = Database.FormattedParameterName(NameAndValue.Item1)
+                    Parameter.Value = NameAndValue.Item2
+                    Command.Parameters.Add(Parameter)
+                Next
+                Command.ExecuteNonQuery()
+            End Using
+        Next
         m_ID = NewGuid
     End Sub
 

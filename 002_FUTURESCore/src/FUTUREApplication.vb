@@ -1050,7 +1050,7 @@ Public Class FUTUREApplication
     Public Sub ShutDown()
         '...Called when closing FUTURE - Saves applicable options and closes actively open files.
         '...The option to save changes before closing a file is taken prior to this procedure.
-        For Each FUTUREModel As Model In Models
+        For Each FUTUREModel As Model In Models.ToList ' Delete takes each model out of Models
             FUTUREModel.Delete()
         Next
 

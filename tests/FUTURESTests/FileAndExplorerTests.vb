@@ -267,7 +267,7 @@ Public Class FileAndExplorerTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 88-90: the Explorer lists the database's root; "New > Folder" adds a folder, a double-click opens it and Back
+    ''' Jobs 88-90: the Explorer lists the database's root; "New > Folder" adds a folder under the name typed, a double-click opens it and Back
     ''' returns; "New > Model" saves a named model there; the View menu switches the list's view.
     ''' </summary>
     <Fact>
@@ -278,7 +278,17 @@ Public Class FileAndExplorerTests
                 Dim Exp = UI(Function() Main.GetActiveDBExplorer)
                 Assert.Equal({"Saved", "Saved_Base"}, Names(B))
                 Choose(B, B.FolderLVToolStripMenuItem, False)
-                Dim Folder = Names(B).Except({"Saved", "Saved_Base"}).Single
+                Dim Folder = "Wells"
+                UI(Sub() ' the name typed over "New Folder" in the label edit that New > Folder starts (the focused box), and Enter
+                       Dim Box As Control = B
+                       Do While TypeOf Box Is ContainerControl : Box = DirectCast(Box, ContainerControl).ActiveControl : Loop
+                       Box.Text = Folder
+                       GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {New KeyEventArgs(Keys.Enter)})
+                   End Sub)
+                Listed(B, Folder)
+                Assert.Equal({"Saved", "Saved_Base", Folder}, Names(B).OrderBy(Function(N) N))
+                Db.RequireFoldersAndRunsRefresh()
+                Assert.NotNull(Db.HeadFolder.SubFolderFromName(Folder))
                 DoubleClick(B, Folder)
                 Assert.Equal(Folder, UI(Function() B.TreeView.SelectedNode.Text))
                 UI(Sub() Exp.BackToolStripButton.PerformClick())
@@ -388,6 +398,63 @@ Public Class FileAndExplorerTests
                 Finally
                     File.Delete(FileName)
                 End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 19: File > Change Spectre GUID on a spectre imported from Excel (Import > Production Data > Excel, in the
+    ''' default compressed format): the spectre opens under its new GUID with both wells' profiles, and still does after
+    ''' Run Monthly Maintenance.
+    ''' </summary>
+    <Fact>
+    Public Sub ChangesASpectresGuidKeepingItsProfiles()
+        WithDatabase(
+            Sub(Db)
+                Dim Sheet = ImportTests.Xlsx({"W1", #2020-01-01#, 100.0, 50.0, 10.0, 0.0, 0.0, 0.0, 31.0}, {"W1", #2020-02-01#, 90.0, 45.0, 12.0, 0.0, 0.0, 0.0, 29.0},
+                                             {"W1", #2020-03-01#, 80.0, 40.0, 14.0, 0.0, 0.0, 0.0, 31.0}, {"W2", #2020-01-01#, 200.0, 60.0, 20.0, 0.0, 0.0, 0.0, 31.0},
+                                             {"W2", #2020-02-01#, 190.0, 55.0, 22.0, 0.0, 0.0, 0.0, 29.0}, {"W2", #2020-03-01#, 180.0, 50.0, 24.0, 0.0, 0.0, 0.0, 31.0})
+                Dim B = Explore(Db)
+                Try
+                    Dim Import = Opens(Of LoadProductionTableFromExcel)(Sub() Main.ProdDataFromExcelToolStripButton.PerformClick())
+                    Main.BeginInvoke(Sub()
+                                         Import.DatabaseTextBox.Text = Db.Address
+                                         Import.RunNameTextBox.Text = "History"
+                                         Import.ExcelFileTextBox.Text = Sheet
+                                         Import.ExcelRangeTextBox.Text = "A1:I6"
+                                         Import.optionTimePeriod.Checked = True
+                                         Import.ImportButton.PerformClick()
+                                     End Sub)
+                    Answer("Negative production rates encountered", "No") ' asked at each import
+                    ' "Data successfully imported. Would you like to load more data?", titled as the import form: No closes both.
+                    Dim Done = WaitFor(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Visible AndAlso F IsNot Main AndAlso F IsNot Import AndAlso F.Text = Import.Text))
+                    UI(Sub() Done.Controls.OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = "No").PerformClick())
+                    WaitFor(Function() Import.IsDisposed)
+                    Db.PauseUntilBackgroundTransactionsExecuted("")
+                Finally
+                    File.Delete(Sheet)
+                End Try
+                Dim NewID = Guid.NewGuid.ToString
+                Dim Change = Opens(Of ChangeDbItemGUID)(Sub() Main.ChangeSpectreGUIDToolStripButton.PerformClick())
+                UI(Sub()
+                       Change.newGuidBox.Text = NewID
+                       Change.spectreNameBox.Text = "History"
+                       Change.DBLocationBox.Text = Db.Address
+                       Change.OKButton.PerformClick()
+                   End Sub)
+                Dim Wells = Function()
+                                UI(Sub() Main.ReportsDockPage.CloseAllDockedControls())
+                                DoubleClick(B, "History")
+                                Dim Viewer = WaitFor(Function() Main.ReportsDockPage.GetDockedControls.OfType(Of SpectreViewer).SingleOrDefault)
+                                Assert.Equal(NewID, Viewer.SpectreID)
+                                Return UI(Function() Viewer.EntitiesListBox.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray)
+                            End Function
+                Assert.Equal({"W1", "W2"}, Wells())
+                Db.Execute("INSERT INTO GUIReservoirs (Run, Reservoir) VALUES ('no such run', 'Lost')") ' gone once maintenance has run
+                Main.BeginInvoke(Sub() Main.RunMaintenanceNowToolStripButton.PerformClick())
+                Answer("Select Database Requiring Maintenance", "Open", Db.Address)
+                WaitFor(Function() CInt(Db.OpenDataTable("SELECT COUNT(*) FROM GUIReservoirs WHERE Run = 'no such run'").Rows(0)(0)) = 0)
+                Db.PauseUntilBackgroundTransactionsExecuted("")
+                Assert.Equal({"W1", "W2"}, Wells())
             End Sub)
     End Sub
 

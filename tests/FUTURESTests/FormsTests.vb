@@ -400,15 +400,15 @@ Public Class FormsTests
             End Sub)
     End Sub
 
-    ''' <summary>Jobs 82, 83 and 85 without their files or a key: the release notes and the AI assistant (its placeholder key) fail with the program's messages; Help passes over the missing file.</summary>
+    ''' <summary>Jobs 82, 83 and 85: Help > Release Notes opens on the change log shipped beside the program; the AI assistant (its placeholder key) fails with the program's message; Help passes over the missing file.</summary>
     <Fact>
-    Public Sub HelpReleaseNotesAndAssistantFailCleanlyWithoutTheirSources()
+    Public Sub HelpReleaseNotesOpenAndAssistantFailsCleanlyWithoutItsKey()
         WithModel(
             Sub(M, GUI)
-                Using F = Shown(New ChangeLogForm)
-                    Assert.Contains("problem accessing the change log", Assert.Single(Dialogs))
-                    Assert.False(F.Visible)
-                End Using
+                Answer = "Close"
+                frmMainV2.Instance.ReleaseNotesToolStripButton.PerformClick() ' the form, modal, is closed by its Close button
+                Assert.StartsWith("FUTURES Release Notes", Assert.Single(Dialogs))
+                Answer = ""
                 Dialogs.Clear()
                 frmMainV2.Instance.HelpContentsToolStripButton.PerformClick() ' Mono's Help.ShowHelp passes over the missing .chm
                 Assert.Empty(Dialogs)

@@ -62,7 +62,7 @@ Public Class ImportTests
     End Sub
 
     ''' <summary>Writes the rows, from A1 of the first sheet, to a new .xlsx by the XlsIO stand-in; returns its path.</summary>
-    Private Shared Function Xlsx(ParamArray Rows As Object()()) As String
+    Friend Shared Function Xlsx(ParamArray Rows As Object()()) As String
         Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Import_" & Guid.NewGuid.ToString("N") & ".xlsx")
         Using E As New ExcelEngine
             Dim Book = E.Excel.Workbooks.Create({"Sheet1"})

@@ -1,5 +1,6 @@
 ' Round trip of a model through a new .ftrs database by the program's own calls (API.vb): a model with a reservoir and
-' a well, given names and properties, is saved under the Community licence and opened again from the database file.
+' a well, given names and properties, is saved under the Community licence and opened again from the database file; and
+' the calls of README's example of another program, ending in ShutDown.
 Public Class ModelRoundTripTests
 
     <Fact>
@@ -39,6 +40,30 @@ Public Class ModelRoundTripTests
         Finally
             DisposeOfDatabasesOnceWritten(App)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 103, as README.md shows another program calling Core: a model created in a new .ftrs under the Community
+    ''' licence, saved, opened, calculated; ShutDown with it open closes it and returns. ShutDown ends the session (its
+    ''' models and databases), so tests/run runs this class in a process of its own.
+    ''' </summary>
+    <Fact>
+    Public Sub ShutDownClosesTheModelsLeftOpen()
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Example_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Dim App = API.GetFUTURESApp("") ' a blank licence: the free Community licence
+        App.CreateFtrsDatabase(FileName)
+        Dim Db = App.FutureDatabaseFromAddress(FileName)
+        Dim M = API.CreateNewModel("Example", Db)
+        M.SaveRunToFile()
+        Db.PauseUntilBackgroundTransactionsExecuted("") ' the save is written in the background
+        Dim Run = Db.DatabaseRunFromId(M.DatabaseRunOpenedFromID)
+        M.Delete() ' closed
+        Dim Opened = API.OpenModel(Run, False)
+        Assert.True(Opened.Calculate(Now, New Progress(Of (Integer, String))(Sub(P) Return), False, Threading.CancellationToken.None))
+        App.ShutDown()
+        Assert.True(Opened.IsDeleted)
+        Assert.Empty(App.Models)
+        Assert.Empty(App.FutureDatabasesInUse)
     End Sub
 
 End Class
