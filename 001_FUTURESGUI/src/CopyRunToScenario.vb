@@ -141,7 +141,7 @@ Partial Public Class CopyRunToScenario
             ' into spaces, so renaming a member changes the displayed text. For example,
             ' Model_Item_Is_Submitted_For_Approval is shown as "Model Item Is Submitted For
             ' Approval".
-            Me.dgvConflicts.Item("conflictColumn", i).Value = c.conflictType.ToString.Replace("_", " ")
+            Me.dgvConflicts.Item("ConflictColumn", i).Value = c.conflictType.ToString.Replace("_", " ")
             Select Case c.conflictType
                 Case conflictTypes.Database_Scenario_Item_Not_In_Model
                     Me.dgvConflicts.Item("ActionColumn", i).Value = "Item ignored"

@@ -155,8 +155,11 @@ Public Class TextBoxBrowseCell
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
         Try
-            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            ' Under Mono the base (DataGridViewTextBoxCell's) puts a text box of its own in place of this editor, and the
+            ' grid hands the editor its grid only after this call: there the base is left out and the grid handed over here.
+            If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
             Dim ctl As TextBoxButtonEditingControl = CType(MyBase.DataGridView.EditingControl, TextBoxButtonEditingControl)
+            ctl.EditingControlDataGridView = MyBase.DataGridView
             If (Me.Value Is Nothing) Then
                 ' An empty cell opens with DefaultNewRowValue, which is "".
                 ctl.txtControl.Text = CStr(Me.DefaultNewRowValue)

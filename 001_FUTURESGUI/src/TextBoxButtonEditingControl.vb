@@ -317,9 +317,10 @@ Friend Class TextBoxButtonEditingControl
 
     Public Sub PrepareEditingControlForEdit(selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
         Try
-            ' The editor is stretched to the width of its parent before any edit. The selectAll
+            ' The text box and button are laid out again at the width the cell gave the editor (its
+            ' parent is a panel of the cell's size in .NET, the whole grid under Mono). The selectAll
             ' argument is ignored, and the text is always fully selected.
-            Me.Width = Me.Parent.Width
+            Me.Width = MyBase.Width
             Me.m_txtControl.SelectAll()
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)

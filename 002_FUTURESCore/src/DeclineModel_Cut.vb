@@ -34,6 +34,11 @@ Public Class DeclineModel_Cut
             HydrocarbonCutOnPlateau = value
         End Set
     End Property
+    ''' <summary>The base copies the curve; the cut on the plateau is this model's own.</summary>
+    Public Overrides Sub CopyAllValuesFromAnotherModel(ModelToBeCopied As DeclineModel)
+        MyBase.CopyAllValuesFromAnotherModel(ModelToBeCopied)
+        HydrocarbonCutOnPlateau = DirectCast(ModelToBeCopied, DeclineModel_Cut).HydrocarbonCutOnPlateau
+    End Sub
     ''' <summary>Oil cut at the present point on the curve.</summary>
     Public ReadOnly Property HydrocarbonCut As Double
         Get

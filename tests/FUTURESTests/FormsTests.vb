@@ -1,4 +1,4 @@
-' GUI forms of the model, job server and help jobs (23-26, 30-37, 72, 74-76, 78-86, 97-100), constructed as their
+' GUI forms of the model, job server and help jobs (22-26, 30-37, 72, 74-76, 78-86, 97-100), constructed as their
 ' ribbon/context handlers construct them, shown non-modally and worked through their controls.
 Imports System.Windows.Forms
 Imports FUTURES.GUI
@@ -12,6 +12,8 @@ Public Class FormsTests
     Private Shared ReadOnly Answered As New HashSet(Of Form)
     ''' <summary>The file name the timer types into a file dialog, which it then accepts (Open or Save).</summary>
     Private Shared FileToGive As String = ""
+    ''' <summary>Set by Through: takes the modal form it is waiting for from the timer (True), instead of its answering it.</summary>
+    Private Shared Driver As Func(Of Form, Boolean)
 
     Private Shared Function Descendants(C As Control) As IEnumerable(Of Control)
         Return C.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
@@ -37,6 +39,7 @@ Public Class FormsTests
                 AddHandler Closer.Tick, Sub()
                                             For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not Answered.Contains(x)).ToList
                                                 Answered.Add(F)
+                                                If Driver IsNot Nothing AndAlso Driver(F) Then Continue For
                                                 Dialogs.Add(AllText(F))
                                                 Dim Name = Descendants(F).OfType(Of ComboBox).FirstOrDefault(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown)
                                                 If Name IsNot Nothing Then Name.Text = FileToGive
@@ -73,6 +76,32 @@ Public Class FormsTests
     Private Shared Sub Send(C As Control, Msg As Integer, Optional W As Integer = 0, Optional L As Integer = -1)
         GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {Message.Create(C.Handle, Msg, New IntPtr(W), New IntPtr(L))})
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks Item, whose handler shows a modal form of type T, and runs Act on that form from its own message loop once
+    ''' it shows; the form is closed afterwards (its changes not taken) if Act left it open.
+    ''' </summary>
+    Private Shared Sub Through(Of T As Form)(Item As ToolStripItem, Act As Action(Of T))
+        Dim Failure As Exception = New TimeoutException(GetType(T).Name & " did not open")
+        Driver = Function(F)
+                     If Not TypeOf F Is T Then Return False
+                     Driver = Nothing
+                     F.BeginInvoke(Sub()
+                                       Try
+                                           Failure = Nothing
+                                           Act(DirectCast(F, T))
+                                       Catch ex As Exception
+                                           Failure = ex
+                                       Finally
+                                           If F.Visible Then Answer = "No" : F.Close() ' a prompt to OK the changes answered No
+                                       End Try
+                                   End Sub)
+                     Return True
+                 End Function
+        Item.PerformClick()
+        Driver = Nothing
+        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
     ''' <summary>Shows the form as the handler would, lets it load, and returns it.</summary>
@@ -205,6 +234,58 @@ Public Class FormsTests
                 End Using
                 Assert.Same(P, W.Project)
                 Assert.Single(Dialogs) ' the model's first well is left unassigned, which OK warns of
+            End Sub)
+    End Sub
+
+    ''' <summary>Selects, in the Approval Manager, the cell naming E (its tab brought up), as a user picks an entity there.</summary>
+    Private Shared Sub Choose(Grid As DataGridView, E As EntityInModel)
+        Dim Page As Control = Grid
+        Do Until TypeOf Page Is TabPage : Page = Page.Parent : Loop
+        DirectCast(Page.Parent, TabControl).SelectedTab = DirectCast(Page, TabPage)
+        Dim Cell = Grid.Rows.Cast(Of DataGridViewRow).SelectMany(Function(R) R.Cells.Cast(Of DataGridViewCell)).First(Function(C) C.Tag Is E AndAlso C.Visible)
+        Grid.ClearSelection()
+        Grid.CurrentCell = Cell
+        Cell.Selected = True
+    End Sub
+
+    ''' <summary>
+    ''' Job 22: in the Approval Manager the node holding a well on the cut decline (oil start rate 8, water cut 0.2) is
+    ''' copied with the ribbon's Copy and pasted with Paste onto the head node, the well's copy with the source's
+    ''' settings and decline; then the well is cut and pasted onto the copied node.
+    ''' </summary>
+    <Fact>
+    Public Sub NodeIsCopiedWithItsCutDeclineWellAndAWellCutToAnother()
+        WithModel(
+            Sub(M, GUI)
+                Dim Head = M.ActiveNetwork.HeadNode, Wll = M.Reservoirs.First.WellSegments.First
+                Dim N1 = M.AddNewEntity(GetType(Node)).AsNode
+                N1.ParentNode = Head
+                Wll.ParentNode = N1
+                Dim Props = DirectCast(Wll(M.Scenarios.First), WellProperties)
+                Props.OilConstraint = 2500
+                Props.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline
+                Props.ProductionModel.OilWaterDeclineModel.RateModel.dQ_dX_OnPlateau = 8 ' as the well's edit form writes them
+                Props.ProductionModel.OilWaterDeclineModel.CutModel.dQ_dX_OnPlateau = 0.8
+                frmMainV2.Instance.RaiseModelChanged(New FUTURESEventArgs(M)) ' as the handlers do after an edit
+                Dim T = GUI.GetModelViews.OfType(Of MACTableForm).Single
+                GUI.ModelTabControlAdv.SelectedTab = DirectCast(T.Parent, TabPage)
+                Choose(T.NodesDGV, N1) : frmMainV2.Instance.CopyToolStripSplitButton.PerformButtonClick()
+                Choose(T.NodesDGV, Head) : frmMainV2.Instance.PasteToolStripSplitButton.PerformButtonClick()
+                Dim Copy = Head.ChildNodes.Single(Function(N) N IsNot N1)
+                Dim WellCopy = Assert.Single(Copy.ChildNodes).AsWellSegment
+                Assert.NotSame(Wll, WellCopy)
+                Dim Settings = Function(W As Well)
+                                   Dim P = DirectCast(W(M.Scenarios.First), WellProperties)
+                                   With P.ProductionModel.OilWaterDeclineModel
+                                       Return {P.OilConstraint, .RateModel.dQ_dX_OnPlateau, .CutModel.dQ_dX_OnPlateau, .RateModel.TechnicalUR, .CutModel.TechnicalUR, .LiquidRate_Initial}
+                                   End With
+                               End Function
+                Assert.Equal(Settings(Wll), Settings(WellCopy))
+                Choose(T.WellsDGV, Wll) : frmMainV2.Instance.CutToolStripButton.PerformClick()
+                Choose(T.NodesDGV, Copy) : frmMainV2.Instance.PasteToolStripSplitButton.PerformButtonClick()
+                Assert.Same(Copy, Wll.ParentNode)
+                Assert.Empty(N1.ChildNodes)
+                Assert.Empty(Dialogs)
             End Sub)
     End Sub
 
@@ -446,27 +527,53 @@ Public Class FormsTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 33: a spreadsheet export added with its defaults and given a file and range.</summary>
+    ''' <summary>
+    ''' Job 33: Home > Spreadsheet Export: an export added with its defaults; its Excel File and Destination Range cells
+    ''' entered, each given a typed value and one from its browse button (a workbook chosen, a range selected in it).
+    ''' </summary>
     <Fact>
     Public Sub SpreadsheetExportIsAdded()
         WithModel(
             Sub(M, GUI)
-                Using F = Shown(New EditSpreadsheetExportForm(M))
-                    F.AddSSEButton.PerformClick()
-                    F.SdgvSpreadsheetExports.Rows(0).Cells("SSEExcelFileColumn").Value = "out.xlsx"
-                    F.SdgvSpreadsheetExports.Rows(0).Cells("SSEDestinationRangeColumn").Value = "A1"
-                    F.btnOK.PerformClick()
-                End Using
-                Assert.Empty(Dialogs)
+                Dim Book = Path.Combine(Path.GetTempPath, "FUTURES_Export_" & Guid.NewGuid.ToString("N") & ".xlsx")
+                ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book).Close()
+                FileToGive = Book : Answer = "Select"
+                Through(frmMainV2.Instance.SpreadsheetExportsToolStripButton,
+                    Sub(F As EditSpreadsheetExportForm)
+                        F.AddSSEButton.PerformClick()
+                        Dim Grid = F.SdgvSpreadsheetExports
+                        Dim Cell = Function(Column As String) Grid.Rows(0).Cells(Column)
+                        Dim Enter = Function(Column As String) ' the cell's editor, its browse button shown in the cell
+                                        Grid.CurrentCell = Cell(Column)
+                                        Grid.BeginEdit(True)
+                                        Dim Editor = DirectCast(Grid.EditingControl, TextBoxButtonEditingControl)
+                                        Dim Button = Editor.btnControl.RectangleToScreen(Editor.btnControl.ClientRectangle)
+                                        Assert.True(Grid.RectangleToScreen(Grid.GetCellDisplayRectangle(Cell(Column).ColumnIndex, 0, False)).Contains(Button.X + Button.Width \ 2, Button.Y + Button.Height \ 2), Column)
+                                        Return Editor
+                                    End Function
+                        Enter("SSEExcelFileColumn").txtControl.Text = "typed.xlsx" : Grid.EndEdit()
+                        Assert.Equal("typed.xlsx", Cell("SSEExcelFileColumn").Value)
+                        Enter("SSEExcelFileColumn").btnControl.PerformClick() ' the workbook chosen, the edit committed
+                        Assert.Equal(Book, Cell("SSEExcelFileColumn").Value)
+                        Enter("SSEDestinationRangeColumn").btnControl.PerformClick()
+                        Assert.NotEqual("", CStr(Cell("SSEDestinationRangeColumn").Value))
+                        Enter("SSEDestinationRangeColumn").txtControl.Text = "B2" : Grid.EndEdit()
+                        F.btnOK.PerformClick()
+                    End Sub)
+                File.Delete(Book)
+                Assert.Equal(2, Dialogs.Count) ' the two browse dialogs, and no error
+                Assert.StartsWith("Select Excel File To Use", Dialogs(0))
+                Assert.StartsWith("Select Range", Dialogs(1))
                 Dim X = Assert.Single(M.SpreadsheetExports.Cast(Of SpreadsheetExport))
-                Assert.Equal("out.xlsx", X.SpreadsheetAddress)
+                Assert.Equal({Book, "B2"}, {X.SpreadsheetAddress, X.ExcelRange})
                 Assert.Same(M.ForecastDefinitions(0), X.ParentForecast)
             End Sub)
     End Sub
 
     ''' <summary>
-    ''' Jobs 35, 72, 74 with a second model: its scenario, saved, is read into the model's (Copy Settings from); Compare
-    ''' Models lists the well only one holds; Reconcile Wells copies that well into the other model.
+    ''' Jobs 35, 72, 74 with a second model: its scenario, saved, is read into the model's (Home > Copy Settings from),
+    ''' the well that only the model holds listed as a conflict; Compare Models lists that well; Reconcile Wells copies it
+    ''' into the other model.
     ''' </summary>
     <Fact>
     Public Sub SettingsAreCopiedModelsComparedAndWellsReconciled()
@@ -478,13 +585,16 @@ Public Class FormsTests
                 Source.SaveRunToFile()
                 M.Database.PauseUntilBackgroundTransactionsExecuted("")
                 Dim ScenarioRun = M.Database.DatabaseRunFromId(Source(False).ID).GetSubRuns.First
-                Using F = Shown(New CopyRunToScenario(M))
-                    F.DBItemBrowseControl.Text = ScenarioRun.LongName
-                    F.Copy_Button.PerformClick()
-                End Using
-                Assert.Contains("Successfully read properties", Assert.Single(Dialogs))
-                Assert.Equal(123.0, Oil(M).OilConstraint, 6)
                 Dim W = NewWell(M)
+                Through(frmMainV2.Instance.ReadScenarioSettingsToolStripButton,
+                    Sub(F As CopyRunToScenario)
+                        F.DBItemBrowseControl.Text = ScenarioRun.LongName
+                        F.Copy_Button.PerformClick()
+                        Dim Row = Assert.Single(F.dgvConflicts.Rows.Cast(Of DataGridViewRow))
+                        Assert.Equal({"Well", W.Name, "Model Item Not In Database Scenario", "Scenario properties retained"}, Row.Cells.Cast(Of DataGridViewCell).Skip(1).Select(Function(C) CStr(C.Value)))
+                    End Sub)
+                Assert.Contains("1 conflicts were encountered", Assert.Single(Dialogs))
+                Assert.Equal(123.0, Oil(M).OilConstraint, 6)
                 Using F = Shown(New CompareModelsForm)
                     F.Controls.OfType(Of FlowLayoutPanel).Single.Controls.OfType(Of Button).Single.PerformClick()
                     Dim Row = Assert.Single(F.Controls.OfType(Of DataGridView).Single.Rows.Cast(Of DataGridViewRow))

@@ -1,5 +1,6 @@
-' One main window (frmMainV2) for the whole test process, as the program runs it: built and shown by Application.Run on
-' its own UI thread, so its Load and Shown handlers (licence check, start-up preference) run. frmMainV2 allows one
+' One main window (frmMainV2) for the whole test process, as the program runs it: its default instance (as My.Application
+' makes it the main form, which code naming frmMainV2 itself reaches), built and shown by Application.Run on its own UI
+' thread, so its Load and Shown handlers (licence check, start-up preference) run. frmMainV2 allows one
 ' instance per process, and Utilities.ErrorsFromGUI ends the process when there is none. Tests act on it through UI
 ' (as a user's click, on the window's thread); a handler that shows a modal dialog is started with Opens, which hands
 ' the dialog back to be driven while its own message loop runs.
@@ -14,7 +15,7 @@ Friend Module MainWindow
             Dim F As frmMainV2 = Nothing
             Dim T As New Threading.Thread(
                 Sub()
-                    F = New frmMainV2
+                    F = FUTURES.GUI.My.MyProject.Forms.frmMainV2
                     AddHandler F.Shown, Sub() Ready.Set()
                     Application.Run(F)
                 End Sub) With {.IsBackground = True}

@@ -1,5 +1,6 @@
 ' Editing a model by the Core calls that the GUI's Home-tab handlers make (frmMainV2 GUIAddNewEntity, ScenariosForm,
-' Undo, Delete Empty Entities, cut/copy/paste), checked in memory and, where the GUI saves, through the database.
+' Undo, Delete Empty Entities), checked in memory and, where the GUI saves, through the database. Cut, copy and paste
+' are tested through the main window's ribbon (FormsTests).
 Public Class ModelEditingTests
 
     ''' <summary>A new model in a new .ftrs database, handed to Test; the database file is deleted afterwards.</summary>
@@ -31,51 +32,6 @@ Public Class ModelEditingTests
         End If
         Return NewEntity
     End Function
-
-    ''' <summary>
-    ''' As ModelMainGUIControl's Cut/Copy and PasteClipboardEntitiesTo within one model: the selection goes to the
-    ''' clipboard, and each entity is pasted into the active entity where valid (else into the model) in one UserEdit,
-    ''' a name already in the model giving a copy.
-    ''' </summary>
-    Private Shared Sub CutOrCopyAndPaste(M As Model, Entity As EntityInModel, Status As CutCopyStates, Destination As EntityInModel)
-        With FUTUREApplication.Instance
-            If .EntitiesInClipboard Is Nothing Then .EntitiesInClipboard = New List(Of EntityInModel) ' as frmMainV2's constructor
-            .EntitiesInClipboard.Clear()
-            Entity.AddToClipboard()
-            .CutCopyStatus = Status
-            Dim Edit As New UserEdit(M, "Pasting " & Entity.Name)
-            If M.EntityFoundFromNameAndType(Entity.Name, Entity.GetType, False) IsNot Nothing Then .OverwriteOrCreateCopyStatus = OverwriteOrCreateCopyStates.CreateCopy
-            For Each E In .EntitiesInClipboard.ToList
-                If E.IsValidForPaste(Destination) Then E.PasteToEntity(Destination, .CutCopyStatus, Edit, True) Else E.PasteToModel(M, .CutCopyStatus, Edit, True)
-            Next
-            Edit.SubmitGroupToDbForUndoChanges()
-            .CutCopyStatus = CutCopyStates.ftNothing
-            .OverwriteOrCreateCopyStatus = OverwriteOrCreateCopyStates.Unspecified
-        End With
-    End Sub
-
-    <Fact>
-    Public Sub CopiesANodeWithItsWellAndCutsAWellToAnotherNode()
-        WithModelInTempDatabase(
-            Sub(M, FileName)
-                Dim Head = M.Networks.First.HeadNode
-                Dim N1 = AddNewEntityAsTheGUIDoes(M, GetType(Node)).AsNode
-                Dim Wll = M.Reservoirs.First.WellSegments.First
-                Wll.ParentNode = N1
-                DirectCast(Wll(M.Scenarios.First), WellProperties).OilConstraint = 2500
-                CutOrCopyAndPaste(M, N1, CutCopyStates.ftCopy, Head)
-                Dim Copy = Head.ChildNodes.Single(Function(N) N IsNot N1)
-                Assert.NotEqual(N1.Name, Copy.Name)
-                Dim WellCopy = Assert.Single(Copy.ChildNodes).AsWellSegment
-                Assert.NotSame(Wll, WellCopy)
-                Assert.Equal(2500.0, DirectCast(WellCopy(M.Scenarios.First), WellProperties).OilConstraint, 6)
-
-                CutOrCopyAndPaste(M, Wll, CutCopyStates.ftCut, Copy)
-                Assert.Same(Copy, Wll.ParentNode)
-                Assert.Empty(N1.ChildNodes)
-                Assert.Equal(2, Copy.ChildNodes.Count)
-            End Sub)
-    End Sub
 
     <Fact>
     Public Sub AddsANewEntityOfEachCommonTypeAndSavesThem()
