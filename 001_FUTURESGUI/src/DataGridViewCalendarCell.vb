@@ -95,14 +95,17 @@ Public Class CalendarCell
         ByVal initialFormattedValue As Object, _
         ByVal dataGridViewCellStyle As DataGridViewCellStyle)
 
-        ' Set the value of the editing control to the current cell value.
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, _
+        ' Set the value of the editing control to the current cell value. Under Mono the base (DataGridViewTextBoxCell's)
+        ' puts a text box of its own in place of this editor, and the grid hands the editor its grid only after this
+        ' call: there the base is left out and the grid handed over here.
+        If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, _
             dataGridViewCellStyle)
 
         ' This relies on EditType making the editing control a CalendarEditingControl, and on the
         ' owning column being a DataGridViewCalendarColumn.
         Dim ctl As CalendarEditingControl = _
          CType(DataGridView.EditingControl, CalendarEditingControl)
+        ctl.EditingControlDataGridView = DataGridView
         ctl.Format = DateTimePickerFormat.Custom
         ctl.CustomFormat = CType(OwningColumn, DataGridViewCalendarColumn).CustomFormatString
         ctl.MinDate = MinDate

@@ -210,4 +210,24 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 28: Table Edit ▸ Planned Change: a date picked in a Completion Date cell is the planned change's once the cell is left and OK pressed.</summary>
+    <Fact>
+    Public Sub TableEditPlannedChangeTakesADatePickedInItsCell()
+        WithNewModel(
+            Sub(M)
+                Dim P = DirectCast(M.AddNewEntity(GetType(PlannedChange))(M.Scenarios.First), PlannedChangeProperties)
+                Dim Captions = WithDialogs(Sub() Main.TableEditPlannedChangeToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                    Sub(F)
+                        Dim Grid = DirectCast(F, TableEditPlannedChangeForm).DGVEditTable
+                        Grid.CurrentCell = Grid.Rows(0).Cells("TerminationDate")
+                        Grid.BeginEdit(True)
+                        DirectCast(Grid.EditingControl, DateTimePicker).Value = New Date(2031, 3, 4)
+                        Grid.CurrentCell = Grid.Rows(0).Cells("Name")
+                        PressOK(F)
+                    End Sub)
+                Assert.Empty(Captions)
+                Assert.Equal(New Date(2031, 3, 4), P.TerminationDate)
+            End Sub)
+    End Sub
+
 End Class
