@@ -280,8 +280,12 @@ Partial Friend Class LoadProductionTable
             ' Skips work in the designer, where the application and main form are not available.
             If Me.DesignMode Then Exit Sub
 
-            ' Pre-fills the database from the model the active window was opened from, if any.
-            If frmMainV2.Instance.GetActiveModel() IsNot Nothing AndAlso
+            ' Pre-fills the database from the model the active window was opened from, if any,
+            ' unless the caller (the Explorer) has named one with the spectre: that database is
+            ' kept as accepted (Tag), so that leaving its box does not clear the spectre name.
+            If DatabaseTextBox.Text <> "" Then
+                DatabaseTextBox.Tag = DatabaseTextBox.Text
+            ElseIf frmMainV2.Instance.GetActiveModel() IsNot Nothing AndAlso
                  CType(frmMainV2.Instance.GetActiveModel(), Run).DatabaseRunOpenedFrom IsNot Nothing Then
                 DatabaseTextBox.Text = CType(frmMainV2.Instance.GetActiveModel(), Run).DatabaseRunOpenedFrom.Database.Address
                 UpdateRunControls()

@@ -482,7 +482,8 @@ Friend Class LoadRSMData
         Dim timeStep As Double
 
         Do
-            RSMDataString = ParseLine(RSMreader.ReadLine)
+            ' The end of the file ends the dates as a blank line does.
+            RSMDataString = ParseLine(If(RSMreader.ReadLine, ""))
             colNum = colNum + 1
             If UBound(RSMDataString) >= dateColumnNumber Then
                 If haveFoundDate Then
@@ -836,26 +837,26 @@ Friend Class LoadRSMData
         ' Anything else, such as BHP or THP, is pressure.
         Select Case varName.Chars(1)
             Case "O"    'as in WOPT
-                If unitsName = "STB" Or unitsName = "STB/DAY" Then
+                If unitsName = "SM3" Or unitsName = "SM3/DAY" Then
                     conversionFactor = 6.2898224
                 End If
             Case "G"    'as in WGPT
-                If unitsName = "MSCF" Or unitsName = "MSCF/DAY" Then
+                If unitsName = "SM3" Or unitsName = "SM3/DAY" Then
                     conversionFactor = 0.035315
                 End If
             Case "W"    'as in WWPT
-                If unitsName = "STB" Or unitsName = "STB/DAY" Then
+                If unitsName = "SM3" Or unitsName = "SM3/DAY" Then
                     conversionFactor = 6.2898224
                 End If
             Case Else
-                ' Pressure is scaled unless it is already PSIA, while volumes are scaled only for
-                ' the field units tested. Any other unit keeps a factor of 1.
+                ' Pressure is scaled unless it is already PSIA, and volumes only from the metric
+                ' units tested (SM3 to STB or MSCF). Any other unit keeps a factor of 1.
                 If unitsName <> "PSIA" Then
                     conversionFactor = 14.503774
                 End If
         End Select
 
-        ' Only these exact multiplier strings apply. For example, STB with "*10**3" gives
+        ' Only these exact multiplier strings apply. For example, SM3 with "*10**3" gives
         ' 6.2898224 × 1000 = 6289.8224.
         Select Case multString
             Case "*10**3"

@@ -199,6 +199,9 @@ SuccessfulOracleHome:
     End Property
 
     Public Function TestConnection() As Boolean
+        ' Under Mono, Microsoft.Data.SqlClient can't load its Windows-only network library: an Open fails, and the half-made
+        ' handle that it leaves to the finalizer ends the program. So none is tried, and the login is refused.
+        If DatabaseType = DatabaseType.ftMicrosoftSQLServer AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then Return False
         Dim CtlConn As IDbConnection = CreateConnection()
         ' A failed open normally throws from CreateConnection, so False is returned only for a
         ' connection that comes back unopened.

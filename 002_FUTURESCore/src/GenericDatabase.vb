@@ -94,17 +94,25 @@ Public Class GenericDatabase
             Case DatabaseType.ftSqlServerCompact
                 Connection = New System.Data.SqlServerCe.SqlCeConnection With {.ConnectionString = "Data Source=" & m_Address}
             Case DatabaseType.ftMicrosoftJet
-                Connection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & m_Address)
+                Connection = NewOleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & m_Address)
             Case Else
                 If m_Ftrl_Content IsNot Nothing Then Return CreateADONETConnectionWithFtrl()
                 If IO.Path.GetExtension(m_Address).ToLower = ".dsn" Then
                     Connection = New Odbc.OdbcConnection("FILEDSN=" & m_Address)
                 Else
-                    Connection = New OleDb.OleDbConnection(GetConnectionString(m_Address, True))
+                    Connection = NewOleDbConnection(GetConnectionString(m_Address, True))
                 End If
         End Select
         Connection.Open()
         Return Connection
+    End Function
+    ''' <summary>
+    ''' An OLE DB connection, not made under Mono: Mono has no OLE DB, its OleDbConnection throws from its constructor, and
+    ''' the half-made connection throws again from its finalizer, which ends the program.
+    ''' </summary>
+    Private Shared Function NewOleDbConnection(ConnectionString As String) As IDbConnection
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New ApplicationException("OLE DB sources (Access databases, .udl files) can't be opened here: Mono has no OLE DB.")
+        Return New OleDb.OleDbConnection(ConnectionString)
     End Function
     ''' <summary>An open connection to the server named in the login file.</summary>
     Protected Overridable Function CreateADONETConnectionWithFtrl() As IDbConnection

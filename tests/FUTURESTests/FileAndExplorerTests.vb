@@ -178,15 +178,18 @@ Public Class FileAndExplorerTests
         End Try
     End Sub
 
-    ''' <summary>Job 3: a .ftrl login to a server that can't be reached is refused with the program's message and no file is written; Cancel ends it.</summary>
-    <Fact>
-    Public Sub FtrlLoginToAnUnreachableServerIsRefused()
+    ''' <summary>
+    ''' Job 3: a .ftrl login to a server that can't be reached (no Oracle or SQL Server runs here) is refused with the
+    ''' program's message and no file is written; Cancel ends it.
+    ''' </summary>
+    <Theory, InlineData("Oracle"), InlineData("Microsoft SQL Server")>
+    Public Sub FtrlLoginToAnUnreachableServerIsRefused(DatabaseType As String)
         Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Login_" & Guid.NewGuid.ToString("N") & ".ftrl")
         Main.BeginInvoke(Sub() Main.NewFTRLToolStripButton.PerformClick())
         Answer("Create empty .ftrl database login", "Save", FileName)
         Dim Login = Opens(Of DbLoginSpecificationForm)(Nothing)
         Main.BeginInvoke(Sub()
-                             Login.DatabaseTypeComboBox.Text = "Oracle"
+                             Login.DatabaseTypeComboBox.Text = DatabaseType
                              Login.ServerNameTextBox.Text = "nohost"
                              Login.UserNameTextBox.Text = "futures" : Login.DbPasswordTextBox.Text = "pw"
                              Login.ftrlPasswordTextBox.Text = "secret" : Login.reenterFtrlPassTextBox.Text = "secret"
@@ -314,7 +317,7 @@ Public Class FileAndExplorerTests
                 Assert.True(OpenModel("Saved")(False).Locked)
                 Explore(Db)
                 DoubleClick(B, "Imported history")
-                Assert.Equal("Imported history", UI(Function() DirectCast(Main.ReportsDockPage.GetDockedControls.Single, SpectreViewer).SpectreToView.Name))
+                Assert.Equal("Imported history", WaitFor(Function() TryCast(Main.ReportsDockPage.GetDockedControls.SingleOrDefault, SpectreViewer)).SpectreToView.Name)
             End Sub)
     End Sub
 
@@ -341,6 +344,44 @@ Public Class FileAndExplorerTests
                 WaitFor(Function() Not B.ListView.Items.Cast(Of ListViewItem).Any(Function(I) I.Text = "Saved"))
                 Db.HeadFolder.RequireRefreshOfContents()
                 Assert.Null(Db.HeadFolder.DatabaseRunFromName("Saved"))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 50 from the Explorer: with a model open from one database, "New > Spectre > From RSM File" in another and a
+    ''' name typed; the file chosen and imported, the spectre is stored under that name in the database right-clicked.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportsAnRsmFileUnderTheNameTypedIntoTheDatabaseRightClicked()
+        WithDatabase(
+            Sub(Db)
+                DoubleClick(Explore(Db), "Saved")
+                OpenModel("Saved")
+                Dim Other = CreateFtrsDatabase(FUTUREApplication.Instance, Path.ChangeExtension(Db.Address, ".other.ftrs"))
+                Dim Rsm = Path.ChangeExtension(Db.Address, ".RSM")
+                File.WriteAllText(Rsm, String.Join(vbCrLf, "", "TIME" & vbTab & "DATE" & vbTab & "WOPT", "DAYS" & vbTab & vbTab & "STB", vbTab & vbTab, vbTab & vbTab & "W1",
+                                                   "0" & vbTab & "2020-01-01" & vbTab & "0", "31" & vbTab & "2020-02-01" & vbTab & "100") & vbCrLf)
+                Dim B = Explore(Other)
+                Choose(B, B.FromRSMFileToolStripMenuItem1, True)
+                Dim Name = Opens(Of frmExplorerNewItemName)(Nothing)
+                UI(Sub()
+                       Name.NewItemNameTextBox.Text = "Typed"
+                       Name.OK_Button.PerformClick()
+                   End Sub)
+                Dim F = Opens(Of LoadRSMData)(Nothing)
+                UI(Sub()
+                       F.RSMTextBox.Select() ' a click into the file's box, which leaves the database's
+                       F.RSMTextBox.Text = Rsm
+                       F.SelectNextControl(F.RSMTextBox, True, True, True, True) ' Tab
+                       F.SelectAllButton.PerformClick()
+                   End Sub)
+                Main.BeginInvoke(Sub() F.ImportButton.PerformClick())
+                ' "Data successfully imported. Would you like to load more data?", titled as the form.
+                Dim Prompt = WaitFor(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x IsNot F AndAlso x.Text = F.Text))
+                UI(Sub() Prompt.Controls.OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = "No").PerformClick())
+                Other.PauseUntilBackgroundTransactionsExecuted("")
+                Other.RequireFoldersAndRunsRefresh()
+                Assert.NotNull(Other.HeadFolder.DatabaseRunFromName("Typed"))
             End Sub)
     End Sub
 

@@ -10,20 +10,41 @@ Public Class ImportTests
     ''' <summary>The texts of the message boxes the program showed during the last Dismissing call.</summary>
     Private ReadOnly Messages As New List(Of String)
 
-    ''' <summary>Runs Act (on this thread) while a timer answers every modal form that comes up (its button named Answer,
-    ''' else closed), keeping its text.</summary>
-    Private Sub Dismissing(Act As Action, Optional Answer As String = "")
+    ''' <summary>Runs Act (on this thread) while each modal form that comes up, on whatever thread (the RSM import reports
+    ''' its errors from a thread of its own while this one waits), is answered from its own message loop: its button named
+    ''' Answer clicked, else closed, its text kept; with Dialog, the first one (the form a ribbon item opens) is handed to
+    ''' Dialog instead and closed after, unless it closed itself.</summary>
+    Private Sub Dismissing(Act As Action, Optional Answer As String = "", Optional Dialog As Action(Of Form) = Nothing)
         Messages.Clear()
-        Using T As New Timer With {.Interval = 200}
-            AddHandler T.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
-                                       Dim Fi = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                       Messages.Add(f.Text & ": " & If(Fi Is Nothing, String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)), CStr(Fi.GetValue(f))))
-                                       Dim B = Descendants(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = Answer)
-                                       If B Is Nothing Then f.Close() Else B.PerformClick()
-                                   Next
-                               End Sub
-            T.Start()
+        Dim Seen As New HashSet(Of Form)
+        Dim Tick = Sub(State As Object)
+                       Dim Shown As List(Of Form)
+                       Try
+                           Shown = Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                       Catch ex As InvalidOperationException ' the list changed meanwhile
+                           Exit Sub
+                       End Try
+                       SyncLock Seen
+                           For Each f In Shown.Where(AddressOf Seen.Add)
+                               If Dialog IsNot Nothing AndAlso Seen.Count = 1 Then
+                                   f.BeginInvoke(Sub()
+                                                     Dialog(f)
+                                                     If f.DialogResult = DialogResult.None Then f.Close()
+                                                 End Sub)
+                                   Continue For
+                               End If
+                               f.BeginInvoke(Sub()
+                                                 Dim Fi = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                                 SyncLock Messages
+                                                     Messages.Add(f.Text & ": " & If(Fi Is Nothing, String.Join(" ", Descendants(f).OfType(Of Label).Select(Function(c) c.Text)), CStr(Fi.GetValue(f))))
+                                                 End SyncLock
+                                                 Dim B = Descendants(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = Answer)
+                                                 If B Is Nothing Then f.Close() Else B.PerformClick()
+                                             End Sub)
+                           Next
+                       End SyncLock
+                   End Sub
+        Using T As New Threading.Timer(Tick, Nothing, 200, 200)
             Act()
             Application.DoEvents()
         End Using
@@ -187,16 +208,17 @@ Public Class ImportTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 50: a simulator summary (RSM, tab-separated as written for Excel) of W1's cumulatives into a spectre
-    ''' named after the file, the file's fields validated as a user leaving them.</summary>
+    ''' <summary>Job 50: a simulator summary (RSM, tab-separated as written for Excel) of W1's cumulatives in metric units
+    ''' into a spectre named after the file, the file's fields validated as a user leaving them; stored in field units (STB,
+    ''' MSCF).</summary>
     <Fact>
     Public Sub LoadsProductionHistoryFromAnRsmFile()
         WithModel(
             Sub(M, Db)
                 Dim Rsm = Path.ChangeExtension(Db.Address, ".RSM")
-                File.WriteAllText(Rsm, String.Join(vbCrLf, "", "TIME" & vbTab & "DATE" & vbTab & "WOPT" & vbTab & "WWPT", "DAYS" & vbTab & vbTab & "SM3" & vbTab & "SM3", vbTab & vbTab & vbTab,
-                                                   vbTab & vbTab & W1 & vbTab & W1, "0" & vbTab & "2020-01-01" & vbTab & "0" & vbTab & "0",
-                                                   "31" & vbTab & "2020-02-01" & vbTab & "100" & vbTab & "10", "60" & vbTab & "2020-03-01" & vbTab & "300" & vbTab & "30") & vbCrLf)
+                File.WriteAllText(Rsm, String.Join(vbCrLf, "", "TIME" & vbTab & "DATE" & vbTab & "WOPT" & vbTab & "WWPT" & vbTab & "WGPT", "DAYS" & vbTab & vbTab & "SM3" & vbTab & "SM3" & vbTab & "SM3", vbTab & vbTab & vbTab & vbTab,
+                                                   vbTab & vbTab & W1 & vbTab & W1 & vbTab & W1, "0" & vbTab & "2020-01-01" & vbTab & "0" & vbTab & "0" & vbTab & "0",
+                                                   "31" & vbTab & "2020-02-01" & vbTab & "100" & vbTab & "10" & vbTab & "1000", "60" & vbTab & "2020-03-01" & vbTab & "300" & vbTab & "30" & vbTab & "3000") & vbCrLf)
                 Using F As New LoadRSMData
                     F.Show()
                     F.DatabaseTextBox.Text = Db.Address
@@ -208,7 +230,56 @@ Public Class ImportTests
                 Dim Run = Db.DatabaseRunFromLongName(Path.GetFileNameWithoutExtension(Rsm))
                 Assert.True(Run IsNot Nothing, String.Join("|", Messages))
                 Dim P = Run.GetProductionProfile(W1)
-                Assert.Equal({300.0, 30.0}, {P.Oil.Cumulative(2), P.Water.Cumulative(2)})
+                Assert.Equal({1886.94672, 188.694672, 105.945}, {P.Oil.Cumulative(2), P.Water.Cumulative(2), P.ProdGas.Cumulative(2)}.Select(Function(x) Math.Round(x, 6)))
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 50 from the ribbon (Import > Production Data > RSM Files): a plain fixed-width summary in field units
+    ''' (two wells, four dates) whose data runs to the end of the file is stored as written, in a spectre named after it.</summary>
+    <Fact>
+    Public Sub LoadsAFieldUnitRsmFileEndingInItsLastRow()
+        WithModel(
+            Sub(M, Db)
+                Dim Rsm = Path.ChangeExtension(Db.Address, ".RSM")
+                ' Each cell 13 characters wide, its first a space.
+                File.WriteAllLines(Rsm, {"SUMMARY", "DATE,WOPT,WOPT,WWPT,WWPT,WBHP,WBHP", ",STB,STB,STB,STB,PSIA,PSIA", ",,,,,,", "," & W1 & ",W2," & W1 & ",W2," & W1 & ",W2",
+                                         "1-JAN-2020,0,0,0,0,3000,3100", "1-FEB-2020,250,100,10,5,2900,3000", "1-MAR-2020,600,200,20,10,2800,2900",
+                                         "1-APR-2020,1000,300,40,15,2700,2800"}.Select(Function(L) " " & String.Join(" ", L.Split(","c).Select(Function(C) C.PadRight(12)))))
+                Dismissing(Sub() frmMainV2.Instance.ProdDataFromRSMToolStripButton.PerformClick(), "No",
+                           Sub(F As LoadRSMData)
+                               F.DatabaseTextBox.Text = Db.Address
+                               F.RSMTextBox.Text = Rsm
+                               F.ValidateChildren()
+                               F.SelectAllButton.PerformClick()
+                               F.ImportButton.PerformClick()
+                           End Sub)
+                Dim Run = Db.DatabaseRunFromLongName(Path.GetFileNameWithoutExtension(Rsm))
+                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+                Dim P = Run.GetProductionProfile(W1)
+                Dim Last = UBound(P.DatesArray)
+                Assert.Equal({1000.0, 40.0, 2700.0}, {P.Oil.Cumulative(Last), P.Water.Cumulative(Last), P.ReservoirOrInPressure(Last)})
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 51 from the ribbon (Import > Production Data > Database): an OLE DB address (a .udl file) is refused with a
+    ''' message saying that it can't be opened here, with no OLE DB connection made: Mono's throws from its constructor and
+    ''' again from its finalizer, which ends the program (not the test host, which lives on).</summary>
+    <Fact>
+    Public Sub RefusesAnOleDbAddressWithoutMakingAConnection()
+        WithModel(
+            Sub(M, Db)
+                Dim Udl = Path.ChangeExtension(Db.Address, ".udl")
+                File.WriteAllText(Udl, "[oledb]" & vbCrLf & "Provider=SQLOLEDB.1;Data Source=nohost" & vbCrLf)
+                Dismissing(Sub() frmMainV2.Instance.ProdDataFromDatabaseToolStripButton.PerformClick(), "No",
+                           Sub(F As LoadProductionTableFromDatabase)
+                               F.DatabaseTextBox.Text = Db.Address
+                               F.RunNameTextBox.Text = "History"
+                               F.SourceDBTextBox.Text = Udl
+                               F.SourceDBQueryTextBox.Text = "OFM"
+                               F.ImportButton.PerformClick()
+                           End Sub)
+                Assert.Contains(Messages, Function(x) x.Contains("can't be opened here"))
+                Assert.Null(Db.DatabaseRunFromLongName("History"))
             End Sub)
     End Sub
 
