@@ -42,7 +42,6 @@ Partial Class EditRunEntityForm
         ' 
         OK_Button.Anchor = AnchorStyles.Bottom
         OK_Button.AutoSize = True
-        OK_Button.DialogResult = DialogResult.OK
         OK_Button.Location = New Point(228, 14)
         OK_Button.Name = "OK_Button"
         OK_Button.Size = New Size(65, 25)
@@ -54,7 +53,6 @@ Partial Class EditRunEntityForm
         ' 
         DeleteButton.Anchor = AnchorStyles.Bottom
         DeleteButton.AutoSize = True
-        DeleteButton.DialogResult = DialogResult.OK
         DeleteButton.Location = New Point(299, 14)
         DeleteButton.Name = "DeleteButton"
         DeleteButton.Size = New Size(65, 25)
@@ -66,7 +64,6 @@ Partial Class EditRunEntityForm
         ' 
         Cancel_Button.Anchor = AnchorStyles.Bottom
         Cancel_Button.AutoSize = True
-        Cancel_Button.DialogResult = DialogResult.Cancel
         Cancel_Button.Location = New Point(370, 14)
         Cancel_Button.Name = "Cancel_Button"
         Cancel_Button.Size = New Size(59, 25)

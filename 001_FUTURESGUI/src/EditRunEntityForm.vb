@@ -59,10 +59,11 @@ Friend Class EditRunEntityForm
             If Me.MyModelEntity IsNot Nothing Then
                 Me.CommitGUIEntityChanges()
             End If
+            ' OK, Delete and Cancel set the DialogResult in their handlers, not as the buttons' own: under Mono that
+            ' closes the form before the handler runs, so a failed commit would close it too. A failure here leaves
+            ' the form open.
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
-            ' The OK button has DialogResult OK, which closes the form after this handler.
-            ' Resetting it to None keeps the form open when the commit fails.
-            Me.DialogResult = Windows.Forms.DialogResult.None
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
     End Sub
@@ -187,9 +188,6 @@ Friend Class EditRunEntityForm
                 deleteIcon = MessageBoxIcon.Warning
             End If
             If EvvezoTaskDialog.EvvezoMessageBox.Show("Do you wish to delete '" & Me.MyModelEntity.Name & "'?", "Confirm Delete", MessageBoxButtons.YesNo, deleteIcon, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then
-                ' Delete also carries DialogResult OK; None stops the form closing when the user
-                ' declines.
-                Me.DialogResult = Windows.Forms.DialogResult.None
                 Exit Sub
             End If
 
@@ -201,9 +199,9 @@ Friend Class EditRunEntityForm
             indexOfEntity = Me.GUIEntities.IndexOf(currentEntity)
             Dim entityParentModel As Model = currentEntity.ParentModel
             currentEntity.Delete(Nothing)
-            entityParentModel.RaiseUserActionCompletedEvent(Me)
-            ' With a single item the result stays OK and the form closes after the delete.
-            ' Otherwise another item is shown and the form stays open.
+            ' With a single item the result is OK and the form closes after the delete.
+            ' Otherwise another item is shown and the form stays open. Either way the form no
+            ' longer shows the deleted item when the completed event makes it reread its item.
             If Me.GUIEntities.Count > 1 Then
                 'Remove the deleted entity from the list and show another one
                 Me.GUIEntities.Remove(currentEntity)
@@ -216,8 +214,10 @@ Friend Class EditRunEntityForm
                 ' SetModelEntity first commits the current entity. CommitGUIEntityChanges returns
                 ' early for a deleted entity.
                 Me.SetModelEntity(Me.GUIEntities(indexOfEntity))
-                Me.DialogResult = Windows.Forms.DialogResult.None
+            Else
+                Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
+            entityParentModel.RaiseUserActionCompletedEvent(Me)
 
             currentEntity = Nothing
             Utilities.SetMicePointers(Cursors.Default)

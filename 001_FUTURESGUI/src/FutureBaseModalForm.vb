@@ -9,6 +9,32 @@ Public Class FutureBaseModalForm
         Initialize()
     End Sub
 
+    ' Under Mono, Close validates every control of the form before its closing events; .NET validates none when a dialog
+    ' closes. A dialog whose DialogResult was set before Close has run its closed events already (an edit form has let go
+    ' of its entity), and its controls' Validating handlers would act on what is gone.
+    Private m_ClosingDialog As Boolean
+
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        Dim WasClosing = m_ClosingDialog
+        m_ClosingDialog = Modal AndAlso m.Msg = &H10 ' WM_CLOSE
+        Try
+            MyBase.WndProc(m)
+        Finally
+            m_ClosingDialog = WasClosing
+        End Try
+    End Sub
+
+    Public Overrides Function ValidateChildren() As Boolean
+        Return m_ClosingDialog OrElse MyBase.ValidateChildren()
+    End Function
+
+    ' .NET starts each ShowDialog with no DialogResult; Mono keeps the one the form last closed with, so a dialog that is
+    ' kept and shown again (as the edit forms are) would take itself for closed.
+    Protected Overrides Sub SetVisibleCore(value As Boolean)
+        If value AndAlso Not Visible Then DialogResult = DialogResult.None
+        MyBase.SetVisibleCore(value)
+    End Sub
+
     Private Sub Initialize()
         FormTools.ApplyOSFont(Me)
         AutoScaleMode = AutoScaleMode.Dpi

@@ -69,6 +69,12 @@ Public Class FutureGUIDockableControl
 
     Friend Sub ShowAsModalDialog(ByVal ownerForm As System.Windows.Forms.Form)
         Me.TopLevel = True
+        ' Under Mono a form that was docked keeps its child window, which TopLevel shows again
+        ' (ShowDialog refuses a visible form) but nowhere on screen, and ShowDialog would disable
+        ' the form as one loaded before it. Hidden and without its window, the form is given a
+        ' top-level window by ShowDialog.
+        Me.Visible = False
+        If Me.IsHandleCreated Then Me.DestroyHandle()
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
         Me.MinimizeBox = False
         Me.Icon = ownerForm.Icon
@@ -92,13 +98,12 @@ Public Class FutureGUIDockableControl
     ''' </summary>
     Protected Overrides Sub OnFormClosing(ByVal e As System.Windows.Forms.FormClosingEventArgs)
         Try
-            ' The flag is set by DisplayDockedFormAsModalFloat. Closing the modal dialog re-docks
-            ' the form instead of closing it. The flag is cleared first so the next close takes
-            ' the normal path.
+            ' The flag is set by DisplayDockedFormAsModalFloat. Closing the modal dialog only ends
+            ' it (DisplayDockedFormAsModalFloat then docks the form again) instead of closing the
+            ' form. The flag is cleared first so the next close takes the normal path.
             If m_IsFormDisplayedAsModalFloat = True Then
                 m_IsFormDisplayedAsModalFloat = False
                 MyBase.Hide()
-                ShowOnMainForm(Me.m_parentDock)
             Else
                 ' Closing a floating window docks it back at the top with size 200 and cancels the
                 ' close.
@@ -153,11 +158,14 @@ Public Class FutureGUIDockableControl
 
     Friend Sub DisplayDockedFormAsModalFloat()
         Me.m_IsFormDisplayedAsModalFloat = True
-        ' Requires the form to be docked first. m_parentDock is kept here so that OnFormClosing
-        ' can re-dock the form when the dialog closes.
+        ' Requires the form to be docked first. m_parentDock is kept so that the form is docked
+        ' again once its dialog has closed and ShowAsModalDialog has made it a child window again
+        ' (while the dialog closes the form is still top-level, and under Mono the end of
+        ' ShowDialog hides it and destroys its window).
         Me.m_parentDock.RemoveDockedControl(Me)
         Me.Hide()
         Me.ShowAsModalDialog(frmMainV2.Instance)
+        ShowOnMainForm(Me.m_parentDock)
     End Sub
 
 

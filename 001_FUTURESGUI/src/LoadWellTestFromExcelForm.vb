@@ -31,7 +31,8 @@ Public Class LoadWellTestFromExcelForm
         Me.CancelButton = Cancel_Button
 
         Me.CancelButton.DialogResult = DialogResult.Cancel
-        OK_Button.DialogResult = DialogResult.OK
+        ' OK_Button has no DialogResult of its own: under Mono that would close the form before OkButton_Click runs,
+        ' which sets OK once the data are loaded and leaves the form open when they are refused.
 
         ExcelBrowseControl.Initialize("ExcelImportFiles", ftrBrowserMode.Open, "")
         DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
@@ -73,21 +74,18 @@ Public Class LoadWellTestFromExcelForm
 
             If LoadWellTestData(errorMessage) Then
                 EvvezoTaskDialog.EvvezoMessageBox.Show("WellTest data successfully loaded.")
+                Me.DialogResult = DialogResult.OK
             Else
                 EvvezoTaskDialog.EvvezoMessageBox.Show(errorMessage,
                                             Me.Text,
                                             MessageBoxButtons.OK,
                                             MessageBoxIcon.Exclamation)
                 UpdateStatusLabel("")
-                ' OK_Button has DialogResult.OK, which would close the dialog. Resetting it to
-                ' None keeps the dialog open so the user can correct the input.
-                Me.DialogResult = DialogResult.None
             End If
 
 
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
-            Me.DialogResult = DialogResult.None
         End Try
     End Sub
 

@@ -183,7 +183,6 @@ Partial Class SelectEntityForm
         '
         Me.OKButton.Anchor = System.Windows.Forms.AnchorStyles.Bottom
         Me.OKButton.AutoSize = True
-        Me.OKButton.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.OKButton.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.OKButton.Location = New System.Drawing.Point(14, 245)
         Me.OKButton.Name = "OKButton"

@@ -100,9 +100,8 @@ Friend Class SelectEntityForm
                                            MessageBoxDefaultButton.Button2) = DialogResult.No Then
                     Me.Close()
                 Else
-                    ' OKButton has DialogResult OK, so resetting it to None keeps the dialog open
-                    ' for the user to pick items.
-                    Me.DialogResult = Windows.Forms.DialogResult.None
+                    ' The dialog stays open for the user to pick items: OKButton has no DialogResult of its
+                    ' own (under Mono that would close the dialog before this handler runs).
                     Exit Sub
                 End If
             End If

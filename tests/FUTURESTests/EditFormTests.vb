@@ -13,7 +13,7 @@ Public Class EditFormTests
     ''' Runs Open, and gives each dialog it shows to the next of Steps, run from the dialog's message loop; message boxes
     ''' are closed and their captions returned. A dialog left over, or a failure in a step, fails the test.
     ''' </summary>
-    Private Shared Function WithDialogs(Open As Action, ParamArray Steps As Action(Of Form)()) As List(Of String)
+    Friend Shared Function WithDialogs(Open As Action, ParamArray Steps As Action(Of Form)()) As List(Of String)
         Dim Captions As New List(Of String), Failure As Exception = Nothing, Done As New HashSet(Of Form), Queue As New Queue(Of Action(Of Form))(Steps)
         Dim Clock = Stopwatch.StartNew
         Using T As New Timer With {.Interval = 100}
@@ -207,6 +207,36 @@ Public Class EditFormTests
                     Assert.Equal(0.9, Enumerable.Range(1, 7).Sum(Function(i) .C(i, 0)), 9)
                 End With
                 Assert.True(R.GasCompBasedOnCorrelation)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Jobs 28 and 99 (issue 14): a change made in the reservoir's, the well's and the work sequence's edit form (Home ▸
+    ''' Dialog Edit), then Cancel: the change is undone and the form closes, with no question and no error.
+    ''' </summary>
+    <Fact>
+    Public Sub CancelOnAnEditFormUndoesTheChange()
+        WithNewModel(
+            Sub(M)
+                M.AddNewEntity(GetType(WorkSequence))
+                Dim S = M.Scenarios.First
+                Dim Values = Function() {CDbl(DirectCast(M.Reservoirs.First()(S), ReservoirProperties).ProductionModel.ProductionModelType),
+                    DirectCast(M.Reservoirs.First.WellSegments.First()(S), WellProperties).UptimeFactor, DirectCast(M.WorkSequences.First()(S), WorkSequenceProperties).CostsPerDay}
+                Dim Before = Values(), Captions As New List(Of String)
+                Dim ChangeAndCancel =
+                    Sub(Item As ToolStripMenuItem, Change As Action(Of Form))
+                        Captions.AddRange(WithDialogs(AddressOf Item.PerformClick, AddressOf SelectAll,
+                            Sub(F)
+                                Change(F)
+                                Assert.NotEqual(Before, Values())
+                                Click(DirectCast(F, EditRunEntityForm).Cancel_Button)
+                            End Sub))
+                    End Sub
+                ChangeAndCancel(Main.EditReservoirToolStripMenuItem, Sub(F) Click(DirectCast(F, EditReservoirForm).DeclineOptionButton))
+                ChangeAndCancel(Main.EditWellElementToolStripMenuItem, Sub(F) Enter(DirectCast(F, EditWellForm).wf1_uptime, "0.9"))
+                ChangeAndCancel(Main.EditWorkSequenceToolStripMenuItem, Sub(F) Enter(DirectCast(F, EditWorkSequenceForm).CostsPerDayTextBox, "0.05"))
+                Assert.Empty(Captions)
+                Assert.Equal(Before, Values())
             End Sub)
     End Sub
 

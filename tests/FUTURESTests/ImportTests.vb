@@ -101,6 +101,31 @@ Public Class ImportTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Job 49 (issue 14): Import ▸ Welltest Data ▸ Excel with a historical source that does not exist: OK says so, and the
+    ''' form stays open with the entries made, to be put right.
+    ''' </summary>
+    <Fact>
+    Public Sub WellTestsFromExcelWithAnUnknownHistoricalSourceLeaveTheFormOpen()
+        WithModel(
+            Sub(M, Db)
+                Dim Sheet = Xlsx({W1, #2020-01-01#, 100.0, 10.0, 50.0, 5.0, 2000.0, 300.0, 32.0})
+                Dim Captions = EditFormTests.WithDialogs(AddressOf frmMainV2.Instance.WelltestFromExcelToolStripButton.PerformClick,
+                    Sub(F)
+                        Dim L = DirectCast(F, LoadWellTestFromExcelForm), Closed = False
+                        AddHandler L.FormClosed, Sub() Closed = True
+                        L.ExcelBrowseControl.Text = Sheet
+                        L.ExcelRangeTextBox.Text = "A1:I1"
+                        L.WelltestBrowseControl.Text = "Tests"
+                        L.HistoricalSpectreBrowseControl.Text = "No such model"
+                        L.OK_Button.PerformClick()
+                        Assert.False(Closed)
+                        L.Cancel_Button.PerformClick()
+                    End Sub)
+                Assert.Contains("Unable To find the specified historical data", Assert.Single(Captions))
+            End Sub)
+    End Sub
+
     ''' <summary>Imports through a LoadProductionTable form (shown, Source set, the spectre "History" chosen as historical,
     ''' negative rates set to zero) and returns W1's profile read back from the database.</summary>
     Private Function ImportHistory(F As LoadProductionTable, Db As FUTUREDatabase, Source As Action) As DatabaseProductionProfile
