@@ -4,11 +4,6 @@ Imports FUTURES.GUI
 
 Public Class DockingTests
 
-    ''' <summary>A mouse message at P to the control, as input sends it (Mono's WndProc raises the mouse events from it).</summary>
-    Private Shared Sub Send(C As Control, Msg As Integer, P As Drawing.Point)
-        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {Message.Create(C.Handle, Msg, New IntPtr(1), New IntPtr(P.Y << 16 Or P.X))})
-    End Sub
-
     ''' <summary>Whether a top-level window titled Title is on the screen (xdotool reads the X server's windows).</summary>
     Private Shared Function OnScreen(Title As String) As Boolean
         Using X = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --maxdepth 1 --name ""^" & Title & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -28,8 +23,8 @@ Public Class DockingTests
         Dim Tabs = UI(Function() Dock.Controls.OfType(Of Syncfusion.Windows.Forms.Tools.DockTabControl).Single)
         Dim P = UI(Function() Tabs.GetTabRect(Tabs.SelectedIndex).Location + New Drawing.Size(5, 5))
         Main.BeginInvoke(Sub() ' the dialog's message loop runs in this double-click
-                             Send(Tabs, &H203, P) ' WM_LBUTTONDBLCLK
-                             Send(Tabs, &H202, P) ' WM_LBUTTONUP
+                             FormsTests.Send(Tabs, &H203, 1, P.Y << 16 Or P.X) ' WM_LBUTTONDBLCLK at P
+                             FormsTests.Send(Tabs, &H202, 1, P.Y << 16 Or P.X) ' WM_LBUTTONUP
                          End Sub)
         WaitFor(Function() Window.Modal OrElse Application.OpenForms.Cast(Of Form).Any(Function(F) F.Visible AndAlso F.GetType.Name = "MessageBoxForm"))
         Assert.True(UI(Function() Window.Modal AndAlso Window.Visible), String.Join(", ", OpenForms.Select(Function(F) F.Text)))

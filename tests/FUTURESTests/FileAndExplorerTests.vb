@@ -83,6 +83,15 @@ Public Class FileAndExplorerTests
                          End Sub)
     End Sub
 
+    ''' <summary>Types Name into the name prompt that a New item of the Explorer's menu shows, and clicks OK.</summary>
+    Private Shared Sub NameNewItem(Name As String)
+        Dim Prompt = Opens(Of frmExplorerNewItemName)(Nothing)
+        UI(Sub()
+               Prompt.NewItemNameTextBox.Text = Name
+               Prompt.OK_Button.PerformClick()
+           End Sub)
+    End Sub
+
     Private Shared Function OpenModel(Name As String) As Model
         Return WaitFor(Function() FUTUREApplication.Instance.Models.FirstOrDefault(Function(M) M.Name = Name))
     End Function
@@ -298,11 +307,7 @@ Public Class FileAndExplorerTests
                 Assert.Equal(Db.HeadFolder.ID, UI(Function() B.TreeView.SelectedNode.Name))
                 DoubleClick(B, Folder)
                 Choose(B, B.RunLVToolStripMenuItem, True)
-                Dim Name = Opens(Of frmExplorerNewItemName)(Nothing)
-                UI(Sub()
-                       Name.NewItemNameTextBox.Text = "In folder"
-                       Name.OK_Button.PerformClick()
-                   End Sub)
+                NameNewItem("In folder")
                 Listed(B, "In folder")
                 Assert.Equal(Folder, OpenModel("In folder")(False).ParentFolder.Name)
                 UI(Sub() Exp.SmallIconsToolStripMenuItem.PerformClick())
@@ -373,11 +378,7 @@ Public Class FileAndExplorerTests
                                                    "0" & vbTab & "2020-01-01" & vbTab & "0", "31" & vbTab & "2020-02-01" & vbTab & "100") & vbCrLf)
                 Dim B = Explore(Other)
                 Choose(B, B.FromRSMFileToolStripMenuItem1, True)
-                Dim Name = Opens(Of frmExplorerNewItemName)(Nothing)
-                UI(Sub()
-                       Name.NewItemNameTextBox.Text = "Typed"
-                       Name.OK_Button.PerformClick()
-                   End Sub)
+                NameNewItem("Typed")
                 Dim F = Opens(Of LoadRSMData)(Nothing)
                 UI(Sub()
                        F.RSMTextBox.Select() ' a click into the file's box, which leaves the database's

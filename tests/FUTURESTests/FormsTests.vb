@@ -71,9 +71,10 @@ Public Class FormsTests
         Return W
     End Function
 
-    ''' <summary>A window message to the control, as input sends it (Mono's WndProc raises the events): the context menu
-    ''' key (&H7B, which opens its ContextMenuStrip from it) or a right press (&H204; a menu it opens takes the release).</summary>
-    Private Shared Sub Send(C As Control, Msg As Integer, Optional W As Integer = 0, Optional L As Integer = -1)
+    ''' <summary>A window message to the control, as input sends it (Mono's WndProc raises the events): e.g. the context
+    ''' menu key (&H7B, which opens its ContextMenuStrip from it), a right press (&H204; a menu it opens takes the release)
+    ''' or a double-click (&H203, with the point in L).</summary>
+    Friend Shared Sub Send(C As Control, Msg As Integer, Optional W As Integer = 0, Optional L As Integer = -1)
         GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {Message.Create(C.Handle, Msg, New IntPtr(W), New IntPtr(L))})
         Application.DoEvents()
     End Sub
