@@ -92,7 +92,7 @@ Public Class DatabasePaymentsProfile
     Public Function CumulativePaymentsAtDate(ByVal AtDate As DateTime) As Double
         Dim Index As Integer
 
-        Index = FindIndexLessThanOrEqualToDateToLocateInOrderedArray(Dates, AtDate, False)
+        Index = FindIndexLessThanOrEqualToDateToLocateInOrderedArray(Dates, AtDate, True)
         ' A negative index from the search gives 0 instead of reading outside the array.
         If Index >= 0 Then
             Return CumulativePayments(Index)

@@ -88,21 +88,28 @@ Public Class CalculateAndSaveTests
 
     ''' <summary>
     ''' Job 9: File > Calculate and Save, "This Computer", OK. The calculation's progress shows (the calculation waits at
-    ''' its first step until it is seen), then the summary; Results > Oil Reserves > By Wells lists both wells with their
-    ''' reserves; the model, closed (File > Close), opens again (Open Model) writable: its lock was released.
+    ''' its first step until it is seen), then the summary, answered.
+    ''' </summary>
+    Private Shared Sub CalculateAndSave(M As Model)
+        Dim Seen As New Threading.ManualResetEventSlim
+        AddHandler M.ReportTimeStepStarted, Sub() Seen.Wait(60000)
+        Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
+        Main.BeginInvoke(Sub() Final.final_ok.PerformClick())
+        Opens(Of CalculationProgress)(Nothing)
+        Seen.Set()
+        Answer("Evvezo FUTURES", "OK") ' Model calculations completed
+        WaitFor(Function() Final.IsDisposed)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9 (CalculateAndSave); Results > Oil Reserves > By Wells lists both wells with their reserves; the model,
+    ''' closed (File > Close), opens again (Open Model) writable: its lock was released.
     ''' </summary>
     <Fact>
     Public Sub CalculatesAndSavesFromTheRibbon()
         WithSavedModel(
             Sub(M)
-                Dim Seen As New Threading.ManualResetEventSlim
-                AddHandler M.ReportTimeStepStarted, Sub() Seen.Wait(60000)
-                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
-                Main.BeginInvoke(Sub() Final.final_ok.PerformClick())
-                Opens(Of CalculationProgress)(Nothing)
-                Seen.Set()
-                Answer("Evvezo FUTURES", "OK") ' Model calculations completed
-                WaitFor(Function() Final.IsDisposed)
+                CalculateAndSave(M)
                 Assert.False(M.ErrorEncounteredDuringCalculation Or M.ProblemsEncounteredDuringCalculation)
                 UI(Sub() Main.OilReservesByWellToolStripMenuItem.PerformClick())
                 Dim Rows = UI(Function() DirectCast(DirectCast(Main.ActiveDockedControl, ReportViewer).ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).ToList)
@@ -154,6 +161,33 @@ Public Class CalculateAndSaveTests
                 UI(Sub() Server.StopButton.PerformClick())
                 WaitFor(Function() CStr(M.Database.OpenDataTable("SELECT Status FROM JobServers", Nothing).Rows(0)(0)) = "Stopped")
                 UI(Sub() Server.Close())
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 66 after job 9: a payment of 100 USD a day at the head node; Results > Payment Profiles, Preview with "No
+    ''' resampling" (a row a month, dated at its start) and with "Specify dates" as offered (the model's five years in
+    ''' 1-year steps): each year's row holds the months dated within that year.
+    ''' </summary>
+    <Fact>
+    Public Sub YearlyPaymentProfilesHoldTheMonthsOfEachYear()
+        WithSavedModel(
+            Sub(M)
+                UI(Sub() DirectCast(New RecurrentPayment(M, "Lease") With {.ParentNode = M.ActiveNetwork.HeadNode, .CurrencyUnit = "USD"}(M.Scenarios(0)), RecurrentPaymentProperties).PerDayTerm = 100)
+                CalculateAndSave(M)
+                Dim Export = Opens(Of ExportPaymentsForm)(Sub() Main.ExportPaymentProfilesToolStripButton.PerformClick())
+                Dim Preview = Function(Resampling As RadioButton)
+                                  UI(Sub() Resampling.Checked = True)
+                                  Dim V = Opens(Of DataTableViewer)(AddressOf Export.PreviewButton.PerformClick)
+                                  Return UI(Function()
+                                                V.Close()
+                                                Return DirectCast(V.DataTableComboBox.Items(0), Data.DataTable).Rows.Cast(Of Data.DataRow).Select(Function(R) (CDate(R("Date")), CDbl(R("CashAmount")))).ToList
+                                            End Function)
+                              End Function
+                Dim Months = Preview(Export.NoResamplingOption), Years = Preview(Export.SpecifyDatesOption)
+                UI(Sub() Export.Close())
+                Assert.Equal(60, Months.Count)
+                Assert.Equal(Years.Select(Function(Y) Months.Where(Function(P) P.Item1 >= Y.Item1 And P.Item1 < Y.Item1.AddYears(1)).Sum(Function(P) P.Item2)), Years.Select(Function(Y) Y.Item2))
             End Sub)
     End Sub
 
