@@ -226,6 +226,9 @@ Public Class WorkSequenceProperties
         ' Stored item dates only set the order. The dates are rebuilt here from StartDate and each
         ' item's duration.
         Me.CalculateDates()
+        ' The items read replace the old ones (an undo reads them too), so the views that show them
+        ' (the Gantt chart) are told, as the edit form tells them of its changes.
+        Me.WorkSequence.NotifyPropertyChanged("ReadPropertiesFromRecordSet")
     End Sub
     ''' <summary>
     ''' Nothing sorts before any item, and two Nothings compare equal.

@@ -85,6 +85,7 @@ Public Class FormsTests
     ''' </summary>
     Private Shared Sub Through(Of T As Form)(Item As ToolStripItem, Act As Action(Of T))
         Dim Failure As Exception = New TimeoutException(GetType(T).Name & " did not open")
+        Answered.RemoveWhere(Function(x) Not x.Visible) ' a form shown again (an edit form is kept) is taken again
         Driver = Function(F)
                      If Not TypeOf F Is T Then Return False
                      Driver = Nothing
@@ -614,7 +615,8 @@ Public Class FormsTests
 
     ''' <summary>
     ''' Job 99: on the Work Sequences tab a sequence is added (its edit form OK'd) and given an item; the item is right-clicked on the Gantt chart, an
-    ''' item added before it and deleted again, and the sequence deleted.
+    ''' item added before it, the sequence edited and the edit cancelled (issue 22: its bars are still pressed with no error), the item deleted
+    ''' again, and the sequence deleted.
     ''' </summary>
     <Fact>
     Public Sub WorkSequencesAreEditedOnTheGanttChart()
@@ -641,6 +643,7 @@ Public Class FormsTests
                 ClickItem()
                 V.AddNewSequenceItemToolStripMenuItem.PerformClick()
                 Assert.Equal(2, Items())
+                Through(Of EditWorkSequenceForm)(V.EditSequenceToolStripMenuItem, Sub(F) F.Cancel_Button.PerformClick())
                 Answer = "Yes"
                 ClickItem()
                 V.DeleteSelectedSequenceItemToolStripMenuItem.PerformClick()
