@@ -236,7 +236,8 @@ Namespace Syncfusion.Windows.Forms.Tools
             Dim page As New DockHost(m_Tabs) With {.Text = ctrl.Text}
             ctrl.Dock = DockStyle.Fill
             page.Controls.Add(ctrl)
-            ctrl.Visible = True
+            ' As in .NET, the docked form is created and loaded once it is seen, not on a hidden page.
+            AddHandler page.VisibleChanged, Sub() If page.Visible Then ctrl.Visible = True
             m_Docked.Add(ctrl)
             m_Tabs.TabPages.Add(page)
             m_Tabs.Visible = True

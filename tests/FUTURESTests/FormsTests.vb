@@ -64,7 +64,7 @@ Public Class FormsTests
     End Sub
 
     ''' <summary>A well added as the GUI's Add Well adds it (frmMainV2.GUIAddNewEntity), in the active reservoir under the head node.</summary>
-    Private Shared Function NewWell(M As Model) As Well
+    Friend Shared Function NewWell(M As Model) As Well
         Dim W = M.AddNewEntity(GetType(Well)).AsWellSegment
         W.ParentReservoir = M.ActiveReservoir
         W.ParentNode = M.ActiveNetwork.HeadNode

@@ -102,25 +102,33 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub FlowPressureChartOpensBesideADockedForecastChart()
-        ' Job 62: the well calculating its THP and reporting its FPR (PI 50, reservoir Pi 3000 psia), chosen in the model's
-        ' table. Its forecast chart (F7) docked, and back on the Models tab, "View Flow-Pressure (FPR) Chart" (F9) docks the
-        ' FPR chart beside it, with no error: the well's inflow line from 3000 psi at no flow to 2980 psi at 1000 stb/d.
+        ' Jobs 61, 62: two wells calculating their THP and reporting their FPR (PI 50, reservoir Pi 3000 psia). The first
+        ' one's forecast chart (F7) docked, and back on the Models tab, "View Flow-Pressure (FPR) Chart" (F9) of both docks
+        ' the FPR chart beside it, with no error and with the curves of the filter's "(All)" drawn: the first well's inflow
+        ' line from 3000 psi at no flow to 2980 psi at 1000 stb/d among them.
         WithCalculatedModel(
             Sub(M, Run, Dir)
                 Dim G = frmMainV2.Instance.GetModelGUI(M), W = M.Reservoirs.First.WellSegments.First
-                DirectCast(G.ActiveView, MACTableForm).WellsDGV.Rows(0).Selected = True
+                Dim Rows = DirectCast(G.ActiveView, MACTableForm).WellsDGV.Rows
+                Rows(0).Selected = True
                 G.ViewForecastMenuItem.PerformClick()
                 frmMainV2.Instance.MainTabControlAdv.SelectedTab = frmMainV2.Instance.ModelsTabPageAdv
+                Rows(1).Selected = True
                 G.ViewFPRMenuItem.PerformClick()
                 Assert.Empty(Dialogs)
-                Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureFPRChart).Single
-                Dim IPR = Chart.ChartsInForm.First.ListOfLegendSeries.Select(Function(l) l.ChartSeries).Single(Function(x) x.Title = "IPR_" & W.Name)
+                Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureFPRChart).Single.ChartsInForm.First
+                Dim Curves = Chart.ListOfLegendSeries.Select(Function(l) l.ChartSeries).ToList
+                Assert.Equal(4, Curves.Count)
+                Assert.All(Curves, Sub(c) Assert.Contains(c, Chart.Series))
+                Dim IPR = Curves.Single(Function(x) x.Title = "IPR_" & W.Name)
                 Assert.Equal({0.0, 3000.0, 1000.0, 2980.0}, {IPR.XValues(0), IPR.YValues(0), IPR.XValues(IPR.Count - 1), IPR.YValues(IPR.Count - 1)})
             End Sub,
             Sub(M)
-                Dim W = M.Reservoirs.First.WellSegments.First
-                W.ReportFlowPressureRelationFlag = True
-                DirectCast(W(M.Scenarios(0)), WellProperties).PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable
+                FormsTests.NewWell(M)
+                For Each W In M.Reservoirs.First.WellSegments
+                    W.ReportFlowPressureRelationFlag = True
+                    DirectCast(W(M.Scenarios(0)), WellProperties).PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable
+                Next
                 DirectCast(EntityPresentationModel.CreateTypeSpecificPM(M.Reservoirs.First()(M.Scenarios(0))), ReservoirPresentationModel).MatBalInitialResPressure = "3000"
             End Sub)
     End Sub
