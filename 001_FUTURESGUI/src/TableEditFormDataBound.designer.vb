@@ -129,7 +129,6 @@ Partial Class TableEditFormDataBound
         ' BtnCancel
         ' 
         BtnCancel.AutoSize = True
-        BtnCancel.DialogResult = DialogResult.Cancel
         BtnCancel.Dock = DockStyle.Left
         BtnCancel.FlatStyle = FlatStyle.System
         BtnCancel.Location = New Point(283, 3)

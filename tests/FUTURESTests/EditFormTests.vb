@@ -9,9 +9,12 @@ Public Class EditFormTests
     ''' <summary>The program's main form (its constructor sets frmMainV2.Instance, which the edit forms and error reports use).</summary>
     Private Shared ReadOnly Main As frmMainV2 = If(frmMainV2.Instance, New frmMainV2)
 
+    ''' <summary>The button that the next WithDialogs clicks on its message boxes (its text); a box without it is closed.</summary>
+    Private Shared Answer As String
+
     ''' <summary>
     ''' Runs Open, and gives each dialog it shows to the next of Steps, run from the dialog's message loop; message boxes
-    ''' are closed and their captions returned. A dialog left over, or a failure in a step, fails the test.
+    ''' are answered (Answer) or closed and their captions returned. A dialog left over, or a failure in a step, fails the test.
     ''' </summary>
     Friend Shared Function WithDialogs(Open As Action, ParamArray Steps As Action(Of Form)()) As List(Of String)
         Dim Captions As New List(Of String), Failure As Exception = Nothing, Done As New HashSet(Of Form), Queue As New Queue(Of Action(Of Form))(Steps)
@@ -27,7 +30,10 @@ Public Class EditFormTests
                     End If
                     Done.RemoveWhere(Function(f) Not f.Visible)
                     For Each Box In Shown.Where(Function(f) f.GetType Is GetType(Form) OrElse f.GetType.Name = "MessageBoxForm")
-                        Captions.Add(Box.Text & ": " & String.Join(" ", Descendants(Box).OfType(Of Label).Select(Function(l) l.Text)) & CStr(Box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Box))) : Box.Close() : Exit Sub
+                        Captions.Add(Box.Text & ": " & String.Join(" ", Descendants(Box).OfType(Of Label).Select(Function(l) l.Text)) & CStr(Box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Box)))
+                        Dim B = Descendants(Box).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = Answer)
+                        If B Is Nothing Then Box.Close() Else B.PerformClick()
+                        Exit Sub
                     Next
                     Dim Dialog = Shown.LastOrDefault(Function(f) Not Done.Contains(f))
                     If Dialog Is Nothing Then Exit Sub
@@ -48,6 +54,7 @@ Public Class EditFormTests
             T.Start()
             Open()
         End Using
+        Answer = Nothing
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
         Assert.True(Queue.Count = 0, "Steps left; messages: " & String.Join(", ", Captions))
         Return Captions
@@ -227,6 +234,38 @@ Public Class EditFormTests
                     End Sub)
                 Assert.Empty(Captions)
                 Assert.Equal(New Date(2031, 3, 4), P.TerminationDate)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 28 (issue 22): Table Edit ▸ Planned Change, the planned change renamed in its cell. Closing the window asks
+    ''' whether to save the edits: Cancel keeps the window open, and then its Cancel button undoes them with no question
+    ''' and no error; No undoes them; Yes keeps them.
+    ''' </summary>
+    <Fact>
+    Public Sub TableEditCancelUndoesAndClosingTheWindowAsksWhetherToSave()
+        WithNewModel(
+            Sub(M)
+                Dim P = M.AddNewEntity(GetType(PlannedChange)), Before = P.Name
+                For Each Reply In {"Cancel", "No", "Yes"}
+                    Answer = Reply
+                    Dim Captions = WithDialogs(Sub() Main.TableEditPlannedChangeToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                        Sub(F)
+                            Dim Grid = DirectCast(F, TableEditPlannedChangeForm).DGVEditTable
+                            Grid.CurrentCell = Grid.Rows(0).Cells("Name")
+                            Grid.BeginEdit(True)
+                            Grid.EditingControl.Text = "Renamed"
+                            Grid.CurrentCell = Grid.Rows(0).Cells("CostText")
+                            Assert.Equal("Renamed", P.Name)
+                            F.Close()
+                            If Reply = "Cancel" Then
+                                Assert.True(F.Visible)
+                                Click(DirectCast(F, TableEditPlannedChangeForm).BtnCancel)
+                            End If
+                        End Sub)
+                    Assert.Contains("Do you want to save the current edits", Assert.Single(Captions))
+                    Assert.Equal(If(Reply = "Yes", "Renamed", Before), P.Name)
+                Next
             End Sub)
     End Sub
 
