@@ -345,8 +345,8 @@ Partial Public Class TableEditFormDataBound
     ''' </summary>
     Private Sub AcceptAllChangesAndSendNotifications() Implements ITableEditForm.AcceptAllChanges
         ' A pending cell edit is committed first, so the bound entity property holds the new value
-        ' before notification.
-        If DGVEditTable.IsCurrentCellDirty() Then
+        ' before notification. (Mono's DataGridView never sets IsCurrentCellDirty.)
+        If DGVEditTable.IsCurrentCellInEditMode Then
             ' This will allow the model entity property (not formatted by dgv, but bound) to be modified.
             DGVEditTable.EndEdit()
         End If

@@ -240,7 +240,7 @@ Public Class EditFormTests
     ''' <summary>
     ''' Job 28 (issue 22): Table Edit ▸ Planned Change, the planned change renamed in its cell. Closing the window asks
     ''' whether to save the edits: Cancel keeps the window open, and then its Cancel button undoes them with no question
-    ''' and no error; No undoes them; Yes keeps them.
+    ''' and no error; No undoes them; Yes keeps them, also the name still being typed in its cell.
     ''' </summary>
     <Fact>
     Public Sub TableEditCancelUndoesAndClosingTheWindowAsksWhetherToSave()
@@ -255,8 +255,7 @@ Public Class EditFormTests
                             Grid.CurrentCell = Grid.Rows(0).Cells("Name")
                             Grid.BeginEdit(True)
                             Grid.EditingControl.Text = "Renamed"
-                            Grid.CurrentCell = Grid.Rows(0).Cells("CostText")
-                            Assert.Equal("Renamed", P.Name)
+                            If Reply <> "Yes" Then Grid.CurrentCell = Grid.Rows(0).Cells("CostText") : Assert.Equal("Renamed", P.Name)
                             F.Close()
                             If Reply = "Cancel" Then
                                 Assert.True(F.Visible)
