@@ -297,9 +297,10 @@ Namespace Steema.TeeChart.Styles
             XValues.DateTime = True
             Return AddPoint("", Color.Empty, x.ToOADate(), y)
         End Function
-        ''' <summary>Adds the pairs of two arrays of numbers or dates (dates make XValues DateTime); the points are
-        ''' always added to those already there, whatever append says.</summary>
+        ''' <summary>Adds the pairs of two arrays of numbers or dates (dates make XValues DateTime); with append False
+        ''' they replace the points already there.</summary>
         Public Sub Add(xValues As Array, yValues As Array, Optional append As Boolean = True)
+            If Not append Then Clear()
             For i = 0 To Math.Min(xValues.Length, yValues.Length) - 1
                 Dim x = xValues.GetValue(i), y = yValues.GetValue(i)
                 If TypeOf x Is Date Then Me.XValues.DateTime = True : x = CDate(x).ToOADate()

@@ -116,13 +116,41 @@ Public Class ResultsTests
                 Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureFPRChart).Single
                 Dim IPR = Chart.ChartsInForm.First.ListOfLegendSeries.Select(Function(l) l.ChartSeries).Single(Function(x) x.Title = "IPR_" & W.Name)
                 Assert.Equal({0.0, 3000.0, 1000.0, 2980.0}, {IPR.XValues(0), IPR.YValues(0), IPR.XValues(IPR.Count - 1), IPR.YValues(IPR.Count - 1)})
-            End Sub,
-            Sub(M)
-                Dim W = M.Reservoirs.First.WellSegments.First
-                W.ReportFlowPressureRelationFlag = True
-                DirectCast(W(M.Scenarios(0)), WellProperties).PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable
-                DirectCast(EntityPresentationModel.CreateTypeSpecificPM(M.Reservoirs.First()(M.Scenarios(0))), ReservoirPresentationModel).MatBalInitialResPressure = "3000"
-            End Sub)
+            End Sub, AddressOf ReportingItsFPR)
+    End Sub
+
+    ''' <summary> The well calculating its THP and reporting its FPR (PI 50, reservoir Pi 3000 psia). </summary>
+    Private Shared Sub ReportingItsFPR(M As Model)
+        Dim W = M.Reservoirs.First.WellSegments.First
+        W.ReportFlowPressureRelationFlag = True
+        DirectCast(W(M.Scenarios(0)), WellProperties).PressureCalcType = NodeProperties.PressureCalcTypes.VfpTable
+        DirectCast(EntityPresentationModel.CreateTypeSpecificPM(M.Reservoirs.First()(M.Scenarios(0))), ReservoirPresentationModel).MatBalInitialResPressure = "3000"
+    End Sub
+
+    <Fact>
+    Public Sub FlowPressureChartsDateButtonDrawsThatDatesCurvesAlone()
+        ' Job 62: the FPR chart (F9), opened from the model's context menu as the first chart, draws each of the first
+        ' date's 41 points once on each curve (the inflow line at 0, 25, ... 1000 stb/d); its date button (►) draws the
+        ' next date's 41 in their place (the inflow line now ending at 984.5 stb/d). The chart is closed after, as the other tests
+        ' of the FPR chart find it alone on the Charts page.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim G = frmMainV2.Instance.GetModelGUI(M)
+                DirectCast(G.ActiveView, MACTableForm).WellsDGV.Rows(0).Selected = True
+                G.ViewFPRMenuItem.PerformClick()
+                Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureFPRChart).Single
+                Dim Curves = Chart.ChartsInForm.SelectMany(Function(c) c.ListOfLegendSeries).Select(Function(l) l.ChartSeries).ToList
+                Dim IPR = Curves.First(Function(x) x.Title = "IPR_" & M.Reservoirs.First.WellSegments.First.Name)
+                Try
+                    Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
+                    Assert.Equal(Enumerable.Range(0, 41).Select(Function(i) 25.0 * i), Enumerable.Range(0, 41).Select(Function(i) Math.Round(IPR.XValues(i), 9)))
+                    Chart.DateSelectionTrackBar.UpButton.PerformClick()
+                    Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
+                    Assert.Equal(984.5, IPR.XValues(40), 9)
+                Finally
+                    Chart.Close()
+                End Try
+            End Sub, AddressOf ReportingItsFPR)
     End Sub
 
     <Fact>
