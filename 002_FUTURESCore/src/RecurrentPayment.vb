@@ -117,10 +117,15 @@ Public Class RecurrentPayment
         Dim ElapsedDays = NextDate.ToOADate - CurrentDate.ToOADate
         ' Returning here also keeps the rate division below from dividing by zero days.
         If ElapsedDays = 0 Then Exit Sub 'nothing to write
+        ' Only the interval's days from the start date up to, not including, the end date are paid.
+        ' An unset date (Date.MinValue, Date.MaxValue) leaves that side open.
+        Dim PaidFrom = If(ForecastProperties.StartDate > CurrentDate, ForecastProperties.StartDate, CurrentDate)
+        Dim PaidUntil = If(ForecastProperties.EndDate < NextDate, ForecastProperties.EndDate, NextDate)
+        Dim DaysPaid = Math.Max(0, PaidUntil.ToOADate - PaidFrom.ToOADate)
         Dim CashAmount As Double
         ' NaN means no per-day term. Adding it anyway would make the whole amount NaN.
         If Not Double.IsNaN(Me.ForecastProperties.PerDayTerm) Then
-            CashAmount += ForecastProperties.PerDayTerm * ElapsedDays
+            CashAmount += ForecastProperties.PerDayTerm * DaysPaid
         End If
         For Each Term In Me.ForecastProperties.FlowRatePaymentTerms
             'now calc cash amount if any
@@ -178,9 +183,9 @@ Public Class RecurrentPayment
                 'not within range
                 DaysApplied = 0
             End If
-            ' The in-band rate is multiplied back by the days to give a volume, then priced. For
+            ' The in-band rate is multiplied back by the days paid to give a volume, then priced. For
             ' example, 30 a day over 30 days at 2 per unit adds 1800.
-            CashAmount += DaysApplied * ElapsedDays * Term.PaymentPerUnit
+            CashAmount += DaysApplied * DaysPaid * Term.PaymentPerUnit
         Next
 
         ' The row is dated at the start of the interval, not the end.

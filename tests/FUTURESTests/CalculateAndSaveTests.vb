@@ -1,10 +1,10 @@
 ' Calculate and Save (job 9) from its ribbon button on the main window (MainWindow.vb): finalform's OK with "This
-' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released) or "Remote Server" (a
-' job in the database's Jobs table, run by the job server and watched to its end); and the same through FUTURES.Core's
-' API (job 103): a model with a reservoir, a well on an oil-rate decline and a node, in a new .ftrs made and saved at once
-' (the new database is not yet due for its maintenance), calculated, and its well's forecast read back from the file:
-' rates positive and declining over the steps, cumulative = rates x days. Also: deleting a reservoir takes its wells
-' with it.
+' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released; the payments report of
+' a recurrent payment dated in its edit form, job 60) or "Remote Server" (a job in the database's Jobs table, run by the
+' job server and watched to its end); and the same through FUTURES.Core's API (job 103): a model with a reservoir, a well
+' on an oil-rate decline and a node, in a new .ftrs made and saved at once (the new database is not yet due for its
+' maintenance), calculated, and its well's forecast read back from the file: rates positive and declining over the
+' steps, cumulative = rates x days. Also: deleting a reservoir takes its wells with it.
 Imports System.Windows.Forms
 Imports FUTURES.GUI
 
@@ -88,21 +88,28 @@ Public Class CalculateAndSaveTests
 
     ''' <summary>
     ''' Job 9: File > Calculate and Save, "This Computer", OK. The calculation's progress shows (the calculation waits at
-    ''' its first step until it is seen), then the summary; Results > Oil Reserves > By Wells lists both wells with their
-    ''' reserves; the model, closed (File > Close), opens again (Open Model) writable: its lock was released.
+    ''' its first step until it is seen), then the summary, answered.
+    ''' </summary>
+    Private Shared Sub CalculateAndSave(M As Model)
+        Dim Seen As New Threading.ManualResetEventSlim
+        AddHandler M.ReportTimeStepStarted, Sub() Seen.Wait(60000)
+        Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
+        Main.BeginInvoke(Sub() Final.final_ok.PerformClick())
+        Opens(Of CalculationProgress)(Nothing)
+        Seen.Set()
+        Answer("Evvezo FUTURES", "OK") ' Model calculations completed
+        WaitFor(Function() Final.IsDisposed)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9: Calculate and Save; Results > Oil Reserves > By Wells lists both wells with their reserves; the model, closed
+    ''' (File > Close), opens again (Open Model) writable: its lock was released.
     ''' </summary>
     <Fact>
     Public Sub CalculatesAndSavesFromTheRibbon()
         WithSavedModel(
             Sub(M)
-                Dim Seen As New Threading.ManualResetEventSlim
-                AddHandler M.ReportTimeStepStarted, Sub() Seen.Wait(60000)
-                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
-                Main.BeginInvoke(Sub() Final.final_ok.PerformClick())
-                Opens(Of CalculationProgress)(Nothing)
-                Seen.Set()
-                Answer("Evvezo FUTURES", "OK") ' Model calculations completed
-                WaitFor(Function() Final.IsDisposed)
+                CalculateAndSave(M)
                 Assert.False(M.ErrorEncounteredDuringCalculation Or M.ProblemsEncounteredDuringCalculation)
                 UI(Sub() Main.OilReservesByWellToolStripMenuItem.PerformClick())
                 Dim Rows = UI(Function() DirectCast(DirectCast(Main.ActiveDockedControl, ReportViewer).ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).ToList)
@@ -154,6 +161,39 @@ Public Class CalculateAndSaveTests
                 UI(Sub() Server.StopButton.PerformClick())
                 WaitFor(Function() CStr(M.Database.OpenDataTable("SELECT Status FROM JobServers", Nothing).Rows(0)(0)) = "Stopped")
                 UI(Sub() Server.Close())
+            End Sub)
+    End Sub
+
+    ''' <summary>A left click at (X, Y) on C, as input sends it: Mono's WndProc focuses C (the control left is validated) and raises its mouse events.</summary>
+    Private Shared Sub ClickAt(C As Control, X As Integer, Y As Integer)
+        FormsTests.Send(C, &H201, 1, Y << 16 Or X) ' WM_LBUTTONDOWN
+        FormsTests.Send(C, &H202, 0, Y << 16 Or X) ' WM_LBUTTONUP
+    End Sub
+
+    ''' <summary>
+    ''' Job 60 (issue 21): Home > Add New > Recurrent Payment, 100 a day typed, its start date (mid-month) and end date each
+    ''' ticked (a click on the date box) and picked, OK clicked; File > Calculate and Save; Results > Payments: the payment
+    ''' is paid from the month of its start to the month before its end, for the days between the two dates.
+    ''' </summary>
+    <Fact>
+    Public Sub RecurrentPaymentIsPaidOnlyBetweenItsDates()
+        WithSavedModel(
+            Sub(M)
+                Dim Dates = {M.StartDate.AddMonths(7).AddDays(14), M.StartDate.AddYears(2)}
+                Dim E = Opens(Of EditRecurrentPaymentForm)(Sub() Main.AddNewRecurrentPaymentToolStripMenuItem.PerformClick())
+                UI(Sub()
+                       E.PerDayTextBox.Focus() : E.PerDayTextBox.Text = "100"
+                       For Each Box In {E.StartDateTimePicker, E.EndDateTimePicker}
+                           ClickAt(Box, 8, Box.Height \ 2) ' its check box
+                           Box.Value = Dates(If(Box Is E.StartDateTimePicker, 0, 1)) ' as a day chosen in its calendar sets it
+                       Next
+                       ClickAt(E.OK_Button, 5, 5)
+                   End Sub)
+                CalculateAndSave(M)
+                UI(Sub() Main.PaymentsReportToolStripButton.PerformClick())
+                Dim Paid = UI(Function() DirectCast(DirectCast(Main.ActiveDockedControl, ReportViewer).ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).Where(Function(R) CDbl(R("Amount")) > 0).ToList)
+                Assert.Equal({M.StartDate.AddMonths(7), Dates(1).AddMonths(-1)}, {CDate(Paid.First()("DatePoint")), CDate(Paid.Last()("DatePoint"))})
+                Assert.Equal(100 * (Dates(1) - Dates(0)).TotalDays, Paid.Sum(Function(R) CDbl(R("Amount"))), 6)
             End Sub)
     End Sub
 
