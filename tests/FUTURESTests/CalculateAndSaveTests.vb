@@ -1,10 +1,10 @@
 ' Calculate and Save (job 9) from its ribbon button on the main window (MainWindow.vb): finalform's OK with "This
-' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released) or "Remote Server" (a
-' job in the database's Jobs table, run by the job server and watched to its end); and the same through FUTURES.Core's
-' API (job 103): a model with a reservoir, a well on an oil-rate decline and a node, in a new .ftrs made and saved at once
-' (the new database is not yet due for its maintenance), calculated, and its well's forecast read back from the file:
-' rates positive and declining over the steps, cumulative = rates x days. Also: deleting a reservoir takes its wells
-' with it.
+' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released; the payments report of
+' a recurrent payment dated in its edit form, job 60) or "Remote Server" (a job in the database's Jobs table, run by the
+' job server and watched to its end); and the same through FUTURES.Core's API (job 103): a model with a reservoir, a well
+' on an oil-rate decline and a node, in a new .ftrs made and saved at once (the new database is not yet due for its
+' maintenance), calculated, and its well's forecast read back from the file: rates positive and declining over the
+' steps, cumulative = rates x days. Also: deleting a reservoir takes its wells with it.
 Imports System.Windows.Forms
 Imports FUTURES.GUI
 
@@ -188,6 +188,39 @@ Public Class CalculateAndSaveTests
                 UI(Sub() Export.Close())
                 Assert.Equal(60, Months.Count)
                 Assert.Equal(Years.Select(Function(Y) Months.Where(Function(P) P.Item1 >= Y.Item1 And P.Item1 < Y.Item1.AddYears(1)).Sum(Function(P) P.Item2)), Years.Select(Function(Y) Y.Item2))
+            End Sub)
+    End Sub
+
+    ''' <summary>A left click at (X, Y) on C, as input sends it: Mono's WndProc focuses C (the control left is validated) and raises its mouse events.</summary>
+    Private Shared Sub ClickAt(C As Control, X As Integer, Y As Integer)
+        FormsTests.Send(C, &H201, 1, Y << 16 Or X) ' WM_LBUTTONDOWN
+        FormsTests.Send(C, &H202, 0, Y << 16 Or X) ' WM_LBUTTONUP
+    End Sub
+
+    ''' <summary>
+    ''' Job 60 (issue 21): Home > Add New > Recurrent Payment, 100 a day typed, its start date (mid-month) and end date each
+    ''' ticked (a click on the date box) and picked, OK clicked; File > Calculate and Save; Results > Payments: the payment
+    ''' is paid from the month of its start to the month before its end, for the days between the two dates.
+    ''' </summary>
+    <Fact>
+    Public Sub RecurrentPaymentIsPaidOnlyBetweenItsDates()
+        WithSavedModel(
+            Sub(M)
+                Dim Dates = {M.StartDate.AddMonths(7).AddDays(14), M.StartDate.AddYears(2)}
+                Dim E = Opens(Of EditRecurrentPaymentForm)(Sub() Main.AddNewRecurrentPaymentToolStripMenuItem.PerformClick())
+                UI(Sub()
+                       E.PerDayTextBox.Focus() : E.PerDayTextBox.Text = "100"
+                       For Each Box In {E.StartDateTimePicker, E.EndDateTimePicker}
+                           ClickAt(Box, 8, Box.Height \ 2) ' its check box
+                           Box.Value = Dates(If(Box Is E.StartDateTimePicker, 0, 1)) ' as a day chosen in its calendar sets it
+                       Next
+                       ClickAt(E.OK_Button, 5, 5)
+                   End Sub)
+                CalculateAndSave(M)
+                UI(Sub() Main.PaymentsReportToolStripButton.PerformClick())
+                Dim Paid = UI(Function() DirectCast(DirectCast(Main.ActiveDockedControl, ReportViewer).ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow).Where(Function(R) CDbl(R("Amount")) > 0).ToList)
+                Assert.Equal({M.StartDate.AddMonths(7), Dates(1).AddMonths(-1)}, {CDate(Paid.First()("DatePoint")), CDate(Paid.Last()("DatePoint"))})
+                Assert.Equal(100 * (Dates(1) - Dates(0)).TotalDays, Paid.Sum(Function(R) CDbl(R("Amount"))), 6)
             End Sub)
     End Sub
 
