@@ -53,13 +53,19 @@ Public Class FutureBaseModalForm
         StartPosition = FormStartPosition.CenterParent ' Centered Within The Mdi Parent Form By Default.
     End Sub
 
-    ' Hiding a modal form ends ShowDialog in .NET but not under Mono, where only a dialog result ends it. A form that
-    ' hides only while it works on, and sets its own result when done, sets KeepsDialogWhileHidden.
+    ' Hiding a modal form ends ShowDialog with Cancel in .NET, which enables the windows it disabled again. Mono ends it
+    ' too, but with no dialog result it raises no FormClosed, and only that enables them again: a hidden modal form gets
+    ' Cancel at once, or, where it hides only while it works on (KeepsDialogWhileHidden), when its dialog ends.
     Protected KeepsDialogWhileHidden As Boolean
 
     Protected Overrides Sub OnVisibleChanged(e As EventArgs)
         MyBase.OnVisibleChanged(e)
         If Not Visible AndAlso Modal AndAlso Not KeepsDialogWhileHidden AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
+    End Sub
+
+    Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+        MyBase.OnFormClosing(e)
+        If Not Visible AndAlso Modal AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
     End Sub
 
 End Class

@@ -99,6 +99,7 @@ Public Class CalculateAndSaveTests
         Seen.Set()
         Answer("Evvezo FUTURES", "OK") ' Model calculations completed
         WaitFor(Function() Final.IsDisposed)
+        Assert.True(UI(Function() Main.Enabled)) ' the main window works again
     End Sub
 
     ''' <summary>
