@@ -60,12 +60,18 @@ Public Class FutureBaseModalForm
 
     Protected Overrides Sub OnVisibleChanged(e As EventArgs)
         MyBase.OnVisibleChanged(e)
-        If Not Visible AndAlso Modal AndAlso Not KeepsDialogWhileHidden AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
+        If IsHiddenDialogWithNoResultUnderMono AndAlso Not KeepsDialogWhileHidden Then DialogResult = DialogResult.Cancel
     End Sub
 
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
-        If Not Visible AndAlso Modal AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then DialogResult = DialogResult.Cancel
+        If IsHiddenDialogWithNoResultUnderMono Then DialogResult = DialogResult.Cancel
     End Sub
+
+    Private ReadOnly Property IsHiddenDialogWithNoResultUnderMono As Boolean
+        Get
+            Return Not Visible AndAlso Modal AndAlso DialogResult = DialogResult.None AndAlso Type.GetType("Mono.Runtime") IsNot Nothing
+        End Get
+    End Property
 
 End Class

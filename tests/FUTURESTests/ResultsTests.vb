@@ -52,6 +52,7 @@ Public Class ResultsTests
             Dialogs.Clear()
             Test(M, M.DatabaseRunOpenedFrom(False), Dir)
         Finally
+            frmMainV2.Instance.ChartsDockPage.CloseAllDockedControls() ' each test finds its own charts alone on the Charts page
             Closer.Dispose()
             OnDialog = Nothing
             DisposeOfDatabasesOnceWritten(App)
@@ -142,8 +143,7 @@ Public Class ResultsTests
     Public Sub FlowPressureChartsDateButtonDrawsThatDatesCurvesAlone()
         ' Job 62: the FPR chart (F9), opened from the model's context menu as the first chart, draws each of the first
         ' date's 41 points once on each curve (the inflow line at 0, 25, ... 1000 stb/d); its date button (►) draws the
-        ' next date's 41 in their place (the inflow line now ending at 984.5 stb/d). The chart is closed after, as the other tests
-        ' of the FPR chart find it alone on the Charts page.
+        ' next date's 41 in their place (the inflow line now ending at 984.5 stb/d).
         WithCalculatedModel(
             Sub(M, Run, Dir)
                 Dim G = frmMainV2.Instance.GetModelGUI(M)
@@ -152,15 +152,11 @@ Public Class ResultsTests
                 Dim Chart = frmMainV2.Instance.ChartsDockPage.GetDockedControls.OfType(Of frmFutureFPRChart).Single
                 Dim Curves = Chart.ChartsInForm.SelectMany(Function(c) c.ListOfLegendSeries).Select(Function(l) l.ChartSeries).ToList
                 Dim IPR = Curves.First(Function(x) x.Title = "IPR_" & M.Reservoirs.First.WellSegments.First.Name)
-                Try
-                    Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
-                    Assert.Equal(Enumerable.Range(0, 41).Select(Function(i) 25.0 * i), Enumerable.Range(0, 41).Select(Function(i) Math.Round(IPR.XValues(i), 9)))
-                    Chart.DateSelectionTrackBar.UpButton.PerformClick()
-                    Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
-                    Assert.Equal(984.5, IPR.XValues(40), 9)
-                Finally
-                    Chart.Close()
-                End Try
+                Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
+                Assert.Equal(Enumerable.Range(0, 41).Select(Function(i) 25.0 * i), Enumerable.Range(0, 41).Select(Function(i) Math.Round(IPR.XValues(i), 9)))
+                Chart.DateSelectionTrackBar.UpButton.PerformClick()
+                Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
+                Assert.Equal(984.5, IPR.XValues(40), 9)
             End Sub, AddressOf ReportingItsFPR)
     End Sub
 
