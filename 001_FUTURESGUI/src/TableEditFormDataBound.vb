@@ -604,9 +604,10 @@ Partial Public Class TableEditFormDataBound
 
     Protected Overridable Sub DGVEditTable_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles m_DGVEditTable.CellValidating
         Try
-            ' Only a dirty current cell is validated. Leaving an unchanged cell never raises the
+            ' Only a cell in edit whose edited value differs from the one shown is validated (Mono's
+            ' DataGridView never sets IsCurrentCellDirty). Leaving an unchanged cell never raises the
             ' error message.
-            If Not DGVEditTable.IsCurrentCellDirty Then Exit Sub
+            If Not DGVEditTable.IsCurrentCellInEditMode OrElse CStr(e.FormattedValue) = CStr(DGVEditTable.Item(e.ColumnIndex, e.RowIndex).FormattedValue) Then Exit Sub
 
             ' cancel validation if cell is read-only
             If DGVEditTable.Item(e.ColumnIndex, e.RowIndex).ReadOnly OrElse DGVEditTable.Columns(e.ColumnIndex).ReadOnly Then Exit Sub

@@ -238,6 +238,36 @@ Public Class EditFormTests
     End Sub
 
     ''' <summary>
+    ''' Job 28 (issue 25): Table Edit ▸ Network, the Boundary Pressure cell left unchanged: no message. "abc" typed into it:
+    ''' leaving the cell gives the program's own message and keeps the cell current and in edit, the pressure unchanged; a
+    ''' number typed then is the network's at OK.
+    ''' </summary>
+    <Fact>
+    Public Sub TableEditRefusesABadNumberInItsCell()
+        WithNewModel(
+            Sub(M)
+                Dim P = DirectCast(M.ActiveNetwork(M.Scenarios.First), NetworkProperties)
+                P.BoundaryPressure = 100
+                Dim Captions = WithDialogs(Sub() Main.TableEditNetworkToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                    Sub(F)
+                        Dim Grid = DirectCast(F, TableEditNetworkForm).DGVEditTable, Cell = Grid.Rows(0).Cells("BoundaryPressure")
+                        For Each Typed In {Nothing, "abc"}
+                            Grid.CurrentCell = Cell
+                            Grid.BeginEdit(True)
+                            If Typed IsNot Nothing Then Grid.EditingControl.Text = Typed
+                            Grid.CurrentCell = Grid.Rows(0).Cells("Name")
+                        Next
+                        Assert.Equal({True, True}, {Grid.CurrentCell Is Cell, Grid.IsCurrentCellInEditMode})
+                        Assert.Equal(100.0, P.BoundaryPressure)
+                        Grid.EditingControl.Text = "120"
+                        PressOK(F)
+                    End Sub)
+                Assert.Equal({"Evvezo FUTURES: Please enter a valid number."}, Captions)
+                Assert.Equal(120.0, P.BoundaryPressure)
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Job 28 (issue 22): Table Edit ▸ Planned Change, the planned change renamed in its cell. Closing the window asks
     ''' whether to save the edits: Cancel keeps the window open, and then its Cancel button undoes them with no question
     ''' and no error; No undoes them; Yes keeps them, also the name still being typed in its cell.
