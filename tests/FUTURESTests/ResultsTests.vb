@@ -141,9 +141,10 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub FlowPressureChartsDateButtonDrawsThatDatesCurvesAlone()
-        ' Job 62: the FPR chart (F9), opened from the model's context menu as the first chart, draws each of the first
-        ' date's 41 points once on each curve (the inflow line at 0, 25, ... 1000 stb/d); its date button (►) draws the
-        ' next date's 41 in their place (the inflow line now ending at 984.5 stb/d).
+        ' Job 62 (issue 25): the FPR chart (F9), opened from the model's context menu as the first chart, draws each of the
+        ' first date's 41 points once on each curve (the inflow line at 0, 25, ... 1000 stb/d); a mouse click on its date
+        ' button (►) moves one report date on and draws that date's 41 in their place (the inflow line now ending at 984.5
+        ' stb/d), and one on ◄ moves back to the first date's.
         WithCalculatedModel(
             Sub(M, Run, Dir)
                 Dim G = frmMainV2.Instance.GetModelGUI(M)
@@ -154,9 +155,18 @@ Public Class ResultsTests
                 Dim IPR = Curves.First(Function(x) x.Title = "IPR_" & M.Reservoirs.First.WellSegments.First.Name)
                 Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
                 Assert.Equal(Enumerable.Range(0, 41).Select(Function(i) 25.0 * i), Enumerable.Range(0, 41).Select(Function(i) Math.Round(IPR.XValues(i), 9)))
-                Chart.DateSelectionTrackBar.UpButton.PerformClick()
+                Dim First = Chart.DateIndex
+                Dim Click = Sub(B As Control)
+                                FormsTests.Send(B, &H201, 1, 16 << 16 Or 16) ' WM_LBUTTONDOWN in the middle of the 32 px button
+                                FormsTests.Send(B, &H202, 0, 16 << 16 Or 16) ' WM_LBUTTONUP
+                            End Sub
+                Click(Chart.DateSelectionTrackBar.UpButton)
+                Assert.Equal({First + 1, First + 1}, {Chart.DateIndex, Chart.DateSelectionBox.SelectedIndex})
                 Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
                 Assert.Equal(984.5, IPR.XValues(40), 9)
+                Click(Chart.DateSelectionTrackBar.DownButton)
+                Assert.Equal({First, First}, {Chart.DateIndex, Chart.DateSelectionBox.SelectedIndex})
+                Assert.Equal(1000.0, IPR.XValues(40), 9)
             End Sub, AddressOf ReportingItsFPR)
     End Sub
 
