@@ -98,12 +98,12 @@ Public Class EvvezoTrackBarWithButtons
 
     Private Sub DownButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DownButton.Click
         ' A mouse press stepped already in MouseDown (Click comes before MouseUp ends the repeat); keys and PerformClick step here.
-        If m_CurrentDirection = RepeatDirection.None Then Me.TrackBar1.Value = Math.Max(Me.TrackBar1.Minimum, Me.TrackBar1.Value - Me.TrackBar1.SmallChange)
+        If m_CurrentDirection = RepeatDirection.None Then Me.DecreaseTrackBar()
         RaiseEvent UserValueChanged(Me, EventArgs.Empty)
     End Sub
 
     Private Sub UpButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles UpButton.Click
-        If m_CurrentDirection = RepeatDirection.None Then Me.TrackBar1.Value = Math.Min(Me.TrackBar1.Maximum, Me.TrackBar1.Value + Me.TrackBar1.SmallChange)
+        If m_CurrentDirection = RepeatDirection.None Then Me.IncreaseTrackBar()
         RaiseEvent UserValueChanged(Me, EventArgs.Empty)
     End Sub
 
