@@ -192,12 +192,6 @@ Public Class CalculateAndSaveTests
             End Sub)
     End Sub
 
-    ''' <summary>A left click at (X, Y) on C, as input sends it: Mono's WndProc focuses C (the control left is validated) and raises its mouse events.</summary>
-    Private Shared Sub ClickAt(C As Control, X As Integer, Y As Integer)
-        FormsTests.Send(C, &H201, 1, Y << 16 Or X) ' WM_LBUTTONDOWN
-        FormsTests.Send(C, &H202, 0, Y << 16 Or X) ' WM_LBUTTONUP
-    End Sub
-
     ''' <summary>
     ''' Job 60 (issue 21): Home > Add New > Recurrent Payment, 100 a day typed, its start date (mid-month) and end date each
     ''' ticked (a click on the date box) and picked, OK clicked; File > Calculate and Save; Results > Payments: the payment
@@ -212,10 +206,10 @@ Public Class CalculateAndSaveTests
                 UI(Sub()
                        E.PerDayTextBox.Focus() : E.PerDayTextBox.Text = "100"
                        For Each Box In {E.StartDateTimePicker, E.EndDateTimePicker}
-                           ClickAt(Box, 8, Box.Height \ 2) ' its check box
+                           FormsTests.ClickAt(Box, 8, Box.Height \ 2) ' its check box
                            Box.Value = Dates(If(Box Is E.StartDateTimePicker, 0, 1)) ' as a day chosen in its calendar sets it
                        Next
-                       ClickAt(E.OK_Button, 5, 5)
+                       FormsTests.ClickAt(E.OK_Button, 5, 5)
                    End Sub)
                 CalculateAndSave(M)
                 UI(Sub() Main.PaymentsReportToolStripButton.PerformClick())

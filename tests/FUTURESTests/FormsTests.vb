@@ -79,6 +79,12 @@ Public Class FormsTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A left click at (X, Y) on C, as input sends it: Mono's WndProc focuses C (the control left is validated) and raises its mouse events.</summary>
+    Friend Shared Sub ClickAt(C As Control, X As Integer, Y As Integer)
+        Send(C, &H201, 1, Y << 16 Or X) ' WM_LBUTTONDOWN
+        Send(C, &H202, 0, Y << 16 Or X) ' WM_LBUTTONUP
+    End Sub
+
     ''' <summary>
     ''' Clicks Item, whose handler shows a modal form of type T, and runs Act on that form from its own message loop once
     ''' it shows; the form is closed afterwards (its changes not taken) if Act left it open.

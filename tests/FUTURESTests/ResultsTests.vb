@@ -156,15 +156,11 @@ Public Class ResultsTests
                 Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
                 Assert.Equal(Enumerable.Range(0, 41).Select(Function(i) 25.0 * i), Enumerable.Range(0, 41).Select(Function(i) Math.Round(IPR.XValues(i), 9)))
                 Dim First = Chart.DateIndex
-                Dim Click = Sub(B As Control)
-                                FormsTests.Send(B, &H201, 1, 16 << 16 Or 16) ' WM_LBUTTONDOWN in the middle of the 32 px button
-                                FormsTests.Send(B, &H202, 0, 16 << 16 Or 16) ' WM_LBUTTONUP
-                            End Sub
-                Click(Chart.DateSelectionTrackBar.UpButton)
+                FormsTests.ClickAt(Chart.DateSelectionTrackBar.UpButton, 16, 16) ' in the middle of the 32 px button
                 Assert.Equal({First + 1, First + 1}, {Chart.DateIndex, Chart.DateSelectionBox.SelectedIndex})
                 Assert.All(Curves, Sub(c) Assert.Equal(41, c.Count))
                 Assert.Equal(984.5, IPR.XValues(40), 9)
-                Click(Chart.DateSelectionTrackBar.DownButton)
+                FormsTests.ClickAt(Chart.DateSelectionTrackBar.DownButton, 16, 16)
                 Assert.Equal({First, First}, {Chart.DateIndex, Chart.DateSelectionBox.SelectedIndex})
                 Assert.Equal(1000.0, IPR.XValues(40), 9)
             End Sub, AddressOf ReportingItsFPR)
