@@ -154,10 +154,10 @@ Public Class AdjustablePoint
 
             Dim AdjPForSlope As AdjustablePoint
             Dim IndexOfAdjPForSlope As Integer = IndexInXorder
-            If IndexOfAdjPForSlope > 0 AndAlso ParentLine.AdjustablePoints(IndexOfAdjPForSlope - 1).IsWithinVisableAreaOnChart Then
-                AdjPForSlope = ParentLine.AdjustablePoints(IndexInXorder - 1)
-            ElseIf IndexOfAdjPForSlope < ParentLine.AdjustablePoints.Count - 1 AndAlso ParentLine.AdjustablePoints(IndexOfAdjPForSlope + 1).IsWithinVisableAreaOnChart Then
-                AdjPForSlope = ParentLine.AdjustablePoints(IndexOfAdjPForSlope + 1)
+            If IndexOfAdjPForSlope > 0 AndAlso PointAtXorder(IndexOfAdjPForSlope - 1).IsWithinVisableAreaOnChart Then
+                AdjPForSlope = PointAtXorder(IndexOfAdjPForSlope - 1)
+            ElseIf IndexOfAdjPForSlope < ParentLine.AdjustablePoints.Count - 1 AndAlso PointAtXorder(IndexOfAdjPForSlope + 1).IsWithinVisableAreaOnChart Then
+                AdjPForSlope = PointAtXorder(IndexOfAdjPForSlope + 1)
             End If
 
             If AdjPForSlope Is Nothing = False Then
@@ -169,6 +169,13 @@ Public Class AdjustablePoint
             End If
         End If
     End Sub
+
+    Private Function PointAtXorder(ByVal XorderIndex As Integer) As AdjustablePoint
+        For Each AdjP As AdjustablePoint In ParentLine.AdjustablePoints
+            If AdjP.IndexInXorder = XorderIndex Then Return AdjP
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' The X coordinate of this point when plotted on its non-log scale
