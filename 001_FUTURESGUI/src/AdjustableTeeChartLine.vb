@@ -157,11 +157,7 @@ Public Class AdjustableTeeChartLine
         End Get
         Set(ByVal value As Boolean)
             m_AdjustablePointsEnabled = value
-            If value = True And Me.Active Then
-                Me.m_DragPoint.Active = True
-            Else
-                Me.m_DragPoint.Active = False
-            End If
+            UpdateAdjustablePointVisibility()
         End Set
     End Property
     Private m_AdjustablePointsEnabled As Boolean = True
