@@ -84,7 +84,7 @@ End Sub
 
 
                     ' Names that match no Well are skipped without any message.
-                    If entity IsNot Nothing Then
+                    If entity IsNot Nothing AndAlso Not dt.Rows(irow).IsNull(icol) Then
                         Dim MinorCategoryName = CStr(dt.Rows(irow)(icol))
                         ' A Category is created the first time its name appears, so later rows
                         ' with the same name reuse it.
