@@ -47,8 +47,10 @@ Public Class Legend2D
                 If (index < 1) OrElse (index > m_RowCount) Then Throw New ArgumentException("Invalid row index: " & index)
 
                 m_RowText(index) = Value
-                m_RowCheckBoxes(index).Text = Value
-                m_ViewRowLabels(index).Text = Value
+                m_EditRowLabels(index).Text = Value
+                For ixView As Integer = 1 To m_VisibleRowCount
+                    If CType(m_ViewRowLabels(ixView).Tag, Integer) = index Then m_ViewRowLabels(ixView).Text = Value
+                Next
             End If
         End Set
     End Property
@@ -67,7 +69,9 @@ Public Class Legend2D
 
                 m_ColumnText(index) = Value
                 m_EditColumnLabels(index).Text = Value
-                m_ViewColumnLabels(index).Text = Value
+                For ixView As Integer = 1 To m_VisibleColumnCount
+                    If CType(m_ViewColumnLabels(ixView).Tag, Integer) = index Then m_ViewColumnLabels(ixView).Text = Value
+                Next
             End If
         End Set
     End Property
@@ -334,6 +338,7 @@ Public Class Legend2D
     Private m_EditButton As Button
     Private m_DoneButton As Button
     Private m_HighlightLabel As Label
+    Private m_HintFont As Font
     Private m_PreferredViewHeight As Integer
 
     Protected m_IsInitialized As Boolean
@@ -555,7 +560,13 @@ Public Class Legend2D
     Private Sub InitializeEditPanel()
         ' Clearing and rebuilding resets every filter box to Checked; ApplySettings in Refresh
         ' restores the hidden ones.
+        Dim oldControls(EditPanel.Controls.Count - 1) As Control
+        EditPanel.Controls.CopyTo(oldControls, 0)
         EditPanel.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
+        If m_HintFont IsNot Nothing Then m_HintFont.Dispose()
         Dim OKButton As Button
         ' The OK button sits 8 pixels in, inside the 60-pixel caption row. It is 44 pixels high
         ' and 16 pixels narrower than the caption column.
@@ -643,7 +654,8 @@ Public Class Legend2D
         HintLabel = CreateLabel(EditPanel.Width - 2 * HintMargin, HintLabelHeight, HintMargin, Top + HintMargin, "", Color.LightGoldenrodYellow)
         HintLabel.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
         HintLabel.TextAlign = ContentAlignment.MiddleCenter
-        HintLabel.Font = New Font(HintLabel.Font.FontFamily, HintLabel.Font.Size, FontStyle.Italic)
+        m_HintFont = New Font(HintLabel.Font.FontFamily, HintLabel.Font.Size, FontStyle.Italic)
+        HintLabel.Font = m_HintFont
         HintLabel.Text = "Click any row or column caption to select that cross-section or use the checkboxes to filter the chart"
         EditPanel.Controls.Add(HintLabel)
     End Sub
@@ -715,13 +727,18 @@ Public Class Legend2D
     Private Sub InitializeViewPanel()
 
         ' Controls.Clear does not dispose the old controls, so their handlers into this control
-        ' are detached first.
+        ' are detached first and the controls are disposed after.
         For Each ctrl As Control In ViewPanel.Controls
             RemoveHandler ctrl.MouseEnter, AddressOf ViewPanel_MouseEnter
             RemoveHandler ctrl.MouseLeave, AddressOf ViewPanel_MouseLeave
             RemoveHandler ctrl.Click, AddressOf HighlightedItem_Click
         Next
+        Dim oldViewControls(ViewPanel.Controls.Count - 1) As Control
+        ViewPanel.Controls.CopyTo(oldViewControls, 0)
         ViewPanel.Controls.Clear()
+        For Each oldControl As Control In oldViewControls
+            oldControl.Dispose()
+        Next
 
         Dim editButton As Button = CreateButton(112, m_RowHeight(0) - 24, 4, 4, "Edit")
         AddHandler editButton.MouseEnter, AddressOf ViewPanel_MouseEnter
