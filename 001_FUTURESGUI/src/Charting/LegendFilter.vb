@@ -113,6 +113,7 @@ Public Class LegendFilter
 
         ' Without at least one entity name and one case name there is nothing to choose between.
         If entityNames.Count < 1 OrElse forecastNames.Count < 1 Then
+            ShowAll()
             Visible = False
             Exit Sub
         End If
