@@ -43,10 +43,10 @@ Public Class MeasureString
             Dim sizeF As SizeF = g.MeasureString(text, font)
             ' Width and height are tracked separately, so they may come from different texts.
             If sizeF.Height > m_Size.Height Then
-                m_Size.Height = CInt(sizeF.Height)
+                m_Size.Height = CInt(Math.Ceiling(sizeF.Height))
             End If
             If sizeF.Width > m_Size.Width Then
-                m_Size.Width = CInt(sizeF.Width)
+                m_Size.Width = CInt(Math.Ceiling(sizeF.Width))
             End If
         End Using
 
