@@ -60,7 +60,7 @@ Public Class TeeChartLegend
 
          Width = localWidth
          Height = Me.PreferredViewHeight
-         Left = chart.Right - localWidth - extraMargin
+         Left = chart.Width - localWidth - extraMargin
 
       Else
          MyBase.Initialize(rowLabels, columnLabels, rowColors, columnImages)
