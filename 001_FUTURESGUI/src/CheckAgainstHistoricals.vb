@@ -211,6 +211,7 @@ Public Class CheckAgainstHistoricals
     ''' </summary>
     Private Sub ShowOption_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ShowAllOption.CheckedChanged, ShowDiffOption.CheckedChanged, ShowSameOption.CheckedChanged
         Try
+            If m_BSforDataTable Is Nothing Then Exit Sub
             If ShowDiffOption.Checked Then
                 ' After a rename, the old row's model side is set to DBNull, so that row counts as
                 ' a difference here.
