@@ -42,7 +42,9 @@ Partial Friend Class CreateActivityGroupsFromExcel
             Dim groupsInExcel As New HashSet(Of String)
 
             For row = 0 To dataRows - 1 'this is extracting the group names from the lst in Excel - no matter how many appear for a given group, the hashset gives a unique set of names
-                groupsInExcel.Add(Trim(dataArray(row, 0)))
+                If Trim(dataArray(row, 0)) <> "" Then
+                    groupsInExcel.Add(Trim(dataArray(row, 0)))
+                End If
             Next
 
             ' An existing Activity Group with this name is reused without a message. Only names
@@ -88,6 +90,8 @@ Partial Friend Class CreateActivityGroupsFromExcel
                         End If
                         If IsNumeric(dataArray(row, 2)) Then
                             lagFromExcel = CType(dataArray(row, 2), Double)
+                        Else
+                            lagFromExcel = 0
                         End If
                         ' Cleared for each row so that only this activity's dates are reapplied.
                         existingCompletionDatesOfActivityGroup.Clear()

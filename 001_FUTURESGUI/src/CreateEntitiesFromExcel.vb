@@ -68,6 +68,12 @@ Friend Class CreateEntitiesFromExcel
             Const Options As ExcelExportDataTableOptions = ExcelExportDataTableOptions.ComputedFormulaValues Or
                                                            ExcelExportDataTableOptions.PreserveOleDate
             Dim fieldsArray As Object(,) = ExcelUtilities.GetDataTableFromXLSIORange(Me.TextWorkbook.Text, Me.DataBox.Text, Options).To2DArray(False)
+            ' Blank cells come as DBNull; as Nothing they read as empty text, so the rows' blank-name checks skip them.
+            For r As Integer = 0 To fieldsArray.GetLength(0) - 1
+                For c As Integer = 0 To fieldsArray.GetLength(1) - 1
+                    If IsDBNull(fieldsArray(r, c)) Then fieldsArray(r, c) = Nothing
+                Next
+            Next
             Dim Entities As List(Of EntityInModel) = CreateEntitiesFromDataArray(fieldsArray)
 
             ' An empty range submits no undo group, but the model is still flagged as changed
