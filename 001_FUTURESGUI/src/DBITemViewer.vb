@@ -114,6 +114,7 @@ Public Class DBItemViewer : Inherits FutureGUIDockableControl
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         Finally
+            m_UpdatingTable = False
             Dim cursorState As Cursor = Cursors.Default
             SetMicePointers(cursorState)
         End Try
