@@ -2,6 +2,8 @@ Imports FUTURES.Core
 Public Class DBItemPropertiesWindow
     Inherits FutureBaseModalForm
     Private m_dbItem As DatabaseItem
+    Private m_windowIcon As Icon
+    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
     Private ReadOnly Property DBItem As DatabaseItem
         Get
             Return m_dbItem
@@ -30,7 +32,14 @@ Public Class DBItemPropertiesWindow
         If bmp IsNot Nothing Then
             ' Only a Bitmap can become the window icon. Any other image leaves the form's icon
             ' unchanged.
-            Me.Icon = Icon.FromHandle(bmp.GetHicon())
+            Dim hIcon = bmp.GetHicon()
+            Dim oldIcon = m_windowIcon
+            Using tmpIcon = Icon.FromHandle(hIcon)
+                m_windowIcon = CType(tmpIcon.Clone(), Icon)
+            End Using
+            If Type.GetType("Mono.Runtime") Is Nothing Then DestroyIcon(hIcon) ' user32 has no DestroyIcon under Mono
+            Me.Icon = m_windowIcon
+            If oldIcon IsNot Nothing Then oldIcon.Dispose()
         End If
         Me.Text = thisDBItem.Name & " Properties"
         IconPictureBox.Image = img
