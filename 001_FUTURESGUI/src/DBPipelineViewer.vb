@@ -182,9 +182,9 @@ Public Class DBPipelineViewer
 
         With Me.DBItemDataGridView
             .Columns(0).Frozen = True
-            .Columns(1).Frozen = True
-            .Columns(2).Frozen = True
-            .Columns(3).Frozen = True
+            If .Columns.Count > 1 Then .Columns(1).Frozen = True
+            If .Columns.Count > 2 Then .Columns(2).Frozen = True
+            If .Columns.Count > 3 Then .Columns(3).Frozen = True
 
         End With
 
