@@ -31,7 +31,7 @@ Public Class DataGridViewCalendarColumn
             ' Type checking is needed at runtime to verify that 
             ' a CalendarCell type or a derived type is being assigned to the
             ' CellTemplate property.
-            If value IsNot Nothing AndAlso Not value.[GetType]().IsAssignableFrom(GetType(CalendarCell)) Then
+            If value IsNot Nothing AndAlso Not GetType(CalendarCell).IsAssignableFrom(value.[GetType]()) Then
                 Throw New InvalidCastException("Must be a CalendarCell")
             End If
             MyBase.CellTemplate = value
@@ -111,7 +111,7 @@ Public Class CalendarCell
         ctl.MinDate = MinDate
         ctl.MaxDate = MaxDate
         ' With no value the picker keeps the value it already had.
-        If Not Me.Value Is Nothing Then
+        If Not Me.Value Is Nothing AndAlso Not IsDBNull(Me.Value) Then
             ctl.Value = CDate(Me.Value)
         End If
     End Sub
