@@ -26,7 +26,9 @@ Public Class DataGridViewCheckBoxDropDownHeaderCell
         Dim dgvCol = CType(Me.OwningColumn, DataGridViewCheckBoxDropDownColumn)
         If dgvCol IsNot Nothing Then
             If Not dgvCol.BackgroundColorOnCheck.IsEmpty Then
-                graphics.FillRectangle(New SolidBrush(dgvCol.BackgroundColorOnCheck), clipBounds)
+                Using backBrush As New SolidBrush(dgvCol.BackgroundColorOnCheck)
+                    graphics.FillRectangle(backBrush, clipBounds)
+                End Using
                 ' This asks for every part except the background, so the base paint cannot cover
                 ' the fill just drawn. Whatever parts the grid passed in are replaced.
                 paintParts = DataGridViewPaintParts.All Xor DataGridViewPaintParts.Background
