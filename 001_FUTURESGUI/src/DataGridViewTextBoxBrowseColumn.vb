@@ -117,7 +117,7 @@ Public Class DataGridViewTextBoxBrowseColumn
             ' Type checking is needed at runtime to verify that 
             ' a TextBoxBrowseCell type is being assigned to the
             ' CellTemplate property.
-            If value IsNot Nothing AndAlso Not value.[GetType]().IsAssignableFrom(GetType(TextBoxBrowseCell)) Then
+            If value IsNot Nothing AndAlso Not GetType(TextBoxBrowseCell).IsAssignableFrom(value.[GetType]()) Then
                 Throw New InvalidCastException("Must be a TextBoxBrowseCell")
             End If
             MyBase.CellTemplate = value
