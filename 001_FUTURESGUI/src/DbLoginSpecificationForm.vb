@@ -127,8 +127,8 @@ Friend Class DbLoginSpecificationForm
             If theFtrlContent.DatabaseType = DatabaseType.ftMicrosoftSQLServer And WindowsAuthenticationRadioButton.Checked Then
                 theFtrlContent.UseWindowsLogin = True
                 ' "Interactive", or no selection, falls to Case Else and is stored as NotAzure.
-                ' The selection is read even when the combo box is hidden.
-                Select Case CStr(AzureAuthenticationModeComboBox.SelectedItem)
+                ' The selection is ignored when the combo box is hidden.
+                Select Case If(AzureAuthenticationModeComboBox.Visible, CStr(AzureAuthenticationModeComboBox.SelectedItem), "")
                     Case "Integrated"
                         theFtrlContent.AzureAuthenticationMode = FtrlContent.SqlServerAzureAuthenticationMode.Integrated
                     Case "Default"
