@@ -23,6 +23,7 @@ Public Class DialogWithTemplate
 
             'Perform main process, asynchronously or synchronously
             If IsBackgroundWorkerNeeded Then
+                IsMainProcessSuccessful = False
                 ' The Using block disposes the wait dialogue once it has closed.
                 Using backgroundWaitDialogue = GetWaitDialogue()
                     backgroundWaitDialogue.ShowDialog()
