@@ -396,7 +396,7 @@ Public Class DifferenceForecastsForm
                 DeleteForecastToolStripMenuItem.Enabled = True
             End If
 
-            If dgvForecasts.MinColumnOfSelection(True) < m_Model.Scenarios.Count + 1 OrElse dgvForecasts.MaxColumnOfSelection(True) > dgvForecasts.ColumnCount - 2 Then
+            If dgvForecasts.MinColumnOfSelection(True) < EnabledColumn.Index OrElse dgvForecasts.MaxColumnOfSelection(True) > EnabledColumn.Index Then
                 ' non-project column selected
                 CheckSelectedToolStripMenuItem.Enabled = False
                 UncheckSelectedToolStripMenuItem.Enabled = False
