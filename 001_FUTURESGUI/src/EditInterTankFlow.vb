@@ -99,9 +99,9 @@ Class EditInterTankFlow
 
             GroupBox1.Enabled = controlEnableSetting
             HydrostaticDropLabel.Enabled = controlEnableSetting
-            ' Whatever the calculation-start choice set above, the material balance check decides
+            ' The calculation-start choice set above and the material balance check together decide
             ' the final enabled state of the hydrostatic box.
-            HydrostaticTextBox.Enabled = controlEnableSetting
+            HydrostaticTextBox.Enabled = controlEnableSetting AndAlso Not .IsPressureCalculatedFromInitialEquilibrium
             HydrostaticUnitsLabel.Enabled = controlEnableSetting
             OilIndexLabel.Enabled = controlEnableSetting
             OilIndexTextBox.Enabled = controlEnableSetting
