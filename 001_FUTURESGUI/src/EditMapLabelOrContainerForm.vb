@@ -194,11 +194,13 @@ Friend Class EditMapLabelOrContainerForm
 
     Private Sub SelectShapeButton_Click(sender As Object, e As EventArgs) Handles SelectShapeButton.Click
         Try
-            Dim dialog As New ShapeDialog
-            dialog.Text = "Select Shape To Use"
-            If dialog.ShowDialog(frmMainV2.Instance) = DialogResult.OK Then
-                ModelMapLabel.ShapeID = dialog.SelectedShapeID
-            End If
+            Using dialog As New ShapeDialog
+                dialog.Text = "Select Shape To Use"
+                If dialog.ShowDialog(frmMainV2.Instance) = DialogResult.OK Then
+                    ModelMapLabel.ShapeID = dialog.SelectedShapeID
+                    Me.ShapeIDLabel.Text = ModelMapLabel.ShapeID
+                End If
+            End Using
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
@@ -217,8 +219,10 @@ Friend Class EditMapLabelOrContainerForm
             Select Case DirectCast(sender, Control).Name
                 Case Me.TransparencyTrackBar.Name
                     ModelMapLabel.TransparencyPercentage = Me.TransparencyTrackBar.Value
+                    Me.TransparencyNumericUpDown.Value = Me.TransparencyTrackBar.Value
                 Case Me.TransparencyNumericUpDown.Name
                     ModelMapLabel.TransparencyPercentage = CDbl(Me.TransparencyNumericUpDown.Value)
+                    Me.TransparencyTrackBar.Value = CInt(Me.TransparencyNumericUpDown.Value)
             End Select
 
         Catch ex As Exception
