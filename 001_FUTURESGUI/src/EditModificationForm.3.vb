@@ -313,10 +313,13 @@ Partial Friend Class EditModificationForm
         'Purpose: to update the modifications constructor with the values from the form
 
         Try
+            If m_initialising OrElse m_ReadingFormDataFromEntity Then
+                Exit Sub 'If we are in process of initialisaing, this routine can exit immediately.
+            End If
             'Always Assign project
             With Me.MyModification
                 'If changing, and going to none, set it to nothing
-                If ProjectsComboBox.SelectedItem.ToString = "" Then
+                If ProjectsComboBox.SelectedItem Is Nothing OrElse ProjectsComboBox.SelectedItem.ToString = "" Then
                     .Project = Nothing
                 Else
                     .Project = .ParentModel.ProjectFoundFromName(ProjectsComboBox.SelectedItem.ToString, True)
@@ -444,9 +447,10 @@ Partial Friend Class EditModificationForm
         'Purpose: update the plannedchange's new destination upon user input
 
         Try
+            If m_initialising OrElse m_ReadingFormDataFromEntity Then Exit Sub
             ' GetType Is GetType(Node) matches only the exact Node type. Any other item in the
             ' list, such as a placeholder, clears the new parent.
-            If changeParentComboBox.SelectedItem.GetType Is GetType(Node) Then
+            If changeParentComboBox.SelectedItem IsNot Nothing AndAlso changeParentComboBox.SelectedItem.GetType Is GetType(Node) Then
                 MyPlannedChangeProperties.NewParentNode = changeParentComboBox.SelectedItem
             Else
                 MyPlannedChangeProperties.NewParentNode = Nothing
@@ -464,9 +468,10 @@ Partial Friend Class EditModificationForm
         'Purpose: update the plannedchange's new pipeline upon user input
 
         Try
+            If m_initialising OrElse m_ReadingFormDataFromEntity Then Exit Sub
             ' Same rule as for the new parent: an item whose type is not exactly Node clears the
             ' step parent.
-            If changeStepparentComboBox.SelectedItem.GetType Is GetType(Node) Then
+            If changeStepparentComboBox.SelectedItem IsNot Nothing AndAlso changeStepparentComboBox.SelectedItem.GetType Is GetType(Node) Then
                 MyPlannedChangeProperties.NewStepParent = changeStepparentComboBox.SelectedItem
             Else
                 MyPlannedChangeProperties.NewStepParent = Nothing
