@@ -258,7 +258,7 @@ Partial Friend Class EditNodeForm
         Try
             ' New rows added in the planned-changes table are pointed at this node through
             ' SetNodeToModifyToThisNode.
-            Dim plnChForm As New TableEditPlannedChangeForm(MyModelEntity.ParentModel) With {
+            Using plnChForm As New TableEditPlannedChangeForm(MyModelEntity.ParentModel) With {
                 .SetInitialParametersForAddedEntity = AddressOf SetNodeToModifyToThisNode
             }
             ' The table is cleared first so that it lists only this node's planned changes.
@@ -270,6 +270,7 @@ Partial Friend Class EditNodeForm
             plnChForm.DGVEditTable.Columns("EntityForModificationName").ReadOnly = True
             plnChForm.ShowDialog(frmMainV2.Instance)
             plnChForm.Close()
+            End Using
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try
@@ -412,9 +413,11 @@ Partial Friend Class EditNodeForm
                                 uptime <= 1 Then
                     DataNode.UptimeFactor = uptime
                 Else
+                    e.Cancel = True
                     Throw New ApplicationException("Uptime must be between 0 and 1.")
                 End If
             Else
+                e.Cancel = True
                 Throw New ApplicationException("Uptime must be between 0 and 1.")
             End If
 
