@@ -138,6 +138,12 @@ Public Class EditProjectsListForm
             Dim projectm As Project
             Dim projectGroupm As ProjectGroup
 
+            For Each projectm In m_Run.Projects
+                If dgvProjects.RowIndexOfEntity(projectm) = -1 AndAlso projectm.ApprovedMeOrDependentOrLowerEntity IsNot Nothing Then
+                    Throw New ApplicationException("Project '" & projectm.Name & "' cannot be deleted, because it contains approved Entities, such as '" & projectm.ApprovedMeOrDependentOrLowerEntity.Name & "'")
+                End If
+            Next
+
             Dim found As Boolean
             For Each projectm In m_Run.Projects
                 ' A project whose row is gone was deleted in the dialog. The question below is
@@ -229,8 +235,8 @@ Public Class EditProjectsListForm
 
                 projectm = m_Run.Projects(q)
                 If dgvProjects.RowIndexOfEntity(projectm) = -1 Then
-                    ' Throwing here goes to the catch and keeps the dialog open. The flags, group
-                    ' changes and any projects already deleted in this loop stay applied.
+                    ' Throwing here goes to the catch and keeps the dialog open. The same check runs
+                    ' before any change is applied, at the start of this handler.
                     Dim containedEntity As Core.EntityInModel = projectm.ApprovedMeOrDependentOrLowerEntity
                     If containedEntity IsNot Nothing Then
                         Throw New ApplicationException("Project '" & projectm.Name & "' cannot be deleted, because it contains approved Entities, such as '" & containedEntity.Name & "'")
@@ -385,7 +391,7 @@ Public Class EditProjectsListForm
     ''' </summary>
     Private Sub UseStandardProjects()
         Dim str As String = m_Run.Database.Address
-        Dim frm = New frmStandardProjects(str)
+        Using frm = New frmStandardProjects(str)
 
         If dgvProjects.RowCount > 0 OrElse dgvProjectGroups.RowCount > 0 Then
             If EvvezoTaskDialog.EvvezoMessageBox.Show("This will overwrite existing Projects or Project Groups. " & _
@@ -433,6 +439,7 @@ Public Class EditProjectsListForm
                 End If
             End If
         End If
+        End Using
     End Sub
 
     Private Sub UseStandardsButton_Click(sender As Object, e As System.EventArgs) Handles UseStandardsButton.Click
