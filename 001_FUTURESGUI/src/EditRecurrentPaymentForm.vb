@@ -236,15 +236,15 @@ Friend Class EditRecurrentPaymentForm
         Try
             If m_initialising Or m_ReadingFormDataFromEntity Then Exit Sub
 
+            'Add a new FrpTerm for the next row.
+            Dim NewFrpTerm As New FlowRatePaymentTerm(DataRecurrentPayment)
+
             'Write the data in the datagrid to all the existing items
             For i As Integer = 0 To RatesDgv.RowCount - 3
 
                 WriteFromRatesDgvToFrpTerms(i)
 
             Next
-
-            'Add a new FrpTerm for the next row.
-            Dim NewFrpTerm As New FlowRatePaymentTerm(DataRecurrentPayment)
 
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
 
@@ -277,10 +277,15 @@ Friend Class EditRecurrentPaymentForm
     Private Sub RatesDgv_Validating(sender As Object, e As ComponentModel.CancelEventArgs) Handles RatesDgv.Validating
         'Write the data in the datagrid to all the existing items
         Try
-            ' Every row except the trailing new row is written. Exceptions are swallowed and
-            ' e.Cancel is never set, so leaving the grid is never blocked.
+            ' Every row except the trailing new row is written. A row that fails is reported and
+            ' the remaining rows are still written. e.Cancel is never set, so leaving the grid is
+            ' never blocked.
             For i As Integer = 0 To RatesDgv.RowCount - 2
-                WriteFromRatesDgvToFrpTerms(i)
+                Try
+                    WriteFromRatesDgvToFrpTerms(i)
+                Catch rowEx As Exception
+                    ErrorsFromGUI(True, rowEx, "", Nothing)
+                End Try
 
             Next
         Catch ex As Exception
