@@ -735,7 +735,10 @@ Friend Class EditRunEntityForm
                     'Undo edits done on Current item - but DON'T EXIT
                     Me.UndoCurrentUserEdit()
                     'Set the entity again so the form is populated with the restored data
+                    'The cancel flag stops the commit in SetModelEntity writing the form back over the restored data
+                    m_CancelOrCancelComboClicked = True
                     Me.SetModelEntity(Me.MyModelEntity)
+                    m_CancelOrCancelComboClicked = False
                 ' Index 3 exists only with four entries. With three, index 2 is the reset entry,
                 ' and FormClosing handles it.
                 Case 0, 2, 3
