@@ -204,7 +204,7 @@ Friend Class EditSpreadsheetCalculationForm
 								input.ValueForConstant = 0.0#
 							End If
 						End If
-						input.Remarks.Append(.Cells("Remarks").EditedFormattedValue)
+						input.Remarks.Clear().Append(.Cells("Remarks").EditedFormattedValue)
 					End With
 				End If
 			Catch ex As Exception
@@ -239,7 +239,7 @@ Friend Class EditSpreadsheetCalculationForm
 						End If
 						output.ExcelRange = .Cells("RangeOfOutput").EditedFormattedValue
 						output.OutputType = CType([Enum].Parse(GetType(SpreadsheetOutput.OutputTypes), .Cells("TypeOfOutput").EditedFormattedValue), SpreadsheetOutput.OutputTypes)
-						output.Remarks.Append(.Cells("RemarksForOutput").EditedFormattedValue)
+						output.Remarks.Clear().Append(.Cells("RemarksForOutput").EditedFormattedValue)
 					End With
 				End If
 			Catch ex As Exception
