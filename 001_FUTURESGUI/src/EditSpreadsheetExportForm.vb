@@ -306,8 +306,8 @@ Public Class EditSpreadsheetExportForm
     Private Sub RefreshSSEButtons()
         AddSSEButton.Enabled = True
         DeleteSSEButton.Enabled = True
-        MoveSSEUpButton.Enabled = False
-        MoveSSEDownButton.Enabled = False
+        MoveSSEUpButton.Enabled = True
+        MoveSSEDownButton.Enabled = True
 
         ' With no current cell, Delete is disabled and Add stays enabled.
         If SdgvSpreadsheetExports.CurrentCell Is Nothing Then  'nothing is selected
