@@ -209,11 +209,12 @@ Friend Class EditStochasticDataForm
                 Case 1, 2, 3
 
                     ' A blank cell passes. Val reads only the leading numeric part with "." as the
-                    ' decimal point: "0.5x" gives 0.5, and "abc" gives 0, which is within the 0 to
-                    ' 1 range.
+                    ' decimal point, so text that does not parse as a number is rejected before the
+                    ' 0 to 1 range is checked.
                     If Not String.IsNullOrWhiteSpace(e.FormattedValue) Then
                         Dim aVal = Val(e.FormattedValue)
-                        If aVal > 1 Or aVal < 0 Then
+                        Dim parsedVal As Double
+                        If (Not Double.TryParse(CStr(e.FormattedValue), parsedVal) AndAlso Not Double.TryParse(CStr(e.FormattedValue), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, parsedVal)) OrElse aVal > 1 OrElse aVal < 0 Then
                             EvvezoTaskDialog.EvvezoMessageBox.Show("Please enter a value less than or equal to 1, or press <Esc> to cancel.", "Edit Stochastic Calculations", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             e.Cancel = True
                         End If
@@ -496,6 +497,7 @@ Friend Class EditStochasticDataForm
             ShowPlot(weightedAverageWellsEntityReservesCorrelations, weightedAverageReservoirsFieldReservesCorrelations, aCorrCollection, wellsReservesCorrelation, reservoirsReservesCorrelation, weightedAverageFieldsReservesCorrelations)
 
         Catch ex As Exception
+            SetMicePointers(Cursors.Default)
             ErrorsFromGUI(True, ex)
         End Try
     End Sub
@@ -695,6 +697,7 @@ Friend Class EditStochasticDataForm
             ShowPlot(weightedAverageWellsEntityRatesCorrelations, weightedAverageReservoirsFieldRatesCorrelations, aCorrCollection, wellsRatesCorrelation, reservoirsRatesCorrelation, weightedAverageFieldsRateCorrelations)
 
         Catch ex As Exception
+            SetMicePointers(Cursors.Default)
             ErrorsFromGUI(True, ex)
         End Try
     End Sub
