@@ -180,6 +180,7 @@ Partial Friend Class EditNodeForm
             ' Modal and owned by the main form; the form is closed once the dialog returns.
             CurbEditForm.ShowDialog(frmMainV2.Instance)
             CurbEditForm.Close()
+            CurbEditForm.Dispose()
 
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)

@@ -150,6 +150,7 @@ Partial Friend Class EditWellForm
 
             DefaultCurbEditForm.ShowDialog(frmMainV2.Instance)
             DefaultCurbEditForm.Close()
+            DefaultCurbEditForm.Dispose()
 
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
@@ -243,7 +244,7 @@ Partial Friend Class EditWellForm
 
     Private Sub CalculateInflowParametersButton_Click(sender As Object, e As System.EventArgs) Handles CalculateInflowParametersButton.Click, CalculateLinearInflowParametersButton.Click
 
-        Dim TempCform As CalculateInflowPerformanceParameters
+        Dim TempCform As CalculateInflowPerformanceParameters = Nothing
 
         Try
             TempCform = New CalculateInflowPerformanceParameters(DataWellSegment)
@@ -273,6 +274,8 @@ Partial Friend Class EditWellForm
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             MyModelEntity.RaiseUserActionCompletionEvents_WithExceptionHandling(Me)
+        Finally
+            If TempCform IsNot Nothing Then TempCform.Dispose()
         End Try
 
     End Sub
