@@ -79,7 +79,7 @@ Friend Class EditWorkSequenceForm
     End Sub
     Private Sub InsertWorkItemsAtCurrentRow()
 
-        Dim RowsToInsertBefore As List(Of DataGridViewRow) = dgvWorkSequenceTable.GetRowsWithSelectedCells.OrderBy(Function(x) x.Index).ToList
+        Dim RowsToInsertBefore As List(Of DataGridViewRow) = dgvWorkSequenceTable.GetRowsWithSelectedCells.OrderByDescending(Function(x) x.Index).ToList
 
         ' With no selected cells, a blank row is appended and its index is used as the insert
         ' position.
@@ -503,11 +503,13 @@ Friend Class EditWorkSequenceForm
                 ItemToUpdate.ActivityBaseProps = ItemToUpdate.ParentSequenceProperties.ParentScenario.ActivityBasePropertiesFoundFromName(CStr(table.Item("clmName", RowIndex).Value))
             Case "Curb"
                 Dim newCurb As CurbProperties = ItemToUpdate.ParentSequenceProperties.ParentScenario.CurbPropsFoundFromName(CStr(table.Item("clmName", RowIndex).Value))
-                ' A curb's duration is fixed by its own dates. For example, implemented on day 10
-                ' and terminated on day 40 gives 30 days, which overwrites any typed duration.
-                Dim CurbDuration As Double = (newCurb.TerminationDate - newCurb.ImplementationDate).TotalDays
-                ItemToUpdate.ActivityBaseProps = newCurb
-                ItemToUpdate.Duration = CurbDuration
+                If newCurb IsNot Nothing Then
+                    ' A curb's duration is fixed by its own dates. For example, implemented on day 10
+                    ' and terminated on day 40 gives 30 days, which overwrites any typed duration.
+                    Dim CurbDuration As Double = (newCurb.TerminationDate - newCurb.ImplementationDate).TotalDays
+                    ItemToUpdate.ActivityBaseProps = newCurb
+                    ItemToUpdate.Duration = CurbDuration
+                End If
             Case Else
                 ' case of Other
                 ItemToUpdate.Name = CStr(table.Item("clmName", RowIndex).Value)
@@ -602,7 +604,7 @@ Friend Class EditWorkSequenceForm
         ElseIf WorkSeq.Count > 0 Then
             ' When appending to an existing sequence, finish-date durations are measured from the
             ' finish of the current last item.
-            LastDate = WorkSeq.Item(WorkSeq.Count).FinishDate
+            LastDate = WorkSeq.Item(WorkSeq.Count - 1).FinishDate
         Else
             LastDate = StartDateBox.Value
         End If
