@@ -95,7 +95,7 @@ Partial Public Class EntityMapGUI
     Private Function GetContainerChildren(ByVal parentContainer As MapContainerPictogram) As IEnumerable(Of DiagramNode)
         ' A child is a non-primary node whose bounds lie wholly inside the container. Primary
         ' entity pictograms never count, even when fully enclosed.
-        Return From nextNode As DiagramNode In DisplayedMap.Nodes Where (Not TypeOf nextNode Is PrimaryEntityBasePictogram) AndAlso parentContainer.Bounds.Contains(nextNode.Bounds)
+        Return From nextNode As DiagramNode In DisplayedMap.Nodes Where (nextNode IsNot parentContainer) AndAlso (Not TypeOf nextNode Is PrimaryEntityBasePictogram) AndAlso parentContainer.Bounds.Contains(nextNode.Bounds)
     End Function
 
     Private Sub SubMaps_LinkDeleting(ByVal sender As Object, ByVal e As LinkValidationEventArgs) Handles SubMaps.LinkDeleting
