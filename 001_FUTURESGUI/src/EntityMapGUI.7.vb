@@ -160,10 +160,13 @@ Partial Public Class EntityMapGUI
                     ' The current view renders only the viewport at 100, while the full export
                     ' renders the whole diagram.
                     If currentViewOnly Then resImage = MainMap.CreateImage(Me.TabbedDiagramView1.Viewport, 100) Else resImage = MainMap.CreateImage
-                    resImage.Save(SaveFileDialog.FileName)
-                    EvvezoTaskDialog.ShowInformationMessage(frmMainV2.Instance, String.Format("'{0}' map successfully exported to '{1}'", _
-                                                                Me.EntityRepresented.Name, SaveFileDialog.FileName), "", "", "")
-                    resImage.Dispose()
+                    Try
+                        resImage.Save(SaveFileDialog.FileName)
+                        EvvezoTaskDialog.ShowInformationMessage(frmMainV2.Instance, String.Format("'{0}' map successfully exported to '{1}'", _
+                                                                    Me.EntityRepresented.Name, SaveFileDialog.FileName), "", "", "")
+                    Finally
+                        resImage.Dispose()
+                    End Try
                 End If
             End Using
         Catch exception As Exception
