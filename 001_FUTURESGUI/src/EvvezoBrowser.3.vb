@@ -15,7 +15,7 @@ Partial Public Class EvvezoBrowser
         Set(ByVal Value As String)
             ' Setting the same address again keeps the open database rather than looking it up
             ' again.
-            If m_DatabaseAddress = Value Then
+            If m_DatabaseAddress = Value AndAlso (m_Database IsNot Nothing Or Value = "") Then
                 Exit Property
             End If
 
@@ -252,7 +252,7 @@ Partial Public Class EvvezoBrowser
         End If
 
         For Each subFolder In ParentFolder.Folders
-            If Me.ShowBackupFolder = True Or subFolder.IsBackupFolder = False Then
+            If subFolder.IsDeletedFromDatabase = False And (Me.ShowBackupFolder = True Or subFolder.IsBackupFolder = False) Then
                 AddDbItemToListOfListViewItems(subFolder, 0, items)
             End If
         Next
