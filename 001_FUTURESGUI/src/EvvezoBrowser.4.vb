@@ -227,7 +227,7 @@ Partial Public Class EvvezoBrowser
             ' The wait cursor is reset on cancel and again in Finally, so every exit path restores
             ' the default.
             SetMicePointers(SetInsertCursor)
-            Dim frmAddToFolder As New frmExplorerNewItemName
+            Using frmAddToFolder As New frmExplorerNewItemName
             With frmAddToFolder
                 .Text = "Enter name for new Model"
                 .NewItemNameTextBox.Text = "New Model"
@@ -240,7 +240,7 @@ Partial Public Class EvvezoBrowser
                     strName = .NewItemNameTextBox.Text
                 End If
             End With
-            frmAddToFolder = Nothing
+            End Using
 
             Dim myRun As Model = frmMainV2.Instance.CreateNewModel(strName, Database, SelectedNodeID)
             ' The run is saved to file before the reload, so the list shows it.
@@ -346,6 +346,8 @@ Partial Public Class EvvezoBrowser
                     folder = CType(dbItem, DatabaseFolder)
                 ElseIf dbItem.GetType Is GetType(DatabaseRun) Then
                     folder = CType(dbItem, DatabaseRun).ParentFolder
+                Else
+                    folder = dbItem.ParentFolder
                 End If
 
                 Dim IsItOkToIncludeRunsWithSpectresOrCases As Boolean = True
@@ -399,6 +401,7 @@ Partial Public Class EvvezoBrowser
             SetInsertCursor = Cursors.Default
             SetMicePointers(SetInsertCursor)
         Catch ex As Exception
+            SetMicePointers(Cursors.Default)
             ErrorsFromGUI(True, ex)
         End Try
     End Sub
