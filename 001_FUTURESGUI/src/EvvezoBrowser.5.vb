@@ -94,11 +94,14 @@ Partial Public Class EvvezoBrowser
             frmNewItemName.Text = "Enter New Spectre name"
             frmNewItemName.ShowDialog(frmMainV2.Instance)
             If frmNewItemName.DialogResult = Windows.Forms.DialogResult.Cancel Then
+                frmNewItemName.Dispose()
+                m_LoadRSMData.Dispose()
                 SetMicePointers(Cursors.Default)
                 Exit Sub
             Else
                 newItemName = frmNewItemName.NewItemNameTextBox.Text
             End If
+            frmNewItemName.Dispose()
             frmNewItemName = Nothing
 
             With m_LoadRSMData
@@ -110,6 +113,7 @@ Partial Public Class EvvezoBrowser
                 .RunNameLabel.Enabled = True
                 .RunBrowseButton.Enabled = True
                 .ShowDialog(frmMainV2.Instance)
+                .Dispose()
             End With
             ' The cached folder and run lists are marked stale before reloading, so a run imported
             ' in the dialog appears in the list. This happens whether or not the dialog completed
@@ -264,7 +268,7 @@ Partial Public Class EvvezoBrowser
                             .Filter = "Excel Workbook (*.xlsx)|*.xlsx" _
                                     & "|Excel Macro-Enabled Workbook (*.xlsm)|*.xlsm" _
                                     & "|Excel 97-2003 Workbook (*.xls)|*.xls" _
-                                    & "|CSV (Comma delimited) (*.csv)|*.xls" _
+                                    & "|CSV (Comma delimited) (*.csv)|*.csv" _
                                     & "|Unicode Text (*.txt)|*.txt"
                     End Select
                     .AddExtension = True 'adds default extension if user does not supply an extension: Not used if user supplies a valid extension from FileAccess
@@ -418,7 +422,7 @@ Partial Public Class EvvezoBrowser
                     Database.RequireFoldersAndRunsRefresh()
                     ReloadData(False, False)
                 End If
-                vform.Close() : vform = Nothing
+                vform.Close() : vform.Dispose() : vform = Nothing
             Else
                 EvvezoTaskDialog.EvvezoMessageBox.Show("Please select a single Model to open.", "Open Previous Versions", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
