@@ -35,6 +35,7 @@ Public Class EvvezoCollapsibleSplitContainer
         End Get
         Set(ByVal value As Boolean)
             If Not value Then
+                Me.Expand()
                 m_IsCollapsed = False
             End If
             m_IsCollapsingEnabled = value
