@@ -300,7 +300,13 @@ Friend Class FilterForDgvOnProperty
     ''' Every row's Tag must hold an object that has this property.
     ''' </summary>
     Protected Overrides Function TextToBeFiltered(ByVal ForRow As DataGridViewRow) As String
-        TextToBeFiltered = OnProperty.GetValue(ForRow.Tag).ToString
+        Dim val = OnProperty.GetValue(ForRow.Tag)
+        ' A property value of Nothing counts as "", as an empty cell does for a column filter.
+        If val Is Nothing Then
+            TextToBeFiltered = ""
+        Else
+            TextToBeFiltered = val.ToString
+        End If
     End Function
 End Class
 Public Class ParentChildDataGridView
@@ -394,6 +400,10 @@ Public Class ParentChildDataGridView
             If RowToDelete = maxOkRow Then
                 RowToDelete = RowToDelete - 1
             End If
+            ' Hidden children of a collapsed parent cannot hold the current cell.
+            Do While RowToDelete >= 0 AndAlso Not Rows(RowToDelete).Visible
+                RowToDelete = RowToDelete - 1
+            Loop
             ' If the deleted row was the only one left, RowToDelete is -1 and nothing is
             ' selected.
             If RowToDelete >= 0 Then
@@ -633,10 +643,11 @@ Public Class MasterParentChildDataGridViewRow
             If newParent Is ParentRow Then Exit Sub
             m_parentRow = newParent
         Else
-            For Each chi As MasterParentChildDataGridViewRow In ChildRows
+            Dim formerChildren As List(Of MasterParentChildDataGridViewRow) = ChildRows
+            m_parentRow = newParent
+            For Each chi As MasterParentChildDataGridViewRow In formerChildren
                 chi.SetAsChildRow()
             Next chi
-            m_parentRow = newParent
             UpdateRowFormat()
         End If
 
