@@ -5,6 +5,7 @@ Partial Class EvvezoDataGridView
         DisabledCells.Clear()
         DisabledColumns.Clear()
         DisabledRows.Clear()
+        If disposing AndAlso components IsNot Nothing Then components.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 
