@@ -1108,6 +1108,7 @@ Partial Public Class EvvezoDataGridView
                 result = PasteFromClipBoard()
             End If
         Catch ex As Exception
+            If Not PasteToEditingControl Then ErrorsFromGUI(True, ex, "", Nothing)
         End Try
         ' Any exception from the editor paste is swallowed, and the result stays False.
         Return result
@@ -2170,7 +2171,7 @@ ByVal sortMode As DataGridViewColumnSortMode)
         If MoreStringsToCheck IsNot Nothing Then
             If MoreStringsToCheck.Contains(NameToCheck) Then
                 DuplicateFound = True
-                TypeOfDuplicationFound = DuplicateTypeToCheck
+                TypeOfDuplicationFound = If(DuplicateTypeToCheck, GetType(WorkItem))
             End If
         End If
 
