@@ -23,8 +23,11 @@ Partial Public MustInherit Class EvvezoDropDownBrowseButtonControl
             If e.Index < 0 Then Return
             tText = ComboBoxControl.Items(e.Index).ToString
 
+            tForeColor = e.ForeColor
             If ComboBoxControl.Enabled = False Then
                 tBackgroundColor = Me.BackColor
+            Else
+                tBackgroundColor = e.BackColor
             End If
             Using tBackgroundBrush As New SolidBrush(tBackgroundColor)
                 e.Graphics.FillRectangle(tBackgroundBrush, e.Bounds)
