@@ -162,7 +162,7 @@ Public Class EvvezoFilteredSelectionBase
         ' The expression joins every column of the source table with "+", so the search text is
         ' the concatenation of their values. Column names are read before the helper columns are
         ' added, so IsChosen, Order and FilterSearch are not part of it.
-        m_FilterSearchColumn = New DataColumn("FilterSearch", GetType(String), String.Join("+", ColumNames))
+        m_FilterSearchColumn = New DataColumn("FilterSearch", GetType(String), String.Join("+", ColumNames.Select(Function(n) "ISNULL(CONVERT([" & n.Replace("\", "\\").Replace("]", "\]") & "], 'System.String'), '')")))
         m_IsChosenColumn = New DataColumn("IsChosen", GetType(Boolean))
         ' Setting this property reapplies the filters at once to whatever view AvailableDGV is
         ' bound to at that moment.
@@ -186,13 +186,15 @@ Public Class EvvezoFilteredSelectionBase
             ' The ordered list exists only when ordering is requested; AddToChosenRows and
             ' RemoveFromChosenRows rely on it.
             m_OrderedChosenRows = New List(Of DataRow)
-            ChosenDGV.Sort(ChosenOrderDGVColumn, System.ComponentModel.ListSortDirection.Ascending)
         Else
             m_OrderedChosenRows = Nothing
         End If
 
         'Resets datasource for GUI. 
         MapDataTableToDataGridView()
+        If m_UseOrdering Then
+            ChosenDGV.Sort(ChosenOrderDGVColumn, System.ComponentModel.ListSortDirection.Ascending)
+        End If
 
         'restore the selection
         ChooseListedItems(CurrentSelection)
@@ -305,7 +307,7 @@ Public Class EvvezoFilteredSelectionBase
     Public ReadOnly Property UseOrdering As Boolean
         Get
             ' Ordering applies only when chosen items are shown in a separate grid. In
-            ' single-column mode chosen rows get no order even if ordering was requested.
+            ' single-column mode the order is still kept but is not shown or reported.
             If DisplayChosenSeparately Then
                 Return m_UseOrdering
             Else
@@ -374,7 +376,7 @@ Public Class EvvezoFilteredSelectionBase
     ''' </summary>
     Private Sub ChooseDataRow(dataRowToModify As DataRow)
         If Not IsRowChosen(dataRowToModify) Then
-            If UseOrdering Then
+            If m_UseOrdering Then
                 AddToChosenRows(dataRowToModify)
             Else
                 dataRowToModify(m_IsChosenColumn) = True
@@ -384,7 +386,7 @@ Public Class EvvezoFilteredSelectionBase
 
     Private Sub RejectDataRow(ByVal dataRowToModify As DataRow)
         If IsRowChosen(dataRowToModify) Then
-            If UseOrdering Then
+            If m_UseOrdering Then
                 RemoveFromChosenRows(dataRowToModify)
             Else
                 dataRowToModify(m_IsChosenColumn) = False
@@ -533,7 +535,7 @@ Public Class EvvezoFilteredSelectionBase
 
             'InvokeRequired is bloody slow and is called way too often. Ideally, we should use a more targeted solution
             If Me.InvokeRequired Then
-                Return AvailableDGV.GetRowsWithSelectedCells.Select(Function(r) CStr(r.Cells(AvailableEntityNameDGVColumn.Index).Value))
+                Return DirectCast(Me.Invoke(New Func(Of List(Of String))(Function() AvailableDGV.GetRowsWithSelectedCells.Select(Function(r) CStr(r.Cells(AvailableEntityNameDGVColumn.Index).Value)).ToList())), List(Of String))
             End If
 
             ToggleSelectedRows(AvailableDGV)
@@ -1177,8 +1179,8 @@ Public Class EvvezoFilteredSelectionBase
     Private Sub AvailableDGV_SelectionChanged(sender As Object, e As EventArgs) Handles AvailableDGV.SelectionChanged
         Try
             ' In single-column mode the grid selection is the chosen set, so everything is
-            ' rejected and then each selected row is chosen. No order is kept here because
-            ' UseOrdering is False whenever DisplayChosenSeparately is False.
+            ' rejected and then each selected row is chosen. When ordering was requested the
+            ' rows get their order in selection order.
             If m_SelectionUpdating OrElse MainDT Is Nothing OrElse DisplayChosenSeparately Then
                 Exit Sub
             End If
