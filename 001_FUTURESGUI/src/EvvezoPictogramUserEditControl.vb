@@ -93,7 +93,7 @@ Public Class EvvezoPictogramUserEditControl
                 Dim converter = New FontConverter()
                 ' The stored description uses the invariant format, the same form written back
                 ' below, so it round-trips regardless of culture.
-                Dim oldFont = DirectCast(converter.ConvertFromInvariantString(PictogramPropsDisplayed?.TextFontDescription), Font)
+                Dim oldFont = If(PictogramPropsDisplayed?.TextFontDescription Is Nothing, Nothing, DirectCast(converter.ConvertFromInvariantString(PictogramPropsDisplayed.TextFontDescription), Font))
 
                 With fontDlg
                     .FontMustExist = True
