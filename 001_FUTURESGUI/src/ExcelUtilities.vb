@@ -62,7 +62,9 @@ Module ExcelUtilities
                     append = append + 1
                     newBareName = String.Format("Copy({0}) of {1}", append, bareName)
                 Loop
-                ' If this save also fails, the recursion tries the next free copy name.
+                ' If this save also fails, the recursion tries the next free copy name; when the
+                ' free name is the one that just failed, the error is rethrown.
+                If String.Equals(newFileName, String.Format("{0}\{1}", DirectoryName, newBareName), StringComparison.OrdinalIgnoreCase) Then Throw
                 SaveXLSIOWorkbook(xlWorkbook, CloseBookOnCompletion, String.Format("{0}\{1}", DirectoryName, newBareName))
                 If frmMainV2.Instance IsNot Nothing Then
                     EvvezoTaskDialog.ShowInformationMessage(frmMainV2.Instance, String.Format("Because of sharing violation, the file has been saved as '{0}'", _
@@ -99,7 +101,7 @@ Module ExcelUtilities
                     ' Excel's 31-character sheet-name limit. For example, a 30-character name
                     ' becomes its first 28 characters followed by "_1".
                     If sheetName.Length > 28 Then
-                        WkshtName = String.Concat(sheetName.AsSpan(0, 28), "_", CStr(I))
+                        WkshtName = String.Concat(sheetName.Substring(0, 28), "_", CStr(I))
                     Else
                         WkshtName = String.Concat(sheetName, "_", CStr(I))
                     End If
