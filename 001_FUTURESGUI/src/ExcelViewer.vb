@@ -91,9 +91,9 @@ Public Class ExcelViewer
         Try
             If My.Computer.FileSystem.FileExists(sourceXLFileName) Then
                 ' ReadWrite sharing lets a file that another program holds open still be read.
-                Dim stream = New System.IO.FileStream(sourceXLFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
-                Spreadsheet1.Open(stream)
-                stream.Dispose()
+                Using stream = New System.IO.FileStream(sourceXLFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+                    Spreadsheet1.Open(stream)
+                End Using
             Else
                 If String.IsNullOrWhiteSpace(sourceXLFileName) Then
                     Throw New FUTUREException("File name Not provided.")
