@@ -319,6 +319,10 @@ Partial Public Class ExportForGALMELIAForm
             ' Resetting the flag means the error report after writing covers only this run.
             FUTUREApplication.Instance.ErrorEncounteredAndReportedOnlyToLog = False
 
+            If Not IsOkToProceed() Then
+                Exit Try
+            End If
+
             ' The run is built before branching, so both paths use the same model, database and
             ' version.
             m_GALMELIAModel = New GalmeliaRun(m_FTRSModel, m_GALMELIADatabase, m_VersionID)
