@@ -277,6 +277,7 @@ Friend Class ExportForPHDWin
 
         ' Do...Loop Until needs at least one row, which the EOF check above guarantees.
         rs.MoveFirst() 'Move to first well in record set
+        Try
 
         If FutureDbOutputRadioButton.Checked Then
             'Write export table to Output DB
@@ -492,8 +493,10 @@ Friend Class ExportForPHDWin
         ' One group is submitted per case. okButton then waits for background execution before
         ' reporting.
         If FutureDbOutputRadioButton.Checked Then phdwinExport.SubmitGroup()
-        rs.Close()
-        rs = Nothing
+        Finally
+            rs.Close()
+            rs = Nothing
+        End Try
     End Sub
     ' -------
 
