@@ -456,6 +456,19 @@ Friend Class ExportForVOLTS
                 ' rows.
                 Do Until dateStep >= maxDate
                     nextDateStep = DateAdd(DateInterval.Month, 1, dateStep)
+                    prestepOil = 0.0
+                    preStepGas = 0.0
+                    preStepProducedGas = 0.0
+                    preStepInjectionGas = 0.0
+                    preStepWater = 0.0
+                    preStepInjectionWater = 0.0
+                    postStepGas = 0.0
+                    myInsertion.ChangeValue("Oil", 0.0)
+                    myInsertion.ChangeValue("LiftGas", 0.0)
+                    myInsertion.ChangeValue("ProducedGas", 0.0)
+                    myInsertion.ChangeValue("InjectionGas", 0.0)
+                    myInsertion.ChangeValue("ProducedWater", 0.0)
+                    myInsertion.ChangeValue("InjectionWater", 0.0)
 
                     myInsertion.ChangeValue("DateAtStartOfMonth", dateStep)
                     If doProducedOil Then
