@@ -179,11 +179,14 @@ Public Class ExportPaymentsForm
         Dim dbRun As DatabaseRun = ProfileDatabase.DatabaseRunFromLongName(RunName)
         Dim cashAccname As String = "Cash"
         ' Callers check that the collection is not empty before this. The first table sets the
-        ' columns, and ImportRow copies later rows by column name into those columns only.
+        ' columns, later tables add any they lack, and ImportRow copies rows by column name.
         Dim newDt As DataTable = CreateTableForOneSetOfProfiles(m_ProfilesCollection(0), True, m_TransposeTable)
         For j = 1 To m_ProfilesCollection.Count - 1
             Dim SourceSetOfProfiles = m_ProfilesCollection(j)
             Dim tempDT = CreateTableForOneSetOfProfiles(SourceSetOfProfiles, True, m_TransposeTable)
+            For Each aCol As DataColumn In tempDT.Columns
+                If Not newDt.Columns.Contains(aCol.ColumnName) Then newDt.Columns.Add(aCol.ColumnName, aCol.DataType)
+            Next
             For Each aRow As DataRow In tempDT.Rows
                 newDT.ImportRow(aRow)
             Next
@@ -529,9 +532,9 @@ Public Class ExportPaymentsForm
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         Finally
-            ' The viewer is modal, so it is closed only after the user dismisses it or an error
-            ' occurs.
-            If dtv IsNot Nothing Then dtv.Close() : dtv = Nothing
+            ' The viewer is modal, so it is closed and disposed only after the user dismisses it or
+            ' an error occurs.
+            If dtv IsNot Nothing Then dtv.Close() : dtv.Dispose() : dtv = Nothing
             theMouse = Cursors.Default
             SetMicePointers(theMouse)
         End Try
@@ -553,7 +556,7 @@ Public Class ExportPaymentsForm
             ExcelSaveDialog = New SaveFileDialog
             With ExcelSaveDialog
                 .Title = "Save As"
-                .Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Macro-Enabled Workbook (*.xlsm)|*.xlsm|Excel 97-2003 Workbook (*.xls)|*.xls|CSV (Comma delimited) (*.csv)|*.xls|Unicode Text (*.txt)|*.txt"
+                .Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Macro-Enabled Workbook (*.xlsm)|*.xlsm|Excel 97-2003 Workbook (*.xls)|*.xls|CSV (Comma delimited) (*.csv)|*.csv|Unicode Text (*.txt)|*.txt"
                 .AddExtension = True
                 .FileName = m_excelfilename
                 .OverwritePrompt = False
