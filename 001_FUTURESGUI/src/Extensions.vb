@@ -160,7 +160,7 @@ Public Module Extensions
 	End Sub
 
 	<System.Runtime.CompilerServices.Extension>
-	Public Sub SetBrightness(c As Color, Brightness_0to1 As Single)
+	Public Sub SetBrightness(ByRef c As Color, Brightness_0to1 As Single)
 		c = ColorUtilities.GetColorFromHSL(c.GetHue, c.GetSaturation, Brightness_0to1, c.A)
 	End Sub
 
@@ -246,7 +246,7 @@ Public Module Extensions
 			.Items.AddRange(AdditionalItems.ToArray)
 			' The selection is restored only if an equal item is in the new list. Otherwise
 			' nothing is selected after a clear.
-			If KeepSelectionIfPossible AndAlso .Items.Contains(selectedItem) Then
+			If KeepSelectionIfPossible AndAlso selectedItem IsNot Nothing AndAlso .Items.Contains(selectedItem) Then
 				.SelectedItem = selectedItem 'Set .SelectedItem as it was originally.
 			End If
 			.EndUpdate()
