@@ -40,6 +40,7 @@ Friend Class FPRSelectionForm
 
     Private Sub okButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKbutton.Click
         Dim CurrentPointer As Cursor
+        Dim frmFPRChart As frmFutureFPRChart = Nothing
         Try
 
             CurrentPointer = Cursors.WaitCursor
@@ -53,17 +54,20 @@ Friend Class FPRSelectionForm
             ' Err.Raise throws, so a rejected selection skips straight to the Catch. The dialog
             ' stays open and the Finally still restores the cursor.
             If DbRun Is Nothing OrElse Not (DbRun.RunType = DatabaseRun.RunTypes.Model Or DbRun.RunType = DatabaseRun.RunTypes.Forecast) Then
-                Err.Raise(7000, OKbutton, "Selection for displaying flow-pressure data is not a valid Model or Forecast.")
+                Err.Raise(7000, OKbutton.Name, "Selection for displaying flow-pressure data is not a valid Model or Forecast.")
             End If
             Dim RefDbRun As DatabaseRun
             If UseReferenceCheckBox.Checked Then
                 RefDbRun = ReferenceEvvezoBrowseDBRunEntity.GetDBRun
                 If RefDbRun Is Nothing OrElse Not (RefDbRun.RunType = DatabaseRun.RunTypes.Model Or RefDbRun.RunType = DatabaseRun.RunTypes.Forecast) Then
-                    Err.Raise(7000, OKbutton, "Selected reference for displaying flow-pressure data is not a valid Model or Forecast.")
+                    Err.Raise(7000, OKbutton.Name, "Selected reference for displaying flow-pressure data is not a valid Model or Forecast.")
+                End If
+                If ReferenceEvvezoBrowseDBRunEntity.SelectedEntityNames.Count = 0 Then
+                    Err.Raise(7000, OKbutton.Name, "No reference entity is selected for displaying flow-pressure data.")
                 End If
             End If
 
-            Dim frmFPRChart = New frmFutureFPRChart
+            frmFPRChart = New frmFutureFPRChart
 
             If OptionFieldUnits.Checked Then
                 frmFPRChart.IsMetricUnits = False
@@ -103,6 +107,9 @@ Friend Class FPRSelectionForm
             Me.Close()
             Return
         Catch ex As System.Exception
+            If frmFPRChart IsNot Nothing AndAlso Not frmFPRChart.Visible Then
+                frmFPRChart.Dispose()
+            End If
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         Finally
             ' Runs on every exit, including the Return and any raised error, so the wait cursor
