@@ -60,6 +60,7 @@ Public Class FUTUREApplicationInGui
                 .Close()
             End With
 
+            dlgPswd.Dispose()
             dlgPswd = Nothing
 
             'If this is invoked (i.e. event raised) from a separate thread, then we bring the main form to front a slightly delayed
