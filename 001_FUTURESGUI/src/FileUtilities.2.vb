@@ -143,6 +143,7 @@ Module FileUtilities
             SetMicePointers(Cursors.WaitCursor)
         End If
 
+        Try
         ' GetTempFileName creates an empty .tmp file, so the copy below must overwrite it.
         Dim tempFile = IO.Path.GetTempFileName()
 
@@ -156,9 +157,11 @@ Module FileUtilities
             End With
         End If
         My.Computer.FileSystem.CopyFile(sourceFileName, tempFile, True)
-        If Not (frmMainV2.Instance Is Nothing) Then SetMicePointers(cursorBefore)
         ' The caller gets the temp path; nothing here deletes it.
         Return tempFile
+        Finally
+        If Not (frmMainV2.Instance Is Nothing) Then SetMicePointers(cursorBefore)
+        End Try
     End Function
 
     Friend Sub WriteSetOfStringsToFile(SetOfStrings As HashSet(Of String), FileAddress As String)

@@ -184,6 +184,7 @@ Module FileUtilities
             aCursor = frmMainV2.Instance.Cursor
             SetMicePointers(Cursors.WaitCursor)
         End If
+        Try
         Dim tempFileName As String = System.IO.Path.GetTempFileName
         If useSameExtension Then
             With My.Computer.FileSystem
@@ -197,8 +198,10 @@ Module FileUtilities
         ' Overwrite must be True because, without a changed extension, the target is the empty
         ' file GetTempFileName created.
         My.Computer.FileSystem.CopyFile(sourceFileName, tempFileName, True)
-        If frmMainV2.Instance IsNot Nothing Then SetMicePointers(aCursor)
         Return tempFileName
+        Finally
+        If frmMainV2.Instance IsNot Nothing Then SetMicePointers(aCursor)
+        End Try
     End Function
     ''' <summary>
     ''' Overwrites the file as UTF-16 XML. GetSetOfStringsFromFile reads it back with the same
