@@ -296,7 +296,7 @@ Module FileUtilities
             ' l1 is the position of the last character before the final dot; with no dot, the
             ' whole name counts as the stem.
             l1 = InStrRev(GiveUnusedFileAddress, ".") - 1
-            If l1 > 0 Then
+            If l1 > 0 AndAlso l1 >= Math.Max(InStrRev(GiveUnusedFileAddress, "\"), InStrRev(GiveUnusedFileAddress, "/")) Then
                 ext = Right(GiveUnusedFileAddress, Len(GiveUnusedFileAddress) - l1)
             Else
                 ext = ""

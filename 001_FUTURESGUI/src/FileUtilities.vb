@@ -250,7 +250,7 @@ Module FileUtilities
         If CloseBook Then xlWorkbook.Close()
     End Sub
     ''' <summary>
-    ''' The dialog is not disposed here. On Cancel it is closed; for any other result it is only
+    ''' The dialog is disposed before returning. On Cancel it is closed; for any other result it is
     ''' hidden. Any result other than Cancel counts as acceptance.
     ''' </summary>
     Public Function ShowOpenRunDialog(RunLongNameTextBox As TextBox, dbAddress As String, recentFolderType As FUTUREDatabase.RecentFolderTypes, dbItemFilter As EvvezoBrowser.TypesToOpen, Optional ShowBackupFolder As Boolean = False) As DialogResult
@@ -268,10 +268,12 @@ Module FileUtilities
             Dim outcome As DialogResult = .DialogResult
             If outcome = DialogResult.Cancel Then
                 MyOpenRunDialog.Close()
+                MyOpenRunDialog.Dispose()
                 MyOpenRunDialog = Nothing
                 Return outcome
             Else
                 MyOpenRunDialog.Hide()
+                MyOpenRunDialog.Dispose()
                 Return outcome
             End If
         End With
@@ -328,10 +330,10 @@ Module FileUtilities
         BrokenAddress = Address
         Do While File.Exists(BrokenAddress)
             ' Value is the position just before the last dot, for example 6 in Pteris.fut. When
-            ' there is no dot, the whole string counts as the name and the extension is empty, so
+            ' there is no dot in the file name, the whole string counts as the name and the extension is empty, so
             ' data becomes data_1.
             Value = InStrRev(BrokenAddress, ".") - 1
-            If Value > 0 Then
+            If Value > 0 AndAlso Value >= Math.Max(InStrRev(BrokenAddress, "\"), InStrRev(BrokenAddress, "/")) Then
                 NextChar = Right(BrokenAddress, Len(BrokenAddress) - Value)
             Else
                 NextChar = ""
