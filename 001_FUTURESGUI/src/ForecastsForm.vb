@@ -451,12 +451,13 @@ Public Class ForecastsForm
                     Case columnIndices.ReservesProbability,
                          columnIndices.RatesProbability,
                              columnIndices.DurationsProbability
-                        ' A blank value is accepted. Val reads only the leading number, so ".25"
-                        ' passes and "1.2" is refused. The range is 0 to 1 inclusive.
+                        ' A blank value is accepted. Any other value must be a number, read as the
+                        ' save reads it, so ".25" passes and "1.2" or "abc" is refused. The range is
+                        ' 0 to 1 inclusive.
                         If Not String.IsNullOrWhiteSpace(e.FormattedValue) Then
-                            Dim probabilityValue As Double = Val(e.FormattedValue)
+                            Dim probabilityValue As Double = If(IsNumeric(e.FormattedValue), Core.Utilities.ftCDbl(e.FormattedValue), -1)
                             If probabilityValue > 1 Or probabilityValue < 0 Then
-                                EvvezoTaskDialog.EvvezoMessageBox.Show("Please enter a value less than or equal to 1, or press <Esc> to cancel.",
+                                EvvezoTaskDialog.EvvezoMessageBox.Show("Please enter a number from 0 to 1, or press <Esc> to cancel.",
                                     "Edit Forecasts", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                 e.Cancel = True
                             End If
@@ -486,7 +487,7 @@ Public Class ForecastsForm
                     ' The text is rewritten as a Double, so "0.50" is stored as 0.5. Blank cells
                     ' are left as they are.
                     If TypeOf dgv.Item(e.ColumnIndex, e.RowIndex).Value Is Double Then Exit Sub ' Mono raises this event even for an unchanged value
-                    dgv.Item(e.ColumnIndex, e.RowIndex).Value = Val(dgv.Item(e.ColumnIndex, e.RowIndex).Value)
+                    dgv.Item(e.ColumnIndex, e.RowIndex).Value = Core.Utilities.ftCDbl(dgv.Item(e.ColumnIndex, e.RowIndex).Value)
             End Select
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)

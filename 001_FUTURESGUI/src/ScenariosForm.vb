@@ -151,10 +151,10 @@ Public Class ScenariosForm
                         e.Cancel = True
                     End If
                 Case columnIndices.ReservesProbability, columnIndices.RatesProbability, columnIndices.DurationsProbability
-                    ' A blank value is accepted. Val reads only the leading number, so "0.25x" is
-                    ' taken as 0.25. The range 0 to 1 is inclusive at both ends.
+                    ' A blank value is accepted. Any other value must be a number, read as the
+                    ' save reads it, so "0.25x" is refused. The range 0 to 1 is inclusive at both ends.
                     If Not String.IsNullOrWhiteSpace(CStr(e.FormattedValue)) Then
-                        Dim db As Double = Val(e.FormattedValue)
+                        Dim db As Double = If(IsNumeric(e.FormattedValue), Core.Utilities.ftCDbl(e.FormattedValue), -1)
                         If (db > 1) Or (db < 0) Then
                             EvvezoMessageBox.Show("Please enter a value less than or equal to 1, or press <Esc> to cancel.", "Edit Forecasts", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             e.Cancel = True
@@ -179,7 +179,7 @@ Public Class ScenariosForm
                     Else
                         ' Replaces the typed text with the parsed Double, so "0.50" is stored as
                         ' 0.5.
-                        dgv(e.ColumnIndex, e.RowIndex).Value = Val(dgv(e.ColumnIndex, e.RowIndex).Value)
+                        dgv(e.ColumnIndex, e.RowIndex).Value = Core.Utilities.ftCDbl(dgv(e.ColumnIndex, e.RowIndex).Value)
                     End If
                 Case Else
             End Select
