@@ -144,6 +144,7 @@ Public Class FormBinder
         Dim f As Form = tfValuesEntry.Key.FindForm()
         m_isLoading = True
         f?.SuspendLayout()
+        Try
 
         For Each valueEntry In m_controlTopropNameDictionary
             Dim ctrl As Control = valueEntry.Key
@@ -165,8 +166,10 @@ Public Class FormBinder
             End If
         Next
 
+        Finally
         f?.ResumeLayout()
         m_isLoading = False
+        End Try
     End Sub
 
 End Class
