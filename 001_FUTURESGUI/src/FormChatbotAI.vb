@@ -91,7 +91,7 @@ Public Class FormChatbotAI
 
             Case msgSender.User
                 ' append the user message
-                Dim userMsg As String = $"<H2 align=""right"", style=""background-color:rgb(134,150,202)"">{message}</H2>"
+                Dim userMsg As String = $"<H2 align=""right"", style=""background-color:rgb(134,150,202)"">{System.Net.WebUtility.HtmlEncode(message)}</H2>"
                 HTMLStringBuilder.AppendLine(userMsg)
 
             Case msgSender.Assistant
@@ -273,7 +273,7 @@ Public Class FormChatbotAI
 ((AIClient.GetMessages(AIThreadID, New MessageCollectionOptions() With {
                          .Order = MessageCollectionOrder.Descending,
                          .BeforeId = messageId
-                     })).First(Function(x) x.Role = MessageRole.Assistant))
+                     })).FirstOrDefault(Function(x) x.Role = MessageRole.Assistant))
 
         If assistantMessage IsNot Nothing Then
             Return GetTextFromMessage(assistantMessage)
