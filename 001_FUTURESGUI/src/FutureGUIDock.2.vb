@@ -341,6 +341,7 @@ Partial Public Class FutureGUIDock
                 e.Cancel = True
             End If
         Catch ex As Exception
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
 
     End Sub

@@ -430,7 +430,7 @@ Public Class FutureGUIDock
                 CloseAllTabsToolStripMenuItem.Enabled = False
             End If
         Catch ex As Exception
-            'do nothing
+            ErrorsFromGUI(True, ex, "", Nothing)
         End Try
 
     End Sub
