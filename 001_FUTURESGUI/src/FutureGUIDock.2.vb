@@ -140,11 +140,11 @@ Partial Public Class FutureGUIDock
 
     End Sub
     Public Sub CloseAllDockedControls()
-        ' This loop ends only if each Close leaves a different control active or none at all. If a
-        ' Close leaves the same control active, the loop never exits.
-        While Me.ActiveDockedControl IsNot Nothing
-            Me.ActiveDockedControl.Close()
-        End While
+        ' Closes each docked control from a list taken before the first Close, so a reset of the
+        ' active control does not end the loop early.
+        For Each controlInDock As FutureGUIDockableControl In Me.GetDockedControls()
+            controlInDock.Close()
+        Next
     End Sub
     Public Function IsDockEmpty() As Boolean
         Dim controlEnumerator As IEnumerator = Me.DockingManager1.Controls

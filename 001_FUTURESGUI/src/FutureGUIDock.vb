@@ -172,13 +172,13 @@ Public Class FutureGUIDock
     End Sub
 
     ''' <summary>
-    ''' Each Close must stop the closed control from being active, for example through
-    ''' RemoveDockedControl, or this loop never ends.
+    ''' Closes each docked FutureGUIDockableControl from a list taken before the first Close, so a
+    ''' reset of the active control does not end the loop early.
     ''' </summary>
     Public Sub CloseAllDockedControls()
-        While Not ActiveDockedControl Is Nothing
-            ActiveDockedControl.Close()
-        End While
+        For Each controlInDock As FutureGUIDockableControl In GetDockedControls()
+            controlInDock.Close()
+        Next
     End Sub
 
     ''' <summary>
