@@ -35,8 +35,16 @@ Public Class GenericPMListManager(Of T As {EntityPresentationModel, New})
 
     End Sub
     Public Sub UpdateListOfScenarioEntities(scenarioEntities As IEnumerable(Of EntityInScenario)) Implements IDataList.UpdateListOfScenarioEntities
-        m_bindSortListOfPM = CreateNewListOfPM(scenarioEntities)
-        'It doesn't raise list change event so call this to make sure datagridview updated properly
+        If m_bindSortListOfPM Is Nothing Then
+            m_bindSortListOfPM = CreateNewListOfPM(scenarioEntities)
+        Else
+            ' Replace the contents of the list the grid is already bound to.
+            m_bindSortListOfPM.Clear()
+            For Each newPM In CreateNewListOfPM(scenarioEntities)
+                m_bindSortListOfPM.Add(newPM)
+            Next
+        End If
+        'Call this to make sure datagridview updated properly
         m_bindSortListOfPM.ResetBindings()
     End Sub
 
