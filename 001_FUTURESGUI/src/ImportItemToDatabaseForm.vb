@@ -131,9 +131,9 @@ Public Class ImportItemToDatabaseForm
                 ' the user confirms. Otherwise, including a same-named item of another type, an
                 ' exception aborts the import before anything is deleted or created.
                 If IsDBItemSameTypeAsImportType(dbItem) AndAlso EvvezoTaskDialog.ShowYesNoPrompt(Me, "Are you sure you want to overwrite the existing item?", True, "", "Confirm Overwrite", "", Nothing) Then
-                    ' The old item is deleted before the new one is built under the same long
-                    ' name.
-                    dbItem.DeleteFromDatabase()
+                    ' The old item is deleted only after the new one, built under the same long
+                    ' name, has read its source file.
+                    m_dbItemToReplace = dbItem
                 Else
                     Throw New FUTUREException($"'{targetLongName}' exists in the database. Please specify a different location or item name.")
                 End If
@@ -180,6 +180,7 @@ Public Class ImportItemToDatabaseForm
         If Not My.Computer.FileSystem.FileExists(sourceFileName) Then
             Throw New FUTUREException(String.Format("'{0}' does not exist.", sourceFileName))
         End If
+        m_dbItemToReplace = Nothing
         Dim dbItem As DatabaseItem = CreateDbItem(destinationDB, targetLongName)
         ' The created item must implement IDBItemFromFile; otherwise this cast throws and nothing
         ' is read.
@@ -187,6 +188,10 @@ Public Class ImportItemToDatabaseForm
         ' The file contents are read into the item before its properties are written to the
         ' database.
         itemFromFile.ReadFromFile(sourceFileName)
+        If m_dbItemToReplace IsNot Nothing Then
+            m_dbItemToReplace.DeleteFromDatabase()
+            m_dbItemToReplace = Nothing
+        End If
         itemFromFile.WritePropertiesToDatabase()
         Return dbItem
     End Function
@@ -240,6 +245,7 @@ Public Class ImportItemToDatabaseForm
     Private m_importFileType As ImportFileType
     Private m_recentDBSaveToFolderType As FUTUREDatabase.RecentFolderTypes
     Private m_dbItemImported As DatabaseItem
+    Private m_dbItemToReplace As DatabaseItem
 #End Region
 
 #Region " Public Enums"
