@@ -84,7 +84,7 @@ Friend Class InterTankFlowDiagram
             MyBase.HeadPen = highlightedLinePen
         Else
             MyBase.Pen = normalLinePen
-            MyBase.HeadPen = highlightedLinePen
+            MyBase.HeadPen = normalLinePen
         End If
     End Sub
 
