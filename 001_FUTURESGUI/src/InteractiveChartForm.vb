@@ -440,7 +440,7 @@ Partial Friend MustInherit Class InteractiveChartForm
     End Sub
     Protected Overrides Sub ActOnGuiNeedsUpdating(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            If MyModelEntity IsNot Nothing And MyModelEntity.IsDeleted Then
+            If MyModelEntity IsNot Nothing AndAlso MyModelEntity.IsDeleted Then
                 Exit Sub
             End If
 
