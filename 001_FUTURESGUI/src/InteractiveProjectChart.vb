@@ -226,7 +226,7 @@ Public Class InteractiveProjectChart
                     ' not match.
                     If clrItem = Color.White Then
                         'if the work item color is not properly set, give it a random color
-                        Select Case m_RandomColors.Next(1, 10)
+                        Select Case m_RandomColors.Next(1, 11)
                             Case 1
                                 clrItem = Color.Cyan
                             Case 2
@@ -415,7 +415,7 @@ Public Class InteractiveProjectChart
                                                 wiNewTmp = Nothing
                                             Else
                                                 wiNewTmp = CurrentWorkSeq.WorkItems.Item(intNewIndex)
-                                                If wiNewTmp.StartDate < NewDateForWorkItem Then intSkips += 1
+                                                If wiNewTmp.StartDate <= NewDateForWorkItem Then intSkips += 1
                                             End If
                                         Loop While (Not wiNewTmp Is Nothing AndAlso wiNewTmp.StartDate <= NewDateForWorkItem)
                                         ciItemShowInChart.ciWorkItem.Move(intSkips)
@@ -439,7 +439,7 @@ Public Class InteractiveProjectChart
                                                 wiNewTmp = Nothing
                                             Else
                                                 wiNewTmp = CurrentWorkSeq.WorkItems.Item(intNewIndex)
-                                                If wiNewTmp.StartDate > NewDateForWorkItem Then intSkips += 1
+                                                If wiNewTmp.StartDate >= NewDateForWorkItem Then intSkips += 1
                                             End If
                                         Loop While (Not wiNewTmp Is Nothing AndAlso wiNewTmp.StartDate >= NewDateForWorkItem)
                                         ciItemShowInChart.ciWorkItem.Move(-intSkips)
