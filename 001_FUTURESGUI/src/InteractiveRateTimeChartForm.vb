@@ -608,7 +608,7 @@ Friend Class InteractiveRateTimeChartForm
             NewCurve.PredictionEnd_X = AddressOf (MyScenEntity.ParentScenario.ParentModel).EndDate.ToOADate
             NewCurve.AdjustablePointsSeries.XValues.DateTime = True
             MainPhaseAdjustableLines.Add(NewCurve)
-            If UseMetricUnits Then NewCurve.FunctionYtoPlotMultiplier = 0.158987
+            If UseMetricUnits Then NewCurve.FunctionYtoPlotMultiplier = If(NetworkType = NetworkTypeList.ftWaterInjection, 0.158987, 0.02831657936)
             ' Injection curve titles always carry the scenario name, even outside multi-scenario
             ' runs.
             NewCurve.Title = GraphTitle & "Injection_" & MyScenEntity.ParentScenario.ScenarioName
@@ -803,7 +803,7 @@ Friend Class InteractiveRateTimeChartForm
                         MyCurve.AdjPointDeterminingXmin = MyPoint
                     End If
 
-                    MyDeclineModel.MoveToPointOnCurves_CumHC(MyDeclineModel.CumHydrocarbonAtPlateauStart)
+                    MyDeclineModel.MoveToPointOnCurves_CumHC(MyDeclineModel.CumHydrocarbonAtPlateauEnd)
                     MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDeclineModel.DateOfCurrentPointOnCurve.ToOADate)
 
                     ' The end point sits on the end date of the last time-step specification.
@@ -944,6 +944,8 @@ Friend Class InteractiveRateTimeChartForm
 
             MyScenarioEntity = MyCurve.ParentEntity
             SourceEntity = CType(MyScenarioEntity, IProductionSource)
+            ds = SourceEntity.ProductionModel.EarliestDateForDeclineStart ' start of earliest well
+            If ds < #1/1/1900# Then ds = #1/1/1900#
             ' Gas curves are revised for decline-curve models in every scenario. For other model
             ' types they are revised only in the active scenario.
             If SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline Or MyScenarioEntity.ParentScenario.IsActiveScenario Then
@@ -1135,6 +1137,8 @@ Friend Class InteractiveRateTimeChartForm
 
             MyScenarioEntity = MyCurve.ParentEntity
             SourceEntity = CType(MyScenarioEntity, IProductionSource)
+            ds = SourceEntity.ProductionModel.EarliestDateForDeclineStart ' start of earliest well
+            If ds < #1/1/1900# Then ds = #1/1/1900#
 
             ' Curves of inactive scenarios are hidden when scenario swapping is on. A curve that
             ' was already hidden is added to HiddenAdjustableLinesSetToNotVisible. A curve that
@@ -1250,7 +1254,7 @@ Friend Class InteractiveRateTimeChartForm
                         MyCurve.AdjPointDeterminingXmin = MyPoint
                     End If
 
-                    MyDeclineModel.MoveToPointOnCurves_CumHC(MyDeclineModel.CumHydrocarbonAtPlateauStart)
+                    MyDeclineModel.MoveToPointOnCurves_CumHC(MyDeclineModel.CumHydrocarbonAtPlateauEnd)
                     MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDeclineModel.DateOfCurrentPointOnCurve.ToOADate)
 
                     Dim MyDate As Date = MyCurve.ParentEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
