@@ -28,8 +28,9 @@ Partial Friend Class JPEGDeclinePlots
                 .ShowNewFolderButton = True
             }
 
-            Call fileSaveDialog.ShowDialog(FUTURES.GUI.frmMainV2.Instance)
-            FolderNameTextBox.Text = fileSaveDialog.SelectedPath
+            If fileSaveDialog.ShowDialog(FUTURES.GUI.frmMainV2.Instance) = DialogResult.OK Then
+                FolderNameTextBox.Text = fileSaveDialog.SelectedPath
+            End If
 
 
         Catch ex As Exception
@@ -68,6 +69,8 @@ Err_Renamed:
         If LogRatesVsTimeCheck.CheckState = CheckState.Checked Then
             ChartForExport = New InteractiveRateTimeChartForm()
             ExportChart(ChartForExport, ForWellSegment, "LogRatesTime")
+            ChartForExport.Close()
+            ChartForExport.Dispose()
         End If
 
 
@@ -76,6 +79,8 @@ Err_Renamed:
             ' This uses the same form as the log chart, with only the left axis switched to
             ' linear.
             ExportChart(ChartForExport, ForWellSegment, "LinearRatesTime", True)
+            ChartForExport.Close()
+            ChartForExport.Dispose()
         End If
 
 
@@ -276,6 +281,7 @@ Err_Renamed:
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         Finally
+            Call Utilities.SetMicePointers(Cursors.Default)
             ' The dialog closes in every case, including after an error.
             Me.Close()
         End Try
