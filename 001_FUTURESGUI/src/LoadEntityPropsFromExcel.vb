@@ -29,13 +29,13 @@ Public Class LoadEntityPropsFromExcel
             .AllowUserToDeleteRows = False
             .AllowUserToOrderColumns = False
             .EditMode = DataGridViewEditMode.EditOnEnter
-            ' Sets the sort mode of all columns to NotSortable.
-            .SetColumnsSortState(DataGridViewColumnSortMode.NotSortable)
             .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         End With
         ' Columns are built before InitializeBindings sets the DataSource, so the bound list's
         ' properties fill these columns by DataPropertyName.
         CreateColumnsForColumnMappingDGV()
+        ' Sets the sort mode of all columns to NotSortable.
+        columnMappingDGV.SetColumnsSortState(DataGridViewColumnSortMode.NotSortable)
 
         With previewDGV
             .ReadOnly = True
