@@ -139,11 +139,11 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If m_SelectedEntityType Is Value Then Exit Property
             If EntityTypes.Contains(Value) Then
                 m_SelectedEntityType = Value
+                EntityNamePropInfo.DisplayName = m_SelectedEntityType.Name + " Name"
                 ' A new type rebuilds the property list and all mappings, so manual assignments
                 ' are lost.
                 ResetColumnMappings(True)
 
-                EntityNamePropInfo.DisplayName = m_SelectedEntityType.Name + " Name"
                 NotifyPropertyChanged("SelectedEntityTypeIndex")
             Else
                 ' Only types listed in CreateEntityTypesList are accepted.
@@ -433,6 +433,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
+                ClearModuleLevelVariables(True)
                 Throw
             End If
             ClearModuleLevelVariables(True)
@@ -505,6 +506,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
+                ClearModuleLevelVariables(True)
                 Throw
             End If
             ClearModuleLevelVariables(True)
@@ -619,6 +621,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
+                ClearModuleLevelVariables(True)
                 Throw
             End If
             ClearModuleLevelVariables(True)
@@ -764,6 +767,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If ShowOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
+                ClearModuleLevelVariables(True)
                 Throw
             End If
             ClearModuleLevelVariables(True)
@@ -814,6 +818,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
+                ClearModuleLevelVariables(True)
                 Throw
             End If
             ClearModuleLevelVariables(True)
@@ -892,9 +897,14 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                 Dim scenarioNameList As List(Of String) = sourceDataTable.GetColumnDataAsList(Of String)(ScenarioNamePropInfo.PropertyName)
                 ' Both lists hold one entry per data row, so index i refers to the same row in
                 ' each.
+                Dim cnt = m_DestinationModel.Scenarios.Count
                 Dim resultTuple = GetEntitiesInScenario(entityNameList, scenarioNameList, groupEdit)
                 EntitiesInScenarioList = resultTuple.Item1
                 AllEntitiesList = resultTuple.Item2
+                ' Directly want to tell user, how many scenarios were created due to import
+                If showOnGUI AndAlso m_DestinationModel.Scenarios.Count <> cnt Then
+                    EvvezoTaskDialog.EvvezoMessageBox.Show("Number of new scenarios created: " & (m_DestinationModel.Scenarios.Count - cnt).ToString, MessageBoxCaption)
+                End If
         End Select
 
         ' Assign parent for nodes that are newly created via import
@@ -974,14 +984,13 @@ Public Class LoadEntityPropsFromExcelPresentationModel
         Dim destScenario As Scenario
         Dim entTuple As (entityInModel As EntityInModel, IsCreated As Boolean)
         Dim scenarioProp As EntityInScenario
-        Dim cnt = m_DestinationModel.Scenarios.Count
 
         For i As Integer = 0 To entityNames.Count - 1
 
             entTuple = m_DestinationModel.FindOrCreateEntityInModel(entityNames(i), SelectedEntityType, groupEdit)
             If entTuple.IsCreated Then AllEntitiesList.Add(entTuple.entityInModel)
             ' A scenario name that is not in the model creates a new scenario. The number created
-            ' is reported at 921.
+            ' is reported by the caller.
             destScenario = m_DestinationModel.FindOrCreateScenario(scenarioNames(i))
 
             scenarioProp = entTuple.entityInModel.ScenarioEntity(destScenario)
@@ -997,11 +1006,6 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                 EntitiesInScenarioList.Add(scenarioProp)
             End If
         Next
-
-        ' Directly want to tell user, how many scenarios were created due to import
-        If m_DestinationModel.Scenarios.Count <> cnt Then
-            EvvezoTaskDialog.EvvezoMessageBox.Show("Number of new scenarios created: " & (m_DestinationModel.Scenarios.Count - cnt).ToString, MessageBoxCaption)
-        End If
 
         Return (EntitiesInScenarioList, AllEntitiesList)
     End Function
@@ -1199,8 +1203,8 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             .Add(EntityPropertyInformation.IgnoredPropInfo)
             AddSeparatorLine()
             .Add(EntityNamePropInfo)
-            ' Scenario Name is offered only when the import is not limited to one scenario.
-            If Not IsAppliedToSingleScenario Then .Add(ScenarioNamePropInfo)
+            ' Scenario Name is offered only when scenarios come from the data.
+            If IsAppliedToScenariosInData Then .Add(ScenarioNamePropInfo)
         End With
 
         If SelectedEntityType Is GetType(WorkSequence) Then
@@ -1211,7 +1215,8 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             AddProjectSpecificPropertiesList()
         Else
             ' Create a Transient EditForm, which will only be used to find the next required properties
-            With GetTableEditForm(SelectedEntityType).DGVEditTable
+            Dim transientEditForm As ITableEditForm = GetTableEditForm(SelectedEntityType)
+            With transientEditForm.DGVEditTable
                 For Each columnGroup As DataGridViewColumnGroup In .ColumnGroups
                     AddSeparatorLine()
                     For propertyIndex As Integer = 0 To columnGroup.ColumnCount - 1
@@ -1226,6 +1231,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                     Next
                 Next
             End With
+            transientEditForm.Dispose()
         End If
         EntityPropertiesList.ResetBindings()
     End Sub
@@ -1467,6 +1473,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
+                ClearModuleLevelVariables(True)
                 Throw
             End If
             ClearModuleLevelVariables(True)
