@@ -76,7 +76,7 @@ Friend Class LoadVFPTables
                     m_TextFileNames(i) = OFD.FileNames(i)
                 Next
                 VFPFileNameTextBox.Text = "<Multiple selection>"
-            Else
+            ElseIf VFPFileNameTextBox.Text <> "<Multiple selection>" Then
                 ReDim m_TextFileNames(0)
             End If
 
@@ -474,15 +474,18 @@ Friend Class LoadVFPTables
         Try
             OriginalCursor = Cursors.WaitCursor
             Utilities.SetMicePointers(OriginalCursor)
-            Dim ThreadJustImportVFP As Thread = New Threading.Thread(AddressOf LoadVfpData)
-            ' An empty name gives the invariant culture. IsNumeric and CInt on the import thread
+            ' An empty name gives the invariant culture while the import runs. IsNumeric and CInt
             ' therefore read '.' as the decimal point whatever the user's regional settings, and
-            ' the UI thread's culture is left alone.
-            ThreadJustImportVFP.CurrentCulture = CultureInfo.CreateSpecificCulture("")
-            ThreadJustImportVFP.Start()
-            ' Join blocks the dialog until every file is processed, so the success flag and
+            ' the previous culture is restored afterwards.
+            Dim savedCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
+            Thread.CurrentThread.CurrentCulture = CultureInfo.CreateSpecificCulture("")
+            ' The import runs until every file is processed, so the success flag and
             ' DbPipelineForSubmission are final when read below.
-            ThreadJustImportVFP.Join()
+            Try
+                LoadVfpData()
+            Finally
+                Thread.CurrentThread.CurrentCulture = savedCulture
+            End Try
 
             ' LoadVfpData has already reported the error, so nothing more is shown.
             If m_LoadVfpDataWasSuccessful = False Then Return
@@ -1016,7 +1019,6 @@ Friend Class LoadVFPTables
 
 
         Catch ex As Exception
-            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             ' Rethrowing stops the file loop in LoadVfpData, so an IXF failure is never counted as
             ' a successful import.
             Throw 'rethrow
