@@ -35,6 +35,8 @@ Friend Class LoadWellTestData
         ' SetStartDate and SetEndDate unchanged.
         Dim FirstDateOfTest As Date = Date.MaxValue
         Dim LastDateOfTest As Date = Date.MinValue
+        Dim histModel As Model = Nothing
+        Dim histModelIsLocal As Boolean = False
         Try
             Dim theMouse As Cursor = Cursors.WaitCursor
             Utilities.SetMicePointers(theMouse)
@@ -70,8 +72,6 @@ Friend Class LoadWellTestData
             Dim theFutureDB As FUTUREDatabase = FUTUREApplication.Instance.FutureDatabaseFromAddress(FuturesDBBrowseControl.Text)
             Dim historicalSource As DatabaseRun = LoadWellTestFunctionality.GetHistoricalSource(theFutureDB, HistoricalSpectreBrowseControl.Text, HistoricalSpectreBrowseControl.DBItem)
             If historicalSource Is Nothing Then Throw New ApplicationException("Unable to find historical data (Model or Spectre) '" & HistoricalSpectreBrowseControl.Text & "'")
-            Dim histModel As Model = Nothing
-            Dim histModelIsLocal As Boolean = False
             If Not LoadWellTestFunctionality.TryResolveHistoricalModel(historicalSource, histModel, histModelIsLocal) Then
                 Throw New ApplicationException("Unable to open historical model '" & HistoricalSpectreBrowseControl.Text & "'")
             End If
@@ -217,6 +217,7 @@ Friend Class LoadWellTestData
             Close()
 
         Catch ex As Exception
+            If histModelIsLocal AndAlso histModel IsNot Nothing Then histModel.Delete()
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
     End Sub

@@ -282,6 +282,8 @@ Public Class LoadWellTestFromExcelForm
             Return False
         End If
 
+        Try
+
         ' This must run before the rows are read in the well loop below, because that loop takes
         ' the values straight from this table.
         If OptionMetricUnits.Checked Then
@@ -433,8 +435,8 @@ Public Class LoadWellTestFromExcelForm
         End If
 
 
-        ' The temporary model is deleted only if TryResolveHistoricalModel asked for it, and only
-        ' on this completed path.
+        ' The temporary model is deleted only if TryResolveHistoricalModel asked for it, either
+        ' on this completed path or when an exception ends the load.
         If _deleteHistoricalModel And Not _tempHistoricalModel Is Nothing Then
 
             _tempHistoricalModel.Delete()
@@ -443,6 +445,11 @@ Public Class LoadWellTestFromExcelForm
 
         UpdateStatusLabel("Completed")
         Return True
+
+        Catch
+            If _deleteHistoricalModel And Not _tempHistoricalModel Is Nothing Then _tempHistoricalModel.Delete()
+            Throw
+        End Try
 
 
     End Function
