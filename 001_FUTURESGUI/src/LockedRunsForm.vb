@@ -103,7 +103,7 @@ Friend Class LockedRunsForm
             Next
             ' Raised once, after all selected locks are removed, so the main window refreshes a
             ' single time.
-            m_DB.RaiseGuiNeedsUpdatingEvent(Me)
+            If m_DB IsNot Nothing Then m_DB.RaiseGuiNeedsUpdatingEvent(Me)
             Me.Close()
             SetMicePointers(Cursors.Default)
         Catch ex As Exception
