@@ -172,7 +172,7 @@ Friend Class LogOfCurrentSession
             ' Len returns 0 for Nothing, so a filter that was never set counts as empty.
             If Len(runFilter) > 0 Then
                 If Len(textFilter) > 0 Then
-                    Return runFilter & " AND " & textFilter
+                    Return runFilter & " AND (" & textFilter & ")"
                 Else
                     Return runFilter
                 End If
