@@ -74,6 +74,7 @@ Partial Class MACTableForm
         Dim selectedTabPage As TabPage = TabControl1.SelectedTab
         If selectedTabPage Is Nothing Then
             TabControl1.SelectedTab = WellsTabPage
+            selectedTabPage = WellsTabPage
         End If
 
         If selectedTabPage Is WellsTabPage Then
@@ -193,6 +194,7 @@ Partial Class MACTableForm
         Dim cellWasValid As Boolean
         Dim mSortOrder As SortOrder
         Dim previousCursor As Cursor
+        Dim layoutSuspended As Boolean
 
         Try
             ' Nothing is rebuilt while refresh is suspended or the model is closing. Because
@@ -205,6 +207,7 @@ Partial Class MACTableForm
             m_initializing = True
 
             SuspendLayout()
+            layoutSuspended = True
             previousCursor = Cursors.WaitCursor
             SetMicePointers(previousCursor)
 
@@ -260,6 +263,7 @@ Partial Class MACTableForm
                 End Try
             End If
             ResumeLayout()
+            layoutSuspended = False
 
             'set default widths on those MoC columns that have auto resizing OFF (i.e. width set via a layout)
             For Each col As DataGridViewColumn In DGVToRefresh.Columns
@@ -279,6 +283,12 @@ Partial Class MACTableForm
         Catch ex As Exception
             Call ErrorsFromGUI(True, ex, "", Nothing)
         Finally
+            If layoutSuspended Then
+                ResumeLayout()
+            End If
+            If previousCursor Is Cursors.WaitCursor Then
+                SetMicePointers(Cursors.Default)
+            End If
             m_initializing = False
         End Try
     End Sub
