@@ -291,13 +291,13 @@ Partial Class MACTableForm
             End If
 
             .RowCount = 6
-            .Rows(0).Cells(0).Value = "STOIIP/ Total GIIP (" & ParentModel.Units_Label.LiqVolume & "/" & ParentModel.Units_Label.GasVolume & ")"
-            .Rows(1).Cells(0).Value = "Solution GIIP (" & ParentModel.Units_Label.GasVolume & ")"
+            .Rows(0).Cells(0).Value = If(ParentModel Is Nothing, "STOIIP/ Total GIIP", "STOIIP/ Total GIIP (" & ParentModel.Units_Label.LiqVolume & "/" & ParentModel.Units_Label.GasVolume & ")")
+            .Rows(1).Cells(0).Value = If(ParentModel Is Nothing, "Solution GIIP", "Solution GIIP (" & ParentModel.Units_Label.GasVolume & ")")
             .Rows(1).DividerHeight = 2
-            .Rows(2).Cells(0).Value = "Cumulative Production (" & ParentModel.Units_Label.LiqVolume & "/" & ParentModel.Units_Label.GasVolume & ")"
+            .Rows(2).Cells(0).Value = If(ParentModel Is Nothing, "Cumulative Production", "Cumulative Production (" & ParentModel.Units_Label.LiqVolume & "/" & ParentModel.Units_Label.GasVolume & ")")
             .Rows(3).Cells(0).Value = "RF To Date, %"
             .Rows(3).DividerHeight = 2
-            .Rows(4).Cells(0).Value = "Ultimate Recovery (" & ParentModel.Units_Label.LiqVolume & "/" & ParentModel.Units_Label.GasVolume & ")"
+            .Rows(4).Cells(0).Value = If(ParentModel Is Nothing, "Ultimate Recovery", "Ultimate Recovery (" & ParentModel.Units_Label.LiqVolume & "/" & ParentModel.Units_Label.GasVolume & ")")
             .Rows(5).Cells(0).Value = "Ultimate RF, %"
 
             ' On the Solution GIIP row only the oil columns (1 to n) are greyed. The gas columns
@@ -538,7 +538,7 @@ Partial Class MACTableForm
 
         Try
             ' Row index -1 is the column header row, which has no entity to edit.
-            If e.RowIndex = -1 Then Exit Sub 'not interested in the column header
+            If e.RowIndex = -1 OrElse e.ColumnIndex = -1 Then Exit Sub 'not interested in the column header
             Dim DGV As EvvezoDataGridView = DirectCast(sender, EvvezoDataGridView)
             SingleEntityEdit(DGV(e.ColumnIndex, e.RowIndex))
 
