@@ -322,6 +322,8 @@ Partial Friend Class MACTableForm
                 newApprovalState = EntityInModel.ApprovalStates.Approved
             ElseIf sender Is SetToSubmittedToolStripMenuItem Then
                 newApprovalState = EntityInModel.ApprovalStates.Submitted
+            ElseIf sender Is SetToWorkingToolStripMenuItem Then
+                newApprovalState = EntityInModel.ApprovalStates.Working
             Else
                 newApprovalState = -1 ' Invalid value - change if further cases added
                 'Does not allow an enabled / disabed property to be defined.
