@@ -649,11 +649,12 @@ Partial Friend Class MACTableForm
 
             Dim actionFilter As FilterForDgvOnColumn = EvvezoDataGridView.FilterAndScenarioForThisColumn(column).Filter
             Dim filterString As String
+            Dim filterType As FilterForDgv.TextFilterTypes
             If sender Is Me.FilterContainsToolStripMenuItem Then
-                actionFilter.TextFilterType = FilterForDgv.TextFilterTypes.tft_Contains
+                filterType = FilterForDgv.TextFilterTypes.tft_Contains
                 filterString = "Filter - " + column.Name + " contains"
             Else
-                actionFilter.TextFilterType = FilterForDgv.TextFilterTypes.tft_ContainsNot
+                filterType = FilterForDgv.TextFilterTypes.tft_ContainsNot
                 filterString = "Filter - " + column.Name + " does not contain"
             End If
 
@@ -661,6 +662,7 @@ Partial Friend Class MACTableForm
             ' the filters unapplied.
             Dim filterValue As String = InputBox(filterString)
             If String.IsNullOrWhiteSpace(filterValue) Then Exit Sub
+            actionFilter.TextFilterType = filterType
             actionFilter.SetText(filterValue)
             activeDGV.ApplyFilters()
 
