@@ -333,6 +333,7 @@ Partial Class MACTableForm
                 .Filter = "XML files (*.xml)|*.xml*|Text files (*.txt)|*.txt*|All files (*.*)|*.*"
                 If .ShowDialog(frmMainV2.Instance) <> DialogResult.OK Or .FileName.Length = 0 Then
                     SetMicePointers(Cursors.Default)
+                    .Dispose()
                     Exit Sub
                 End If
                 Dim pathOfFile As String = My.Computer.FileSystem.GetParentPath(.FileName)
@@ -432,9 +433,9 @@ Partial Class MACTableForm
                 SelStringFoundInTable.Add(currString)
             End If
         Next
-        ' HashSet counts each distinct matched text once. Example: 6 saved names, 4 distinct names
+        ' HashSet counts each distinct matched text once. Example: 6 distinct saved names, 4 distinct names
         ' matched in the column, so NotFoundCount = 2.
-        Dim NotFoundCount As Integer = Selection.Names.Count - SelStringFoundInTable.Count
+        Dim NotFoundCount As Integer = Selection.Names.Distinct.Count - SelStringFoundInTable.Count
         If NotFoundCount > 0 Then
             Dim Msg As String
             Dim warnMsg As New StringBuilder
@@ -517,6 +518,7 @@ Partial Class MACTableForm
             SetMicePointers(Cursors.Default)
             NewCheckAgainstHistoricals.ShowDialog(frmMainV2.Instance)
             NewCheckAgainstHistoricals.Close()
+            NewCheckAgainstHistoricals.Dispose()
         Catch ex As Exception
             ErrorsFromGUI(True, ex)
         End Try
