@@ -48,6 +48,8 @@ Friend Class MapDiagramControlsDialog
         MinimumNodeSpacingTextBox.Text = MapDisplay.MinimumNodeSpacing.ToString()
         DisplayRulerCheckBox.Checked = MapDisplay.ShowRuler
         DisplayGridCheckBox.Checked = MapDisplay.ShowGrid
+        ShowGridAsLinesRadioButton.Enabled = MapDisplay.ShowGrid
+        ShowGridAsPointsRadioButton.Enabled = MapDisplay.ShowGrid
         ' Only one button is set. Both share the form as container, so the other unchecks itself.
         If (MapDisplay.IsGridDisplayedAsPoints) Then
             ShowGridAsPointsRadioButton.Checked = True
@@ -57,6 +59,8 @@ Friend Class MapDiagramControlsDialog
         SnapToGridCheckBox.Checked = MapDisplay.SnapToGrid
         AutoAlignToNodesCheckBox.Checked = MapDisplay.AutoAlignNodes
         PreventOverlapCheckBox.Checked = MapDisplay.RestrictOverlap
+        MinSpacingLabel.Enabled = MapDisplay.RestrictOverlap
+        MinimumNodeSpacingTextBox.Enabled = MapDisplay.RestrictOverlap
 
         MapDisplay = Nothing 'dereference
         m_UpdatingForm = False
@@ -114,6 +118,18 @@ Friend Class MapDiagramControlsDialog
 
         End Try
 
+    End Sub
+
+    Private Sub MapDiagramControlsDialog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            If (Me.DialogResult = DialogResult.Cancel AndAlso Not String.IsNullOrEmpty(m_UndoString)) Then
+                m_MapSettings = Core.XMLUtilities.DeserializeFromXMLString(Of MapAlignmentSettings)(m_UndoString)
+            End If
+        Catch ex As Exception
+
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+
+        End Try
     End Sub
 
     Private Sub DisplayGridCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles DisplayGridCheckBox.CheckedChanged
