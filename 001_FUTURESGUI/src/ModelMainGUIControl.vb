@@ -72,9 +72,9 @@ Public Class ModelMainGUIControl
 
         ' Remove tabs that are no longer needed. 
         For Each nextMapControlForRemoval In m_EntityMapsForRemoval
-            ' The loop variable is an entity, so this calls the entity overload, which looks the
-            ' tab up by reference.
-            RemoveModelViewControl(nextMapControlForRemoval)
+            ' The tab is looked up by reference and removed through the view overload, so the
+            ' entity is not queued again.
+            RemoveModelViewControl(FindMapModelView(nextMapControlForRemoval))
         Next
         m_EntityMapsForRemoval.Clear()
 
@@ -264,12 +264,12 @@ Public Class ModelMainGUIControl
             tab.Image = frmMainV2.Instance.GetFuturesImage("reservoirs")
         End If
         For Each nwk In ModelRepresented.Networks
-            ' Only non-producing networks are reset to the gas-injection image. Tabs of producing
+            ' Only non-producing networks are reset to their injection image. Tabs of producing
             ' networks keep their current image.
             If nwk.NetworkType <> FUTURES.Core.NetworkTypeList.ftProduction Then
                 tab = FindParentTab(nwk)
                 If tab IsNot Nothing Then
-                    tab.Image = frmMainV2.Instance.GetFuturesImage("networkgasinjection")
+                    tab.Image = frmMainV2.Instance.GetFuturesImage(If(nwk.DiagramMapType = Core.DiagramMapTypes.WaterInjectionNetwork, "networkwaterinjection", "networkgasinjection"))
                 End If
             End If
         Next
