@@ -736,6 +736,7 @@ MyBase.UpdatesAfterTransparencyChanged()
 ' again for the new transparency to show.
 UpdateLineToParent()
 UpdateLineToStepParent()
+UpdateLineThicknesses()
 UpdateModificationLabelStatus()
 UpdateConstraintsEffectLabelStatus()
 UpdateAllProdInjConnectors()
