@@ -149,6 +149,8 @@ Public Class OpenRunExplorer
             End If
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
+        Finally
+            Utilities.SetMicePointers(Cursors.Default)
         End Try
     End Sub
 End Class
