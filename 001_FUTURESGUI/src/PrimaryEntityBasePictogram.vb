@@ -464,12 +464,12 @@ Friend MustInherit Class PrimaryEntityBasePictogram
       For Each shapeDec As ShapeDecoration In Me.Shape.ShapeDecorations
         Dim mySolidBrush As MindFusion.Drawing.SolidBrush = TryCast(shapeDec.Brush, MindFusion.Drawing.SolidBrush)
         If Not mySolidBrush Is Nothing Then
-          Dim r As New SolidBrush(GetDynamicColor(mySolidBrush.Color))
+          Dim r As New SolidBrush(System.Drawing.Color.FromArgb(Me.TransparencyAlphaValue, mySolidBrush.Color))
           shapeDec.Brush = r
         End If
         ' This must follow the Pen assignment above, because a decoration with no pen takes the
         ' node's pen colour.
-        shapeDec.Pen = New MindFusion.Drawing.Pen(GetDynamicColor(If(shapeDec.Pen Is Nothing, Me.Pen.Color, shapeDec.Pen.Color)))
+        shapeDec.Pen = New MindFusion.Drawing.Pen(System.Drawing.Color.FromArgb(Me.TransparencyAlphaValue, If(shapeDec.Pen Is Nothing, Me.Pen.Color, shapeDec.Pen.Color)))
       Next
     End If
 
@@ -609,10 +609,11 @@ Friend MustInherit Class PrimaryEntityBasePictogram
         newPos.Y = RectMine.Y
         halign = 3
 
-      ' newPos stays at (0, 0) here and halign at 0, so the caption is moved to the diagram
-      ' origin.
+      ' The caption keeps the size of the rotated bounds and is placed over the pictogram.
       Case Else   'PositionCenter
-        'don't care
+        newPos.X = RectMine.X
+        newPos.Y = RectMine.Y
+        halign = 0
 
     End Select
 
