@@ -121,10 +121,6 @@ Partial Public Class ResampleDataAndResultsForm
     Private Async Sub ResampleDataAndResultsForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
 
-            m_DbRun = Nothing
-            m_ModelForWellInfo = Nothing
-
-
             m_formValues.WriteToSettings(Me)
 
             If (m_runningTask IsNot Nothing AndAlso (Not m_runningTask.IsCompleted)) Then
@@ -148,6 +144,9 @@ Partial Public Class ResampleDataAndResultsForm
                 Me.Close()
                 Return
             End If
+
+            m_DbRun = Nothing
+            m_ModelForWellInfo = Nothing
 
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
