@@ -177,7 +177,7 @@ Public Class ReportViewer
             UnitLabReserveGas = "Δ Gas Reserves at " & m_StartDate.ToFUTUREStoredDateFormat & " [" & m_unitsLabel.GasVolume & "]"
             UnitLabPeakGasRate = "Max. Δ produced gas rate between " & m_StartDate.ToFUTUREStoredDateFormat & " and " & m_EndDate.ToFUTUREStoredDateFormat & " [" & m_unitsLabel.GasRate_k & " (calendar)]"
             UnitLabMINGasRate = "Min. Δ produced gas rate between " & m_StartDate.ToFUTUREStoredDateFormat & " and " & m_EndDate.ToFUTUREStoredDateFormat & " [" & m_unitsLabel.GasRate_k & " (calendar)]"
-            Me.Text = "Difference in Reserves: Δ = (Head - Base) where Head = " & DatabaseRunBeingViewed.Name & ", Base = "
+            Me.Text = "Difference in Reserves: Δ = (Head - Base) where Head = " & DatabaseRunBeingViewed.Name & ", Base = " & If(BaseForecast IsNot Nothing, BaseForecast.Name, "")
         End If
 
         col = New System.Data.DataColumn
@@ -556,7 +556,7 @@ Public Class ReportViewer
                 ' One row per impact of each activity. Each impact's Tag holds the node where it
                 ' was measured, and is cast to Node.
                 For Each impact As DoubleFluidSet In Act.Impacts
-                    If Act.ForecastProperties.TerminationDate >= m_StartDate And Act.ForecastProperties.TerminationDate <= m_EndDate Then
+                    If Act.ForecastProperties.ImpactStartDate >= m_StartDate And Act.ForecastProperties.ImpactStartDate <= m_EndDate Then
                         Dim ImpactNode As Node
                         ImpactNode = CType(impact.Tag, Node)
                         Dim dr As System.Data.DataRow = rpt.NewRow()
@@ -821,7 +821,7 @@ Public Class ReportViewer
                     y = DatabaseRunBeingViewed.StartDate.ToOADate
                     With BasePJ.CumulativesAsXYfnsOfTime
                         If DisplayFluid = DisplayFluids.Oil Then
-                            dr.Item(UnitLabCum) = .Oil.f(y, True, True, Double.NaN) / 1000000
+                            dr.Item(UnitLabCum) = .Oil.f(y, False, True, Double.NaN) / 1000000
                         Else
                             dr.Item(UnitLabCum) = .ProducedGas.f(y, False, True, Double.NaN) / 1000000
                         End If
@@ -1592,7 +1592,7 @@ Public Class ReportViewer
 
             saveExcelDialog.Title = "Save As"
             saveExcelDialog.Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Macro-Enabled Workbook (*.xlsm)" & _
-                "|*.xlsm|Excel 97-2003 Workbook (*.xls)|*.xls|CSV (Comma delimited) (*.csv)|*.xls|" & _
+                "|*.xlsm|Excel 97-2003 Workbook (*.xls)|*.xls|CSV (Comma delimited) (*.csv)|*.csv|" & _
                 "Unicode Text (*.txt)|*.txt"
 
             saveExcelDialog.AddExtension = True
