@@ -498,8 +498,8 @@ Partial Public Class ResampleDataAndResultsForm
         result(78) = "Fuel Gas Cumulative (" + gasMass_s + ")"
         result(79) = "Fuel Gas Capacity (" + gas_s + ")"
         result(80) = "Fuel Oil Rate (" + oil_s + ")"
-        result(81) = "Fuel Oil Cumulative (" + gasMass_s + ")"
-        result(82) = "Fuel Oil Capacity (" + gas_s + ")"
+        result(81) = "Fuel Oil Cumulative (" + oil_c + ")"
+        result(82) = "Fuel Oil Capacity (" + oil_s + ")"
         result(83) = "Liquid Rate (" + water_s + ")"
         result(84) = "Liquid Cumulative (" + volume_c + ")"
 
