@@ -86,11 +86,11 @@ Partial Friend Class ReservesReportSelectionForm
         Dim ModelName As EvvezoDropdownBrowseMRU
         Try 
             If sender Is Me.DB1BrowseControl Then
-                DB = Core.FUTUREApplication.Instance.FutureDatabaseFromAddress(DB1BrowseControl.Text)
                 ModelName = Model1BrowseControl
+                DB = Core.FUTUREApplication.Instance.FutureDatabaseFromAddress(DB1BrowseControl.Text)
             Else
-                DB = Core.FUTUREApplication.Instance.FutureDatabaseFromAddress(DB2BrowseControl.Text)
                 ModelName = Model2BrowseControl
+                DB = Core.FUTUREApplication.Instance.FutureDatabaseFromAddress(DB2BrowseControl.Text)
             End If
             If Not DB Is Nothing Then  
                 ModelName.Enabled = True
