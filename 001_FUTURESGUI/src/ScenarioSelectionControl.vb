@@ -46,14 +46,19 @@ Public Class ScenarioSelectionControl
             ' Only editable scenarios are listed, by name. Setting Text can raise
             ' SelectedValueChanged, which reassigns the same active scenario.
             Me.ScenariosComboBox.Items.AddRange(Me.ParentModel.Scenarios.Where(Function(s) s.IsEditable).Select(Function(s) s.ScenarioName).ToArray)
-            Me.ScenariosComboBox.Text = Me.ParentModel.ActiveScenario.ScenarioName
+            Me.ScenariosComboBox.Text = If(Me.ParentModel.ActiveScenario Is Nothing, "", Me.ParentModel.ActiveScenario.ScenarioName)
         Else
             Me.ScenariosButton.Enabled = False
             Me.ScenariosComboBox.Enabled = False
-            Me.ScenariosComboBox.Items.Clear()
-            ' An empty item lets the blank text match an entry in the drop-down list.
-            Me.ScenariosComboBox.Items.Add("")
-            Me.ScenariosComboBox.Text = ""
+            Me.m_initialising = True
+            Try
+                Me.ScenariosComboBox.Items.Clear()
+                ' An empty item lets the blank text match an entry in the drop-down list.
+                Me.ScenariosComboBox.Items.Add("")
+                Me.ScenariosComboBox.Text = ""
+            Finally
+                Me.m_initialising = False
+            End Try
         End If
     End Sub
 
