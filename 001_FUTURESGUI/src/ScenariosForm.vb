@@ -235,6 +235,7 @@ Public Class ScenariosForm
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         Dim xScenario As Core.Scenario
         Dim xRow As DataGridViewRow
+        Dim xCreatedScenario As Core.Scenario = Nothing
 
         Try
 
@@ -260,10 +261,12 @@ Public Class ScenariosForm
             ' second pass to add or update the Scenarios from the Datagridview rows
             For Each xRow In dgvScenarios.Rows
                 xScenario = CType(xRow.Tag, Core.Scenario)
+                xCreatedScenario = Nothing
                 Dim newName = CStr(xRow.Cells(columnIndices.ScenarioName).Value)
                 ' An untagged row was added in this dialog and becomes a new model scenario.
                 If xScenario Is Nothing Then
                     xScenario = m_Model.AddNewScenario(newName)
+                    xCreatedScenario = xScenario
                 End If
                 ' Gives the model the grid's order, so moves made with the up and down buttons are
                 ' kept.
@@ -291,7 +294,7 @@ Public Class ScenariosForm
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
             Try
-                If xScenario IsNot Nothing Then xScenario.Delete()
+                If xCreatedScenario IsNot Nothing Then xCreatedScenario.Delete()
             Catch
             End Try
         End Try
