@@ -241,6 +241,9 @@ Public Class SearchRunForm
                 End Select
             Next
 
+            ' Header clicks only sort, so they open nothing.
+            If e.RowIndex < 0 Then Exit Sub
+
             Select Case e.ColumnIndex
                 Case DatabaseIndex
                     frmMainV2.Instance.OpenDBExplorer(CStr(Me.dgvSearchResults.Item(DatabaseIndex, e.RowIndex).Value))
