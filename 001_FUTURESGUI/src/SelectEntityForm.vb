@@ -98,7 +98,9 @@ Friend Class SelectEntityForm
                                            MessageBoxButtons.YesNo,
                                            MessageBoxIcon.Warning,
                                            MessageBoxDefaultButton.Button2) = DialogResult.No Then
+                    Me.DialogResult = Windows.Forms.DialogResult.Cancel
                     Me.Close()
+                    Exit Sub
                 Else
                     ' The dialog stays open for the user to pick items: OKButton has no DialogResult of its
                     ' own (under Mono that would close the dialog before this handler runs).
