@@ -48,7 +48,7 @@ Public Class SelectMSProjectFromDBForm
             Dim lDataGrid = CType(sender, DataGridView)
 
             ' Disable OK when no row is selected
-            If lDataGrid.CurrentCell.RowIndex < 0 Or lDataGrid.CurrentCell.ColumnIndex < 0 Then
+            If lDataGrid.CurrentCell Is Nothing OrElse lDataGrid.CurrentCell.RowIndex < 0 OrElse lDataGrid.CurrentCell.ColumnIndex < 0 Then
                 Me.OK_Button.Enabled = False
             Else
                 Me.OK_Button.Enabled = True
@@ -63,8 +63,8 @@ Public Class SelectMSProjectFromDBForm
         Try
             Dim lID As String
             Dim lName As String
-            Dim lLastModified As String
-            Dim lAuthor As String
+            Dim lLastModified As Object
+            Dim lAuthor As Object
             Dim lDataReader = m_ProjectDataTable.CreateDataReader
 
             ' With no projects the dialog closes before any row is added, so the caller does not
