@@ -158,7 +158,7 @@ Public Class SelectParametersForm
             DialogResult = DialogResult.Cancel
             Close()
         Catch ex As Exception
-            Utilities.ErrorsFromGUI(True, Nothing, "", Nothing)
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
     End Sub
 
@@ -167,7 +167,7 @@ Public Class SelectParametersForm
             DialogResult = DialogResult.OK
             Close()
         Catch ex As Exception
-            Utilities.ErrorsFromGUI(True, Nothing, "", Nothing)
+            Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
     End Sub
 
