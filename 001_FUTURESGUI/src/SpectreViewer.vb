@@ -70,6 +70,8 @@ Public Class SpectreViewer
             Else
                 Me.LockLabel.Text = RemoveDBNullsFromString(RS.Fields("NameOfUserLockingRun").Value, "")
             End If
+            RS.Close()
+            RS = Nothing
         End If
 
     End Sub
@@ -140,7 +142,9 @@ Public Class SpectreViewer
             If EntitiesListBox.Items.Count < 10 Then
                 Dim entity As Object
                 For Each entity In EntitiesListBox.Items
-                    ST.AddProfilesForOneEntity(SpectreToView, entity.ToString)
+                    If entity.ToString <> "No items found." Then
+                        ST.AddProfilesForOneEntity(SpectreToView, entity.ToString)
+                    End If
                 Next
             Else
                 Dim entity As String = EntitiesListBox.SelectedItem.ToString
@@ -233,8 +237,10 @@ Public Class SpectreViewer
                 ' The target path is the chosen folder and the new name joined by a backslash.
                 newSpectrePath = newFolderStructure.FullPathLabel.Text & "\" & newFolderStructure.NewItemName
             Else
+                newFolderStructure.Dispose()
                 Return
             End If
+            newFolderStructure.Dispose()
             newFolderStructure = Nothing
 
             Dim oldPointer = Cursors.WaitCursor
