@@ -157,6 +157,7 @@ Partial Public Class TableEditFormDataBound
                 ScenariosCollection.Add(ParentModel.ScenarioFoundFromName(CStr(MyForm.ScenariosListBox.SelectedItems(i))))
             Next
             MyForm.Close()
+            MyForm.Dispose()
         End If
         ' If nothing was picked, or the picker was not shown, all editable scenarios are used.
         If ScenariosCollection.Count = 0 Then
@@ -764,16 +765,19 @@ Partial Public Class TableEditFormDataBound
         Try
             Dim TableDGV As DataGridView = DGVEditTable
             Dim MyFutureProfileChart As New frmFutureProfileChart
-            'get the case and spectre from the current row
-            Dim rowIndex As Integer = TableDGV.CurrentCell.RowIndex
-            ' The run is taken from the "Name of Spectre" cell of the current row.
-            Dim MyDatabaseRun As DatabaseRun = ParentModel.Database.DatabaseRunFromLongName(CStr(TableDGV.Item("Name of Spectre", rowIndex).Value))
-            If MyFutureProfileChart.AddProfilesForOneEntity(MyDatabaseRun, CStr(TableDGV.Item("Name of Entity", rowIndex).Value)) Then
-                MyFutureProfileChart.ShowAsModalDialog(frmMainV2.Instance)
-            End If
-            ' The chart form is disposed whether or not profiles were found and shown.
-            MyFutureProfileChart.Dispose()
-            MyFutureProfileChart = Nothing
+            Try
+                'get the case and spectre from the current row
+                Dim rowIndex As Integer = TableDGV.CurrentCell.RowIndex
+                ' The run is taken from the "Name of Spectre" cell of the current row.
+                Dim MyDatabaseRun As DatabaseRun = ParentModel.Database.DatabaseRunFromLongName(CStr(TableDGV.Item("Name of Spectre", rowIndex).Value))
+                If MyFutureProfileChart.AddProfilesForOneEntity(MyDatabaseRun, CStr(TableDGV.Item("Name of Entity", rowIndex).Value)) Then
+                    MyFutureProfileChart.ShowAsModalDialog(frmMainV2.Instance)
+                End If
+            Finally
+                ' The chart form is disposed whether or not profiles were found and shown.
+                MyFutureProfileChart.Dispose()
+                MyFutureProfileChart = Nothing
+            End Try
         Catch ex As Exception
             ErrorsFromGUI(True, ex)
         End Try
