@@ -284,6 +284,7 @@ Public Class TableEditFormUnbound
             Next
             ' The dialog is closed only after its selected names have been read.
             PickScenario.Close()
+            PickScenario.Dispose()
         End If
 
         If Me.ScenariosCollection.Count = 0 Then
@@ -318,6 +319,8 @@ Public Class TableEditFormUnbound
                     Dim tempEdit As UserEdit = New UserEdit(ModelEntity, ModelEntityEdits)
 
                 Catch ex As Exception
+                    EntitiesToCheck.Add(ModelEntity)
+                    Utilities.ErrorsFromGUI(False, ex)
                 End Try
             End If
         Next
@@ -918,14 +921,17 @@ Public Class TableEditFormUnbound
         Try
             Dim TableGrid As DataGridView = Me.DGVEditTable
             Dim xForm As frmFutureProfileChart = New frmFutureProfileChart()
-            RowIndex = TableGrid.CurrentCell.RowIndex
-            Dim ActualSpectre As DatabaseRun = Me.ParentModel.Database.DatabaseRunFromLongName(CType(TableGrid.Item("Name of Spectre", RowIndex).Value, String))
+            Try
+                RowIndex = TableGrid.CurrentCell.RowIndex
+                Dim ActualSpectre As DatabaseRun = Me.ParentModel.Database.DatabaseRunFromLongName(CType(TableGrid.Item("Name of Spectre", RowIndex).Value, String))
 
-            If xForm.AddProfilesForOneEntity(ActualSpectre, CType(TableGrid.Item("Name of Entity", RowIndex).Value, String)) Then
-                xForm.ShowAsModalDialog(frmMainV2.Instance)
+                If xForm.AddProfilesForOneEntity(ActualSpectre, CType(TableGrid.Item("Name of Entity", RowIndex).Value, String)) Then
+                    xForm.ShowAsModalDialog(frmMainV2.Instance)
 
-            End If
-            xForm.Dispose()
+                End If
+            Finally
+                xForm.Dispose()
+            End Try
             xForm = Nothing
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex)
