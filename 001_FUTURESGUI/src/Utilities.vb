@@ -15,10 +15,10 @@ Public Module Utilities
         Dim EntryIsBug As Boolean, EntryIsInvalidInput As Boolean, EntryIsSolverNumericalError As Boolean
 
         Try
-            ' The main text always comes from Err.Description and never from ex.Message. From
-            ' ex, only the inner exception messages, the stack trace and the type checks are
-            ' used.
-            strErrMsg = Trim(Err.Description)
+            ' The main text comes from ex.Message when ex is present, otherwise from
+            ' Err.Description. From ex, the inner exception messages, the stack trace and the
+            ' type checks are also used.
+            If ex Is Nothing Then strErrMsg = Trim(Err.Description) Else strErrMsg = Trim(ex.Message)
 
             If Not ex Is Nothing Then
 
@@ -48,7 +48,7 @@ Public Module Utilities
             lngErrNumber = Err.Number
 
             'forget displaying all errors if there is no main form anymore (when closing the application, sometimes derived errors are shown when execution of calling code continues)...
-            If frmMainV2.Instance Is Nothing OrElse frmMainV2.Instance.IsClosing Then End
+            Dim mainFormAvailable As Boolean = Not (frmMainV2.Instance Is Nothing OrElse frmMainV2.Instance.IsClosing)
 
             ' This catches the null-reference text when it arrives through Err rather than as
             ' a NullReferenceException in ex, for example when ex is Nothing.
@@ -75,7 +75,7 @@ Public Module Utilities
                 ' Index 0 holds the oldest of the last three message-box times. The dialog is
                 ' skipped when that time is 10 seconds old or less, so at most three dialogs
                 ' appear in any 10-second span.
-                If (Now - m_TimesOfLastThreeErrorsWithMsgBox(0)).TotalSeconds > 10 Then
+                If mainFormAvailable AndAlso (Now - m_TimesOfLastThreeErrorsWithMsgBox(0)).TotalSeconds > 10 Then
 
                     'display report to user only if three errors were not reported already within the last ten seconds
 
