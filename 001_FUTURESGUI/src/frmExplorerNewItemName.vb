@@ -27,7 +27,7 @@ Public Class frmExplorerNewItemName
 
     Private Sub frmExplorerNewItemName_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            NewItemNameTextBox.Focus()
+            Me.ActiveControl = NewItemNameTextBox
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
         End Try
