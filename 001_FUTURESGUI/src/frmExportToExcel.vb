@@ -156,7 +156,7 @@ Friend Class frmExportToExcel
                 ' No overwrite prompt: an existing file is an accepted target, since the OK
                 ' handler gets or creates the workbook at this address.
                 .OverwritePrompt = False
-                .Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Macro-Enabled Workbook (*.xlsm)|*.xlsm|Excel 97-2003 Workbook (*.xls)|*.xls|CSV (Comma delimited) (*.csv)|*.xls|Unicode Text (*.txt)|*.txt"
+                .Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Macro-Enabled Workbook (*.xlsm)|*.xlsm|Excel 97-2003 Workbook (*.xls)|*.xls|CSV (Comma delimited) (*.csv)|*.csv|Unicode Text (*.txt)|*.txt"
                 .AddExtension = True
                 .ShowDialog(frmMainV2.Instance)
                 If Len(.FileName) = 0 Then
@@ -901,7 +901,7 @@ Friend Class frmExportToExcel
                 FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.BSW.GetArray(True, 1, Double.NaN))
 
                 myRangeToFill = .Range(5, 12, maxColumnIndex, 12)
-                FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.Liquid.GetArray_Cumulative_Metric())
+                FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.Liquid.GetArray_RatePerCalendarDay_Metric(False))
 
                 myRangeToFill = .Range(5, 13, maxColumnIndex, 13)
                 FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.ActiveWells)
@@ -974,7 +974,7 @@ Friend Class frmExportToExcel
                 FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.BSW.GetArray(False, 1, Double.NaN))
 
                 myRangeToFill = .Range(5, 12, maxColumnIndex, 12)
-                FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.Liquid.GetCumArray(False))
+                FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.Liquid.GetArray_RatePerCalendarDay(False))
 
                 myRangeToFill = .Range(5, 13, maxColumnIndex, 13)
                 FillRangeWithArray_1_DimDouble(myRangeToFill, True, profileToAdd.ActiveWells)
@@ -1296,8 +1296,8 @@ Friend Class frmExportToExcel
 
         myRange2 = GetRangeSSG(mySheet, firstRowIndex, y_ColumnIndex, lastRowIndex, y_ColumnIndex)
         mySeries.Values = myRange2
-        ' Every series is drawn 1 point wide.
-        mySeries.Format.Line.Weight = 1.0
+        ' Every series is drawn lineThickness points wide.
+        mySeries.Format.Line.Weight = lineThickness
         mySeries.Format.Line.ForeColor.RGB = GetSpreadsheetGearColor(colorIndex)
         ' Lines only, with no markers at the data points.
         mySeries.MarkerStyle = MarkerStyle.None
@@ -1351,7 +1351,7 @@ Friend Class frmExportToExcel
         With xlDataSheet
             If m_PlotOptions.UseMetric Then
                 liquidUnitString = "sm³"
-                gasUnitString = "sm³"
+                gasUnitString = "ksm³"
             Else
                 liquidUnitString = "stb"
                 gasUnitString = "kscf"
@@ -1615,7 +1615,7 @@ Friend Class frmExportToExcel
                                 ' of its block.
                                 .Name = dateRange.Item(0, 0).Value.ToString
 
-                                dateRange = GetRangeSSG(currentProfileSheet, 7, currentColumnIndex + 0 - 1, LastDataRow, currentColumnIndex + 0 - 1)
+                                dateRange = GetRangeSSG(currentProfileSheet, 7, 4, LastDataRow, 4)
                                 .XValues = dateRange
                                 dateRange = GetRangeSSG(currentProfileSheet, 7, currentColumnIndex + varIndex, LastDataRow, currentColumnIndex + varIndex)
                                 .Values = dateRange
@@ -1681,7 +1681,7 @@ Friend Class frmExportToExcel
         Dim liquidUnitString, gasUnitString As String
         If useMetric Then
             liquidUnitString = "sm³"
-            gasUnitString = "sm³"
+            gasUnitString = "ksm³"
         Else
             liquidUnitString = "stb"
             gasUnitString = "kscf"
