@@ -54,6 +54,7 @@ Friend Class frmFreezeRun
 
         ' m_DB is what ok_Click and runTextBox_TextChanged look runs up in, so it always follows
         ' the database address in DBBox.
+        m_DB = Nothing
         m_DB = FUTURES.Core.FUTUREApplication.Instance.FutureDatabaseFromAddress(Me.DBBox.Text)
     End Sub
 
