@@ -51,6 +51,7 @@ Friend Class frmFutureBaseChart
         xTab.Controls.Add(xChart)
         xChart.Dock = DockStyle.Fill
         SSTab1.TabPages.Add(xTab)
+        m_ChartsInForm = Nothing
         ' Selecting the tab raises SelectedIndexChanged, which makes the legend visible on this
         ' chart.
         SSTab1.SelectedTab = xTab
