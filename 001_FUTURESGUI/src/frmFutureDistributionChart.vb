@@ -217,7 +217,7 @@ Friend Class frmFutureDistributionChart
         AddFastLineToChart(densChart, xComment, meanPlotValues(0), meanPlotValues(2), "Mean", meanColor, lineThickness, lineStyleMean, False, entityName, modelName, modelName)
 
         'Change from nonexceedance to exceedance if that is the current setting.
-        InvertProbability(xSeries, m_plotAsExceedance)
+        InvertProbability(xSeries, plotAsExceedanceCheckBox.Checked)
         Return True
     End Function
 
