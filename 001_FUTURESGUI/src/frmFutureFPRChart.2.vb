@@ -546,7 +546,7 @@ Friend Class frmFutureFPRChart
                     If plottingLine Then
                         oilRate = profile.ProdGas.RatePerProductionDay(profileIndex) * gasFactor
                     End If
-                    UpdateFPRCurve(TotalGasFPRTChart, curveTitle, .TotalGasPerOpDays(IsMetricUnits), pressureArray, .ParentDatabaseFPR, oilRate, pressure)
+                    UpdateFPRCurve(TotalGasFPRTChart, curveTitle, .TotalGasLessLiftGasPerOpDays(IsMetricUnits), pressureArray, .ParentDatabaseFPR, oilRate, pressure)
                     If plottingLine Then
                         oilRate = profile.Water.RatePerProductionDay(profileIndex) * oilFactor
                     End If
