@@ -574,7 +574,7 @@ Friend Class frmFutureFPRChart
                     If addProdAnnot Then
                         xRate = ProfileForProduction.ProdGas.RatePerProductionDay(ProductionIndex) * gasFactor
                     End If
-                    UpdateFPRCurve(TotalGasFPRTChart, ChartTitle, XYarray.TotalGasPerOpDays(IsMetricUnits), junctionPressures, XYarray.ParentDatabaseFPR, xRate, pObstructionToThisDiaDrop)
+                    UpdateFPRCurve(TotalGasFPRTChart, ChartTitle, XYarray.TotalGasLessLiftGasPerOpDays(IsMetricUnits), junctionPressures, XYarray.ParentDatabaseFPR, xRate, pObstructionToThisDiaDrop)
                     If addProdAnnot Then
                         xRate = ProfileForProduction.Water.RatePerProductionDay(ProductionIndex) * oilFactor
                     End If
