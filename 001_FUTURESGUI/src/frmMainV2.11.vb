@@ -426,7 +426,7 @@ Partial Public Class frmMainV2
                     Else
                         'The file does not exist and cannot be checked to be an Oracle database
                         ' Ensure file extension is ftrs and if not create new FTRS database
-                        If (InStr(Len(DatabaseAddressToSaveTo) - 6, DatabaseAddressToSaveTo, ".ftrs") <= 0) Then
+                        If (InStr(Len(DatabaseAddressToSaveTo) - 6, DatabaseAddressToSaveTo.ToLower, ".ftrs") <= 0) Then
                             DatabaseAddressToSaveTo = DatabaseAddressToSaveTo + ".ftrs"
                         End If
 
@@ -547,6 +547,7 @@ Partial Public Class frmMainV2
 
                     DatabaseRunForm.ShowDialog(Me)
                     If DatabaseRunForm.Cancelled = True Then
+                        DatabaseRunForm.Dispose()
                         MyDB = Nothing
                         MyCursor = Cursors.Default
                         SetMicePointers(MyCursor)
@@ -559,6 +560,7 @@ Partial Public Class frmMainV2
                     If DatabaseRunForm.RenameOption.Checked = True Then
                         ModelToSave.Name = DatabaseRunForm.newNameBox.Text
                         DatabaseRunForm.Close()
+                        DatabaseRunForm.Dispose()
                         DatabaseRunForm = Nothing
                     Else
                         ' Lock, freeze and write permission are cleared before the stored run is
@@ -573,8 +575,10 @@ Partial Public Class frmMainV2
                             End If
                             DatabaseRun.DeleteFromDatabase()
                             DatabaseRunForm.Close()
+                            DatabaseRunForm.Dispose()
                             DatabaseRunForm = Nothing
                         End If
+                        DatabaseRunForm?.Dispose()
 
                         MyDB = Nothing
                         Exit Do
@@ -606,6 +610,7 @@ Partial Public Class frmMainV2
             Return True
 
         Catch ex As Exception
+            SetMicePointers(Cursors.Default)
             Call Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Return False
         End Try
