@@ -317,6 +317,7 @@ Partial Public Class frmMainV2
     Friend Sub ShowForecastSelectionForm(Optional ByVal preselectedModel As Model = Nothing, Optional ByVal preselectedNames As SortedSet(Of String) = Nothing)
 
         If m_FrmProfileOnScreen Is Nothing Or preselectedNames IsNot Nothing Then
+            If m_FrmProfileOnScreen IsNot Nothing Then m_FrmProfileOnScreen.Dispose()
             m_FrmProfileOnScreen = New frmProfileOnScreen
         End If
         With m_FrmProfileOnScreen
@@ -503,19 +504,19 @@ Partial Public Class frmMainV2
 
         m_DelegateForInvokeOnWorkerThread = method
         m_ArgsForInvokeOnWorkerThread = args
-        ThreadPool.QueueUserWorkItem(AddressOf InvokeUsingModuleVariables)
+        ThreadPool.QueueUserWorkItem(AddressOf InvokeUsingModuleVariables, New Object() {method, args})
 
     End Sub
 
     ''' <summary>
-    ''' Runs on a thread-pool thread. The fields are read when this runs, not when it was queued, so
-    ''' it uses whatever delegate and args were stored most recently.
+    ''' Runs on a thread-pool thread. It uses the delegate and args passed in as state when it was
+    ''' queued.
     ''' </summary>
     Private Sub InvokeUsingModuleVariables(state As Object)
 
         'The method immediately above puts the delegate and arguments for m_DelegateForInvokeOnWorkerThread
         'and m_ArgsForInvokeOnWorkerThread into module variables before queuing this method to the Threadpool.
-        'Threadpool threads pick the module variables immediately, and use them to do the Invoke.
+        'The same delegate and arguments are also passed as state, and the Invoke uses those.
 
         Try
             ' The form can still close between this check and the Invoke. The empty Catch below
@@ -523,7 +524,8 @@ Partial Public Class frmMainV2
             If IsClosing Or Me.IsDisposed Or Me.Disposing Then
                 Exit Sub
             End If
-            Me.Invoke(m_DelegateForInvokeOnWorkerThread, m_ArgsForInvokeOnWorkerThread)
+            Dim queued() As Object = DirectCast(state, Object())
+            Me.Invoke(DirectCast(queued(0), [Delegate]), DirectCast(queued(1), Object()))
         Catch ex As Exception
         End Try
 
@@ -748,7 +750,7 @@ Partial Public Class frmMainV2
                 dbrunForReport = GetActiveModel(True).DatabaseRunOpenedFrom(False)
             Else
                 Dim db As FUTUREDatabase = Nothing
-                Using ofd As OpenFileDialog = New FutureOpenFileDialog().OFD
+                Using wrapper As New FutureOpenFileDialog, ofd As OpenFileDialog = wrapper.OFD
                     ofd.Title = "Specify database"
                     If ofd.ShowDialog(Me) = DialogResult.OK Then
                         db = FUTUREApplication.Instance.FutureDatabaseFromAddress(ofd.FileName)
@@ -815,6 +817,8 @@ Partial Public Class frmMainV2
 
         Catch ex As Exception
 
+            SetMicePointers(Cursors.Default)
+            UpdateStatusBarText("Ready")
             ErrorsFromGUI(True, ex, "", Nothing)
 
         End Try
