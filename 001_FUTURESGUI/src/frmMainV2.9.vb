@@ -484,6 +484,7 @@ Partial Public Class frmMainV2
                     ' window opens.
                     Dim DbLoginSpecificationForm As New DbLoginSpecificationForm(dbFileAddress)
                     DbLoginSpecificationForm.ShowDialog()
+                    DbLoginSpecificationForm.Dispose()
                     If DbLoginSpecificationForm.DialogResult = DialogResult.Cancel Then
                         Exit Sub
                     End If
@@ -500,7 +501,7 @@ Partial Public Class frmMainV2
                     End If
                 Case ".ftrs"
                     FUTUREApplication.Instance.CreateFtrsDatabase(dbFileAddress)
-                Case "*.ftrx"
+                Case ".ftrx"
                     FUTUREApplication.Instance.CreateFtrxDatabase(dbFileAddress)
                 Case Else
                     Throw New FUTUREException("Unrecognized database file type '" & fileTypeExtension & "'")
