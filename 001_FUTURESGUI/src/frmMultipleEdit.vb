@@ -88,8 +88,8 @@ Public Class frmMultipleEdit : Inherits FutureBaseModalForm
                     ComboBox1.Items.Add(item)
                 Next
 
-                ' Preselects the first item, so the column needs at least one item.
-                ComboBox1.Text = CStr(ComboBox1.Items(0))
+                ' Preselects the first item when the column has any.
+                If ComboBox1.Items.Count > 0 Then ComboBox1.Text = CStr(ComboBox1.Items(0))
                 ComboBox1.Visible = True
             Case GetType(DataGridViewCalendarColumn)
                 DateTimePicker1.Format = DateTimePickerFormat.Custom
