@@ -47,14 +47,18 @@ Friend Class frmOptions
 	
 	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Try
-            Dim folderBrowser As New Windows.Forms.FolderBrowserDialog
+            Using folderBrowser As New Windows.Forms.FolderBrowserDialog
 
-            folderBrowser.Description = "Select folder for temporary utility files"
-            folderBrowser.ShowNewFolderButton = True
+                folderBrowser.Description = "Select folder for temporary utility files"
+                folderBrowser.ShowNewFolderButton = True
 
-            Call folderBrowser.ShowDialog(frmMainV2.Instance)
+                If folderBrowser.ShowDialog(frmMainV2.Instance) = Windows.Forms.DialogResult.OK Then
 
-            Me.utilityFolderBox.Text = folderBrowser.SelectedPath
+                    Me.utilityFolderBox.Text = folderBrowser.SelectedPath
+
+                End If
+
+            End Using
 
         Catch ex As Exception
             Call ErrorsFromGUI(True, ex, "", Nothing)
@@ -242,21 +246,25 @@ Friend Class frmOptions
 
             ' Runs only when the chosen folder differs from the full path of the current one. It
             ' then moves the undo database to the new folder.
-            If My.Computer.FileSystem.GetDirectoryInfo(FUTUREApplication.Instance.UtilityDirectory).FullName <> Me.utilityFolderBox.Text Then
+            If Not String.Equals(My.Computer.FileSystem.GetDirectoryInfo(FUTUREApplication.Instance.UtilityDirectory).FullName.TrimEnd(Path.DirectorySeparatorChar), My.Computer.FileSystem.GetDirectoryInfo(Trim(Me.utilityFolderBox.Text)).FullName.TrimEnd(Path.DirectorySeparatorChar), StringComparison.OrdinalIgnoreCase) Then
 
                 ' Read before UtilityDirectory changes, so this keeps the undo database path under
                 ' the old folder.
                 Dim originalDB As String = FUTUREApplication.Instance.DBForUndoChanges_Address
+                Dim originalDir As String = FUTUREApplication.Instance.UtilityDirectory
+                Dim undoDBCopied As Boolean = False
                 FUTUREApplication.Instance.UtilityDirectory = Trim(Me.utilityFolderBox.Text)
 
                 ' Any undo database already in the new folder is deleted, so the copy below
-                ' replaces it. If the delete fails, the old file stays and the copy is skipped.
+                ' replaces it. If the delete fails, the old file stays, the copy is skipped and
+                ' the utility directory is put back.
                 If File.Exists(FUTUREApplication.Instance.DBForUndoChanges_Address) Then
                     Try
                         My.Computer.FileSystem.DeleteFile(FUTUREApplication.Instance.DBForUndoChanges_Address)
 
                     Catch ex As Exception
                         Call ErrorsFromGUI(False, ex, "", Nothing)
+                        FUTUREApplication.Instance.UtilityDirectory = originalDir
 
                     End Try
 
@@ -266,6 +274,7 @@ Friend Class frmOptions
 
                     'Copy to the new directory
                     My.Computer.FileSystem.CopyFile(originalDB, FUTUREApplication.Instance.DBForUndoChanges_Address)
+                    undoDBCopied = True
 
                 End If
 
@@ -274,7 +283,7 @@ Friend Class frmOptions
                 FUTUREApplication.Instance.ReSetPointerForUtilityDatabases()
 
                 Try
-                    If File.Exists(originalDB) Then
+                    If undoDBCopied AndAlso File.Exists(originalDB) Then
                         My.Computer.FileSystem.DeleteFile(originalDB)
                     End If
                 Catch ex As Exception
