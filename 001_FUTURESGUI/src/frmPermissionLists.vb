@@ -213,7 +213,7 @@ Partial Friend Class frmPermissionLists
     End Sub
 
     Private Sub frmPermissionLists_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Dim rst As FutureRecordSet
+        Dim rst As FutureRecordSet = Nothing
         Dim item As Object
         Dim found As Boolean
         Dim activeModel As Run
@@ -286,6 +286,8 @@ Partial Friend Class frmPermissionLists
 
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex, "", Nothing)
+        Finally
+            If rst IsNot Nothing Then rst.Close()
         End Try
     End Sub
 
