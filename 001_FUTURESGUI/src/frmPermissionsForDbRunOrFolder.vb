@@ -59,10 +59,11 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
 
     ''' <summary>
     ''' Errors from the lookup are ignored, so an address that does not resolve leaves m_DB as
-    ''' Nothing or at its earlier value, and OK then reports the database as not found.
+    ''' Nothing, and OK then reports the database as not found.
     ''' </summary>
     Private Sub DBBox_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DBBox.TextChanged
         On Error Resume Next
+        m_DB = Nothing
         m_DB = FUTUREApplication.Instance.FutureDatabaseFromAddress(Me.DBBox.Text)
         ' m_DB is set first so that clearing the item name, which raises runNameBox_TextChanged,
         ' reloads the lists against the new database.
