@@ -215,7 +215,7 @@ Public Class frmReconcileEntities
             Next
             If Me.CopyToToolStripMenuItem.Enabled Then
                 For Each pCell As DataGridViewCell In .SelectedCells
-                    If pCell.Value Is Nothing OrElse String.IsNullOrWhiteSpace(pCell.Value.ToString) Then
+                    If pCell.Tag Is Nothing Then
                         Me.CopyToToolStripMenuItem.Enabled = False
                         Exit For
                     End If
@@ -581,8 +581,10 @@ Public Class frmReconcileEntities
                     .Item("clmEntityName", xRow).Value = xEntityName
                 End If
 
-                .Item(xCell.ColumnIndex, xRow).Tag = xCell.Tag
-                xCell.Tag = Nothing
+                If xRow <> xCell.RowIndex Then
+                    .Item(xCell.ColumnIndex, xRow).Tag = xCell.Tag
+                    xCell.Tag = Nothing
+                End If
 
             End If
 
