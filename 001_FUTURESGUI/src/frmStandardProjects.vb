@@ -126,8 +126,8 @@ Public Class frmStandardProjects
                         TheRecordSet.MoveNext()
                     End While
                 End If
+                TheRecordSet.Close()
             Next
-            TheRecordSet.Close()
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)
         End Try
