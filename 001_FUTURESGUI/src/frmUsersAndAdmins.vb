@@ -122,10 +122,11 @@ Friend Class frmUsersAndAdmins
     Private Sub DBBox_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles dbBox.TextChanged
 		Try
 			If My.Computer.FileSystem.FileExists(dbBox.Text) = False Then
+				m_FutureDB = Nothing
 				Exit Sub
 			Else
-                ' Runs only when the text names an existing file. Until then m_FutureDB stays as
-                ' it was, which is Nothing if no file has been found yet.
+                ' Runs only when the text names an existing file. Otherwise m_FutureDB is set to
+                ' Nothing, so OK reports that the database cannot be found.
                 m_FutureDB = FUTUREApplication.Instance.FutureDatabaseFromAddress(dbBox.Text)
                 FillUsersTable()
 			End If
