@@ -9,6 +9,7 @@ Public Class ucDateIntervalStep
 #Region "======================================================================================================= Method"
     Public Sub PopulateFromExistingSetOfTimeSpecifications(ExistingSet As SetOfTimeStepsSpecifications)
         Me.dgvTimeStepCollection.Rows.Clear()
+        m_ActualSetOfTimespecification = Nothing
         For Each LoopSpec As SetOfTimeStepsSpecifications.TimeStepsSpecification In ExistingSet.Specifications
 
             Dim RowInd As Integer = dgvTimeStepCollection.Rows.Add
@@ -27,8 +28,8 @@ Public Class ucDateIntervalStep
 
     Public ReadOnly Property ActualSetOfTimespecification As SetOfTimeStepsSpecifications
         Get
-            ' The built set is cached and cleared only in CellEndEdit, so values written by code
-            ' (chaining, defaults, populating) do not clear it.
+            ' The built set is cached and cleared only in CellEndEdit and when populating, so values
+            ' written by code (chaining, defaults) do not clear it.
             If m_ActualSetOfTimespecification Is Nothing Then
                 m_ActualSetOfTimespecification = New SetOfTimeStepsSpecifications
                 ' The set's start date comes from the first row only; later rows take their start
@@ -134,7 +135,7 @@ Public Class ucDateIntervalStep
             Dim strMsg As String = ""
             Dim IsValueCorrect As Boolean = True
 
-            ' An invalid value only brings up a message; e.Cancel is never set, so the edit is not
+            ' An invalid value brings up a message and e.Cancel is set, so the edit is
             ' blocked.
             If Not String.IsNullOrWhiteSpace(e.FormattedValue) Then
                 Select Case e.ColumnIndex
@@ -166,6 +167,7 @@ Public Class ucDateIntervalStep
 
             If Not IsValueCorrect Then
                 EvvezoTaskDialog.EvvezoMessageBox.Show(strMsg, "Error in entering value in the grid cell", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                e.Cancel = True
             End If
         Catch ex As Exception
             Utilities.ErrorsFromGUI(False, ex, "", Nothing)
