@@ -518,7 +518,8 @@ Public Class workSequenceViewControl
                         If m_ControlOnMouseDown Then
                             ' With CTRL held, dragging across bars adds each one. The known index
                             ' skips the lookup.
-                            AddWorkItemToSelectedWorkItems(WorkItemsByPointIndex.Item(MySeriesIndex), False, MySeriesIndex)
+                            WorkItemsByPointIndex.TryGetValue(MySeriesIndex, MyWorkItem)
+                            AddWorkItemToSelectedWorkItems(MyWorkItem, False, MySeriesIndex)
                         End If
 
                     Else
