@@ -166,6 +166,7 @@ Public Module ADONETUtilities
             xlSheet.Name = astrdx
             ' The chart is placed at the top left, 800 by 550 points.
             xlShape = xlSheet.Shapes.AddChart(0, 0, 800, 550)
+            xlShape.Name = astrdx
             xlChart = xlShape.Chart
             xlChart.PlotArea.Format.Fill.Solid()
             If xlChart.SeriesCollection.Count > 0 Then xlChart.SetSourceData(c, RowCol.Rows)

@@ -126,7 +126,7 @@ Namespace SpreadsheetGear.Shapes
         Function AddChart(left As Double, top As Double, width As Double, height As Double) As IShape
     End Interface
     Public Interface IShape
-        ReadOnly Property Name As String
+        Property Name As String
         ReadOnly Property Chart As Charts.IChart
         Property Width As Double
         Property Height As Double

@@ -464,10 +464,14 @@ Namespace SpreadsheetGear
                 Return Me
             End Get
         End Property
-        Public ReadOnly Property Name As String Implements IShape.Name
+        Private m_Name As String
+        Public Property Name As String Implements IShape.Name
             Get
-                Return "Comment " & m_C.ShapeId
+                Return If(m_Name, "Comment " & m_C.ShapeId)
             End Get
+            Set(value As String)
+                m_Name = value
+            End Set
         End Property
         Public ReadOnly Property Chart As Charts.IChart Implements IShape.Chart
             Get
