@@ -234,7 +234,7 @@ Public MustInherit Class ActivityBaseProperties
                 Dim OtherSequenceProps As WorkSequenceProperties = OtherEntity.ParentScenario.WorkSequencePropsFoundFromName(ImplementationWork.ParentSequenceProperties.Name)
                 If OtherSequenceProps IsNot Nothing Then
                     'Find an equivalent or the next lowest following work item in that sequence:
-                    Dim InsertBeforeThisOne As Integer = ImplementationWork.ParentSequenceProperties.Count
+                    Dim InsertBeforeThisOne As Integer = OtherSequenceProps.Count
                     Dim SequenceEntry As WorkItem
                     Dim iEntry As Integer
                     For iEntry = 0 To ImplementationWork.ParentSequenceProperties.Count - 1
