@@ -267,8 +267,10 @@ Public MustInherit Class ActivityProperties
             If ParentActivityGroupProperties Is Nothing Then
                 Return MyBase.IsUsingDefaultDates
             End If
-            ' Only the lags are compared. The linkage choice does not change the result.
+            ' Both the linkages and the lags are compared with their defaults.
             If ParentActivityGroupProperties.IsUsingDefaultDates AndAlso
+                    StartLinkage = LinkageToGroup.ToGroupStart AndAlso
+                    CompletionLinkage = LinkageToGroup.ToGroupEnd AndAlso
                     CompletionLag = 0 AndAlso
                     StartLag = 0 Then
                 Return True
