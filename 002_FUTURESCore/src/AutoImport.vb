@@ -16,6 +16,7 @@ Public Class AutoImport
 
     <XmlIgnore>
     Public Property ModelToApplyTo As Model
+    Private ReadOnly appliedQueries As New Dictionary(Of AutoImportItem, (Original As String, Applied As String))
     Public Sub SaveToXMLFile(filename As String)
         XMLUtilities.SerializeToXMLFile(Me, filename, "")
     End Sub
@@ -73,8 +74,14 @@ Public Class AutoImport
             xImport.SelectedScenarioName = OverridingSelectedScenarioName
         End If
         If Not String.IsNullOrWhiteSpace(SQLWhereClause) Then
-            ' The clause is added to the item's current query after a single space.
-            xImport.SourceQueryOrRange = xImport.SourceQueryOrRange & " " & Trim(SQLWhereClause)
+            ' The clause is added after a single space to the item's query as it was before any earlier run added one.
+            Dim baseQuery As String = xImport.SourceQueryOrRange
+            Dim previous As (Original As String, Applied As String)
+            If appliedQueries.TryGetValue(xImport, previous) AndAlso previous.Applied = baseQuery Then
+                baseQuery = previous.Original
+            End If
+            xImport.SourceQueryOrRange = baseQuery & " " & Trim(SQLWhereClause)
+            appliedQueries(xImport) = (baseQuery, xImport.SourceQueryOrRange)
         End If
 
     End Sub
