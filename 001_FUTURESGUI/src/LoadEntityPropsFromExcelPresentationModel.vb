@@ -1319,7 +1319,7 @@ Public Class LoadEntityPropsFromExcelPresentationModel
                 ' EntityInModel. An unqualified name gets the namespace put in front. For example,
                 ' "Well" becomes that namespace followed by ".Well".
                 If .SelectedEntityTypeName.StartsWith("FUTURE.", StringComparison.OrdinalIgnoreCase) Then
-                    .SelectedEntityTypeName = .SelectedEntityTypeName.Replace("FUTURE.", [nameSpace] & ".")
+                    .SelectedEntityTypeName = [nameSpace] & "." & .SelectedEntityTypeName.Substring("FUTURE.".Length)
                 Else
                     .SelectedEntityTypeName = [nameSpace] & "." & .SelectedEntityTypeName
                 End If

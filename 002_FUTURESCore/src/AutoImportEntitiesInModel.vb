@@ -188,7 +188,7 @@ Public Class AutoImportEntitiesInModel
         Dim entType As Type = baseAsm.GetType(typeName, throwOnError:=False, ignoreCase:=True)
         If entType Is Nothing Then
             If typeName.StartsWith("FUTURE.", StringComparison.OrdinalIgnoreCase) Then
-                typeName = typeName.Replace("FUTURE.", baseNS & ".")
+                typeName = baseNS & "." & typeName.Substring("FUTURE.".Length)
             Else
                 typeName = baseNS & "." & typeName
             End If
@@ -238,6 +238,11 @@ Public Class AutoImportEntitiesInModel
                     ' The index is zero-based. Throwing stops the import, and rows handled before
                     ' this one keep their changes.
                     Dim rowIdx = m_sourceDT.Rows.IndexOf(row)
+                    If groupUndo.LowerEdits.Count > 0 Then
+                        groupUndo.SubmitGroupToDbForUndoChanges()
+                    Else
+                        groupUndo.Delete()
+                    End If
                     Throw New FUTUREException($"The scenario '{scenarioName}' in row {rowIdx} was not found or is not editable.")
                 End If
             End If
@@ -292,7 +297,7 @@ Public Class AutoImportEntitiesInModel
         End If
 
         For Each propName In MappedPropertyNames
-            If String.Equals("<Ignore>", propName) Then
+            If String.Equals("<Ignore>", propName, StringComparison.OrdinalIgnoreCase) Then
                 Continue For
             End If
             Dim propInfo As Reflection.PropertyInfo = pmType.GetProperty(propName, Reflection.BindingFlags.IgnoreCase Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public)
