@@ -332,7 +332,9 @@ Public Class MapLabel
 		' Always call mybase first in copy settings.
 		MyBase.CopySettingsTo(AnotherEntityInRun)
 		Dim Lab As MapLabel = AnotherEntityInRun
-		Lab.textFont = textFont
+		If Not Lab.textFont.Equals(textFont) Then
+			Lab.textFont = CType(textFont.Clone(), Font)
+		End If
 		Lab.textHorizontalAlignment = textHorizontalAlignment
 		Lab.textVerticalAlignment = textVerticalAlignment
 		Lab.ShapeID = ShapeID
@@ -410,8 +412,10 @@ Public Class MapLabel
 		End Get
 		Set(ByVal value As Font)
 			If Not m_Font.Equals(value) Then
+				Dim oldFont As Font = m_Font
 				m_Font = value
 				NotifyPropertyChanged("textFont")
+				oldFont.Dispose()
 			End If
 		End Set
 	End Property
@@ -680,7 +684,11 @@ Public Class MapLabel
 		If MapFontIsItalic Then
 			MapFontStyle = MapFontStyle Or FontStyle.Italic
 		End If
-		Me.textFont = New Font(MapFontFamilyName, MapFontSizeInPoints, MapFontStyle)
+		Dim loadedFont As New Font(MapFontFamilyName, MapFontSizeInPoints, MapFontStyle)
+		Me.textFont = loadedFont
+		If Not Me.textFont Is loadedFont Then
+			loadedFont.Dispose()
+		End If
 		Dim tempAlignment As StringAlignment = StringAlignment.Center ' default value.
 		If [Enum].TryParse(Of StringAlignment)(RemoveDBNullsFromString(RS.Fields("TextAlignment").Value, "Center"), True, tempAlignment) Then
 			textHorizontalAlignment = tempAlignment
