@@ -84,7 +84,9 @@ Public Class Category
                     item.SetCategoryToNothing(m_ParentCategorisation)
                 Next
 
-                m_ParentCategorisation.Categories.Remove(Me)
+                If m_ParentCategorisation IsNot Nothing Then
+                    m_ParentCategorisation.Categories.Remove(Me)
+                End If
                 m_ParentCategorisation = value
                 m_ParentCategorisation.Categories.Add(Me)
             End If
