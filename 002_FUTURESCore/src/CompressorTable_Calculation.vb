@@ -73,7 +73,7 @@ Partial Class Node
                         ' gives 0.25. A negative ratio fails the next test and stops the
                         ' setup.
                         BhpThpRatioArray(i) = 1 / CompressionRatios.Item(i)
-                        If Not (BhpThpRatioArray(i) > 0) Then
+                        If Not (BhpThpRatioArray(i) > 0) OrElse Double.IsInfinity(BhpThpRatioArray(i)) Then
                             Dim newLogEntry As New LogEntry
                             With newLogEntry
                                 .EntryType = LogEntryTypes.Calculation_Error
