@@ -127,6 +127,13 @@ Public Class Connector
             ' Assigning the node already held does nothing, so a node's Connectors list never gets
             ' this connector twice.
             If Not (ParentNode_NEW Is m_SourceNode) Then
+                If Not (ParentNode_NEW Is Nothing) Then
+                    ' Only a production-network node may be a source; any other node throws.
+                    If ParentNode_NEW.ParentNetwork.NetworkType <> NetworkTypeList.ftProduction Then
+                        Throw New System.ApplicationException(ParentNode_NEW.Name & " - a Source Node must be in a Production Network. ")
+                    End If
+                End If
+
                 '
                 ' End old relationship.
                 '
@@ -139,12 +146,7 @@ Public Class Connector
                 ' Start new relationship.
                 '
                 If Not (ParentNode_NEW Is Nothing) Then
-                    ' Only a production-network node may be a source; any other node throws.
-                    If ParentNode_NEW.ParentNetwork.NetworkType <> NetworkTypeList.ftProduction Then
-                        Throw New System.ApplicationException(ParentNode_NEW.Name & " - a Source Node must be in a Production Network. ")
-                    Else
-                        ParentNode_NEW.Connectors.Add(Me)
-                    End If
+                    ParentNode_NEW.Connectors.Add(Me)
                 End If
                 m_SourceNode = ParentNode_NEW
 
@@ -175,6 +177,14 @@ Public Class Connector
         End Get
         Set(ByVal ChildNode_NEW As Node)
             If Not (ChildNode_NEW Is m_EndNode) Then
+                If Not (ChildNode_NEW Is Nothing) Then
+                    ' Any node outside a production network may be an end; a production node
+                    ' throws.
+                    If ChildNode_NEW.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
+                        Throw New System.ApplicationException(ChildNode_NEW.Name & " - an End Node must be in an injection Network. ")
+                    End If
+                End If
+
                 '
                 ' End old relationship.
                 '
@@ -187,13 +197,7 @@ Public Class Connector
                 ' Start new relationship.
                 '
                 If Not (ChildNode_NEW Is Nothing) Then
-                    ' Any node outside a production network may be an end; a production node
-                    ' throws.
-                    If ChildNode_NEW.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
-                        Throw New System.ApplicationException(ChildNode_NEW.Name & " - an End Node must be in an injection Network. ")
-                    Else
-                        ChildNode_NEW.Connectors.Add(Me)
-                    End If
+                    ChildNode_NEW.Connectors.Add(Me)
                 End If
                 m_EndNode = ChildNode_NEW
 
