@@ -365,7 +365,7 @@ Public Class Curb
             Return EntityForModification.Name
         End Get
         Set(ByVal Value As String)
-            Dim ParentNode As Node = ParentModel.NodeFoundFromName(NameOfParentNode, True, False)
+            Dim ParentNode As Node = ParentModel.NodeFoundFromName(Value, True, False)
 
             If ParentNode Is Nothing Then
                 Throw New ApplicationException("Cannot find the node '" & Value & "' which is specified as the ParentNode of the Curb '" & Name & "'. ")
