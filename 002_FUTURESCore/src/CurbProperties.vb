@@ -87,7 +87,7 @@ Public Class CurbProperties
         Select Case Now
             Case Is < ImplementationDate
                 Return 0.0R
-            Case Is > TerminationDate
+            Case Is >= TerminationDate
                 Return 1.0R
             Case Else
                 Return (Now - ImplementationDate).TotalSeconds / (TerminationDate - ImplementationDate).TotalSeconds
