@@ -220,6 +220,7 @@ Public Class DatabaseCompositionProfile
                     .Item(i)(IndexOfTimeStepInResampled) = CompositionArrays(i)(TimeStep)
                 Next
             End With
+            ResampledDbProfile.m_NoDataFound = False
         End If
     End Sub
 
