@@ -248,6 +248,7 @@ Public Class DatabaseFolder
             ' stored.
             dbs = New DatabaseSpreadsheet(Database)
         End While
+        RS.Close()
     End Sub
     Public ReadOnly Property DbSpreadsheets() As List(Of DatabaseSpreadsheet)
         Get
@@ -288,6 +289,7 @@ Public Class DatabaseFolder
             ' A fresh instance per row, for the same reason as the spreadsheets loop.
             dbp = New DatabasePipeline(Database)
         End While
+        RS.Close()
     End Sub
 
     Public ReadOnly Property DbRuns() As List(Of DatabaseRun)
@@ -314,6 +316,7 @@ Public Class DatabaseFolder
             Database.AddOrUpdateDatabaseRunsDictionary(DatabaseRun) 'add or update Databaserun in Database's run dictionary
             RS.MoveNext()
         End While
+        RS.Close()
     End Sub
     Friend Sub RefreshDbImages()
         m_DbImages.Clear()
@@ -331,6 +334,7 @@ Public Class DatabaseFolder
             ' A fresh instance per row, for the same reason as the spreadsheets loop.
             dbi = New DatabaseImage(Database)
         End While
+        RS.Close()
     End Sub
     Friend Sub RefreshDbAutoImports()
         m_DbAutoImports.Clear()
@@ -347,6 +351,7 @@ Public Class DatabaseFolder
             ' A fresh instance per row, for the same reason as the spreadsheets loop.
             dbai = New DatabaseAutoImport(Database)
         End While
+        RS.Close()
     End Sub
 
 
@@ -539,7 +544,7 @@ Public Class DatabaseFolder
             End If
             m_Name = NewName
             UpdatePropertiesInDatabase()
-            ParentFolder.Folders?.Sort()
+            ParentFolder?.Folders?.Sort()
         End If
     End Sub
 
@@ -571,11 +576,11 @@ Public Class DatabaseFolder
     Public Overrides Function Paste(DestinationFolder As DatabaseFolder) As DatabaseItem
         ' Only a cut within the same database is a move. A copy, or a cut into another database,
         ' rebuilds the folder and its contents under the destination.
+        'Error message if the destination folder is this folder or lies within it
+        If DestinationFolder Is Me OrElse DestinationFolder.IsDescendantOf(Me) Then
+            Throw New ApplicationException("Cannot paste folder '" & Name & "' into folder '" & DestinationFolder.Name & "', since the latter is contained within the former.")
+        End If
         If Database.Address = DestinationFolder.Database.Address And CutCopyStatus = CutCopyStates.ftCut Then
-            'Error message if the destination folder is this folder or lies within it
-            If DestinationFolder Is Me OrElse DestinationFolder.IsDescendantOf(Me) Then
-                Throw New ApplicationException("Cannot paste folder '" & Name & "' into folder '" & DestinationFolder.Name & "', since the latter is contained within the former.")
-            End If
             ChangeParentFolder(DestinationFolder)
             Return Me
         Else
