@@ -117,14 +117,17 @@ Partial Public Class DatabaseImage
   End Function
 
   Public Function GetThumbnail(width As Integer, height As Integer) As Drawing.Image
-    Dim ImgWithThumb As Drawing.Image = GetImage()
-    Dim thumbnailCallback As New Image.GetThumbnailImageAbort(AddressOf Me.ThumbnailCallback)
-    Dim myThumbnail As Image
-    If ImgWithThumb IsNot Nothing Then
-      myThumbnail = ImgWithThumb.GetThumbnailImage(width, height, thumbnailCallback, System.IntPtr.Zero)
-    Else
+    Dim ImgBytes As Byte() = ImageFile
+    If ImgBytes Is Nothing Then
       Return Nothing
     End If
+    Dim thumbnailCallback As New Image.GetThumbnailImageAbort(AddressOf Me.ThumbnailCallback)
+    Dim myThumbnail As Image
+    Using MS As New MemoryStream(ImgBytes)
+      Using ImgWithThumb As Drawing.Image = Image.FromStream(MS)
+        myThumbnail = ImgWithThumb.GetThumbnailImage(width, height, thumbnailCallback, System.IntPtr.Zero)
+      End Using
+    End Using
     Return myThumbnail
   End Function
 
