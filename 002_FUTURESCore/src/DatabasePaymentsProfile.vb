@@ -55,7 +55,7 @@ Public Class DatabasePaymentsProfile
         End If
         ' When the parent set groups all entities, grouping by date sums every entity's amounts on
         ' the same date.
-        Sqlstr = Sqlstr & " GROUP BY DatePoint"
+        Sqlstr = Sqlstr & " GROUP BY DatePoint ORDER BY DatePoint"
 
         DT = ParentSet.ParentRun.Database.OpenDataTable(Sqlstr, Nothing)
         ' No rows gives -1, so the arrays are empty and UpperBound is -1.
