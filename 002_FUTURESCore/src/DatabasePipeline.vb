@@ -304,12 +304,12 @@ Public Class DatabasePipeline
 
 
             Me.WFR_defn = ChooseText(True, linebuffer, "WOR", "WCT", "WGR")
-            Me.GFR_defn = ChooseText(True, linebuffer, "GOR", "GLR", "OGR", "LGR")
+            Me.GFR_defn = ChooseText(True, linebuffer, "GOR", "OGR", "LGR", "GLR")
         ElseIf VFPTableType = VFPTableTypes.Inj Then
             ' Injection tables need only FLO. WFR and GFR may come back "".
             Me.FLO_defn = ChooseText(True, linebuffer, "WAT", "GAS")
             Me.WFR_defn = ChooseText(False, linebuffer, "WOR", "WCT", "WGR")
-            Me.GFR_defn = ChooseText(False, linebuffer, "GOR", "GLR", "OGR", "LGR")
+            Me.GFR_defn = ChooseText(False, linebuffer, "GOR", "OGR", "LGR", "GLR")
         Else
             Throw New ApplicationException("Unrecognised type of VFP table. Please contact support - tel +44 20 7946 0000 or email support@vendor.example. ")
         End If
