@@ -270,7 +270,7 @@ Partial Public Class DatabaseProductionProfile
             FuelOil.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("FuelOilPerCalendarDay").Value, FuelOil01)
             Flare.RatePerCalendarDay(j) = RemoveDBNulls(RS.Fields("FlarePerCalendarDay").Value, Flare01)
             ' The default uptime is operating days over calendar days: 15 of 30 gives 0.5.
-            UptimeFraction(j) = RemoveDBNulls(RS.Fields("UptimeFraction").Value, DeltaDaysOper / Days01)
+            UptimeFraction(j) = RemoveDBNulls(RS.Fields("UptimeFraction").Value, If(j < UB, DeltaDaysOper / Days01, 0))
 
             ' This flag is only ever cleared here, so the caller must set it True beforehand. It
             ' stays True only if every stored rate, for every record but the last, matches the
