@@ -160,7 +160,7 @@ Partial Public Class DatabaseProductionProfile
 		If WellInParentModel Is Nothing = False Then
 			Dim AnswerCategorisation As Categorisation = WellInParentModel.ParentModel.CategorisationFoundFromName(ForCategorisation, False)
 
-			If ForCategorisation Is Nothing = False Then
+			If AnswerCategorisation Is Nothing = False Then
 
 				Dim CatObj As Category = WellInParentModel.GetDirectOrInheritedCategory(AnswerCategorisation)
 				If CatObj Is Nothing = False Then Return CatObj.Name
