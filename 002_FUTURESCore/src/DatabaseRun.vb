@@ -372,7 +372,9 @@ Public Class DatabaseRun
         Set(value As String)
             Dim sql As String = "UPDATE Runs SET ParentRun = '" & value & "' WHERE Run = '" & ID & "'"
             Database.Execute(sql)
+            m_ParentRunID = value
             m_ParentRun = Nothing
+            m_ParentRunAlreadySearchedFor = False
         End Set
     End Property
 
@@ -457,6 +459,7 @@ Public Class DatabaseRun
                                 SqlPart = SqlPart & ", '" & subrun.ID & "'"
                             End If
                         Next
+                        If foundFirstSubrun = False Then SqlPart = "('" & ID & "'"
                     Else
                         IdsSql = "'" & ParentRunID & "'"
                         SqlPart = "('" & ID & "'"
@@ -581,6 +584,7 @@ Public Class DatabaseRun
                 newDbRun.SetParentRun(Me)
                 rs.MoveNext()
             Loop
+            rs.Close()
         End If
         Return result
     End Function
@@ -1406,8 +1410,8 @@ Public Class DatabaseRun
     End Property
 
     Public Overloads Sub DeleteFromDatabase(SetDBFlag_AlwaysUseAdminPrivilegesToForceDeletionOfWriteProtectedRuns As Boolean)
-        DeleteFromDatabase()
         Database.AlwaysUseAdminPrivilegesToForceDeletionOfWriteProtectedRuns = SetDBFlag_AlwaysUseAdminPrivilegesToForceDeletionOfWriteProtectedRuns
+        DeleteFromDatabase()
     End Sub
 
     Public Overrides Sub DeleteFromDatabase()
