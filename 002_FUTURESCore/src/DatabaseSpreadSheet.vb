@@ -78,10 +78,13 @@ Public Class DatabaseSpreadsheet
         ' The file column is read only here, not in SqlFieldsForReadPropertiesFromDatabase, so
         ' loading properties doesn't pull the whole file.
         RS = Database.OpenReadOnlyRecordSet("SELECT ExcelFile FROM Spreadsheets WHERE SpreadsheetID = '" & Replace(m_ID, "'", "''") & "'")
-        If RS.EOF = False Then
-            m_ExcelBytes = RS.Fields("ExcelFile").Value
-        End If
-        RS.Close()
+        Try
+            If RS.EOF = False Then
+                m_ExcelBytes = RS.Fields("ExcelFile").Value
+            End If
+        Finally
+            RS.Close()
+        End Try
         RS = Nothing
     End Sub
 
@@ -135,8 +138,14 @@ Public Class DatabaseSpreadsheet
             ' accesses reuse that path until DeleteTemporaryFile clears it. The file carries
             ' the temp-file name and extension, not FileExtension.
             If m_LocationOfTemporaryFile = "" Then
-                m_LocationOfTemporaryFile = IO.Path.GetTempFileName
-                WriteSpreadsheetToFile(m_LocationOfTemporaryFile)
+                Dim TempPath As String = IO.Path.GetTempFileName
+                Try
+                    WriteSpreadsheetToFile(TempPath)
+                Catch
+                    System.IO.File.Delete(TempPath)
+                    Throw
+                End Try
+                m_LocationOfTemporaryFile = TempPath
             End If
             Return m_LocationOfTemporaryFile
         End Get
