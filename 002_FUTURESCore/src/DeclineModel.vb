@@ -224,7 +224,7 @@ Public MustInherit Class DeclineModel : Implements IDisposable
       ' cumulative, so a last cumulative of 50000 gives 1e6.
       Dim Slope1 As Double = (yArray_dQ_dX(EndIndex) - yArray_dQ_dX(0)) / (xval1 - xArray_Cum(0))
       Dim Intercept1 As Double = yArray_dQ_dX(0) - Slope1 * xArray_Cum(0)
-      If Intercept1 < 0.0 Then
+      If Slope1 < 0.0 And Intercept1 > 0.0 Then
         Dim LikelyMinimumPoint As Double = -Intercept1 / Slope1
         m_UpperBoundOnUrForAutofit = xval1 + 3.0 * (LikelyMinimumPoint - xval1)
       Else
