@@ -359,9 +359,9 @@ Public Class DeclineModel_Gas
         Dim CumOilSincePlateauEnd As Double = CumulativeOil - CumOilAtPlateauEnd
         Dim CumGasSincePlateauEnd As Double
         Dim m As Double = Cgr_m
-        Dim c As Double = Cgr_c
-        ' Before plateau end, or on a flat trend, the ratio is constant. With m = 0, Cgr_c equals
-        ' Cgr_Initial, so this matches the linear branch of CumOilSincePlateauEnd. A zero
+        Dim c As Double = Cgr_Initial
+        ' Before plateau end, or on a flat trend, the ratio is constant. With m = 0, the ratio is
+        ' c, so this matches the linear branch of CumOilSincePlateauEnd. A zero
         ' Cgr_Initial makes this division infinite or NaN.
         If CumOilSincePlateauEnd <= 0 Or m = 0 Then
             CumGasSincePlateauEnd = CumOilSincePlateauEnd / Cgr_Initial
@@ -374,8 +374,8 @@ Public Class DeclineModel_Gas
             End If
             ' Solves 0.5*m*x² + c*x = y (the integral in CumOilSincePlateauEnd) for the gas
             ' cumulative x. The root sign follows c, so the result tends to y / c as m approaches
-            ' zero. Example: m = -0.5, c = 60, y = 575 gives sqrt(3600 - 575) = 55 and x = (-60 +
-            ' 55) / -0.5 = 10. A negative discriminant gives NaN.
+            ' zero. Example: m = -0.5, c = 50, y = 475 gives sqrt(2500 - 475) = 45 and x = (-50 +
+            ' 45) / -0.5 = 10. A negative discriminant gives NaN.
             CumGasSincePlateauEnd = (-c + Factor * Math.Sqrt(c * c + 2 * m * CumOilSincePlateauEnd)) / m
         End If
         MoveToPointOnCurves_CumHC(CumHydrocarbonAtPlateauEnd + CumGasSincePlateauEnd)
@@ -383,21 +383,21 @@ Public Class DeclineModel_Gas
 
 #Region " Cumulatives "
     Private Function CumWaterSincePlateauEnd(CumGasSincePlateauEnd As Double) As Double
-        ' Same integral for water, using the WGR slope and intercept. Before plateau end, the
+        ' Same integral for water, using the WGR slope and Wgr_Initial. Before plateau end, the
         ' ratio is held at Wgr_Initial.
         If CumGasSincePlateauEnd >= 0 Then
-            Return CumGasSincePlateauEnd * (0.5 * Wgr_m * CumGasSincePlateauEnd + Wgr_c)
+            Return CumGasSincePlateauEnd * (0.5 * Wgr_m * CumGasSincePlateauEnd + Wgr_Initial)
         Else
             Return Wgr_Initial * CumGasSincePlateauEnd
         End If
     End Function
 
     Private Function CumOilSincePlateauEnd(CumGasSincePlateauEnd As Double) As Double
-        ' Integral of the linear ratio m*x + c from zero to x. With m = -0.5, c = 60 and x = 10,
-        ' the cumulative is 10 * (-2.5 + 60) = 575. Before plateau end, the ratio is held at
+        ' Integral of the linear ratio m*x + Cgr_Initial from zero to x. With m = -0.5, Cgr_Initial = 50
+        ' and x = 10, the cumulative is 10 * (-2.5 + 50) = 475. Before plateau end, the ratio is held at
         ' Cgr_Initial.
         If CumGasSincePlateauEnd >= 0 Then
-            Return CumGasSincePlateauEnd * (0.5 * Cgr_m * CumGasSincePlateauEnd + Cgr_c)
+            Return CumGasSincePlateauEnd * (0.5 * Cgr_m * CumGasSincePlateauEnd + Cgr_Initial)
         Else
             Return Cgr_Initial * CumGasSincePlateauEnd
         End If
@@ -558,6 +558,7 @@ Public Class DeclineModel_Gas
             If Me.CgrWgrStartOption = ParameterSpecification.HonorLastPriorWellTest Then
                 PriorProfile = .LastWellTestPriorToStart
             End If
+            If PriorProfile Is Nothing Then Return Double.NaN
             With PriorProfile
                 If .NoDataFound Then Return Double.NaN
                 ' Index 0 is the first entry of the prior profile. Its cumulative gas anchors both
@@ -626,6 +627,7 @@ Public Class DeclineModel_Gas
             If Me.CgrWgrStartOption = ParameterSpecification.HonorLastPriorWellTest Then
                 PriorProfile = .LastWellTestPriorToStart
             End If
+            If PriorProfile Is Nothing Then Return Double.NaN
             With PriorProfile
                 If .NoDataFound Then Return Double.NaN
                 ' A zero gas rate returns a CGR of zero rather than NaN. Callers therefore treat
@@ -690,6 +692,7 @@ Public Class DeclineModel_Gas
             If Me.CgrWgrStartOption = ParameterSpecification.HonorLastPriorWellTest Then
                 PriorProfile = .LastWellTestPriorToStart
             End If
+            If PriorProfile Is Nothing Then Return Double.NaN
             With PriorProfile
                 If .NoDataFound Then Return Double.NaN
                 ' A zero gas rate returns a WGR of zero rather than NaN, so the point still counts
