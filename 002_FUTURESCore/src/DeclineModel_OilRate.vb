@@ -43,7 +43,7 @@ Public Class DeclineModel_OilRate
 				' The 0.5 averages the initial and current liquid rates across the
 				' post-plateau oil.
 				Dim CumLiquidAfterPlateau = 0.5 * Me.CumHydrocarton_AmountAfterPlateau * (Me.ParentOilWaterDeclineModel.LiquidRate + Me.ParentOilWaterDeclineModel.LiquidRate_Initial)
-				Return CumLiquidDuringPlateau - CumLiquidAfterPlateau
+				Return CumLiquidDuringPlateau + CumLiquidAfterPlateau
 			Else
 				Throw New NotImplementedException("Unexpected type of decline liquid calculation. Please contact Evvezo - tel 555-0100 or email future@support.example. ")
 			End If
@@ -85,7 +85,7 @@ Public Class DeclineModel_OilRate
 					Dim LiquidRate_Initial = .LiquidRate_Initial
 					Dim c = -CumLiquidAfterPlateau
 					Dim t = (-LiquidRate_Initial + Math.Sqrt(LiquidRate_Initial * LiquidRate_Initial - 4 * LiquidTrend * c)) / (2 * LiquidTrend)
-					Call Me.MoveToPointOnCurves_CumHC(CumLiquidAfterPlateau + Me.CumHydrocarbonAtPlateauEnd)
+					Call Me.MoveToPointOnCurves_CumHC(t + Me.CumHydrocarbonAtPlateauEnd)
 				End With
 			End If
 		End If
