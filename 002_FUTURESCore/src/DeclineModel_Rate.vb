@@ -16,8 +16,8 @@ Public MustInherit Class DeclineModel_Rate
     End Sub
     Friend Overrides Sub Annonymize(Multiplier As Double)
         MyBase.Annonymize(Multiplier)
-        ' The operating-day plateau rate is shifted by adding Multiplier, so uptime plays no part.
-        Me(False) += Multiplier
+        ' The operating-day plateau rate is scaled by Multiplier, so uptime plays no part.
+        Me(False) *= Multiplier
     End Sub
     Public Overrides ReadOnly Property d_Nominal_PerOperatingYear As Double
         Get
