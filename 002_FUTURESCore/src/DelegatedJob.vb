@@ -23,6 +23,7 @@ Public Class DelegatedJob
    Private ReadOnly m_msg_separator As String = Environment.NewLine & Environment.NewLine
 
    Private m_messageUpdateBusy As Boolean = False
+   Private ReadOnly m_messageLock As New Object()
    Private m_lastWrittenCount As Integer = 0
    Private m_sqlUpdate As JobRecordSqlUpdaterV2
 
@@ -244,10 +245,12 @@ Public Class DelegatedJob
       ' Callers wait here by polling the flag every 50 ms. The Finally below clears the flag even
       ' when the upload throws, so later messages are not blocked.
       While True
-         If Not m_messageUpdateBusy Then
-            m_messageUpdateBusy = True
-            Exit While
-         End If
+         SyncLock m_messageLock
+            If Not m_messageUpdateBusy Then
+               m_messageUpdateBusy = True
+               Exit While
+            End If
+         End SyncLock
          Threading.Thread.Sleep(50)
       End While
 
@@ -264,7 +267,9 @@ Public Class DelegatedJob
             m_lastWrittenCount = stackCount
          End If
       Finally
-         m_messageUpdateBusy = False
+         SyncLock m_messageLock
+            m_messageUpdateBusy = False
+         End SyncLock
       End Try
 
    End Sub
@@ -700,6 +705,7 @@ Public Class DelegatedJob
          m_NumberOfCases = .NumberOfEnabledCalculationCases
          m_ReportStepsPerCase = .TimeSteps.NumberOfPrimarySteps
          m_Cases_X_ReportSteps = m_NumberOfCases * m_ReportStepsPerCase
+         m_CaseReportStepsStarted = 0.0
          ' The time estimate is measured from here.
          m_TimeAtStartOfFirstReportStep = Now
 
@@ -827,7 +833,7 @@ Public Class DelegatedJob
          SendMessage($"Successfully opened '{originalModelLongName}' for update.")
 
          UpdateLogFileOnJobsTable(calcModel(False))
-         sw.Start()
+         sw.Restart()
 
          ' Open the AutoImport
          ct.ThrowIfCancellationRequested()
