@@ -137,7 +137,7 @@ Public Class DifferenceForecast
         End Get
         Set(ByVal value As Integer)
             With ParentModel.DifferenceForecasts
-                If value >= 0 AndAlso value <= .Count Then
+                If value >= 0 AndAlso value < .Count Then
                     .Remove(Me)
                     .Insert(value, Me)
                 End If
