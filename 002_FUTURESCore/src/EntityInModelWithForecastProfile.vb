@@ -951,12 +951,12 @@ Public MustInherit Class EntityInModelWithForecastProfile
                             ResultsProfile.Composition.CompositionArrays.Gas_SpecificGravity(TimeIndexPrevious) += (.Gas_SpecificGravity(TimeIndexPrevious) * ProductionFromWellGasIncrement)
                         End With
                     End If
-                    If OilProductionIncrement > 0 Then
-                        'Attend to the Oil Specific Gravity
-                        ProductionFromWellOilIncrement = Node_Weight_Pair.Value.Oil * (ProfileForReferenceFluid.Oil.Cumulative(TimeIndex) - ProfileForReferenceFluid.Oil.Cumulative(TimeIndexPrevious)) / OilProductionIncrement
-                        If ProductionFromWellOilIncrement > 0 Then _
-                            ResultsProfile.Composition.CompositionArrays.Oil_SpecificGravity(TimeIndexPrevious) += (Node_Weight_Pair.Key.ResultsProfile.Composition.CompositionArrays.Oil_SpecificGravity(TimeIndexPrevious) * ProductionFromWellOilIncrement)
-                    End If
+                End If
+                If OilProductionIncrement > 0 Then
+                    'Attend to the Oil Specific Gravity
+                    ProductionFromWellOilIncrement = Node_Weight_Pair.Value.Oil * (ProfileForReferenceFluid.Oil.Cumulative(TimeIndex) - ProfileForReferenceFluid.Oil.Cumulative(TimeIndexPrevious)) / OilProductionIncrement
+                    If ProductionFromWellOilIncrement > 0 Then _
+                        ResultsProfile.Composition.CompositionArrays.Oil_SpecificGravity(TimeIndexPrevious) += (Node_Weight_Pair.Key.ResultsProfile.Composition.CompositionArrays.Oil_SpecificGravity(TimeIndexPrevious) * ProductionFromWellOilIncrement)
                 End If
 
 
