@@ -481,9 +481,10 @@ Public MustInherit Class Entity
         End Try
     End Function
     Friend Overridable Sub ReadPropertiesFromRecordSet(RS As FutureRecordSet, RunID As String, DatabaseToRead As FUTUREDatabase)
-        ' The flag is cleared only at the end, so an exception partway through leaves it True
-        ' and leaves the properties read so far already set.
+        ' The flag is cleared at the end even when an exception occurs partway through, which
+        ' leaves the properties read so far already set.
         m_IsReadingFromDatabaseQuery = True
+        Try
         Dim PropertyInformationArray As System.Reflection.PropertyInfo()
 
         PropertyInformationArray = Me.GetType.GetProperties()
@@ -525,7 +526,7 @@ Public MustInherit Class Entity
                                    PropertyInformation.PropertyType Is GetType(System.Int64) Then
                                 ' CInt throws OverflowException for stored values outside the
                                 ' Int32 range.
-                                PropertyInformation.SetValue(Me, CInt(FieldValue), Nothing)
+                                PropertyInformation.SetValue(Me, System.Convert.ChangeType(CInt(FieldValue), PropertyInformation.PropertyType), Nothing)
                             End If
 
                     End Select
@@ -533,7 +534,9 @@ Public MustInherit Class Entity
                 End If
             Next
         Next
-        m_IsReadingFromDatabaseQuery = False
+        Finally
+            m_IsReadingFromDatabaseQuery = False
+        End Try
     End Sub
     Friend ReadOnly Property IsReadingFromDatabaseQuery As Boolean
         Get
@@ -574,7 +577,7 @@ Public MustInherit Class Entity
         ' Quotes are doubled inside both literals, so a name A'1 is sent as 'A''1'.
         SQL = "SELECT * FROM " & DatabaseTableName() & " WHERE Run = " & "'" & Replace(DBrun.ID, "'", "''") & "' AND " & DatabaseFieldHoldingName() & " = " & "'" & Replace(Name, "'", "''") & "'"
         RS = DBrun.Database.OpenReadOnlyRecordSet(SQL)
-
+        Try
         ' When several rows match, only the current one is read.
         If RS.EOF = False Then
             ReadPropertiesFromRecordSet(RS, DBrun.ID, DBrun.Database)
@@ -582,8 +585,10 @@ Public MustInherit Class Entity
         Else
             RestorePropertiesFromDatabaseRun = False
         End If
-        RS.Close()
-        RS = Nothing
+        Finally
+            RS.Close()
+            RS = Nothing
+        End Try
     End Function
     Friend Overridable Function DatabaseFieldHoldingName() As String
         DatabaseFieldHoldingName = "Name"
@@ -613,6 +618,7 @@ Public MustInherit Class EntityInScenario
     ''' entity's ScenarioEntities.
     ''' </summary>
     Friend Sub New(Parent_Scenario As Scenario, ParentMsEntity As EntityInModel)
+        m_IsExampleInstance = False
         m_ParentScenario = Parent_Scenario
 
         m_MsEntity = ParentMsEntity
