@@ -293,6 +293,7 @@ Public Class EntityMapGUIModel
                     ErrorCount += 1
                     ' The first failing row stops the whole read with a FUTUREException, and rows
                     ' after it are not processed.
+                    RS.Close()
                     Throw New FUTUREException("Errors encountered while reading map containers", ex)
                 End Try
                 RS.MoveNext()
@@ -323,6 +324,7 @@ Public Class EntityMapGUIModel
 
                 Catch ex As Exception
                     ErrorCount += 1
+                    RS.Close()
                     Throw New FUTUREException("Errors encountered while reading map labels", ex)
                 End Try
                 RS.MoveNext()
