@@ -82,6 +82,9 @@ Public Module ExpressionGetSetModule
             Return value
         End If
 
+        'a nullable target is coerced to its underlying type
+        targetType = If(Nullable.GetUnderlyingType(targetType), targetType)
+
         'Special case: coerces strings to Boolean, Enum, or a numeric type
         If TypeOf value Is String Then
             Dim strVal As String = DirectCast(value, String).Trim()
