@@ -24,9 +24,9 @@ Public Module Extensions
     <Runtime.CompilerServices.Extension> Public Function ToIso8601AutoTruncateTimeString(ByVal DateToFormat As Date) As String
         ' Exactly midnight gives the date alone; otherwise milliseconds are kept.
         If DateToFormat.TimeOfDay.TotalSeconds = 0 Then
-            Return DateToFormat.ToString("yyyy-MM-dd")
+            Return DateToFormat.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
         Else
-            Return DateToFormat.ToString("yyyy-MM-ddTHH:mm:ss.fff")
+            Return DateToFormat.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)
         End If
     End Function
 
@@ -110,7 +110,7 @@ Public Module Extensions
                     sb.Append(groupSeparator)
                 End If
             Next
-            sb.Append(listToAdd.Last())
+            sb.Append(listToAdd(maxNumItemsToAppend - 1))
             If truncated Then
                 sb.Append(".....etc")
             End If
