@@ -453,6 +453,49 @@ Public Class ImportTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 54: activity groups from Excel over a range that runs past the last filled row, as the form's
+    ''' default does: the blank rows are passed over, and a row without a lag gives its activity none.</summary>
+    <Fact>
+    Public Sub CreatesActivityGroupsFromARangeWithBlankRows()
+        WithModel(
+            Sub(M, Db)
+                Dim Well1 = DirectCast(M.EntityFoundFromName(W1), Well)
+                Dim Well2 As New Well(Well1.ParentNode, Well1.ParentReservoir, "W2")
+                Using F As New CreateActivityGroupsFromExcel
+                    F.Show()
+                    F.TextWorkbook.Text = Xlsx({"Drill", W1, 30.0}, {"Drill", "W2"})
+                    F.DataBox.Text = "A1:C5"
+                    Dismissing(Sub() F.CommandButtonOK.PerformClick())
+                End Using
+                Assert.True(Messages.Count = 0, String.Join("|", Messages))
+                Dim Drill = Assert.Single(M.ActivityGroups) ' none named after a blank cell
+                Assert.Equal("Drill", Drill.Name)
+                Assert.Same(Drill, Well1.ActivityGroup) : Assert.Same(Drill, Well2.ActivityGroup)
+                Assert.Equal({30.0, 0.0}, {Well1, Well2}.Select(Function(w) DirectCast(w(M.Scenarios.First), ActivityProperties).CompletionLag))
+            End Sub)
+    End Sub
+
+    ''' <summary>Job 54: category membership from Excel where a well belongs to no category of one categorisation: its
+    ''' cell is empty, and every other cell is still applied.</summary>
+    <Fact>
+    Public Sub AssignsCategoriesFromExcelPassingOverAnEmptyCell()
+        WithModel(
+            Sub(M, Db)
+                Dim Well1 = DirectCast(M.EntityFoundFromName(W1), Well)
+                Dim Well2 As New Well(Well1.ParentNode, Well1.ParentReservoir, "W2")
+                Using F As New CategoryMembershipFromExcel
+                    F.Show()
+                    F.TextWorkbook.Text = Xlsx({"Well", "Area", "Zone"}, {W1, Nothing, "Upper"}, {"W2", "South", "Lower"})
+                    F.DataBox.Text = "A1:C3"
+                    Dismissing(Sub() F.CommandButtonOK.PerformClick())
+                    Assert.True(F.DialogResult = DialogResult.OK, String.Join("|", Messages))
+                End Using
+                Dim Area = M.CategorisationFoundFromName("Area", False), Zone = M.CategorisationFoundFromName("Zone", False)
+                Assert.Null(Well1.GetCategory(Area))
+                Assert.Equal({"Upper", "South", "Lower"}, {Well1.GetCategory(Zone)?.Name, Well2.GetCategory(Area)?.Name, Well2.GetCategory(Zone)?.Name})
+            End Sub)
+    End Sub
+
     ''' <summary>Job 53: "Load properties from Excel" on the active model: wells chosen, a headed range whose columns the
     ''' form maps by their display names (well name, oil constraint), applied to the first scenario.</summary>
     <Fact>
