@@ -244,6 +244,23 @@ Public Class MapTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 47 (issue 28): a group drawn on the map and then dragged to another place, which is stored in its entity.</summary>
+    <Fact>
+    Public Sub DraggingAGroupStoresItsNewPlace()
+        WithNetworkMap(
+            Sub(M, Map, N1, N2)
+                Dim X = Map.DisplayedMap.Nodes.Max(Function(n) n.Bounds.Right) + 100, Y = Map.DisplayedMap.Nodes.Max(Function(n) n.Bounds.Bottom) + 100 ' an empty place
+                Map.DrawGroupOption.Checked = True
+                Answering(Sub() Drag(Map.TabbedDiagramView1, New PointF(X, Y), New PointF(X + 200, Y + 100)), Sub(F) DirectCast(F, EditRunEntityForm).OK_Button.PerformClick())
+                Dim Group = Assert.Single(M.ActiveNetwork.MapModel.MapContainerLabels)
+                Dim P = Map.DisplayedMap.FindNode(Group), Was = P.Bounds
+                Map.SelectOption.Checked = True
+                Answering(Sub() Drag(Map.TabbedDiagramView1, Center(P.Bounds), Center(P.Bounds) + New SizeF(120, 80)))
+                Assert.True(P.Bounds.Left > Was.Left + 100)
+                Assert.Equal(P.Bounds, Group.Bounds)
+            End Sub)
+    End Sub
+
     ''' <summary>An answer to the colour dialog: the colour chosen, then OK.</summary>
     Private Shared Function PickColour(C As Color) As Action(Of Form)
         Return Sub(F)
