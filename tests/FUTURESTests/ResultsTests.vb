@@ -276,6 +276,29 @@ Public Class ResultsTests
     End Sub
 
     <Fact>
+    Public Sub VOLTSExportGivesAShutInWellNoVolumes()
+        ' Job 67 (issue 28): a second well, shut in (uptime 0), exported to VOLTS after the producing well: its rows hold
+        ' no oil, gas or water, while the producing well's rows hold its volumes.
+        Dim ShutIn As Well = Nothing
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim v As New ExportForVOLTS
+                v.Show() : Application.DoEvents()
+                v.futureRunBox.Text = Run.GetProfileRuns.Single.LongName : v.voltsRunBox.Text = "V1"
+                v.okbutton.PerformClick() : Application.DoEvents()
+                M.Database.PauseUntilBackgroundTransactionsExecuted("")
+                Dim Sums = M.Database.OpenDataTable("SELECT EntityName, COUNT(*) AS N, SUM(Oil) + SUM(ProducedGas) + SUM(ProducedWater) AS V FROM ExportForVOLTS GROUP BY EntityName", Nothing).Rows.Cast(Of Data.DataRow).ToDictionary(Function(r) CStr(r(0)))
+                Assert.True(CInt(Sums(ShutIn.Name)(1)) >= 60, String.Join(vbLf, Dialogs))
+                Assert.Equal(0.0, CDbl(Sums(ShutIn.Name)(2)))
+                Assert.True(CDbl(Sums(M.Reservoirs.First.WellSegments.First.Name)(2)) > 0)
+            End Sub,
+            Sub(M)
+                ShutIn = FormsTests.NewWell(M)
+                DirectCast(ShutIn(M.Scenarios(0)), WellProperties).UptimeFactor = 0
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub UncompressProfileWritesTheWellsProfileUncompressed()
         ' Job 71: a model storing its profiles compressed; "Uncompress Profile" opens on its database and run, and with
         ' the well chosen, Uncompress writes the well's forecast profile to CumulativesandPressures, a row a report step.
