@@ -340,6 +340,34 @@ Public Class ImportTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 56 (issue 28): an image stored again under the same name, the overwrite confirmed, from a file that
+    ''' another program holds locked: the import fails, and the image stored first is still in the database.</summary>
+    <Fact>
+    Public Sub AFailedOverwriteKeepsTheStoredImage()
+        WithModel(
+            Sub(M, Db)
+                Dim Png = Path.ChangeExtension(Db.Address, ".png")
+                Using B As New Drawing.Bitmap(4, 4)
+                    B.Save(Png, Drawing.Imaging.ImageFormat.Png)
+                End Using
+                For Each Locked In {False, True}
+                    Using Lock = If(Locked, New FileStream(Png, FileMode.Open, FileAccess.Read, FileShare.None), Nothing),
+                          F As New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.ImageFile)
+                        F.Show()
+                        F.DatabaseBrowseControl.Text = Db.Address
+                        F.FileBrowseControl.Text = Png
+                        F.DBItemBrowseControl.Text = "Logo"
+                        Dismissing(Sub() F.OKButton.PerformClick(), "Yes")
+                    End Using
+                Next
+                Assert.Contains(Messages, Function(x) x.Contains("overwrite the existing item"))
+                Db.PauseUntilBackgroundTransactionsExecuted("")
+                Dim Stored = Db.OpenDataTable("SELECT ImageFile FROM Images WHERE Name = 'Logo'").Rows
+                Assert.Equal(1, Stored.Count)
+                Assert.Equal(File.ReadAllBytes(Png), CType(Stored(0)(0), Byte()))
+            End Sub)
+    End Sub
+
     ''' <summary>An AutoImport file setting W1's oil constraint (a well property, by its presentation model's name) from a
     ''' production database's table; returns its path.</summary>
     Private Shared Function AutoImportFile(Db As FUTUREDatabase) As String
