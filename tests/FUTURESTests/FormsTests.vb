@@ -220,6 +220,30 @@ Public Class FormsTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 32 (issue 28): "abc" typed into a forecast's reserves probability: leaving the cell gives the program's
+    ''' message and keeps the cell current, so no probability of 0 is stored; 0.25 typed then is the forecast's at OK.</summary>
+    <Fact>
+    Public Sub ForecastProbabilityRefusesText()
+        WithModel(
+            Sub(M, GUI)
+                M.AddNewScenario("High").ReservesProbability = 0.9 ' a second scenario with a probability, as Edit Scenarios adds it
+                Using F = Shown(New ForecastsForm(M))
+                    F.addItemButton.PerformClick()
+                    Dim Grid = F.dgvForecasts, Row = Grid.Rows(Grid.Rows.Count - 1), Cell = Row.Cells(8)
+                    For Each Typed In {"abc", "0.25"}
+                        Grid.CurrentCell = Cell
+                        Grid.BeginEdit(True)
+                        Grid.EditingControl.Text = Typed
+                        Grid.CurrentCell = Row.Cells(0)
+                        Assert.Equal(Typed = "abc", Grid.CurrentCell Is Cell)
+                    Next
+                    F.btnOk.PerformClick()
+                End Using
+                Assert.Equal(0.25, M.ForecastDefinitions.Last.ReservesSumProbability, 6)
+                Assert.Contains(Dialogs, Function(x) x.Contains("Please enter a number from 0 to 1"))
+            End Sub)
+    End Sub
+
     ''' <summary>Jobs 36 and 37: a project added in Edit Projects, then a new well cut from the unassigned ones and pasted into it.</summary>
     <Fact>
     Public Sub ProjectIsAddedAndAWellAssignedToIt()
