@@ -493,6 +493,33 @@ Public Class FormsTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 75: Options OK'd with the utility folder in use, typed with a trailing separator, keeps the undo database and its session log.</summary>
+    <Fact>
+    Public Sub OptionsKeepTheSessionLogWhenTheUtilityFolderIsUnchanged()
+        WithModel(
+            Sub(M, GUI)
+                Dim Folder = FUTUREApplication.Instance.UtilityDirectory
+                Dim Marker = "Options test entry " & Guid.NewGuid.ToString
+                ErrorsFromGUI(False, New ApplicationException(Marker), Marker)
+                FUTUREApplication.Instance.DBForUndoChanges.PauseUntilBackgroundTransactionsExecuted("")
+                Try
+                    Through(frmMainV2.Instance.OptionsToolStripButton,
+                        Sub(F As frmOptions)
+                            F.utilityFolderBox.Text = Folder & Path.DirectorySeparatorChar
+                            F.OKbutton.PerformClick()
+                        End Sub)
+                    Using F = New LogOfCurrentSession
+                        F.ReadLog(False)
+                        Shown(F)
+                        Assert.Contains(F.LogDataGridView.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("TextOfEntry").Value).Contains(Marker))
+                    End Using
+                Finally
+                    FUTUREApplication.Instance.UtilityDirectory = Folder
+                    FUTUREApplication.Instance.ReSetPointerForUtilityDatabases()
+                End Try
+            End Sub)
+    End Sub
+
     ''' <summary>Job 76: the session log lists an error just logged; the calculation log of a model never saved says so.</summary>
     <Fact>
     Public Sub SessionLogListsTheLatestEntry()
