@@ -187,6 +187,27 @@ Public Class FileAndExplorerTests
         End Try
     End Sub
 
+    ''' <summary>Job 7: Save of a new model asks for a database; one named with its extension in capitals (.FTRS) is created under that name.</summary>
+    <Fact>
+    Public Sub SavesANewModelIntoADatabaseNamedInCapitals()
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Caps_" & Guid.NewGuid.ToString("N") & ".FTRS")
+        Try
+            Dim M = UI(Function()
+                           Main.NewModelToolStripButton.PerformClick()
+                           Return Main.GetActiveModel(False)
+                       End Function)
+            Main.BeginInvoke(Sub() Main.QuickSaveToolStripButton.PerformClick())
+            Answer("Select Database (each can hold multiple Models)", "Save", FileName)
+            WaitFor(Function() M.Database IsNot FUTUREApplication.Instance.DBForNewRuns)
+            Assert.Equal(FileName, M.Database.Address)
+            Assert.True(File.Exists(FileName))
+        Finally
+            CloseAll()
+            File.Delete(FileName)
+            File.Delete(FileName & ".ftrs")
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Job 3: a .ftrl login to a server that can't be reached (no Oracle or SQL Server runs here) is refused with the
     ''' program's message and no file is written; Cancel ends it.
