@@ -383,6 +383,21 @@ Public Class FileAndExplorerTests
             End Sub)
     End Sub
 
+    ''' <summary>Jobs 91, 92: a folder copied and pasted into itself is refused, and nothing is added to it.</summary>
+    <Fact>
+    Public Sub RefusesToPasteAFolderIntoItself()
+        WithDatabase(
+            Sub(Db)
+                Dim Folder As New DatabaseFolder(Db.HeadFolder, "Wells")
+                Dim B = Explore(Db)
+                UI(Sub() B.ReloadData())
+                Choose(B, B.CopyRunSpectreToolStripMenuItem, False, "Wells")
+                Choose(B, B.PasteRunSpectreToolStripMenuItem, True, "Wells")
+                Answer("Invalid input", "OK")
+                Assert.Equal(0, CInt(Db.OpenDataTable("SELECT COUNT(*) FROM FutureFolders WHERE FolderParent = " & Folder.ID).Rows(0)(0)))
+            End Sub)
+    End Sub
+
     ''' <summary>
     ''' Job 50 from the Explorer: with a model open from one database, "New > Spectre > From RSM File" in another and a
     ''' name typed; the file chosen and imported, the spectre is stored under that name in the database right-clicked.

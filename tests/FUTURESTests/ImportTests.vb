@@ -424,22 +424,38 @@ Public Class ImportTests
     Public Sub LoadsAVfpTable()
         WithModel(
             Sub(M, Db)
-                Dim Vfp = Path.ChangeExtension(Db.Address, ".vfp")
-                File.WriteAllLines(Vfp, {"VFPPROD", "-- table datum FLO WFR GFR THP ALQ UNITS", "1 2000.0 'OIL' 'WCT' 'GOR' 'THP' '' 'FIELD' 'BHP' /",
-                                         "100 200 /", "10 20 /", "0 /", "100 /", "0 /", "1 1 1 1 150 160 /", "2 1 1 1 170 180 /"})
-                Using F As New LoadVFPTables
-                    F.Show()
-                    F.DatabaseBrowseControl.Text = Db.Address
-                    F.VFPFileNameTextBox.Text = Vfp
-                    F.PipelineBrowseControl.Text = "Tubing"
-                    Dismissing(Sub() F.OKButton.PerformClick())
-                End Using
-                Dim Pipe = Db.DatabasePipelineFromLongName("Tubing", False)
-                Assert.True(Pipe IsNot Nothing, String.Join("|", Messages))
+                Dim Pipe = LoadedVfp(Db, "'GOR' 'THP' ''", "100 /")
                 Assert.Equal({100.0, 200.0}, Pipe.FLO_values)
                 Assert.Equal({150.0, 160.0, 170.0, 180.0}, Pipe.BHP_values)
             End Sub)
     End Sub
+
+    ''' <summary>Job 57: a VFPPROD table whose gas fraction is OGR and whose lift quantity is IGLR keeps OGR as its gas fraction.</summary>
+    <Fact>
+    Public Sub LoadsTheOgrOfAVfpTableWithIglrLift()
+        WithModel(
+            Sub(M, Db)
+                Assert.Equal("OGR", LoadedVfp(Db, "'OGR' 'THP' 'IGLR'", "0.01 /").GFR_defn)
+            End Sub)
+    End Sub
+
+    ''' <summary>Loads a VFPPROD table of 2 rates by 2 tubing-head pressures, field units, with the gas fraction, THP and
+    ''' lift names and the gas fraction values given, into the new pipeline "Tubing" (LoadVFPTables).</summary>
+    Private Function LoadedVfp(Db As FUTUREDatabase, GfrThpAlq As String, GfrValues As String) As DatabasePipeline
+        Dim Vfp = Path.ChangeExtension(Db.Address, ".vfp")
+        File.WriteAllLines(Vfp, {"VFPPROD", "-- table datum FLO WFR GFR THP ALQ UNITS", "1 2000.0 'OIL' 'WCT' " & GfrThpAlq & " 'FIELD' 'BHP' /",
+                                 "100 200 /", "10 20 /", "0 /", GfrValues, "0 /", "1 1 1 1 150 160 /", "2 1 1 1 170 180 /"})
+        Using F As New LoadVFPTables
+            F.Show()
+            F.DatabaseBrowseControl.Text = Db.Address
+            F.VFPFileNameTextBox.Text = Vfp
+            F.PipelineBrowseControl.Text = "Tubing"
+            Dismissing(Sub() F.OKButton.PerformClick())
+        End Using
+        Dim Pipe = Db.DatabasePipelineFromLongName("Tubing", False)
+        Assert.True(Pipe IsNot Nothing, String.Join("|", Messages))
+        Return Pipe
+    End Function
 
     ''' <summary>Runs one of the "Create from Excel" forms on a one-row range; the form closes itself with OK on success.</summary>
     Private Sub CreateFromExcel(F As CreateEntitiesFromExcel, ParamArray Row As Object())
