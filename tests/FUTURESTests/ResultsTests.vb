@@ -102,6 +102,28 @@ Public Class ResultsTests
     End Sub
 
     <Fact>
+    Public Sub ImpactOfActivityReportListsACurbThatStartsInTheRun()
+        ' Job 59: a curb on the well from the second year to a year past the run's end; "Impact of Activity" on the
+        ' calculated model lists it, at its start, as the report of the run read from the database would.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                frmMainV2.Instance.ImpactOfActivityReportToolStripButton.PerformClick()
+                Dim Rows = DirectCast(frmMainV2.Instance.ReportsDockPage.GetDockedControls.OfType(Of ReportViewer).Last.ReportDataGridView.DataSource, Data.DataTable).Rows.Cast(Of Data.DataRow)
+                Dim Row = Assert.Single(Rows.Where(Function(r) CStr(r("Activity")) = "Shut-in"))
+                Assert.Equal(M.TimeSteps.StartDate.AddYears(1), CDate(Row("Start Date")))
+            End Sub,
+            Sub(M)
+                Dim C = M.AddNewEntity(GetType(Curb)).AsCurb
+                C.Name = "Shut-in"
+                C.EntityForModification = M.Reservoirs.First.WellSegments.First
+                Dim P = DirectCast(C(M.Scenarios(0)), CurbProperties)
+                P.TerminationDate = M.TimeSteps.EndDate.AddYears(1)
+                P.ImplementationDate = M.TimeSteps.StartDate.AddYears(1)
+                P.LossOfUptime = 0.5
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FlowPressureChartOpensBesideADockedForecastChart()
         ' Jobs 61, 62: two wells calculating their THP and reporting their FPR (PI 50, reservoir Pi 3000 psia). The first
         ' one's forecast chart (F7) docked, and back on the Models tab, "View Flow-Pressure (FPR) Chart" (F9) of both docks
