@@ -492,9 +492,9 @@ Partial Public Class frmMainV2
     End Sub
 
     ''' <summary>
-    ''' Stores the delegate and args in shared fields and queues a pool thread to do the blocking
-    ''' Invoke, so the worker thread that calls this does not wait for the UI thread. Callers pass
-    ''' an Object() array, which VB binds directly as the ParamArray.
+    ''' Queues a pool thread, with the delegate and args as its state, to do the blocking Invoke,
+    ''' so the worker thread that calls this does not wait for the UI thread. Callers pass an
+    ''' Object() array, which VB binds directly as the ParamArray.
     ''' </summary>
     Private Sub InvokeOnWorkerThread(method As [Delegate], ParamArray args() As Object)
 
@@ -502,8 +502,6 @@ Partial Public Class frmMainV2
             Exit Sub
         End If
 
-        m_DelegateForInvokeOnWorkerThread = method
-        m_ArgsForInvokeOnWorkerThread = args
         ThreadPool.QueueUserWorkItem(AddressOf InvokeUsingModuleVariables, New Object() {method, args})
 
     End Sub
@@ -513,10 +511,6 @@ Partial Public Class frmMainV2
     ''' queued.
     ''' </summary>
     Private Sub InvokeUsingModuleVariables(state As Object)
-
-        'The method immediately above puts the delegate and arguments for m_DelegateForInvokeOnWorkerThread
-        'and m_ArgsForInvokeOnWorkerThread into module variables before queuing this method to the Threadpool.
-        'The same delegate and arguments are also passed as state, and the Invoke uses those.
 
         Try
             ' The form can still close between this check and the Invoke. The empty Catch below

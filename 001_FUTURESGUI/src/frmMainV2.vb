@@ -99,8 +99,6 @@ Partial Public Class frmMainV2
     ''' </summary>
     Private m_ClientReporter As IProgress(Of String)
     Private m_ServerReporter As IProgress(Of String)
-    Private m_ArgsForInvokeOnWorkerThread As Object()
-    Private m_DelegateForInvokeOnWorkerThread As [Delegate]
     Private DelegatetoUpdateStatusBarText As SubWithStringParam
     Private DelegatetoUpdateStatusStripProgressBar As SubWithDoubleAndStringParam
 
