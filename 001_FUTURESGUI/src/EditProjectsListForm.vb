@@ -138,6 +138,8 @@ Public Class EditProjectsListForm
             Dim projectm As Project
             Dim projectGroupm As ProjectGroup
 
+            ' A deleted project that holds approved entities is refused before any change is
+            ' applied: throwing goes to the catch and keeps the dialog open.
             For Each projectm In m_Run.Projects
                 If dgvProjects.RowIndexOfEntity(projectm) = -1 AndAlso projectm.ApprovedMeOrDependentOrLowerEntity IsNot Nothing Then
                     Throw New ApplicationException("Project '" & projectm.Name & "' cannot be deleted, because it contains approved Entities, such as '" & projectm.ApprovedMeOrDependentOrLowerEntity.Name & "'")
@@ -235,26 +237,19 @@ Public Class EditProjectsListForm
 
                 projectm = m_Run.Projects(q)
                 If dgvProjects.RowIndexOfEntity(projectm) = -1 Then
-                    ' Throwing here goes to the catch and keeps the dialog open. The same check runs
-                    ' before any change is applied, at the start of this handler.
-                    Dim containedEntity As Core.EntityInModel = projectm.ApprovedMeOrDependentOrLowerEntity
-                    If containedEntity IsNot Nothing Then
-                        Throw New ApplicationException("Project '" & projectm.Name & "' cannot be deleted, because it contains approved Entities, such as '" & containedEntity.Name & "'")
-                    Else
-                        ' Each deleted project gets its own UserEdit. Members deleted with it
-                        ' share that edit, so one undo restores the project and its members
-                        ' together.
-                        Dim ue = New Core.UserEdit(m_Run, "Deletion of Project '" & projectm.Name & "'")
+                    ' Each deleted project gets its own UserEdit. Members deleted with it
+                    ' share that edit, so one undo restores the project and its members
+                    ' together.
+                    Dim ue = New Core.UserEdit(m_Run, "Deletion of Project '" & projectm.Name & "'")
 
-                        If deleteContainedEntities Then
-                            For Each member In projectm.GetDirectMembers
-                                member.Delete(ue)
-                            Next
-                        End If
-
-                        projectm.Delete(ue)
-                        ue.SubmitGroupToDbForUndoChanges()
+                    If deleteContainedEntities Then
+                        For Each member In projectm.GetDirectMembers
+                            member.Delete(ue)
+                        Next
                     End If
+
+                    projectm.Delete(ue)
+                    ue.SubmitGroupToDbForUndoChanges()
                 Else
                     q += 1
                 End If
