@@ -430,13 +430,12 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             End If
             PrepareTableAndScenarioEntities = True
         Catch ex As Exception
+            ClearModuleLevelVariables(True)
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
-                ClearModuleLevelVariables(True)
                 Throw
             End If
-            ClearModuleLevelVariables(True)
             PrepareTableAndScenarioEntities = False
         Finally
             ' The Finally block restores the cursor even when the error is rethrown.
@@ -503,13 +502,12 @@ Public Class LoadEntityPropsFromExcelPresentationModel
 
             Return True
         Catch ex As Exception
+            ClearModuleLevelVariables(True)
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
-                ClearModuleLevelVariables(True)
                 Throw
             End If
-            ClearModuleLevelVariables(True)
             Return False
         End Try
     End Function
@@ -618,13 +616,12 @@ Public Class LoadEntityPropsFromExcelPresentationModel
 
             Return True
         Catch ex As Exception
+            ClearModuleLevelVariables(True)
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
-                ClearModuleLevelVariables(True)
                 Throw
             End If
-            ClearModuleLevelVariables(True)
             Return False
         End Try
     End Function
@@ -764,13 +761,12 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             End With
             Return True
         Catch ex As Exception
+            ClearModuleLevelVariables(True)
             If ShowOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
-                ClearModuleLevelVariables(True)
                 Throw
             End If
-            ClearModuleLevelVariables(True)
             Return False
         End Try
     End Function
@@ -815,13 +811,12 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             ClearModuleLevelVariables(IsUndoRequired)
             PostProcess = Not IsUndoRequired
         Catch ex As Exception
+            ClearModuleLevelVariables(True)
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
-                ClearModuleLevelVariables(True)
                 Throw
             End If
-            ClearModuleLevelVariables(True)
             PostProcess = False
         Finally
             newCursor = Cursors.Default
@@ -1470,13 +1465,12 @@ Public Class LoadEntityPropsFromExcelPresentationModel
             End If
             Return True
         Catch ex As Exception
+            ClearModuleLevelVariables(True)
             If showOnGUI Then
                 Utilities.ErrorsFromGUI(True, ex, "", Nothing)
             Else
-                ClearModuleLevelVariables(True)
                 Throw
             End If
-            ClearModuleLevelVariables(True)
             Return False
         End Try
     End Function
