@@ -560,12 +560,7 @@ Public Class Legend2D
     Private Sub InitializeEditPanel()
         ' Clearing and rebuilding resets every filter box to Checked; ApplySettings in Refresh
         ' restores the hidden ones.
-        Dim oldControls(EditPanel.Controls.Count - 1) As Control
-        EditPanel.Controls.CopyTo(oldControls, 0)
-        EditPanel.Controls.Clear()
-        For Each oldControl As Control In oldControls
-            oldControl.Dispose()
-        Next
+        ClearAndDisposeControls(EditPanel)
         If m_HintFont IsNot Nothing Then m_HintFont.Dispose()
         Dim OKButton As Button
         ' The OK button sits 8 pixels in, inside the 60-pixel caption row. It is 44 pixels high
@@ -733,12 +728,7 @@ Public Class Legend2D
             RemoveHandler ctrl.MouseLeave, AddressOf ViewPanel_MouseLeave
             RemoveHandler ctrl.Click, AddressOf HighlightedItem_Click
         Next
-        Dim oldViewControls(ViewPanel.Controls.Count - 1) As Control
-        ViewPanel.Controls.CopyTo(oldViewControls, 0)
-        ViewPanel.Controls.Clear()
-        For Each oldControl As Control In oldViewControls
-            oldControl.Dispose()
-        Next
+        ClearAndDisposeControls(ViewPanel)
 
         Dim editButton As Button = CreateButton(112, m_RowHeight(0) - 24, 4, 4, "Edit")
         AddHandler editButton.MouseEnter, AddressOf ViewPanel_MouseEnter
@@ -931,6 +921,18 @@ Public Class Legend2D
     Private Shared Function CheckBoxColumn(ForCheckBox As CheckBox) As Integer
         Return CType(ForCheckBox.Tag, Integer())(1)
     End Function
+
+    ''' <summary>
+    ''' Empties the panel and disposes the controls taken out, which Controls.Clear does not do.
+    ''' </summary>
+    Private Shared Sub ClearAndDisposeControls(panel As Control)
+        Dim oldControls(panel.Controls.Count - 1) As Control
+        panel.Controls.CopyTo(oldControls, 0)
+        panel.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
+    End Sub
 
     Private Shared Function CreateButton(width As Integer, height As Integer, left As Integer, top As Integer, text As String) As Button
         Dim Result As New Button
