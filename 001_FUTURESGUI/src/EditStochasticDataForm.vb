@@ -208,13 +208,12 @@ Friend Class EditStochasticDataForm
                     ' nothing to do - not Validating
                 Case 1, 2, 3
 
-                    ' A blank cell passes. Val reads only the leading numeric part with "." as the
-                    ' decimal point, so text that does not parse as a number is rejected before the
-                    ' 0 to 1 range is checked.
+                    ' A blank cell passes. Any other value must be a number, read as the value-changed
+                    ' handler stores it, so text that is not a number is rejected before the 0 to 1
+                    ' range is checked.
                     If Not String.IsNullOrWhiteSpace(e.FormattedValue) Then
-                        Dim aVal = Val(e.FormattedValue)
-                        Dim parsedVal As Double
-                        If (Not Double.TryParse(CStr(e.FormattedValue), parsedVal) AndAlso Not Double.TryParse(CStr(e.FormattedValue), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, parsedVal)) OrElse aVal > 1 OrElse aVal < 0 Then
+                        Dim aVal = If(IsNumeric(e.FormattedValue), Core.Utilities.ftCDbl(e.FormattedValue), -1)
+                        If aVal > 1 Or aVal < 0 Then
                             EvvezoTaskDialog.EvvezoMessageBox.Show("Please enter a value less than or equal to 1, or press <Esc> to cancel.", "Edit Stochastic Calculations", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             e.Cancel = True
                         End If
@@ -250,7 +249,7 @@ Friend Class EditStochasticDataForm
                     ' Assigning Value raises this event again. The second pass turns 0.5 into 0.5,
                     ' so the loop settles after one repeat.
                     If TypeOf aDGV.Item(e.ColumnIndex, e.RowIndex).Value Is Double Then Exit Sub ' Mono raises it even for an unchanged value
-                    aDGV.Item(e.ColumnIndex, e.RowIndex).Value = Val(aDGV.Item(e.ColumnIndex, e.RowIndex).Value)
+                    aDGV.Item(e.ColumnIndex, e.RowIndex).Value = Core.Utilities.ftCDbl(aDGV.Item(e.ColumnIndex, e.RowIndex).Value)
             End Select
 
         Catch ex As Exception ' sender might not be a EvvezoDataGridView
