@@ -599,7 +599,7 @@ Partial Public Class frmMainV2
             SetMicePointers(Cursors.WaitCursor)
             ' Background transactions are allowed to finish before the core application shuts
             ' down.
-            For Each DB As GenericWriteableDatabase In FUTUREApplication.Instance.FutureDatabasesInUse
+            For Each DB As GenericWriteableDatabase In FUTUREApplication.Instance.FutureDatabasesInUse.ToList
                 DB.PauseUntilBackgroundTransactionsExecuted("Pausing on application Exit")
             Next
 

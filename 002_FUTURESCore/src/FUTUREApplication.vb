@@ -321,18 +321,20 @@ Public Class FUTUREApplication
     End Function
 
     ''' <summary>
-    ''' FUTURE databases are searched first, outside the lock and before the file-exists check.
+    ''' FUTURE databases are searched first, under their own lock and before the file-exists check.
     ''' A cached FUTUREDatabase is therefore returned instead of opening a second, generic
     ''' connection to the same file.
     ''' </summary>
     Public Function GenericDatabaseFromAddress(ByVal DBAddress As String) As GenericDatabase
         Dim AccessingDB As GenericDatabase = Nothing
         DBAddress = Trim(DBAddress)
-        For Each ConsideredDB As FUTUREDatabase In FutureDatabasesInUse
-            If ConsideredDB.Address = DBAddress Then
-                Return ConsideredDB
-            End If
-        Next
+        SyncLock FutureDatabasesInUse
+            For Each ConsideredDB As FUTUREDatabase In FutureDatabasesInUse
+                If ConsideredDB.Address = DBAddress Then
+                    Return ConsideredDB
+                End If
+            Next
+        End SyncLock
         SyncLock GenericDatabasesInUse
             If Not IO.File.Exists(DBAddress) Then
                 Return Nothing
@@ -800,7 +802,7 @@ Public Class FUTUREApplication
         Dim H2S_MoleFrac As Double = H2S_ppm / 1000000
         Dim HC_SpecGrav As Double
         Dim Tot_HCfrac As Double = 1 - CO2_MoleFrac - N2_MoleFrac - H2S_MoleFrac
-        Dim OSR_GasComp As Double = (CO2_MoleFrac * 44.01 / 18.97) + (N2_MoleFrac * 18.01 / 18.97) + (H2S_MoleFrac * 34.07 / 18.97)
+        Dim OSR_GasComp As Double = (CO2_MoleFrac * 44.01 / 28.97) + (N2_MoleFrac * 28.01 / 28.97) + (H2S_MoleFrac * 34.07 / 28.97)
 
         ' If the CO2, N2 and H2S fractions add up to 1, Tot_HCfrac is 0. HC_SpecGrav then
         ' becomes infinite or NaN, and NaN passes every clamp below unchanged.
@@ -1211,7 +1213,7 @@ Public Class FUTUREApplication
         End Set
     End Property
 
-    Public EntitiesInClipboard As List(Of EntityInModel)
+    Public EntitiesInClipboard As New List(Of EntityInModel)
     Public ExplorerItemsCopied As New List(Of DatabaseItem)
     Public IDsOfItemsAlreadyProcessedInThisPaste As New HashSet(Of String)
     Public NodesMissingStepParentAfterPaste As New List(Of Node.StepParentMissingDuringPaste)
