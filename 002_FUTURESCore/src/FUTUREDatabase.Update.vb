@@ -33,7 +33,7 @@ Partial Public Class FUTUREDatabase
                 ' string literals. For example, Rig's becomes 'Rig''s'. The ORDER BY puts the
                 ' earliest StartDate first, and only that first row is read below. Where NULL
                 ' start dates sort depends on the database engine.
-                Sql = "SELECT StartDate, ConstraintType FROM WorkItems WHERE Run = '" + Replace(CStr(rs.Fields("Run").Value), "'", "''") + "' AND Sequence = '" + Replace(CStr(rs.Fields("Sequence").Value), "'", "''") + "' ORDER by StartDate"
+                Sql = "SELECT StartDate, ConstraintType FROM WorkItems WHERE " + If(IsDBNull(rs.Fields("Run").Value), "Run IS NULL", "Run = '" + Replace(CStr(rs.Fields("Run").Value), "'", "''") + "'") + " AND " + If(IsDBNull(rs.Fields("Sequence").Value), "Sequence IS NULL", "Sequence = '" + Replace(CStr(rs.Fields("Sequence").Value), "'", "''") + "'") + " ORDER by StartDate"
                 rs2 = OpenReadOnlyRecordSet(Sql)
                 isrt = New SqlInsertion(Me)
                 isrt.TableName = "WorkSequences"
