@@ -309,7 +309,7 @@ Public Class ReadOnlyWrapperForFluidSet(Of T)
 
     Private m_FluidSet As FluidSet(Of T)
 
-    Public Const UpperBound As Integer = 17
+    Public Const UpperBound As Integer = 20
 
     Public ReadOnly Property Oil() As T
         Get
