@@ -797,7 +797,7 @@ Public Class ForecastDefinition
 
                         End If
                     Else
-                        If Wll.Project Is Nothing Or UngroupedProjects.ContainsKey(Wll.Project) Then
+                        If Wll.Project Is Nothing OrElse UngroupedProjects.ContainsKey(Wll.Project) Then
                             AddWell = True
                         End If
                     End If
@@ -833,7 +833,7 @@ Public Class ForecastDefinition
 
                     End If
                 Else
-                    If PC.Project Is Nothing Or UngroupedProjects.ContainsKey(PC.Project) Then
+                    If PC.Project Is Nothing OrElse UngroupedProjects.ContainsKey(PC.Project) Then
                         AddPC = True
                     End If
                 End If
@@ -867,7 +867,7 @@ Public Class ForecastDefinition
 
                     End If
                 Else
-                    If Crb.Project Is Nothing Or UngroupedProjects.ContainsKey(Crb.Project) Then
+                    If Crb.Project Is Nothing OrElse UngroupedProjects.ContainsKey(Crb.Project) Then
                         AddCurb = True
                     End If
                 End If
@@ -974,9 +974,9 @@ Public Class ForecastDefinition
             .ChangeValue("DurationsSumProbability", DurationsSumProbability)
             .ChangeValue("ReservesSumProbability", ReservesSumProbability)
             .ChangeValue("RatesSumProbability", RatesSumProbability)
-            ' This stores the effective value, so a variant of a disabled parent is saved as
-            ' omitted even when its own flag is set.
-            .ChangeValue("OmitFromCalculations", Not Enabled)
+            ' This stores the forecast's own flag, so a variant of a disabled parent keeps its
+            ' own setting when saved.
+            .ChangeValue("OmitFromCalculations", Not m_Enabled)
             .ChangeValue("IgnoreNodeConstraints", IgnoreNodeConstraints)
             .ChangeValue("IgnorePowerAndGhg", IgnorePowerAndGhg)
             .ChangeValue("ReportImpactsFlag", ReportImpactsFlag)
