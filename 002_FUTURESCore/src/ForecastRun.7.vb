@@ -11,6 +11,8 @@ Partial Public Class ForecastRun
     Inherits Model
     Implements IForecastCalculation, IProductionProfileSource
 
+    Private m_IndexOfNextPlannedChangeToCheck As Int32 = 0
+
     ''' <summary>
     ''' Advances the forecast one time step at a time up to UpToDate. The default date runs it to
     ''' the end. Stopping earlier keeps all state, so a further call continues where this one left
@@ -18,7 +20,7 @@ Partial Public Class ForecastRun
     ''' </summary>
     Public Sub CalculateSingleCase(Optional ByVal UpToDate As DateTime = #1/1/9999#)
         Try
-            Dim IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep As Int32 = 0
+            Dim IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep As Int32 = m_IndexOfNextPlannedChangeToCheck
             Dim nTotalResultsRecordsUpdated As Int32
             Dim CurrentReservoir As Reservoir
             Dim CurrentNetwork As Network
@@ -107,6 +109,7 @@ Partial Public Class ForecastRun
                 ' Sorted by termination date, with ties broken by name ignoring case so the order
                 ' is repeatable. The per-step scan for starting changes depends on this order.
                 m_PlannedChangesInOrder = PlannedChanges.OrderBy(Function(pc) pc.ForecastProperties.TerminationDate).ThenBy(Function(pc) pc.Name, StringComparer.OrdinalIgnoreCase).ToList
+                IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep = 0
 
                 If LinearSolver = LinearSolvers.ProrityListEmulator And Me.ClientVariant = ClientVariants.RenaissanceGalmelia Then
                     SetUpValueMultipliersForGalmeliaForecast()
@@ -139,8 +142,8 @@ Partial Public Class ForecastRun
                 Dim IndexOfFirstChangeInCurrentCalculationStep As Int32 = IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep
                 Dim IndexOfLastChangeInCurrentCalculationStep As Integer = -1
                 ' Relies on m_PlannedChangesInOrder being sorted. Scanning stops at the first
-                ' change that does not start in this step, and the cursor only moves forward
-                ' within one call. The first and last indices bound this step's changes for the
+                ' change that does not start in this step, and the cursor only moves forward,
+                ' also across calls. The first and last indices bound this step's changes for the
                 ' impact pass.
                 Do While IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep < m_PlannedChangesInOrder.Count
                     Dim CurrentPlannedChange As PlannedChange = m_PlannedChangesInOrder(IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep)
@@ -161,6 +164,7 @@ Partial Public Class ForecastRun
                         End If
                     End If
                 Loop
+                m_IndexOfNextPlannedChangeToCheck = IndexToLookForEndOfChangeActionsThatEndOnOrAfterStartOfCurrentCalculationStep
 
                 ' A NaN MaxWellCount means the curb sets no well limit.
                 For Each Curb In Curbs
@@ -245,7 +249,7 @@ Partial Public Class ForecastRun
                         Dim CurrentChange As PlannedChange = m_PlannedChangesInOrder(CurrentChangeIndex)
                         If Not CurrentChange.OmitFromImpactReport Then
                             If NodesWithChangesAlreadyCalculated.Contains(CurrentChange.NodeForModification) Then
-                                CurrentChange.NodeForModification.IsOverwrittenPlannedChange = True
+                                CurrentChange.IsOverwrittenPlannedChange = True
                             Else
                                 NodesWithChangesAlreadyCalculated.Add(CurrentChange.NodeForModification)
                                 ' An included change is reversed to measure the case without it.
@@ -507,7 +511,11 @@ Partial Public Class ForecastRun
 
                 ' A cancel returns at once, skipping the final writes, the completion log and
                 ' database run updates.
-                If ParentModel.CalculationCancelledByUser Then Exit Sub
+                If ParentModel.CalculationCancelledByUser Then
+                    SubmitLogMessages()
+                    CalculationInProgress = False
+                    Exit Sub
+                End If
 
             Loop
 
