@@ -149,7 +149,7 @@ Public MustInherit Class GenericWriteableDatabase
             'Bulk insert is implemented only for SqlServer (MS doesn't offer a similar method for other
             'database types, so could revert to writing via a series of inserts).
             Using MyADONETConnection As SqlConnection = CType(CreateADONETConnection(), SqlConnection)
-                MyADONETConnection.Open()
+                If MyADONETConnection.State <> ConnectionState.Open Then MyADONETConnection.Open()
                 Using MyTransaction As SqlTransaction = MyADONETConnection.BeginTransaction
                     Try
                         Using BulkCopy As SqlBulkCopy = New SqlBulkCopy(MyADONETConnection, SqlBulkCopyOptions.Default, MyTransaction)  'Options could be relevant as OR of the following:  KeepNulls Or KeepIdentity Or CheckConstraints Or TableLock.
@@ -266,6 +266,12 @@ Public MustInherit Class GenericWriteableDatabase
             Using conn As IDbConnection = CreateADONETConnection()
                 MyQueueTrans.Execute(conn) 'Executes immediately
             End Using
+            If Not (MyQueueTrans.Completed) Then
+                LogEntry.WriteToLog("Warning - Database '" & Me.Address & "' - Failure (and roll-back) of first immediate submission of queue item #" & MyQueueTrans.SubmissionIndex.ToString, False, Nothing, LogEntryTypes.Calculation_Warning)
+                Using RetryConn As IDbConnection = CreateADONETConnection()
+                    MyQueueTrans.ExecuteCommandsInIndividualTransactions(RetryConn)
+                End Using
+            End If
             Return
         End If
 
@@ -443,7 +449,7 @@ Public MustInherit Class GenericWriteableDatabase
                 MySB.Append("Parameter values = (")
                 For ParameterIndex As Integer = 0 To Math.Min(OfCommand.Parameters.Count, 6) - 1
                     Dim MyParm As Common.DbParameter = CType(OfCommand.Parameters(ParameterIndex), Common.DbParameter)
-                    MySB.Append(MyParm.Value.ToString & ", ")
+                    MySB.Append(Convert.ToString(MyParm.Value) & ", ")
                 Next
                 MySB.Append("...)")
             End If
@@ -1031,10 +1037,10 @@ Public MustInherit Class GenericWriteableDatabase
         If Not BackgroundSqlThreadsToBeUsed Then Exit Sub
 
         Dim TimeStart As DateTime = Now
-        ' This checks only the queue count, so items already dequeued may still be executing
-        ' when it returns. With ContinueOnceMemoryAvailable it also stops once memory is
+        ' This waits until the queue is empty and no worker is still executing a dequeued
+        ' item. With ContinueOnceMemoryAvailable it also stops once memory is
         ' available again.
-        While m_QueueOfTransactionsForBackgroundWriting.Count > 0 AndAlso (Not ContinueOnceMemoryAvailable OrElse Not IsMemoryAvailableForQueuedCommands())
+        While IsProcessingBackgroundWritingQueue AndAlso (Not ContinueOnceMemoryAvailable OrElse Not IsMemoryAvailableForQueuedCommands())
             ' The timeout is 100 times StandardDatabaseTimeOut, in elapsed milliseconds,
             ' polled every DURATION_OF_PAUSE_FOR_EXECUTEAFTER ms.
             If (Now - TimeStart).TotalMilliseconds > 100 * FUTUREApplication.Instance.CoreSettings.StandardDatabaseTimeOut Then
