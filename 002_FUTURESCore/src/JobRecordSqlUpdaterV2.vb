@@ -37,7 +37,7 @@ Public Class JobRecordSqlUpdaterV2
             Dim thisStr As String = fieldValue
             ' Text values longer than 250 characters are cut to their first 250. For example, a
             ' 300-character note is stored as its first 250 characters.
-            If thisStr.Length > 250 Then
+            If thisStr IsNot Nothing AndAlso thisStr.Length > 250 Then
                 fieldValue = thisStr.Substring(0, 250)
             End If
         End If
