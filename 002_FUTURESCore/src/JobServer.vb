@@ -8,7 +8,7 @@ Public NotInheritable Class JobServer
     Implements IDisposable
     ''' <summary>
     ''' Instance field initialisers run in declaration order, so this GUID must stay declared above
-    ''' _myID, which is built from it once when the instance is created.
+    ''' _myID, which is built from it when the instance is created and rebuilt on each Start.
     ''' </summary>
     Private m_GUID_ForThisStart As Guid = Guid.NewGuid()
     Private _myID As String = $"{Environment.MachineName}-{m_GUID_ForThisStart.ToString()}"
@@ -154,6 +154,7 @@ Public NotInheritable Class JobServer
         If DropBoxDB Is Nothing Then Throw New FUTUREException("Job queue database is not specified.")
 
         m_GUID_ForThisStart = Guid.NewGuid()
+        _myID = $"{Environment.MachineName}-{m_GUID_ForThisStart.ToString()}"
         ' The server row must exist before the loop starts, because every cycle updates its
         ' heartbeat by ServerID.
         InsertJobServerInDatabaseTable()
@@ -242,6 +243,7 @@ Public NotInheritable Class JobServer
             Catch ex As OperationCanceledException
             Catch ex As Exception
                 LogEntry.WriteToLog($"Error encountered. {Environment.NewLine}---{Environment.NewLine}{ex.Message}{Environment.NewLine}{Environment.NewLine}---{Environment.NewLine}{ex.StackTrace}", True, Nothing, LogEntryTypes.Information)
+                Thread.Sleep(PollingInterval)
             End Try
         End While
     End Sub
@@ -253,12 +255,14 @@ Public NotInheritable Class JobServer
             ' SendMessage and Status are not yet available.
             job = New DelegatedJob(jobID, DropBoxDB)
         Catch ex As OperationCanceledException
+            m_semaphore.Release()
             JobRecordSqlUpdaterV2.UpdateSingleField(DropBoxDB, jobID, "Status", "Cancelled")
             JobRecordSqlUpdaterV2.UpdateSingleField(DropBoxDB, jobID, "Message", "Operation cancelled by user")
             JobRecordSqlUpdaterV2.UpdateSingleField(DropBoxDB, jobID, "HasExited", True)
             Exit Sub
 
         Catch ex As Exception
+            m_semaphore.Release()
             JobRecordSqlUpdaterV2.UpdateSingleField(DropBoxDB, jobID, "Status", $"Failed: {ex.Message}")
             JobRecordSqlUpdaterV2.UpdateSingleField(DropBoxDB, jobID, "Message", $"JobID '{jobID}' - {ex.Message}")
             JobRecordSqlUpdaterV2.UpdateSingleField(DropBoxDB, jobID, "HasExited", True)
@@ -339,7 +343,7 @@ Public NotInheritable Class JobServer
         Dim whereClauseCriteria As String = $"({Date.UtcNow.ToEpochSeconds} - LastHeartbeatUTCSeconds) > {HeartbeatTimeout.TotalSeconds}"
         ' This applies to any server's unfinished jobs, including ones this server is still
         ' running if their heartbeats are late.
-        Dim sql As String = $"UPDATE {JobsTable} SET Status = 'Pending', AcceptedByServerID = NULL WHERE HasExited <> 1 AND {whereClauseCriteria};"
+        Dim sql As String = $"UPDATE {JobsTable} SET Status = 'Pending', AcceptedByServerID = NULL WHERE HasExited <> 1 AND Status <> 'Cancel' AND {whereClauseCriteria};"
         DropBoxDB.Execute(sql, True)
     End Sub
 
@@ -466,7 +470,7 @@ Public NotInheritable Class JobServer
 
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If IsRunning Then StopWorker()
+        If IsRunning Then Task.Run(Function() StopWorker()).Wait()
 
 
         If m_cts IsNot Nothing Then m_cts.Dispose()
