@@ -190,8 +190,8 @@ Module LinearRegressionFunctions
                         CumulativeWeighitngOfPoints += (DaysSinceLastValidDate - 31) / 150 '(31 = (10+52/3) is mean of 21 and 42 which has End Offset of 3, 150 = 3*69-52
 
                     End If
-                    LastValidDate = dateVals(j)
                 End If
+                LastValidDate = dateVals(j)
 
                 ReducedDataSize += 1
 
