@@ -311,7 +311,14 @@ Public Module LoadProductionDataUtilities
         ' The view sort compares names with the table's CaseSensitive setting, which is off by
         ' default, so names differing only in case sort next to each other. Each well's rows are
         ' read in date order whatever the source order. Note that this changes the caller's
-        ' DefaultView sort.
+        ' DefaultView sort, and that string names in the caller's table are trimmed in place
+        ' first, so that the sort groups them as the loop below does.
+        For Each sourceRow As System.Data.DataRow In dtFromSource.Rows
+            If sourceRow.RowState <> System.Data.DataRowState.Deleted AndAlso TypeOf sourceRow("Name") Is String Then
+                Dim trimmedName As String = CStr(sourceRow("Name")).Trim
+                If trimmedName <> CStr(sourceRow("Name")) Then sourceRow("Name") = trimmedName
+            End If
+        Next
         dtFromSource.DefaultView.Sort = "Name ASC, DatePoint ASC"
 
         Dim currentEntityName As String = ""
