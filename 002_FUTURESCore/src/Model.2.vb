@@ -132,7 +132,7 @@ Partial Public Class Model
     End Sub
 
     Private Sub MonitorSubmittedCalculationJob(jobID As String, maxHeartbeatInterval As TimeSpan, pollingInterval As TimeSpan, ct As Threading.CancellationToken)
-        Dim maxHeartbeatIntervalInTicks As Long = CType(Math.Ceiling(maxHeartbeatInterval.TotalSeconds * 10), Long)
+        Dim maxHeartbeatIntervalInTicks As Long = CType(Math.Ceiling(maxHeartbeatInterval.TotalSeconds), Long)
         Dim jobStatus As FUTUREDatabase.JobQueueEntryStatus
         Try
             Do
