@@ -418,10 +418,11 @@ Partial Public Class Model
             Dim ErrorMessage As Boolean
 
             ' Waits for the historicals thread so that table and pipeline loading does not overlap
-            ' it. The Finally block of that thread clears the field, so a finished thread is not
-            ' joined.
-            If m_ThreadForReadingWellHistoricals IsNot Nothing Then
-                m_ThreadForReadingWellHistoricals.Join()
+            ' it. The Finally block of that thread clears the field, so the field is read once
+            ' into a local before it is joined.
+            Dim historicalsThread As Thread = m_ThreadForReadingWellHistoricals
+            If historicalsThread IsNot Nothing Then
+                historicalsThread.Join()
             End If
 
             For Each Reservoir In Me.Reservoirs.GetRange(0, Me.Reservoirs.Count)

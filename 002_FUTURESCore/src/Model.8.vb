@@ -470,10 +470,12 @@ Partial Public Class Model
 
         TimeSteps.CreateArraysOfAllStepDates()
 
-        If Not m_ThreadForReadingWellHistoricals Is Nothing Then
+        ' The field is read once into a local, since the thread's Finally clears it.
+        Dim historicalsThread As System.Threading.Thread = m_ThreadForReadingWellHistoricals
+        If Not historicalsThread Is Nothing Then
             ' Wait for the background read of well historicals, because the cumulatives read next
             ' depend on them.
-            m_ThreadForReadingWellHistoricals.Join()
+            historicalsThread.Join()
         End If
 
         ReadCumsAtPredStartFromHist()
