@@ -43,6 +43,8 @@ Public Class SpreadsheetCalculation
         DatesForWriteRead = DatesForWriteReadOptions.EveryReportStep
         m_UsesAutomaticSchema = True
         UsesAutomaticCopyTo = True
+        m_Inputs = New List(Of SpreadsheetInputOrExport)
+        m_Outputs = New List(Of SpreadsheetOutput)
     End Sub
 
     Public Sub SetFileAddress(NewAddress As String)
@@ -82,6 +84,9 @@ Public Class SpreadsheetCalculation
             Return m_DateRange
         End Get
         Set(value As String)
+            If m_DateRange <> value Then
+                m_DatesFromRange = Nothing
+            End If
             m_DateRange = value
         End Set
     End Property
@@ -255,6 +260,7 @@ Public Class SpreadsheetCalculation
     End Property
 
     Friend Sub DisposeOfSsgWorkbook()
+        m_DatesFromRange = Nothing
         If m_SSG_Workbook Is Nothing = False Then
             m_SSG_Workbook.Close()
             m_SSG_Workbook = Nothing
@@ -331,6 +337,8 @@ Public Class SpreadsheetCalculation
     ''' </summary>
     Friend Sub WriteAndReadForAllDates()
         m_CurrentReadWriteStep = 0
+        Dim OriginalRowOffset As Integer = RowOffset
+        Dim OriginalColumnOffset As Integer = ColumnOffset
         Dim OriginalCalculation As SpreadsheetGear.Calculation
 
         ' Exports write their source information into cell comments once, before any step runs.
@@ -346,6 +354,8 @@ Public Class SpreadsheetCalculation
         For StepIndex As Integer = 0 To DatesArrayForReadWrite.GetUpperBound(0)
             WriteAndReadNow()
         Next
+        RowOffset = OriginalRowOffset
+        ColumnOffset = OriginalColumnOffset
         ' Without outputs no step calculates, so one recalculation here leaves the workbook
         ' consistent with the last values written.
         If SpreadsheetOutputs.Count = 0 Then
