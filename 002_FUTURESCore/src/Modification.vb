@@ -61,7 +61,7 @@ Public MustInherit Class Modification : Inherits Activity
             myExistingModification = myDestinationModel.PlannedChangeFoundFromName(mySourceName, False)
         End If
         Dim myCreateNewFlag As Boolean
-        If myExistingModification Is Nothing Then
+        If myExistingModification Is Nothing OrElse myExistingModification Is Me Then
             myCreateNewFlag = True
         Else
             'Direction of copy is me to Destination. Check if User has set a pre-established response
