@@ -203,9 +203,9 @@ Partial Public Class Node
 
         Dim RateMultiplier As Double = Me.RateMultiplierInCurrentTimeStep
         For Index As Integer = 0 To Number_of_Flow_Rates
-            ' Lift gas runs from 0 to RateMultiplier * MaxGLRate in 40 equal steps. With MaxGLRate
+            ' Stored lift gas runs from 0 to RateMultiplier * MaxGLRate in 40 equal steps. With MaxGLRate
             ' 5000 and a multiplier of 1, each step is 125.
-            Dim LiftGasRate As Double = RateMultiplier * MaxGLRate * Index / Number_of_Flow_Rates
+            Dim LiftGasRate As Double = MaxGLRate * Index / Number_of_Flow_Rates
             GLPerOpDay(Index) = LiftGasRate * RateMultiplier
             OilPerOpDay(Index) = Oil_lm * RateMultiplier
             TotalGasPerOpDay(Index) = Gas_lm * RateMultiplier
