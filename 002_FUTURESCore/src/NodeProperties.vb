@@ -209,7 +209,7 @@ Public Class NodeProperties : Inherits ActivityProperties
                 Const gas_per_cuft_sc As Double = 0.78709 'kg per ft3
                 Dim MassOfFieldGasType1 As Double = ConvertUnit(1, PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric) * gas_per_cuft_sc
 
-                Dim MassOfFieldGasResultType1 As Double = ConvertUnit(GasToGasTransFactor, PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric) * 0.7288
+                Dim MassOfFieldGasResultType1 As Double = ConvertUnit(GasToGasTransFactor, PhysicalQuantityList.ftGasCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric) * gas_per_cuft_sc
                 Dim MassOfFieldOilResult As Double = ConvertUnit(GasToOilTransFactor, PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric) * 753
                 Dim MassOfFieldWaterResult As Double = ConvertUnit(GasToWaterTransFactor, PhysicalQuantityList.ftLiquidCumulative, UnitsSystem.ftField, UnitsSystem.ftMetric) * 1000
                 Return (MassOfFieldGasResultType1 + MassOfFieldOilResult + MassOfFieldWaterResult) / MassOfFieldGasType1
