@@ -283,7 +283,7 @@ Partial Class Node
                 If AllZeroRatesToParentFromSimplex = False Then
                     Return Node.RatesCD.LiftGas * Node.FactorToConvertRatesFromCalDayWithMultiplierToOpDayWithoutMultiplier
                 Else
-                    Return 1.01 * m_ALQ_lm
+                    Return 1.01 * LiftGas_lm
                 End If
             End Get
         End Property
