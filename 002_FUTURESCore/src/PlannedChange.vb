@@ -159,7 +159,8 @@ Public Class PlannedChange
             If .NewThp <> -999.25 Then bp.NewThp = ap.ThpLimit
 
             If .NewTransformationFactors Then
-                bp.UseTransformationFactors = True
+                bp.NewTransformationFactors = True
+                bp.UseTransformationFactors = ap.UseTransformationFactors
                 bp.OilToOilTransFactor = ap.OilToOilTransFactor
                 bp.OilToGasTransFactor = ap.OilToGasTransFactor
                 bp.OilToWaterTransFactor = ap.OilToWaterTransFactor
