@@ -37,10 +37,10 @@ Public Class CurbPresentationModel
                 Exit Property
             End If
 
-            ' Unparseable text also ends as zero, because TryParse writes 0 on failure and VB
-            ' copies that back into the property. Parsing uses the current culture, matching
-            ' the getter's ToString.
-            Double.TryParse(Value, MyCurbProperties.LossOfUptime)
+            ' Unparseable text leaves the value as it was. Parsing uses the current culture,
+            ' matching the getter's ToString.
+            Dim tvalue As Double
+            If Double.TryParse(Value, tvalue) Then MyCurbProperties.LossOfUptime = tvalue
         End Set
     End Property
 

@@ -281,7 +281,8 @@ Public Class PlannedChangePresentationModel
         End Get
         Set(ByVal Value As String)
             If Me.IsEntityForModificationAWell = True Then
-                Double.TryParse(Value, Me.MyPlannedChangeProperties.ReservesMultiplier)
+                Dim tvalue As Double
+                If Double.TryParse(Value, tvalue) Then Me.MyPlannedChangeProperties.ReservesMultiplier = tvalue
             End If
         End Set
     End Property
@@ -296,7 +297,8 @@ Public Class PlannedChangePresentationModel
         End Get
         Set(ByVal Value As String)
             If Me.IsEntityForModificationAWell = True Then
-                Double.TryParse(Value, Me.MyPlannedChangeProperties.ValueMultiplier)
+                Dim tvalue As Double
+                If Double.TryParse(Value, tvalue) Then Me.MyPlannedChangeProperties.ValueMultiplier = tvalue
             End If
         End Set
     End Property
@@ -310,7 +312,8 @@ Public Class PlannedChangePresentationModel
             Return Me.MyPlannedChangeProperties.PowerUsedMultiplier.ToString
         End Get
         Set(ByVal Value As String)
-            Double.TryParse(Value, Me.MyPlannedChangeProperties.PowerUsedMultiplier)
+            Dim tvalue As Double
+            If Double.TryParse(Value, tvalue) Then Me.MyPlannedChangeProperties.PowerUsedMultiplier = tvalue
         End Set
     End Property
 
@@ -328,7 +331,8 @@ Public Class PlannedChangePresentationModel
         End Get
         Set(ByVal Value As String)
             If Me.IsEntityForModificationAWell = False Then
-                Double.TryParse(Value, Me.MyPlannedChangeProperties.GhgMultiplier)
+                Dim tvalue As Double
+                If Double.TryParse(Value, tvalue) Then Me.MyPlannedChangeProperties.GhgMultiplier = tvalue
             End If
         End Set
     End Property
@@ -343,7 +347,8 @@ Public Class PlannedChangePresentationModel
         End Get
         Set(ByVal Value As String)
             If Me.IsEntityForModificationAWell = False Then
-                Double.TryParse(Value, Me.MyPlannedChangeProperties.FuelConsumptionMultiplier)
+                Dim tvalue As Double
+                If Double.TryParse(Value, tvalue) Then Me.MyPlannedChangeProperties.FuelConsumptionMultiplier = tvalue
             End If
         End Set
     End Property
