@@ -126,11 +126,11 @@ Public Class QuickView
                 .Width = xReader.ReadElementContentAsFloat
                 .Height = xReader.ReadElementContentAsFloat
             End With
-            ' Index is optional; when absent the view is moved to the front.
+            ' Index is optional; when absent the view stays at the end.
             If .NodeType = XmlNodeType.Element Then
                 Me.Index = xReader.ReadElementContentAsInt
             Else
-                Me.Index = 0
+                Me.Index = m_ParentEntity.MapModel.QuickViews.Count - 1
             End If
         End With
     End Sub
