@@ -474,6 +474,18 @@ Public Class RandomVariable
                 Return MathNet.Numerics.Distributions.Normal.CDF(Me.Mean, Me.SD, x)
             Case Is = DistributionTypes.LogNormal
                 Return MathNet.Numerics.Distributions.LogNormal.CDF(Me.m_LogNormalMu, Me.m_LogNormalSigma, x)
+            Case Is = DistributionTypes.Trapezium
+                Dim p As Double
+                For Each Trapez As PdfTrapezium In Trapezia
+                    p = Trapez.CDF(x)
+                    If Not Double.IsNaN(p) Then
+                        Return p
+                    End If
+                Next
+                If x < Trapezia(0).X0 Then
+                    Return 0
+                End If
+                Return 1
             Case Is = DistributionTypes.CdfArray
                 Return m_CdfFromArray.f(x, False, False, Double.NaN)
             Case Else
@@ -511,7 +523,8 @@ Public Class RandomVariable
 
     ''' <summary>
     ''' Returns x, cumulative probability and the spline slope dP/dx at each point. Probabilities
-    ''' fall from 1 to 0, e.g. 1, 0.9, …, 0 for 11 points. Fewer than two points would divide by
+    ''' fall from 1 to 0, e.g. 1, 0.9, …, 0 for 11 points, except that an end with infinite x is
+    ''' taken at 1 - 0.5/numPoints or 0.5/numPoints instead. Fewer than two points would divide by
     ''' zero.
     ''' </summary>
     Public Function GetValuesForPlot(Optional ByVal numPoints As Integer = 11) As Double()()
@@ -524,8 +537,13 @@ Public Class RandomVariable
         Dim x As Double
         For i As Integer = 0 To numPoints - 1
             Probability = 1 - i / (numPoints - 1)
-            Probabilities(i) = Probability
             xValues(i) = InvCDF(Probability)
+            If Double.IsInfinity(xValues(i)) Then
+                ' An unbounded end is drawn 0.5/numPoints in from its limit.
+                Probability = 1 - (i + 0.5) / numPoints
+                xValues(i) = InvCDF(Probability)
+            End If
+            Probabilities(i) = Probability
         Next
         Spline = CubicSpline.InterpolateNatural(xValues, Probabilities)
         For i As Integer = 0 To numPoints - 1
