@@ -587,7 +587,7 @@ Public Class ReservoirPresentationModel
         End Get
         Set(value As String)
             If ModelIsDecline Then
-                MyReservoirProperties.ProductionModel.OilWaterDeclineModel.CutModel.PlateauFraction = 1 - ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1.0, 1.0)
+                MyReservoirProperties.ProductionModel.OilWaterDeclineModel.CutModel.HydrocarbonCutOnPlateau = 1 - ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 1.0, 1.0)
             End If
         End Set
     End Property
