@@ -347,11 +347,11 @@ Public MustInherit Class Run
 	End Property
 
 	Private Sub GetDatabaseRunOpenedFrom()
+		' If a refresh is already in progress, this call does nothing and leaves the cache to
+		' that refresh.
+		If m_IsGettingDatabaseRunOpenedFrom Then Exit Sub
+		m_IsGettingDatabaseRunOpenedFrom = True
 		Try
-			' If a refresh is already in progress, this call does nothing and leaves the cache to
-			' that refresh.
-			If m_IsGettingDatabaseRunOpenedFrom Then Exit Sub
-			m_IsGettingDatabaseRunOpenedFrom = True
 			If Database Is Nothing Then
 				m_DatabaseRunOpenedFrom = Nothing
 			Else
@@ -549,7 +549,7 @@ Public MustInherit Class Run
 			Dim xLongName As String
 			' LongName is added only when the folder is found. Otherwise the column gets no value
 			' from this insertion.
-			Dim DF As DatabaseFolder = Database.DatabaseFolderFromId(FolderID)
+			Dim DF As DatabaseFolder = Database.DatabaseFolderFromId(FolderIDtoUse)
 			If Not DF Is Nothing Then
 				xLongName = DF.LongName & "\" & RunNameToBeUsedInDB
 				' long name is created on the fly when database is opened, and edited only when we change folder hierarchy of database, see comments in DatabaseFolder.LongName
