@@ -90,8 +90,11 @@ Public Class Scenario
         ' Single quotes in the ID are doubled so the ID stays one SQL string literal.
         Dim SQLstr As String = "SELECT * FROM Runs WHERE  Run = '" & Replace(DbRunToOpen.ID, "'", "''") & "'"
         Dim RS As FutureRecordSet = DbRunToOpen.Database.OpenReadOnlyRecordSet(SQLstr)
-        ReadPropertiesFromRecordSet(RS)
-        RS.Close()
+        Try
+            ReadPropertiesFromRecordSet(RS)
+        Finally
+            RS.Close()
+        End Try
         RS = Nothing
 
         ' ID has to be set before GetDataTableOfAllAdjustableTables, because that query filters on
