@@ -80,6 +80,7 @@ Public Class SetOfCumulativesOrRatesAsXYFns
         TotalGas.Delete()
         Water.Delete()
         LiftGas.Delete()
+        LiftGasUsed.Delete()
         ProducedGas.Delete()
         InjectionGas.Delete()
         InjectionWater.Delete()
@@ -484,6 +485,16 @@ Public Class SetOfCumulativesOrRatesAsXYFns
                     values(I, 1) = .Liquid.RateCapacity(I)
                 Next I
                 Liquid.LoadData(values)
+
+                For I = 0 To .UpperBound
+                    values(I, 1) = .Condensate.RateCapacity(I)
+                Next I
+                Condensate.LoadData(values)
+
+                For I = 0 To .UpperBound
+                    values(I, 1) = .SolutionGas.RateCapacity(I)
+                Next I
+                SolutionGas.LoadData(values)
 
                 For I = 0 To .UpperBound
                     values(I, 1) = .UserDefinedFluid.RateCapacity(I)
