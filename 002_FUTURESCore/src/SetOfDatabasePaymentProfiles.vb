@@ -99,6 +99,8 @@ Public Class SetOfDatabasePaymentProfiles
             Dim DatabasePaymentProfile = New FUTURES.Core.DatabasePaymentsProfile(Me, CashFlow, CurrencyUnit)
         Next
 
+        m_DateTimeReadFromDatabase = DateTime.Now
+
         DT.Dispose()
     End Sub
 
