@@ -772,7 +772,7 @@ Public Class SimplexMethodLinearOptimizationProblem : Inherits LinearOptimizatio
 
                     Dim Denominator As Double
                     If Math.Abs(ValueOfCoeff) < 0.000001 And LinExp.Constant = 0 Then ' The coefficient under consideration and the constant for the expression are both too small to analyse accurately. 
-                        Denominator = Double.MaxValue
+                        Denominator = Double.MinValue
                     Else
 
                         Dim ReplacementValue As Double
