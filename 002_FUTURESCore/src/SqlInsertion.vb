@@ -242,7 +242,7 @@ Public Class SqlInsertion
                     Dim NewRow As DataRow = TableToInsertTo.NewRow()
                     With NewRow
                         For j = 0 To Me.m_Fields.Count - 1
-                            .Item(j) = Me.m_Fields(j).ListOfFormattedValues(i)
+                            If Me.m_Fields(j).DataType <> FutureDataType.ftAutoNumber Then .Item(Me.m_Fields(j).Name) = Me.m_Fields(j).ListOfFormattedValues(i)
                         Next
                     End With
                     TableToInsertTo.Rows.Add(NewRow)
@@ -294,7 +294,7 @@ Public Class SqlInsertion
         ' Note: it is acceptable to write zero records to the database
         '   Zero records may be written, for instance, if no checks were made, eg the ProductionProfile was empty
 
-        If Me.ArrayRecordCount >= MaxGroupRecordCount Then
+        If If(Me.Database.ArrayInsertsCanBeUsed, Me.ArrayRecordCount, Me.BatchForGroupOfSubmissions.Count) >= MaxGroupRecordCount Then
             Me.SubmitGroup()
         End If
 
