@@ -406,6 +406,7 @@ Public Class UserEdit
 
         Else
             LogEntry.WriteToLog("Undo not yet supported for entities of type " + Me.EntityType.ToString + ". ", False, Me.ParentModel, LogEntryTypes.Calculation_Warning)
+            Return
         End If
 
         ' Undoing a creation just deletes the entity. No snapshot or scenario data is read.
