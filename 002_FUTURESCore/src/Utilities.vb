@@ -1568,7 +1568,7 @@ CheckBounds:
             Case SpreadsheetGear.FileFormat.Excel8
                 Return 255
             Case Else
-                Return 16384
+                Return 16383
         End Select
     End Function
 
@@ -2371,7 +2371,7 @@ CheckBounds:
 
 
         ' Platform-specific check using Windows registry for network drives
-        Dim rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Network\\" + path(0))
+        Using rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Network\\" + path(0))
         ' Only drive letters with a key under HKEY_CURRENT_USER\Network are mapped; other paths
         ' come back unchanged.
         If rk IsNot Nothing Then
@@ -2387,6 +2387,7 @@ CheckBounds:
         Else
             Return path
         End If
+        End Using
 
     End Function
 
