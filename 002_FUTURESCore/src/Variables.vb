@@ -344,7 +344,7 @@ Public Structure NeumaierDouble
         }
         ' c recovers the rounding lost in the main sum; for example, 1e16 + 1 gives MainTerm 1e16
         ' and c = 1 - (1e16 - 1e16) = 1.
-        Dim c As Double = ND2.MainTerm - (Result.MainTerm - ND1.MainTerm)
+        Dim c As Double = If(Math.Abs(ND1.MainTerm) >= Math.Abs(ND2.MainTerm), ND2.MainTerm - (Result.MainTerm - ND1.MainTerm), ND1.MainTerm - (Result.MainTerm - ND2.MainTerm))
         Result.LowerTerm += c
         Result.ValidateTerms(ND1.Value)
         Return Result
@@ -356,7 +356,7 @@ Public Structure NeumaierDouble
             .MainTerm = ND1.MainTerm + D2,
             .LowerTerm = ND1.LowerTerm
         }
-        Dim c As Double = D2 - (Result.MainTerm - ND1.MainTerm)
+        Dim c As Double = If(Math.Abs(ND1.MainTerm) >= Math.Abs(D2), D2 - (Result.MainTerm - ND1.MainTerm), ND1.MainTerm - (Result.MainTerm - D2))
         Result.LowerTerm += c
         Result.ValidateTerms(ND1.Value)
         Return Result
@@ -501,7 +501,10 @@ Friend Class GaussianElimination
     End Property
     Private Sub EliminateFirstVariable(FromExpression As LinearExpression)
 
-        If FromExpression.VariableCoefficients.Count = 0 Then Return ' Expression has no variables
+        If FromExpression.VariableCoefficients.Count = 0 Then
+            If Utilities.IsWithinTolerance(FromExpression.Constant, 0, 0.000001) Then Return ' Expression has no variables
+            Throw New FUTUREException("No variables in " & FromExpression.Name & " . ")
+        End If
 
         ' Normalise so that the expression gives the value of its first variable.
         Dim FirstEntry As KeyValuePair(Of Variable, NeumaierDouble()) = FromExpression.VariableCoefficients.First()
