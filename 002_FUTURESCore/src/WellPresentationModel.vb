@@ -786,7 +786,7 @@ Public Class WellPresentationModel
                        Return ConvertFromFieldToGuiUnitsString(MyWell.CumGasInjAtPredStart, PhysicalQuantityList.ftGasCumulative, _
                                                                1 / 10 ^ 9, 1 / 10 ^ 6, , 10)
                    Case NetworkTypeList.ftProduction
-                       Return ConvertFromFieldToGuiUnitsString(MyWell.CumTotalGasAtPredStart / 10 ^ 6, PhysicalQuantityList.ftGasCumulative, _
+                       Return ConvertFromFieldToGuiUnitsString(MyWell.CumTotalGasAtPredStart, PhysicalQuantityList.ftGasCumulative, _
                                                                1 / 10 ^ 9, 1 / 10 ^ 6, , 10)
                    Case Else
                        Return "0"
@@ -1399,7 +1399,7 @@ Public Class WellPresentationModel
                        If Not UserInputsDeclineRateNotUR Then
                            Dim bbls As Double = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftLiquidCumulative, _
                                                             10 ^ 6, 10 ^ 6)
-                           .TechnicalUR = bbls
+                           .TechnicalUR = bbls + .CumHydrocarbonAtPredictionStart
                        Else
                            'User inputs c.dec at pred.start
                        End If
@@ -1417,7 +1417,7 @@ Public Class WellPresentationModel
                        If .UsePlateau Then
                            Return ConvertFromFieldToGuiUnitsString(.CumHydrocarbonAtPlateauStart / 10 ^ 6, PhysicalQuantityList.ftLiquidCumulative)
                        Else
-                           Return "#NA"
+                           Return ""
                        End If
                    End With
                End If
@@ -1796,7 +1796,7 @@ Public Class WellPresentationModel
        Public Property GasDecline_CGRWGRDataSource() As String
            Get
                If MyWellProperties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
-                   Return EnumDescriptorUtilities.GetEnumDescription(MyWellProperties.ProductionModel.GasDeclineModel(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR))
+                   Return EnumDescriptorUtilities.GetEnumDescription(MyWellProperties.ProductionModel.GasDeclineModel.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR))
                Else
                    Return "#NA"
                End If
@@ -1805,10 +1805,8 @@ Public Class WellPresentationModel
                Dim enumValue As ParameterSpecification
                If MyWellProperties.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.GasOnly Then
                    If EnumDescriptorUtilities.TryParseEnumDescription(value, enumValue) Then
-                       ' This writes the same PredictionStartOption as
-                       ' GasDecline_InitialGasRateDataSource, so changing either one changes
-                       ' both.
-                       MyWellProperties.ProductionModel.GasDeclineModel.PredictionStartOption = enumValue
+                       ' This writes the same CGR/WGR source that the getter shows.
+                       MyWellProperties.ProductionModel.GasDeclineModel.CgrWgrStartOption(DeclineModel.OptionsWhenSettingRatesToHonourPredStartOption.MaintainTechUR) = enumValue
                    End If
                End If
            End Set
