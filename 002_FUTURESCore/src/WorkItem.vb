@@ -147,6 +147,7 @@ Public Class WorkItem
         End If
         With m_ParentSequenceProperties.WorkItems
             Dim Current As Integer = CurrentPlaceInSequence
+            If NewIndex < 0 Then NewIndex = 0
             If NewIndex = Current Then
                 Exit Sub
             End If
@@ -221,7 +222,7 @@ Public Class WorkItem
             NewDist.DefineTrapeziumFromPointsInCDF(ValuesInOrder, ProbabilitiesInReverseOrder)
         Catch e As Exception
             Dim log As New LogEntry
-            log.AboutEntity = ActivityBaseProps.ModelEntity
+            If ActivityBaseProps IsNot Nothing Then log.AboutEntity = ActivityBaseProps.ModelEntity
             log.EntryType = LogEntryTypes.Calculation_Warning
             log.TextOfEntry = "Error in WorkItem duration distribution. Details = " & e.Message
             log.WriteAndClear()
@@ -231,7 +232,7 @@ Public Class WorkItem
         ' A NaN mean or SD is treated as a failure, just like an exception.
         If Double.IsNaN(NewDist.Mean) Or Double.IsNaN(NewDist.SD) Then
             Dim log As New LogEntry
-            log.AboutEntity = ActivityBaseProps.ModelEntity
+            If ActivityBaseProps IsNot Nothing Then log.AboutEntity = ActivityBaseProps.ModelEntity
             log.EntryType = LogEntryTypes.Calculation_Warning
             log.TextOfEntry = "Error in WorkItem duration distribution."
             log.WriteAndClear()
