@@ -29,7 +29,7 @@ Public Class WorkSequenceProperties
         'be added too. Look in the WorkDefinitionController at ReactivateDeletedEntity
 
         Dim sequenceNumber = WorkItemToAdd.CurrentPlaceInSequence
-        Dim lastItem = Me.WorkItems.Last
+        Dim lastItem = Me.WorkItems.LastOrDefault
         WorkItemToAdd.Delete(True)
         Me.WorkItems.Add(WorkItemToAdd)
         WorkItemToAdd.ParentSequenceProperties = Me
@@ -151,11 +151,15 @@ Public Class WorkSequenceProperties
             .StartDate = Me.StartDate
             .CostsPerDay = Me.CostsPerDay
             .ClearWorkItems()
+            Dim NewActiveItem As WorkItem = Nothing
             For Each wi In Me.WorkItems
                 Dim newWi As New WorkItem(AnotherWorkSequenceProperties, wi.Name)
                 wi.CopySettingsTo(newWi)
+                If wi Is ActiveItem Then NewActiveItem = newWi
             Next
-            .ActiveItem = ActiveItem
+            ' Each new item made itself the active one, so the copy of this sequence's active item
+            ' is set only now.
+            .ActiveItem = NewActiveItem
             .CalculateDates()
         End With
 
