@@ -3,6 +3,8 @@ Imports System.Xml.Serialization
 Public Module XMLUtilities
     ' General helper functions for converting classes to xml and back
     ' used to store costs and assets in a standard way
+    Private ReadOnly rootSerializers As New Dictionary(Of Tuple(Of Type, String), XmlSerializer)
+
     Public Sub SerializeToXMLFile(ByVal itemToSerialize As Object,
                                   ByVal filename As String,
                                   Optional rootElementName As String = "")
@@ -12,8 +14,14 @@ Public Module XMLUtilities
         If String.IsNullOrWhiteSpace(rootElementName) Then
             serializer = New XmlSerializer(itemToSerialize.GetType)
         Else
-            serializer = New XmlSerializer(itemToSerialize.GetType,
-                                           New XmlRootAttribute(rootElementName))
+            Dim key = Tuple.Create(itemToSerialize.GetType, rootElementName)
+            SyncLock rootSerializers
+                If Not rootSerializers.TryGetValue(key, serializer) Then
+                    serializer = New XmlSerializer(itemToSerialize.GetType,
+                                                   New XmlRootAttribute(rootElementName))
+                    rootSerializers.Add(key, serializer)
+                End If
+            End SyncLock
         End If
 
 
