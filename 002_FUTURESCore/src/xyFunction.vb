@@ -502,11 +502,11 @@ Public Class xyFunction
             Dim index As Integer
             Dim aa, bb As Double
 
-            ' The flat start gives slope 0 before any bounds check, and so do one or two points
-            ' (m_N <= 1).
+            ' The flat start gives slope 0 before any bounds check, and so does a single point
+            ' (m_N = 0).
             If Not Double.IsNaN(Me.m_xAtStartOfSpline) AndAlso X < Utilities.ftCDbl(Me.m_xAtStartOfSpline) Then
                 Return 0
-            ElseIf m_N <= 1 Then
+            ElseIf m_N = 0 Then
                 Return 0
             End If
 
@@ -894,8 +894,9 @@ Public Class xyFunction
         MaxN = UBound(InputData)
         ReDim m_x(MaxN)
         ReDim m_y(MaxN)
-        ' The inverse belongs to the old data.
+        ' The inverse and the quadratic coefficients belong to the old data.
         m_Inverse = Nothing
+        m_qa = Nothing
 
         ' ensure that all members of m_x are > m_x(0)
         m_x(0) = InputData(0, 0)
