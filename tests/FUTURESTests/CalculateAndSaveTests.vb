@@ -1,10 +1,11 @@
 ' Calculate and Save (job 9) from its ribbon button on the main window (MainWindow.vb): finalform's OK with "This
 ' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released; the payments report of
 ' a recurrent payment dated in its edit form, job 60) or "Remote Server" (a job in the database's Jobs table, run by the
-' job server and watched to its end); and the same through FUTURES.Core's API (job 103): a model with a reservoir, a well
-' on an oil-rate decline and a node, in a new .ftrs made and saved at once (the new database is not yet due for its
-' maintenance), calculated, and its well's forecast read back from the file: rates positive and declining over the
-' steps, cumulative = rates x days. Also: deleting a reservoir takes its wells with it.
+' job server and watched to its end, or reported stale once the server taking it falls silent); and the same through
+' FUTURES.Core's API (job 103): a model with a reservoir, a well on an oil-rate decline and a node, in a new .ftrs made
+' and saved at once (the new database is not yet due for its maintenance), calculated, and its well's forecast read
+' back from the file: rates positive and declining over the steps, cumulative = rates x days. Also: deleting a
+' reservoir takes its wells with it.
 Imports System.Windows.Forms
 Imports FUTURES.GUI
 
@@ -162,6 +163,36 @@ Public Class CalculateAndSaveTests
                 UI(Sub() Server.StopButton.PerformClick())
                 WaitFor(Function() CStr(M.Database.OpenDataTable("SELECT Status FROM JobServers", Nothing).Rows(0)(0)) = "Stopped")
                 UI(Sub() Server.Close())
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9 with "Remote Server", a job server on another computer (its row in JobServers) taking the job and then falling
+    ''' silent: with a job timeout of 12 s (Job Server > Server), the model's watch reports the job stale, its last
+    ''' heartbeat being 30 s old.
+    ''' </summary>
+    <Fact>
+    Public Sub CalculateAndSaveReportsAJobWhoseServerFellSilent()
+        WithSavedModel(
+            Sub(M)
+                Dim Server = Opens(Of JobServerForm)(Sub() Main.ServerPropertiesToolStripButton.PerformClick())
+                UI(Sub()
+                       Server.JobTimeoutTextBox.Text = "12" ' typed in and left (validated)
+                       GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Server.JobTimeoutTextBox, {EventArgs.Empty})
+                       Server.Close()
+                   End Sub)
+                Dim Secs = DateTimeOffset.UtcNow.ToUnixTimeSeconds
+                M.Database.Execute($"INSERT INTO JobServers (ServerID, Status, HasExited, LastHeartBeatUTCSeconds) VALUES ('Other', 'Running', 0, {Secs})")
+                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnHomeTabToolStripButton.PerformClick())
+                Main.BeginInvoke(Sub()
+                                     Final.RunOnServerRadioButton.Checked = True
+                                     Final.final_ok.PerformClick()
+                                 End Sub)
+                Answer("Evvezo FUTURES", "OK") ' Job 'Calculate Calc' was submitted
+                M.Database.Execute($"UPDATE Jobs SET Status = 'PickedUp', AcceptedByServerID = 'Other', LastHeartBeatUTCSeconds = {Secs - 30}")
+                Answer("Evvezo FUTURES", "OK") ' Calculation job appears stale/unresponsive
+                Assert.StartsWith("Calculation job appears stale", UI(Function() Main.ToolStripStatusLabel.Text))
+                WaitFor(Function() Final.IsDisposed)
             End Sub)
     End Sub
 
