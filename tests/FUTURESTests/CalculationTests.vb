@@ -8,6 +8,14 @@ Public Class CalculationTests
     ''' rates (per calendar day) of the well's forecast profile, one a report step while the well is open.
     ''' </summary>
     Private Shared Function CalculatedWellOilRates(FileName As String, Setup As Action(Of Model), ParamArray PlateauRates As Double()) As Double()
+        Dim M = NewSavedModel(FileName, Setup, PlateauRates)
+        Dim Run = Calculated(M)
+        Dim Rates = WellOilRates(Run)
+        M.Delete()
+        Return Rates
+    End Function
+
+    Private Shared Function NewSavedModel(FileName As String, Setup As Action(Of Model), PlateauRates As Double()) As Model
         Dim App = API.GetFUTURESApp("")
         Dim M = API.CreateNewModel("Calc", CreateFtrsDatabase(App, FileName))
         Setup?.Invoke(M)
@@ -19,14 +27,26 @@ Public Class CalculationTests
             Decline.RateModel.SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(PlateauRates(i), Decline.RateModel.CumHydrocarbonAtPredictionStart)
         Next
         M.SaveRunToFile()
+        Return M
+    End Function
+
+    Private Shared Function Calculated(M As Model) As ForecastRun
         Dim Progress As New Progress(Of (Integer, String))(Sub(t) Return)
         Assert.True(Task.Factory.StartNew(Function() M.Calculate(Now, Progress, False, New Threading.CancellationTokenSource().Token)).Result)
         Assert.False(M.ErrorEncounteredDuringCalculation)
-        Dim Profile = M.ForecastDefinitions.First.ForecastRun.GetProductionProfile(M.Reservoirs.First.WellSegments.First.Name)
-        Dim Rates = Profile.Oil.GetArray_RatePerCalendarDay()
-        M.Delete()
-        Return Rates
+        Return M.ForecastDefinitions.First.ForecastRun
     End Function
+
+    Private Shared Function WellOilRates(Run As ForecastRun) As Double()
+        Return Run.GetProductionProfile(Run.Reservoirs.First.WellSegments.First.Name).Oil.GetArray_RatePerCalendarDay()
+    End Function
+
+    ''' <summary>A planned change (on the head node, where Add Planned Change puts it) that starts after the given years.</summary>
+    Private Shared Sub AddPlannedChange(M As Model, Years As Integer, Change As Action(Of PlannedChangeProperties))
+        Dim P = DirectCast(M.AddNewEntity(GetType(PlannedChange))(M.Scenarios.First), PlannedChangeProperties)
+        P.TerminationDate = M.TimeSteps.StartDate.AddYears(Years)
+        Change(P)
+    End Sub
 
     Private Shared Sub InTempDatabase(Test As Action(Of String))
         Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Calculation_" & Guid.NewGuid.ToString("N") & ".ftrs")
@@ -56,6 +76,50 @@ Public Class CalculationTests
     <Fact>
     Public Sub TheForecastUsesThePropertiesOfItsScenario()
         InTempDatabase(Sub(F) Assert.Equal(2500.0, CalculatedWellOilRates(F, Sub(M) M.ForecastDefinitions.First.ScenarioRun = M.AddNewScenario("High"), 1000, 2500)(0), 6))
+    End Sub
+
+    ''' <summary>
+    ''' Planned changes cap the head node's oil at 800/d after one year and at 100/d after three. A program calling Core
+    ''' calculates the run up to an interim date (after two years), then on to its end: the later change applies too.
+    ''' </summary>
+    <Fact>
+    Public Sub APlannedChangeAfterAnInterimDateAppliesWhenTheRunGoesOn()
+        InTempDatabase(
+            Sub(F)
+                Dim M = NewSavedModel(F, Sub(N)
+                                             AddPlannedChange(N, 1, Sub(P) P.OilConstraint = 800)
+                                             AddPlannedChange(N, 3, Sub(P) P.OilConstraint = 100)
+                                         End Sub, {1000})
+                Dim Run = M.ForecastDefinitions.First.API_SetUpForecastRun(False)
+                Run.CalculateSingleCase(M.TimeSteps.StartDate.AddYears(2))
+                Run.CalculateSingleCase()
+                Dim Rates = WellOilRates(Run)
+                M.Delete()
+                Assert.Equal(1000.0, Rates(0), 6)
+                Assert.All(Rates.Skip(13).Take(23), Sub(R) Assert.InRange(R, 1.0, 800.001))
+                Assert.All(Rates.Skip(37).Take(23), Sub(R) Assert.InRange(R, 1.0, 100.001))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A planned change after one year sets the head node's transformation factors (oil to oil 0.5). The calculation,
+    ''' reporting impacts as a forecast does by default, measures the change against the node without it: half the oil.
+    ''' </summary>
+    <Fact>
+    Public Sub TheImpactOfNewTransformationFactorsIsMeasuredAgainstTheFactorsTheyReplace()
+        InTempDatabase(
+            Sub(F)
+                Dim M = NewSavedModel(F, Sub(N) AddPlannedChange(N, 1, Sub(P)
+                                                                          P.NewTransformationFactors = True
+                                                                          P.UseTransformationFactors = True
+                                                                          P.OilToOilTransFactor = 0.5
+                                                                      End Sub), {1000})
+                Dim Run = Calculated(M)
+                Dim Impact = Run.PlannedChanges.First.Impacts.Single.Oil
+                Dim WellOil = WellOilRates(Run)(12)
+                M.Delete()
+                Assert.Equal(-0.5 * WellOil, Impact, 3)
+            End Sub)
     End Sub
 
     ''' <summary>
