@@ -328,4 +328,52 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
+    ''' <summary>Issue 30: Table Edit ▸ Reservoir, a decline model's Initial BSW typed into its cell: the oil cut on the plateau is one minus it, and the fraction of reserves in the plateau is left as it was.</summary>
+    <Fact>
+    Public Sub TableEditReservoirWritesTheInitialBSWToTheCut()
+        WithNewModel(
+            Sub(M)
+                Dim PM = DirectCast(M.Reservoirs.First()(M.Scenarios.First), ReservoirProperties).ProductionModel
+                PM.ProductionModelType = ProductionModel.ProductionModelTypes.Decline
+                With PM.OilWaterDeclineModel.CutModel
+                    .TechnicalUR = 5000000
+                    .PlateauFraction = 0.4
+                End With
+                Dim Captions = WithDialogs(Sub() Main.TableEditReservoirToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                    Sub(F)
+                        Dim Grid = DirectCast(F, TableEditReservoirForm).DGVEditTable
+                        Grid.CurrentCell = Grid.Rows(0).Cells("DeclineInitialBSW")
+                        Grid.BeginEdit(True)
+                        Grid.EditingControl.Text = "0.3"
+                        Grid.CurrentCell = Grid.Rows(0).Cells("Name")
+                        PressOK(F)
+                    End Sub)
+                Assert.Empty(Captions)
+                With PM.OilWaterDeclineModel.CutModel
+                    Assert.Equal({0.7, 0.4}, {Math.Round(.HydrocarbonCutOnPlateau, 9), Math.Round(.PlateauFraction, 9)})
+                End With
+            End Sub)
+    End Sub
+
+    ''' <summary>Issue 30: Table Edit ▸ Planned Change, text that is no number typed into the Power Used Multiplier cell (a text cell, which the grid lets through): the multiplier keeps its value.</summary>
+    <Fact>
+    Public Sub TableEditPlannedChangeKeepsAMultiplierOnTextThatIsNoNumber()
+        WithNewModel(
+            Sub(M)
+                Dim P = DirectCast(M.AddNewEntity(GetType(PlannedChange))(M.Scenarios.First), PlannedChangeProperties)
+                P.PowerUsedMultiplier = 2
+                Dim Captions = WithDialogs(Sub() Main.TableEditPlannedChangeToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                    Sub(F)
+                        Dim Grid = DirectCast(F, TableEditPlannedChangeForm).DGVEditTable
+                        Grid.CurrentCell = Grid.Rows(0).Cells("PowerUsedMultiplier")
+                        Grid.BeginEdit(True)
+                        Grid.EditingControl.Text = "two"
+                        Grid.CurrentCell = Grid.Rows(0).Cells("Name")
+                        PressOK(F)
+                    End Sub)
+                Assert.Empty(Captions)
+                Assert.Equal(2.0, P.PowerUsedMultiplier)
+            End Sub)
+    End Sub
+
 End Class
