@@ -66,4 +66,29 @@ Public Class ModelRoundTripTests
         Assert.Empty(App.FutureDatabasesInUse)
     End Sub
 
+    ''' <summary>Issue 30: a variant forecast saved while its standard forecast is disabled keeps its own flag: once the model is
+    ''' opened again and the standard forecast enabled, the variant is enabled too.</summary>
+    <Fact>
+    Public Sub AVariantOfADisabledForecastIsSavedWithItsOwnFlag()
+        Dim App = API.GetFUTURESApp("")
+        Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_ModelRoundTrip_" & Guid.NewGuid.ToString("N") & ".ftrs")
+        Try
+            App.CreateFtrsDatabase(FileName)
+            Dim M = API.CreateNewModel("Variants", App.FutureDatabaseFromAddress(FileName))
+            Dim Standard As New ForecastDefinition(M, "Standard")
+            Dim Var As New ForecastDefinition(M, "Variant") With {.ParentStandardForecastDefinition = Standard}
+            Standard.Enabled = False
+            M.SaveRunToFile()
+            Dim RunID = M(False).ID
+            M.Delete()
+            DisposeOfDatabasesOnceWritten(App)
+            Dim Opened = API.OpenModel(App.FutureDatabaseFromAddress(FileName).DatabaseRunFromId(RunID), False)
+            Assert.False(Opened.ForecastFoundFromName("Variant").Enabled)
+            Opened.ForecastFoundFromName("Standard").Enabled = True
+            Assert.True(Opened.ForecastFoundFromName("Variant").Enabled)
+        Finally
+            DisposeOfDatabasesOnceWritten(App)
+        End Try
+    End Sub
+
 End Class
