@@ -163,4 +163,77 @@ Public Class CalculationTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A whole-profile export into a block of two rows of twelve cells: each date's 24 values fill the block row by row
+    ''' (the dates run down a column, so each date's block starts a row lower), and nothing is written beside it.
+    ''' </summary>
+    <Fact>
+    Public Sub WritesAProfileExportRowByRowInsideItsRange()
+        Dim Book = Path.Combine(Path.GetTempPath, "FUTURES_Export_" & Guid.NewGuid.ToString("N") & ".xlsx")
+        Try
+            InTempDatabase(
+                Sub(F)
+                    CalculatedWellOilRates(F,
+                        Sub(M)
+                            Dim Wb = ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book)
+                            Dim Dates = ADONETUtilities.GetRangeSSG(ADONETUtilities.FindOrCreateExcelSheetSSG(Wb, "Forecast", True), 1, 1, 3, 1)
+                            Utilities.FillRangeWithArray_1_DimDates(Dates, True, {M.TimeSteps.StartDate, M.TimeSteps.StartDate.AddYears(1), M.TimeSteps.StartDate.AddYears(2)})
+                            Wb.Save()
+                            Wb.Close()
+                            M.ExecuteSpreadsheetExportsFlag = True
+                            With New SpreadsheetExport(M.ForecastDefinitions.First, "Profile export")
+                                .Enabled = True
+                                .SourceEntity = M.Reservoirs.First.WellSegments.First
+                                .InputType = SpreadsheetInputOrExport.InputTypes.Profile
+                                .SpreadsheetAddress = Book
+                                .DateRange = "Forecast!A1:A3"
+                                .ExcelRange = "Forecast!B1:M2"
+                            End With
+                        End Sub, 1000)
+                End Sub)
+            Dim Sheet = ADONETUtilities.GetSpreadsheetGearWorkbook(Book).Worksheets("Forecast")
+            ' Rows 1 to 3 start with each date's first twelve values (the export's name second); row 4 holds the last
+            ' date's other twelve (its oil cumulative third); column N stays empty.
+            For Row = 0 To 2
+                Assert.Equal("Profile export", Sheet.Cells(Row, 2).Value)
+            Next
+            Assert.True(CDbl(Sheet.Cells(3, 3).Value) > 0)
+            For Row = 0 To 4
+                Assert.Null(Sheet.Cells(Row, 13).Value)
+            Next
+        Finally
+            File.Delete(Book)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The stochastic chart's curve (GetValuesForPlot) of a reservoir's reserves, its two wells each with a low and a high
+    ''' case and negatively correlated: their sum is a Normal, whose probabilities 0 and 1 lie at infinity.
+    ''' </summary>
+    <Fact>
+    Public Sub PlotsTheReservesOfNegativelyCorrelatedWells()
+        InTempDatabase(
+            Sub(F)
+                Dim M = API.CreateNewModel("Stochastic", CreateFtrsDatabase(API.GetFUTURESApp(""), F))
+                M.AddNewScenario("High")
+                M.Scenarios(0).ReservesProbability = 0.1
+                M.Scenarios(1).ReservesProbability = 0.9
+                M.EntityReservesCorrelation = -0.5
+                Dim W2 = M.AddNewEntity(GetType(Well)).AsWellSegment
+                W2.ParentReservoir = M.ActiveReservoir
+                W2.ParentNode = M.ActiveNetwork.HeadNode
+                For Each W In M.Reservoirs.First.WellSegments
+                    For i = 0 To 1
+                        Dim Decline = DirectCast(W(M.Scenarios(i)), WellProperties).ProductionModel.OilWaterDeclineModel
+                        Decline.LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.RateDeclineWithLiquidTrend
+                        Decline.RateModel.TechnicalUR = 1000000 * (i + 1)
+                        Decline.RateModel.SetPlateau_dQ_dX_with_dQ_dX_And_CumHC(1000, Decline.RateModel.CumHydrocarbonAtPredictionStart)
+                    Next
+                Next
+                Assert.True(M.Reservoirs.First.SetUpReservesDistribution())
+                Assert.All(M.Reservoirs.First.ReservesDistribution.GetValuesForPlot().SelectMany(Function(V) V), Sub(V) Assert.False(Double.IsNaN(V) OrElse Double.IsInfinity(V)))
+                M.Delete()
+            End Sub)
+    End Sub
+
 End Class
