@@ -48,6 +48,27 @@ Public Class CalculationTests
         Change(P)
     End Sub
 
+    ''' <summary>
+    ''' A spreadsheet export of the model's well (as EditSpreadsheetExportForm defines it) into a new workbook Book, whose
+    ''' sheet "Forecast" holds the run's start date and the dates one and two years on in A1:A3; exports are ticked to run.
+    ''' </summary>
+    Private Shared Sub AddSpreadsheetExport(M As Model, Book As String, Name As String, InputType As SpreadsheetInputOrExport.InputTypes, ExcelRange As String)
+        Dim Wb = ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book)
+        Dim Dates = ADONETUtilities.GetRangeSSG(ADONETUtilities.FindOrCreateExcelSheetSSG(Wb, "Forecast", True), 1, 1, 3, 1)
+        Utilities.FillRangeWithArray_1_DimDates(Dates, True, {M.TimeSteps.StartDate, M.TimeSteps.StartDate.AddYears(1), M.TimeSteps.StartDate.AddYears(2)})
+        Wb.Save()
+        Wb.Close()
+        M.ExecuteSpreadsheetExportsFlag = True
+        With New SpreadsheetExport(M.ForecastDefinitions.First, Name)
+            .Enabled = True
+            .SourceEntity = M.Reservoirs.First.WellSegments.First
+            .InputType = InputType
+            .SpreadsheetAddress = Book
+            .DateRange = "Forecast!A1:A3"
+            .ExcelRange = ExcelRange
+        End With
+    End Sub
+
     Private Shared Sub InTempDatabase(Test As Action(Of String))
         Dim FileName = Path.Combine(Path.GetTempPath, "FUTURES_Calculation_" & Guid.NewGuid.ToString("N") & ".ftrs")
         Try
@@ -134,23 +155,7 @@ Public Class CalculationTests
         Try
             InTempDatabase(
                 Sub(F)
-                    Rates = CalculatedWellOilRates(F,
-                        Sub(M)
-                            Dim Wb = ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book)
-                            Dim Dates = ADONETUtilities.GetRangeSSG(ADONETUtilities.FindOrCreateExcelSheetSSG(Wb, "Forecast", True), 1, 1, 3, 1)
-                            Utilities.FillRangeWithArray_1_DimDates(Dates, True, {M.TimeSteps.StartDate, M.TimeSteps.StartDate.AddYears(1), M.TimeSteps.StartDate.AddYears(2)})
-                            Wb.Save()
-                            Wb.Close()
-                            M.ExecuteSpreadsheetExportsFlag = True
-                            With New SpreadsheetExport(M.ForecastDefinitions.First, "Oil export")
-                                .Enabled = True
-                                .SourceEntity = M.Reservoirs.First.WellSegments.First
-                                .InputType = SpreadsheetInputOrExport.InputTypes.OilPerCalendarDay
-                                .SpreadsheetAddress = Book
-                                .DateRange = "Forecast!A1:A3"
-                                .ExcelRange = "Forecast!B1"
-                            End With
-                        End Sub, 1000)
+                    Rates = CalculatedWellOilRates(F, Sub(M) AddSpreadsheetExport(M, Book, "Oil export", SpreadsheetInputOrExport.InputTypes.OilPerCalendarDay, "Forecast!B1"), 1000)
                 End Sub)
             Dim Sheet = ADONETUtilities.GetSpreadsheetGearWorkbook(Book).Worksheets("Forecast")
             ' The declining monthly rates, averaged over each year (months differ by a few days: within 0.1 %)
@@ -173,23 +178,7 @@ Public Class CalculationTests
         Try
             InTempDatabase(
                 Sub(F)
-                    CalculatedWellOilRates(F,
-                        Sub(M)
-                            Dim Wb = ADONETUtilities.GetOrCreateSpreadsheetGearWorkbookForWriting(Book)
-                            Dim Dates = ADONETUtilities.GetRangeSSG(ADONETUtilities.FindOrCreateExcelSheetSSG(Wb, "Forecast", True), 1, 1, 3, 1)
-                            Utilities.FillRangeWithArray_1_DimDates(Dates, True, {M.TimeSteps.StartDate, M.TimeSteps.StartDate.AddYears(1), M.TimeSteps.StartDate.AddYears(2)})
-                            Wb.Save()
-                            Wb.Close()
-                            M.ExecuteSpreadsheetExportsFlag = True
-                            With New SpreadsheetExport(M.ForecastDefinitions.First, "Profile export")
-                                .Enabled = True
-                                .SourceEntity = M.Reservoirs.First.WellSegments.First
-                                .InputType = SpreadsheetInputOrExport.InputTypes.Profile
-                                .SpreadsheetAddress = Book
-                                .DateRange = "Forecast!A1:A3"
-                                .ExcelRange = "Forecast!B1:M2"
-                            End With
-                        End Sub, 1000)
+                    CalculatedWellOilRates(F, Sub(M) AddSpreadsheetExport(M, Book, "Profile export", SpreadsheetInputOrExport.InputTypes.Profile, "Forecast!B1:M2"), 1000)
                 End Sub)
             Dim Sheet = ADONETUtilities.GetSpreadsheetGearWorkbook(Book).Worksheets("Forecast")
             ' Rows 1 to 3 start with each date's first twelve values (the export's name second); row 4 holds the last

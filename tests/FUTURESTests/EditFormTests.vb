@@ -328,7 +328,7 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
-    ''' <summary>Issue 30: Table Edit ▸ Reservoir, a decline model's Initial BSW typed into its cell: the oil cut on the plateau is one minus it, and the fraction of reserves in the plateau is left as it was.</summary>
+    ''' <summary>Job 28 (issue 30): Table Edit ▸ Reservoir, a decline model's Initial BSW typed into its cell: the oil cut on the plateau is one minus it, and the fraction of reserves in the plateau is left as it was.</summary>
     <Fact>
     Public Sub TableEditReservoirWritesTheInitialBSWToTheCut()
         WithNewModel(
@@ -355,7 +355,7 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
-    ''' <summary>Issue 30: Table Edit ▸ Planned Change, text that is no number typed into the Power Used Multiplier cell (a text cell, which the grid lets through): the multiplier keeps its value.</summary>
+    ''' <summary>Job 28 (issue 30): Table Edit ▸ Planned Change, text that is no number typed into the Power Used Multiplier cell (a text cell, which the grid lets through): the multiplier keeps its value.</summary>
     <Fact>
     Public Sub TableEditPlannedChangeKeepsAMultiplierOnTextThatIsNoNumber()
         WithNewModel(

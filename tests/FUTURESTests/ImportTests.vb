@@ -179,29 +179,22 @@ Public Class ImportTests
     ''' <summary>Job 52: monthly production (time-period volumes) from Excel into a new historical spectre.</summary>
     <Fact>
     Public Sub LoadsProductionHistoryFromExcel()
-        WithModel(
-            Sub(M, Db)
-                Dim Sheet = Xlsx({W1, #2020-01-01#, 100.0, 50.0, 10.0, 0.0, 0.0, 0.0, 31.0},
-                                 {W1, #2020-02-01#, 200.0, 60.0, 20.0, 0.0, 0.0, 0.0, 29.0})
-                Using F As New LoadProductionTableFromExcel
-                    Dim P = ImportHistory(F, Db, Sub()
-                                                     F.ExcelFileTextBox.Text = Sheet
-                                                     F.ExcelRangeTextBox.Text = "A1:I2"
-                                                     F.optionTimePeriod.Checked = True
-                                                 End Sub)
-                    Assert.Equal(300.0, P.Oil.Cumulative(UBound(P.DatesArray)))
-                End Using
-            End Sub)
+        LoadsTwoMonthsOfHistoryFromExcel(W1)
     End Sub
 
     ''' <summary>Job 52 with the well's name typed with a leading space in its February row: the rows of both spellings are one
     ''' well's, read in date order.</summary>
     <Fact>
     Public Sub LoadsProductionHistoryFromExcelWithAPaddedWellName()
+        LoadsTwoMonthsOfHistoryFromExcel(" " & W1)
+    End Sub
+
+    ''' <summary>Job 52 on the well's January and February rows, the second under the name FebruaryName: 300 of oil in all.</summary>
+    Private Sub LoadsTwoMonthsOfHistoryFromExcel(FebruaryName As String)
         WithModel(
             Sub(M, Db)
                 Dim Sheet = Xlsx({W1, #2020-01-01#, 100.0, 50.0, 10.0, 0.0, 0.0, 0.0, 31.0},
-                                 {" " & W1, #2020-02-01#, 200.0, 60.0, 20.0, 0.0, 0.0, 0.0, 29.0})
+                                 {FebruaryName, #2020-02-01#, 200.0, 60.0, 20.0, 0.0, 0.0, 0.0, 29.0})
                 Using F As New LoadProductionTableFromExcel
                     Dim P = ImportHistory(F, Db, Sub()
                                                      F.ExcelFileTextBox.Text = Sheet

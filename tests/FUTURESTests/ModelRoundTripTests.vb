@@ -66,8 +66,10 @@ Public Class ModelRoundTripTests
         Assert.Empty(App.FutureDatabasesInUse)
     End Sub
 
-    ''' <summary>Issue 30: a variant forecast saved while its standard forecast is disabled keeps its own flag: once the model is
-    ''' opened again and the standard forecast enabled, the variant is enabled too.</summary>
+    ''' <summary>
+    ''' Job 30 (issue 30), through Core's API: a variant forecast saved while its standard forecast is disabled keeps its
+    ''' own flag: once the model is opened again and the standard forecast enabled, the variant is enabled too.
+    ''' </summary>
     <Fact>
     Public Sub AVariantOfADisabledForecastIsSavedWithItsOwnFlag()
         Dim App = API.GetFUTURESApp("")
