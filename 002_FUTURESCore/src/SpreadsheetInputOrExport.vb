@@ -413,23 +413,16 @@ Partial Public MustInherit Class SpreadsheetInputOrExport
         Else
             ' Range is more than 1 column
             Dim OneColumnToFill As SpreadsheetGear.IRange
-            If NumberOfRowsInRange > 1 Then
-                For ColNo As Integer = 0 To NumberOfRowsInRange - 1
-                    ' Loop through rows
-                    If ColNo * NumberOfColumnsInRange >= NumberOfValuesReturnedForRun Then Exit For
-                    ' Each row takes the next NumberOfColumnsInRange values, fewer in the last row.
-                    Dim ValuesForRow(Math.Min(NumberOfColumnsInRange, NumberOfValuesReturnedForRun - ColNo * NumberOfColumnsInRange) - 1) As Object
-                    Array.Copy(ValuesForExcel, ColNo * NumberOfColumnsInRange, ValuesForRow, 0, ValuesForRow.Length)
-                    OneColumnToFill = WholeRange(ColNo, 0, ColNo, NumberOfColumnsInRange - 1)
-                    Utilities.FillRangeWithArray_1_DimObject(OneColumnToFill, False, ValuesForRow, 0)
-                Next
-            Else
-                If NumberOfColumnsInRange < NumberOfValuesReturnedForRun Then
-                    ' If range block is not big enough then truncate values array.
-                    ReDim Preserve ValuesForExcel(NumberOfColumnsInRange - 1)
-                End If
-                Utilities.FillRangeWithArray_1_DimObject(WholeRange, False, ValuesForExcel, 0)
-            End If
+            For ColNo As Integer = 0 To NumberOfRowsInRange - 1
+                ' Loop through rows
+                If ColNo * NumberOfColumnsInRange >= NumberOfValuesReturnedForRun Then Exit For
+                ' Each row takes the next NumberOfColumnsInRange values, fewer in the last row; values
+                ' beyond the block are left out.
+                Dim ValuesForRow(Math.Min(NumberOfColumnsInRange, NumberOfValuesReturnedForRun - ColNo * NumberOfColumnsInRange) - 1) As Object
+                Array.Copy(ValuesForExcel, ColNo * NumberOfColumnsInRange, ValuesForRow, 0, ValuesForRow.Length)
+                OneColumnToFill = WholeRange(ColNo, 0, ColNo, NumberOfColumnsInRange - 1)
+                Utilities.FillRangeWithArray_1_DimObject(OneColumnToFill, False, ValuesForRow, 0)
+            Next
         End If
 
     End Sub
