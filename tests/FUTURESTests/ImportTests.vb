@@ -320,22 +320,34 @@ Public Class ImportTests
             End Sub)
     End Sub
 
+    ''' <summary>A 4 x 4 PNG beside the database; returns its path.</summary>
+    Private Shared Function SmallPng(Db As FUTUREDatabase) As String
+        Dim Png = Path.ChangeExtension(Db.Address, ".png")
+        Using B As New Drawing.Bitmap(4, 4)
+            B.Save(Png, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Return Png
+    End Function
+
+    ''' <summary>Job 56: the image file Png stored in the database as "Logo" through ImportItemToDatabaseForm's OK, a message
+    ''' box answered with Answer.</summary>
+    Private Sub StoreImage(Db As FUTUREDatabase, Png As String, Optional Answer As String = "")
+        Using F As New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.ImageFile)
+            F.Show()
+            F.DatabaseBrowseControl.Text = Db.Address
+            F.FileBrowseControl.Text = Png
+            F.DBItemBrowseControl.Text = "Logo"
+            Dismissing(Sub() F.OKButton.PerformClick(), Answer)
+        End Using
+    End Sub
+
     ''' <summary>Job 56: an image and (ImportSpreadsheetForCalculationsForm) a spreadsheet stored in the database.</summary>
     <Fact>
     Public Sub StoresAnImageAndASpreadsheetInTheDatabase()
         WithModel(
             Sub(M, Db)
-                Dim Png = Path.ChangeExtension(Db.Address, ".png")
-                Using B As New Drawing.Bitmap(4, 4)
-                    B.Save(Png, Drawing.Imaging.ImageFormat.Png)
-                End Using
-                Using F As New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.ImageFile)
-                    F.Show()
-                    F.DatabaseBrowseControl.Text = Db.Address
-                    F.FileBrowseControl.Text = Png
-                    F.DBItemBrowseControl.Text = "Logo"
-                    Dismissing(Sub() F.OKButton.PerformClick())
-                End Using
+                Dim Png = SmallPng(Db)
+                StoreImage(Db, Png)
                 Dim Image = TryCast(Db.DatabaseItemFromLongName("Logo"), DatabaseImage)
                 Assert.True(Image IsNot Nothing, String.Join("|", Messages))
                 Assert.Equal(File.ReadAllBytes(Png), Image.ImageFile)
@@ -358,18 +370,10 @@ Public Class ImportTests
     Public Sub AFailedOverwriteKeepsTheStoredImage()
         WithModel(
             Sub(M, Db)
-                Dim Png = Path.ChangeExtension(Db.Address, ".png")
-                Using B As New Drawing.Bitmap(4, 4)
-                    B.Save(Png, Drawing.Imaging.ImageFormat.Png)
-                End Using
+                Dim Png = SmallPng(Db)
                 For Each Locked In {False, True}
-                    Using Lock = If(Locked, New FileStream(Png, FileMode.Open, FileAccess.Read, FileShare.None), Nothing),
-                          F As New ImportItemToDatabaseForm(ImportItemToDatabaseForm.ImportFileType.ImageFile)
-                        F.Show()
-                        F.DatabaseBrowseControl.Text = Db.Address
-                        F.FileBrowseControl.Text = Png
-                        F.DBItemBrowseControl.Text = "Logo"
-                        Dismissing(Sub() F.OKButton.PerformClick(), "Yes")
+                    Using Lock = If(Locked, New FileStream(Png, FileMode.Open, FileAccess.Read, FileShare.None), Nothing)
+                        StoreImage(Db, Png, "Yes")
                     End Using
                 Next
                 Assert.Contains(Messages, Function(x) x.Contains("overwrite the existing item"))
