@@ -1,6 +1,6 @@
 ' Stand-in for the HiGHS solver's .NET classes (not available here): the model, solver and solution classes that
 ' Core and the GUI call. The LP is solved for real by Debian's Clp (coinor-libclp1) through its C interface.
-' HighsInfo and HighsBasis_WrapC are the GUI's own (001_FUTURESGUI/src/Highs), so getInfo and getBasis return Object.
+' HighsInfo and HighsBasis_WrapC are the GUI's own (FUTURESGUI/Highs), so getInfo and getBasis return Object.
 Imports System.Globalization
 Imports System.Runtime.InteropServices
 
