@@ -1,5 +1,6 @@
 ' Results-tab and Tools-tab jobs (58, 60, 61, 64-68, 70, 71, 73, 77) on a model saved to a new .ftrs and calculated, through
-' the forms and ribbon buttons of the handlers (frmMainV2.5/6/7/9/10.vb), with the model open in the main window as after
+' the forms and ribbon buttons of the handlers (frmMainV2.RibbonAndUserSettings, .LoadAndClosing, .RibbonPagesAndFileCommands,
+' .EditFormsAndClipboard and .ToolsAndFileTabCommands.vb), with the model open in the main window as after
 ' "Open Model", in the tests' main window (MainWindow.Main), on its thread; a message box met on the way is closed and its
 ' text kept in Dialogs.
 Imports System.Windows.Forms
