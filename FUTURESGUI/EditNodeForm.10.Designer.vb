@@ -1,4 +1,0 @@
-Partial Class EditNodeForm
-    Inherits EditRunEntityForm
-
-End Class

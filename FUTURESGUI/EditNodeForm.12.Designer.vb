@@ -1,4 +1,0 @@
-Partial Class EditNodeForm
-    Inherits FUTURES.GUI.EditRunEntityForm
-
-End Class
