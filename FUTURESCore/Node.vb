@@ -9,7 +9,7 @@ Partial Public Class Node
 
 
 #Region "Declarations"
-    'Locks to guard HashSets used for PropogateNodeChange - Issue 422
+    'Locks to guard HashSets used for PropogateNodeChange
     Private m_LockOnAllLowerNodesHashSet As New Object
     Private m_LockOnAllUpperNodesHashSet As New Object
     Private m_LockOnDirectLowerNodesHashSet As New Object
@@ -64,7 +64,6 @@ Partial Public Class Node
 
     Public IsSalesPoint As Boolean = False
 
-    'Issue 345...
     Public SalesAllocationMethod As SalesAllocationMethods = SalesAllocationMethods.WellHeadRates
     Private m_PathProfilesForWellsInTranche As Dictionary(Of Well, DatabaseProductionProfile)
     Private m_NameOfCategoryForSalesAllocation As String
