@@ -159,7 +159,7 @@ Partial Public Class ForecastRun
                                 ' the impact pass can restore the state it replaces.
                                 CurrentPlannedChange.SetupReverseChange()
                             End If
-                            CurrentPlannedChange.Exe_cute()
+                            CurrentPlannedChange.Execute()
                             CurrentPlannedChange.ExecuteMaxWellCountChange()
                         End If
                     End If
@@ -260,13 +260,13 @@ Partial Public Class ForecastRun
                                     CurrentChange.ApplyReverseChange()
                                 Else
                                     CurrentChange.SetupReverseChange()
-                                    CurrentChange.Exe_cute()
+                                    CurrentChange.Execute()
                                 End If
                                 CurrentChange.UpdateRelevantNodeUptimesAndWellPotentialsDuringImpactCalculations()
                                 Solve()
                                 CurrentChange.TakeNoteOfReferenceNodesProduction()
                                 If CurrentChange.IsIncludedInForecast Then
-                                    CurrentChange.Exe_cute()
+                                    CurrentChange.Execute()
                                 Else
                                     CurrentChange.ApplyReverseChange()
                                 End If

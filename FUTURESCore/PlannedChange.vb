@@ -67,7 +67,7 @@ Public Class PlannedChange
             Me.m_ReverseChange.Remarks = New System.Text.StringBuilder(Me.NodeForModification.Remarks.ToString)
         End If
 
-        ' The reversal records the node's current values, so this must run before Exe_cute. Run
+        ' The reversal records the node's current values, so this must run before Execute. Run
         ' afterwards, it would capture the changed values and undo nothing.
         Dim ap As NodeProperties = Me.NodeForModification.ForecastProperties
         Dim bp As PlannedChangeProperties = Me.m_ReverseChange.ForecastProperties
@@ -77,13 +77,13 @@ Public Class PlannedChange
         With Me.ForecastProperties
             If Not .NewParentNode Is Nothing Then bp.NewParentNode = Me.NodeForModification.ParentNode
             If Not .NewStepParent Is Nothing Then bp.NewStepParent = Me.NodeForModification.StepParentNode
-            ' This uses the same condition as Exe_cute, read from the node's current choke
+            ' This uses the same condition as Execute, read from the node's current choke
             ' setting. If that setting differs when the reversal runs, its fractions are ignored.
             If Me.NodeForModification.ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed And Not Me.NodeForModification.NodeTypeIsBase Then
                 If .OilFractionToStepParent = -999.25 Then
                     bp.OilFractionToStepParent = -999.25
                 Else
-                    ' Exe_cute sets carry-through = 1 - fraction, so the reversal fraction is 1 -
+                    ' Execute sets carry-through = 1 - fraction, so the reversal fraction is 1 -
                     ' current carry-through. For example, carry-through 0.7 gives a reversal
                     ' fraction of 0.3, and applying that restores 0.7.
                     bp.OilFractionToStepParent = 1 - ap.TopChoke.OilCarryThroughFactor
@@ -174,10 +174,10 @@ Public Class PlannedChange
 
             If .PipelineId <> "" Then bp.PipelineId = ap.TopPipelineId
 
-            ' Exe_cute multiplies the node's multipliers, so the reversal divides its own
+            ' Execute multiplies the node's multipliers, so the reversal divides its own
             ' multipliers by this change's. A change multiplier of 2 gives the reversal 1/2 of its
             ' starting value. Undoing needs a non-zero multiplier. Base-only multipliers follow
-            ' the same base-node test as Exe_cute.
+            ' the same base-node test as Execute.
             If Me.NodeForModification.NodeTypeIsBase Then
                 bp.ReservesMultiplier /= .ReservesMultiplier
                 bp.RateMultiplier /= .RateMultiplier
@@ -202,11 +202,11 @@ Public Class PlannedChange
     ''' ImplementedFlag False for this change, not for the reversal.
     ''' </summary>
     Friend Sub ApplyReverseChange()
-        Me.m_ReverseChange.Exe_cute()
+        Me.m_ReverseChange.Execute()
         Me.m_ImplementedFlag = False
     End Sub
     ''' <summary>
-    ''' MaxWellCount is applied separately from Exe_cute, and the reversal does not capture it, so
+    ''' MaxWellCount is applied separately from Execute, and the reversal does not capture it, so
     ''' ApplyReverseChange leaves it as changed.
     ''' </summary>
     Friend Sub ExecuteMaxWellCountChange()
@@ -229,7 +229,7 @@ Public Class PlannedChange
             Return result
         End Get
     End Property
-    Public Overloads Sub Exe_cute()
+    Public Overloads Sub Execute()
         'We assume that the new parent (if applicable) and the new step parent (default is the same as the current parent) are not enabled, under construction, or abandoned.
         If Me.IsUsingRemarksForGalmeliaModuleID Then
             ' The node's remarks are replaced before the network check below. A throw there leaves
