@@ -88,9 +88,9 @@ Public MustInherit Class ActivityBase
     ''' </summary>
     Friend Overridable ReadOnly Property IsSuitableForStochasticStartCalculation() As Boolean
         Get
-            Dim ImplDgate As DateTime = ForecastProperties.ImpactStartDate
-            Return IsIncludedInForecast And ImplDgate > ParentModel.StartDate _
-                And ImplDgate < ParentModel.EndDate _
+            Dim ImpactDate As DateTime = ForecastProperties.ImpactStartDate
+            Return IsIncludedInForecast And ImpactDate > ParentModel.StartDate _
+                And ImpactDate < ParentModel.EndDate _
                     And ForecastProperties.ImplementationWork Is Nothing _
                         And ScenarioNameUsedInForecast = ParentModel.MeAsForecastRun.ForecastDefinition.ScenarioRun.ScenarioName
         End Get

@@ -656,13 +656,13 @@ Public MustInherit Class DeclineModel : Implements IDisposable
     If Equation = DeclineEquation.ftHarmonic Then Exit Sub
 
     Dim bh_Present As Double = bh_Equivalent
-    Dim X_UnivOrEvt_M As Double = CumHydrocarbonAtPredictionStart
-    If X_UnivOrEvt_M < CumHydrocarbonAtPlateauEnd Then X_UnivOrEvt_M = CumHydrocarbonAtPlateauEnd
+    Dim X_Present As Double = CumHydrocarbonAtPredictionStart
+    If X_Present < CumHydrocarbonAtPlateauEnd Then X_Present = CumHydrocarbonAtPlateauEnd
 
-    MoveToPointOnCurves_CumHC(X_UnivOrEvt_M)
-    Dim dq_dx_UnivOrEvt_M As Double = Me.dQ_dX
+    MoveToPointOnCurves_CumHC(X_Present)
+    Dim dq_dx_Present As Double = Me.dQ_dX
     Dim D_Present As Double = Me.d_Nominal
-    If dq_dx_UnivOrEvt_M <= 0.0 Or D_Present <= 0.0 Or IsInfinityOrNaN(D_Present) Then Exit Sub
+    If dq_dx_Present <= 0.0 Or D_Present <= 0.0 Or IsInfinityOrNaN(D_Present) Then Exit Sub
 
 
     ' Mixed equations cannot be blended as they are, so the result becomes a C-curve if either
@@ -679,7 +679,7 @@ Public MustInherit Class DeclineModel : Implements IDisposable
     If Me.Equation = DeclineEquation.ftCcurve Then
       ac = (1.0 - FractionToOther) * Me.ac + FractionToOther * ToOther.ac
     End If
-    SetParametersFrom_D_and_dQ_dX(D_Present, X_UnivOrEvt_M, dq_dx_UnivOrEvt_M, X_UnivOrEvt_M)
+    SetParametersFrom_D_and_dQ_dX(D_Present, X_Present, dq_dx_Present, X_Present)
 
   End Sub
 
@@ -1154,11 +1154,11 @@ Public MustInherit Class DeclineModel : Implements IDisposable
     Dim TechRange2 As Double = Q2 - ForecastStartX
 
     MoveToPointOnCurves_CumHC(Q1)
-    Dim d_ActualOnUnivOrEvt As Double = Me.d_Nominal
+    Dim d_ActualAtQ1 As Double = Me.d_Nominal
 
     ' Skip solving when the current parameters already reproduce both D1 at Q1 and the rate at
     ' Q2, within a fractional tolerance of 1e-12.
-    If Utilities.IsWithinFractionalTolerance(D1, d_ActualOnUnivOrEvt, 1.0E-12) Or (D1 > 100000.0 And d_ActualOnUnivOrEvt > 100000) Then
+    If Utilities.IsWithinFractionalTolerance(D1, d_ActualAtQ1, 1.0E-12) Or (D1 > 100000.0 And d_ActualAtQ1 > 100000) Then
       MoveToPointOnCurves_CumHC(Q2)
       If Utilities.IsWithinFractionalTolerance(dQ_dX2, Me.dQ_dX, 1.0E-12) Then
         'No need to solve any parameters to fit both D and dQ_dX: already so in solution with current parameters.
@@ -1582,8 +1582,8 @@ Public MustInherit Class DeclineModel : Implements IDisposable
           Else
             ' For a cut model with an extrapolated value above 1, the cumulative where ln(cut)
             ' reaches 0 is computed, and the UR is placed from there with a plateau value of 1.
-            Dim A_rzLRU As Double = Math.Log(dQ_dX1) / Math.Log(dQ_dX2)
-            Q_UCplat = (A_rzLRU * CumHydrocarbon2 - CumHydrocarbon1) / (A_rzLRU - 1)
+            Dim LogRateRatio As Double = Math.Log(dQ_dX1) / Math.Log(dQ_dX2)
+            Q_UCplat = (LogRateRatio * CumHydrocarbon2 - CumHydrocarbon1) / (LogRateRatio - 1)
             RatioDenominator = (CumHydrocarbon2 - Q_UCplat)
             dq_dxbcPrime = RatioDenominator * Math.Log(Me.CutOffForTechnicalUR) / Math.Log(dQ_dX2)
             TechnicalUR = Q_UCplat + dq_dxbcPrime
@@ -1598,54 +1598,54 @@ Public MustInherit Class DeclineModel : Implements IDisposable
         ' For a general C-curve, iterate on the remaining fraction at point 1 between the lower
         ' bracket and 0.99999999999. The plateau rate implied by point 2 must reproduce the rate
         ' at point 1. A Newton step falls back to the midpoint when it leaves the bracket.
-        Dim rzs_r_X As Double = dQ_dX1
-        Dim TZO As Double = 0.99999999999
-        Dim OYHDelta As Double = 1.0 - (CumHydrocarbon1 - Q_UCplat) / (CumHydrocarbon2 - Q_UCplat)
-        Dim IYHDelta As Double = (CumHydrocarbon2 - Q_UCplat) / (CumHydrocarbon1 - Q_UCplat)
-        dq_dxbc = 1.0 - (1.0 - TZO) * IYHDelta
-        Dim dQ_dX_effJshIn As Double = dQ_dX2 / (ac * dq_dxbc + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbc) * (bc + 1.0)))
-        dq_dxbc = 1.0 - (1.0 - OYHDelta) * IYHDelta
-        Dim dQ_dX_effJshOUT As Double = dQ_dX2 / (ac * dq_dxbc + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbc) * (bc + 1.0)))
+        Dim TargetRate As Double = dQ_dX1
+        Dim UpperFraction As Double = 0.99999999999
+        Dim LowerFraction As Double = 1.0 - (CumHydrocarbon1 - Q_UCplat) / (CumHydrocarbon2 - Q_UCplat)
+        Dim hcFractionToUltRec As Double = (CumHydrocarbon2 - Q_UCplat) / (CumHydrocarbon1 - Q_UCplat)
+        dq_dxbc = 1.0 - (1.0 - UpperFraction) * hcFractionToUltRec
+        Dim dQ_dX_effUpper As Double = dQ_dX2 / (ac * dq_dxbc + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbc) * (bc + 1.0)))
+        dq_dxbc = 1.0 - (1.0 - LowerFraction) * hcFractionToUltRec
+        Dim dQ_dX_effLower As Double = dQ_dX2 / (ac * dq_dxbc + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbc) * (bc + 1.0)))
 
-        Dim r_effJshIn, r_effpPOUT, dQ_dX_effJsh, r_effJsh As Double
-        r_effJshIn = dQ_dX_effJshIn * (ac * TZO + (1.0 - ac) * Math.Exp(Math.Log(TZO) * (bc + 1.0)))
-        r_effpPOUT = ac * OYHDelta + (1.0 - ac) * Math.Exp(Math.Log(OYHDelta) * (bc + 1.0))
+        Dim r_effUpper, r_effLower, dQ_dX_effTrial, r_effTrial As Double
+        r_effUpper = dQ_dX_effUpper * (ac * UpperFraction + (1.0 - ac) * Math.Exp(Math.Log(UpperFraction) * (bc + 1.0)))
+        r_effLower = ac * LowerFraction + (1.0 - ac) * Math.Exp(Math.Log(LowerFraction) * (bc + 1.0))
 
         Do
-          rp = dQ_dX_effJshIn * (ac + (1.0 - ac) * Math.Exp(Math.Log(TZO) * bc) * (bc + 1.0))
+          rp = dQ_dX_effUpper * (ac + (1.0 - ac) * Math.Exp(Math.Log(UpperFraction) * bc) * (bc + 1.0))
           If rp <> 0.0 Then
-            dq_dxbcPrime = TZO - (r_effJshIn - rzs_r_X) / rp
+            dq_dxbcPrime = UpperFraction - (r_effUpper - TargetRate) / rp
           Else
             dq_dxbcPrime = -10000000000.0
           End If
 
           'Bisection method with Midpoint
-          If dq_dxbcPrime <= OYHDelta Or dq_dxbcPrime >= TZO Then dq_dxbcPrime = (TZO + OYHDelta) / 2.0
+          If dq_dxbcPrime <= LowerFraction Or dq_dxbcPrime >= UpperFraction Then dq_dxbcPrime = (UpperFraction + LowerFraction) / 2.0
 
-          dq_dxbc = 1.0 - (1.0 - dq_dxbcPrime) * IYHDelta
-          dQ_dX_effJsh = dQ_dX2 / (ac * dq_dxbc + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbc) * (bc + 1.0)))
-          r_effJsh = dQ_dX_effJsh * (ac * dq_dxbcPrime + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbcPrime) * (bc + 1.0)))
+          dq_dxbc = 1.0 - (1.0 - dq_dxbcPrime) * hcFractionToUltRec
+          dQ_dX_effTrial = dQ_dX2 / (ac * dq_dxbc + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbc) * (bc + 1.0)))
+          r_effTrial = dQ_dX_effTrial * (ac * dq_dxbcPrime + (1.0 - ac) * Math.Exp(Math.Log(dq_dxbcPrime) * (bc + 1.0)))
 
-          If r_effJsh < rzs_r_X Then
-            TZO = dq_dxbcPrime
-            dQ_dX_effJshIn = dQ_dX_effJsh
-            r_effJshIn = r_effJsh
+          If r_effTrial < TargetRate Then
+            UpperFraction = dq_dxbcPrime
+            dQ_dX_effUpper = dQ_dX_effTrial
+            r_effUpper = r_effTrial
           Else
-            OYHDelta = dq_dxbcPrime
+            LowerFraction = dq_dxbcPrime
           End If
 
-        Loop While Math.Abs(r_effJsh - rzs_r_X) > 0.000000000000001 And Math.Abs(TZO - OYHDelta) > 0.000000000000001
+        Loop While Math.Abs(r_effTrial - TargetRate) > 0.000000000000001 And Math.Abs(UpperFraction - LowerFraction) > 0.000000000000001
         If IsCcurve Then
-          If dQ_dX_effJsh > 1 Then
+          If dQ_dX_effTrial > 1 Then
             DirectCast(Me, DeclineModel_Cut).Set_ZeroBSWendAndTechURfromTwoPoints(CumHydrocarbon1, dQ_dX1, CumHydrocarbon2, dQ_dX2)
           Else
             ' Once the remaining fraction r1 at point 1 is known, the range is x1/(1 - r1).
             TechnicalUR = Q_UCplat + ((CumHydrocarbon1 - Q_UCplat) / (1.0 - dq_dxbcPrime))
-            dQ_dX_OnPlateau = dQ_dX_effJsh
+            dQ_dX_OnPlateau = dQ_dX_effTrial
           End If
         Else
           TechnicalUR = Q_UCplat + ((CumHydrocarbon1 - Q_UCplat) / (1.0 - dq_dxbcPrime))
-          dQ_dX_OnPlateau = dQ_dX_effJsh
+          dQ_dX_OnPlateau = dQ_dX_effTrial
         End If
       End If
     End If

@@ -130,8 +130,8 @@ Public Class DeclineModel_Gas
         Get
             Dim sb As New Text.StringBuilder
             Dim units As String, cumUnits As String
-            Dim pensUR_000m3 As Double
-            Dim water As Double
+            Dim CondensateUR As Double
+            Dim RemainingCondensate As Double
             If Me.ParentModel.ParentMsEntity.ParentModel.Units = "Metric" Then
                 units = " m³/km³"
                 cumUnits = " MM m³"
@@ -143,15 +143,15 @@ Public Class DeclineModel_Gas
             MoveToPointOnCurves_CumHC(CumHydrocarbonAtPredictionStart)
             sb.Append("CGR AT RUN START" & vbLf & " = " & ParentModel.ParentMsEntity.ParentModel.ConvertFromFieldToGuiUnitsString(Cgr, PhysicalQuantityList.ftCGR, 1000, 1000, "G12", 0) & units)
             ' CType throws if the scenario parent is not WellProperties.
-            pensUR_000m3 = CType(Me.ParentModel.ParentAsScenarioEntity, WellProperties).OilUR_LimitIgnoringReserveMultiplier
+            CondensateUR = CType(Me.ParentModel.ParentAsScenarioEntity, WellProperties).OilUR_LimitIgnoringReserveMultiplier
             ' The UR limit less cumulative oil at prediction start; negative once that limit has
             ' been passed.
-            water = pensUR_000m3 - Me.ParentModel.ParentAsSource.CumOilAtPredStart
+            RemainingCondensate = CondensateUR - Me.ParentModel.ParentAsSource.CumOilAtPredStart
             sb.Append(vbLf & "---CONDENSATE---")
             sb.Append(vbLf & "UR = ")
-            sb.Append(Me.ParentModel.ParentMsEntity.ParentModel.ConvertFromFieldToGuiUnitsString(pensUR_000m3, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001, "G12", 0) & cumUnits)
+            sb.Append(Me.ParentModel.ParentMsEntity.ParentModel.ConvertFromFieldToGuiUnitsString(CondensateUR, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001, "G12", 0) & cumUnits)
             sb.Append(vbLf & "Remaining = ")
-            sb.Append(Me.ParentModel.ParentMsEntity.ParentModel.ConvertFromFieldToGuiUnitsString(water, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001, "G12", 0) & cumUnits)
+            sb.Append(Me.ParentModel.ParentMsEntity.ParentModel.ConvertFromFieldToGuiUnitsString(RemainingCondensate, PhysicalQuantityList.ftLiquidCumulative, 0.000001, 0.000001, "G12", 0) & cumUnits)
             Return sb.ToString
         End Get
     End Property
@@ -406,10 +406,10 @@ Public Class DeclineModel_Gas
     Private ReadOnly Property CumWaterAtPlateauEnd() As Double
         Get
             ' Same anchoring for water: CumWater at prediction start equals CumWaterAtPredStart.
-            Dim QingWaterAtPredStart As Double = Me.ParentModel.ParentAsSource.CumWaterAtPredStart()
-            Dim QingGasSincePlateauEnd As Double = CumHydrocarbonAtPredictionStart - CumHydrocarbonAtPlateauEnd
-            Dim QingGWaterSincePlateauEnd As Double = CumWaterSincePlateauEnd(QingGasSincePlateauEnd)
-            Return QingWaterAtPredStart - QingGWaterSincePlateauEnd
+            Dim WaterAtPredStart As Double = Me.ParentModel.ParentAsSource.CumWaterAtPredStart()
+            Dim GasSincePlateauEnd As Double = CumHydrocarbonAtPredictionStart - CumHydrocarbonAtPlateauEnd
+            Dim WaterSincePlateauEnd As Double = CumWaterSincePlateauEnd(GasSincePlateauEnd)
+            Return WaterAtPredStart - WaterSincePlateauEnd
         End Get
     End Property
 
@@ -418,26 +418,26 @@ Public Class DeclineModel_Gas
             ' Back-calculated from the recorded cumulative oil at prediction start, less the oil
             ' the trend gives between plateau end and prediction start. As a result, CumOil at
             ' prediction start always equals CumOilAtPredStart, whatever the trend.
-            Dim QingOilAtPredStart As Double = Me.ParentModel.ParentAsSource.CumOilAtPredStart
-            Dim QingGasSincePlateauEnd As Double = CumHydrocarbonAtPredictionStart - CumHydrocarbonAtPlateauEnd
-            Dim QingGOilSincePlateauEnd As Double = CumOilSincePlateauEnd(QingGasSincePlateauEnd)
-            Return QingOilAtPredStart - QingGOilSincePlateauEnd
+            Dim OilAtPredStart As Double = Me.ParentModel.ParentAsSource.CumOilAtPredStart
+            Dim GasSincePlateauEnd As Double = CumHydrocarbonAtPredictionStart - CumHydrocarbonAtPlateauEnd
+            Dim OilSincePlateauEnd As Double = CumOilSincePlateauEnd(GasSincePlateauEnd)
+            Return OilAtPredStart - OilSincePlateauEnd
         End Get
     End Property
 
     Public ReadOnly Property CumOil() As Double
         Get
-            Dim QingGasSincePlateauEnd As Double = CumHydrocarbon - CumHydrocarbonAtPlateauEnd
-            Dim QingGOilSincePlateauEnd As Double = CumOilSincePlateauEnd(QingGasSincePlateauEnd)
-            Return CumOilAtPlateauEnd + QingGOilSincePlateauEnd
+            Dim GasSincePlateauEnd As Double = CumHydrocarbon - CumHydrocarbonAtPlateauEnd
+            Dim OilSincePlateauEnd As Double = CumOilSincePlateauEnd(GasSincePlateauEnd)
+            Return CumOilAtPlateauEnd + OilSincePlateauEnd
         End Get
     End Property
 
     Public ReadOnly Property CumWater() As Double
         Get
-            Dim QingGasSincePlateauEnd As Double = CumHydrocarbon - CumHydrocarbonAtPlateauEnd
-            Dim QingGWaterSincePlateauEnd As Double = CumWaterSincePlateauEnd(QingGasSincePlateauEnd)
-            Return CumWaterAtPlateauEnd + QingGWaterSincePlateauEnd
+            Dim GasSincePlateauEnd As Double = CumHydrocarbon - CumHydrocarbonAtPlateauEnd
+            Dim WaterSincePlateauEnd As Double = CumWaterSincePlateauEnd(GasSincePlateauEnd)
+            Return CumWaterAtPlateauEnd + WaterSincePlateauEnd
         End Get
     End Property
 

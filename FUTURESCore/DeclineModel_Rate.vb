@@ -71,9 +71,9 @@ GetOut:
                     ' The rate is taken to fall exponentially with cumulative, from the plateau
                     ' rate down to 1 at TechnicalUR, so time is (exp(D·ΔQ)−1)/(q·D). With q = e²,
                     ' TUR − plateau-end cum = 2, D is 1, and ΔQ = 1 gives (e−1)/e² ≈ 0.233 days.
-                    Dim HeidD As Double = Math.Log(
+                    Dim LogRateSlope As Double = Math.Log(
                         d_NominalPerOperatingDay / m_HydrocarbonRateForHarmonicTechnicalUR) / (Me.TechnicalUR - Me.CumHydrocarbonAtPlateauEnd)
-                    CumTime = (Math.Exp(HeidD * (Me.m_CumHydrocarbon.Value - Me.CumHydrocarbonAtPlateauEnd)) - 1) / (d_NominalPerOperatingDay * HeidD)
+                    CumTime = (Math.Exp(LogRateSlope * (Me.m_CumHydrocarbon.Value - Me.CumHydrocarbonAtPlateauEnd)) - 1) / (d_NominalPerOperatingDay * LogRateSlope)
                 Else
                     Dim Ans As Double
                     ' Any other non-zero ac takes the middle branch; zero takes the last.

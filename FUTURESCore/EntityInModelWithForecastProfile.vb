@@ -1196,24 +1196,24 @@ Public MustInherit Class EntityInModelWithForecastProfile
                     ResultsProfile.ProdGas.Cumulative(0) = 0
                     ResultsProfile.Liquid.Cumulative(0) = 0
                 Else
-                    Dim m_You_Know_The_Start_Date_Daddy As Date = ParentModel.TimeSteps.StartDate
-                    Dim m_start_cumo_li_ga_we_injec As Double = m_You_Know_The_Start_Date_Daddy.ToOADate
+                    Dim ModelStartDate As Date = ParentModel.TimeSteps.StartDate
+                    Dim ModelStartOADate As Double = ModelStartDate.ToOADate
                     ' Each well's start cumulatives are read from its historical cumulative
                     ' functions at the model's time-step start date. A well with no historical
                     ' data gets zeros instead.
                     Dim SetOfCumulativesOrRatesAsXYfns As SetOfCumulativesOrRatesAsXYfns = Me.HistoricalProductionProfile.CumulativesAsXYfnsOfTime
                     With SetOfCumulativesOrRatesAsXYfns
                         'For Each Fluid type
-                        ResultsProfile.Oil.Cumulative(0) = .Oil.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.TotalGas.Cumulative(0) = .TotalGas.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.Water.Cumulative(0) = .Water.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.InjectionGas.Cumulative(0) = .InjectionGas.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.InjectionWater.Cumulative(0) = .InjectionWater.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
+                        ResultsProfile.Oil.Cumulative(0) = .Oil.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.TotalGas.Cumulative(0) = .TotalGas.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.Water.Cumulative(0) = .Water.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.InjectionGas.Cumulative(0) = .InjectionGas.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.InjectionWater.Cumulative(0) = .InjectionWater.f(ModelStartOADate, True, True, Double.NaN)
                         'Operating days are measured from the start of the forecast
-                        ResultsProfile.CumulativeOperatingDays(0) = .OperatingDays.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.LiftGas.Cumulative(0) = .LiftGas.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.ProdGas.Cumulative(0) = .ProducedGas.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
-                        ResultsProfile.Liquid.Cumulative(0) = .Liquid.f(m_start_cumo_li_ga_we_injec, True, True, Double.NaN)
+                        ResultsProfile.CumulativeOperatingDays(0) = .OperatingDays.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.LiftGas.Cumulative(0) = .LiftGas.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.ProdGas.Cumulative(0) = .ProducedGas.f(ModelStartOADate, True, True, Double.NaN)
+                        ResultsProfile.Liquid.Cumulative(0) = .Liquid.f(ModelStartOADate, True, True, Double.NaN)
                     End With
                 End If
             End If

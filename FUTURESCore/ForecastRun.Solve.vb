@@ -233,11 +233,11 @@ Partial Public Class ForecastRun
                 Next
                 ' The earliest termination across the whole set sets one time factor for every
                 ' well in the category.
-                Dim lostFetDays As Double = (lowestWellTerminationDate - StartDate).TotalDays
+                Dim daysToTermination As Double = (lowestWellTerminationDate - StartDate).TotalDays
                 ' 36500 days is 100 years of 365 days. For example, termination 3650 days
                 ' after StartDate gives 0.9, and an Undeveloped Reserves well then gets 0.9 ×
                 ' 0.9 = 0.81.
-                Dim timeFactor As Double = 1.0# - lostFetDays / 36500.0#
+                Dim timeFactor As Double = 1.0# - daysToTermination / 36500.0#
                 ' Floor at 0.05, reached at 34675 days or more. A termination before StartDate
                 ' gives a factor above 1.
                 If timeFactor < 0.05 Then timeFactor = 0.05
