@@ -690,7 +690,7 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
             ' Within one model the copied head node gets a name built from the target
             ' network's name; otherwise it takes the source head node's name. Later copy steps
             ' look nodes up by name.
-            If NN.ParentModel Is ParentModel Then .HeadNode.Name = "Head node for " & CStr(.Name) Else .HeadNode.Name = HeadNode.Name
+            If NN.ParentModel Is ParentModel Then .HeadNode.Name = "Head node for " & .Name Else .HeadNode.Name = HeadNode.Name
             MapModel.CopySettingsTo(.MapModel)
         End With
         MyBase.CopySettingsTo(AnotherEntity)

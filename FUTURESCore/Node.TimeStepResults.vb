@@ -161,7 +161,7 @@ Partial Public Class Node
             .ShutInWells(TimeIndex - 1) = 0.0
             ' A well counts itself only once its TerminationDate is on or before this step's date.
             ' Statuses other than those listed add nothing.
-            If TypeOf Me Is Well AndAlso CDate(AsWellSegment.ForecastProperties.TerminationDate) <= CDate(ParentModel.MeAsForecastRun.TimeStepArray(TimeIndex - 1)) Then
+            If TypeOf Me Is Well AndAlso AsWellSegment.ForecastProperties.TerminationDate <= ParentModel.MeAsForecastRun.TimeStepArray(TimeIndex - 1) Then
                 Dim contribution As Double = AsWellSegment.ForecastProperties.WellCountContribution
                 Select Case ForecastProperties.Status
                     Case NodeStates.Abandoned
@@ -188,7 +188,7 @@ Partial Public Class Node
                 For Each subnode In AllLowerNodes
                     If subnode.NodeTypeIsBase Then
                         With subnode.AsWellSegment
-                            If CDate(.ForecastProperties.TerminationDate) <= CDate(ParentModel.MeAsForecastRun.TimeStepArray(TimeIndex - 1)) Then
+                            If .ForecastProperties.TerminationDate <= ParentModel.MeAsForecastRun.TimeStepArray(TimeIndex - 1) Then
                                 Dim contribution As Double = .ForecastProperties.WellCountContribution
                                 Select Case subnode.ForecastProperties.Status
                                     Case NodeStates.Abandoned

@@ -1897,14 +1897,14 @@ Partial Public Class Well
         If Math.Abs(ZeroCrossingOfStartFloVal) < 0.1 Then Return StartFloVal
         ' A positive residual at the table end means the well could deliver more than the
         ' table covers, so the table end is returned.
-        If InflowBhpMinusOutflowsBhp(CDbl(UpperBound)) >= 0 Then Return UpperBound 'water injection wells as getting too much water
+        If InflowBhpMinusOutflowsBhp(UpperBound) >= 0 Then Return UpperBound 'water injection wells as getting too much water
         ' The bracket has a positive residual at LowerFalseBound and a negative one at
         ' UpperTrueBound.
         If ZeroCrossingOfStartFloVal > 0 Then
             LowerFalseBound = StartFloVal
             UpperTrueBound = UpperBound
         Else
-            If InflowBhpMinusOutflowsBhp(CDbl(LowerBound)) > 0 Then
+            If InflowBhpMinusOutflowsBhp(LowerBound) > 0 Then
                 LowerFalseBound = LowerBound
                 UpperTrueBound = StartFloVal
             Else

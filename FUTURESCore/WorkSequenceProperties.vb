@@ -209,7 +209,7 @@ Public Class WorkSequenceProperties
     Friend Overrides Sub ReadPropertiesFromRecordSet(RS As FutureRecordSet, RunID As String, DatabaseToRead As FUTUREDatabase)
         ' Null columns fall back to 1 Jan 1900 and a cost of zero.
         Me.StartDate = Utilities.RemoveDBNullsFromDate(RS.Fields("StartDate").Value, #1/1/1900#)
-        Me.CostsPerDay = Utilities.RemoveDBNulls(RS.Fields("CostsPerDay").Value, CType(0.0, Double))
+        Me.CostsPerDay = Utilities.RemoveDBNulls(RS.Fields("CostsPerDay").Value, 0.0)
         Me.ClearWorkItems()
 
         ' Single quotes are doubled to keep the values inside the SQL string literals. The ORDER

@@ -28,7 +28,7 @@ Public Class xnyFunction
         Get
             Dim ArrayIndex As Integer
             For i = 0 To UBound(ActiveIndices)
-                ArrayIndex += ActiveIndices(i) * CInt(Me.m_CycleSize(i))
+                ArrayIndex += ActiveIndices(i) * Me.m_CycleSize(i)
             Next i
             Y_Value = Me.m_Values(ArrayIndex)
         End Get
