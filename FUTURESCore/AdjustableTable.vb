@@ -934,8 +934,7 @@ Public Class AdjustableTable
             If Parent.Uptime > 0.0 Then
                 ' A negative OpDaysAtTableStart moves the date back; −90 operating days at 0.9
                 ' uptime is 100 calendar days before prediction start.
-                Dim OADateAtStartOfTable As Double = Parent.PredictionStartDate.ToOADate + OpDaysAtTableStart / Parent.Uptime
-                Return OADateAtStartOfTable
+                Return Parent.PredictionStartDate.ToOADate + OpDaysAtTableStart / Parent.Uptime
             Else
                 Return Parent.PredictionStartDate.ToOADate
             End If

@@ -891,8 +891,7 @@ Public Class DeclineModel_OilWater
                 ' Inverts the cached table from cum liquid to op-days. Reading the table may
                 ' rebuild it, which moves and then restores the current point.
                 Dim OpDaysSincePlatEnd As Double = CumLiquidFromOpDaysSincePlateauEnd.invF(CumLiquidAtPlatEnd, True, True)
-                Dim tmp As Double = OpDaysAtEndOfPlateau + OpDaysSincePlatEnd
-                Return tmp
+                Return OpDaysAtEndOfPlateau + OpDaysSincePlatEnd
             End If
         End Get
     End Property

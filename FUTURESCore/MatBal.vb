@@ -221,22 +221,19 @@ Public Class MatBal
 
     Public ReadOnly Property ParentReservoirProps As ReservoirProperties
         Get
-            Dim result As ReservoirProperties = m_ParentReservoirProps
-            Return result
+            Return m_ParentReservoirProps
         End Get
     End Property
 
 
     Public ReadOnly Property STOIIP As Double
         Get
-            Dim result As Double = m_STOIIP
-            Return result
+            Return m_STOIIP
         End Get
     End Property
     Public ReadOnly Property GIIP As Double
         Get
-            Dim result As Double = m_GIIP
-            Return result
+            Return m_GIIP
         End Get
     End Property
     Public ReadOnly Property FGIIP As Double
@@ -285,8 +282,7 @@ Public Class MatBal
     End Function
     Public ReadOnly Property WIIP As Double
         Get
-            Dim result As Double = m_WIIP
-            Return result
+            Return m_WIIP
         End Get
     End Property
     Public ReadOnly Property ResTemp As Double

@@ -230,8 +230,7 @@ Partial Public Class Model
 
     Public ReadOnly Property ReportingGroups As List(Of ReportingGroup)
         Get
-            Dim ListOfReportingGroups As List(Of ReportingGroup) = m_ReportingGroups
-            Return ListOfReportingGroups
+            Return m_ReportingGroups
         End Get
     End Property
 

@@ -860,8 +860,7 @@ Public Class NodeProperties : Inherits ActivityProperties
 
     Public Property TopChoke As Choke
         Get
-            Dim Retval As Choke = m_Choke
-            Return Retval
+            Return m_Choke
         End Get
         Set(value As Choke)
             ' A Nothing value is not accepted: the back-reference assignment dereferences it.

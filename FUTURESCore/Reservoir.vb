@@ -406,8 +406,7 @@ Partial Public Class Reservoir
 
     Public Property ActiveWellSegment As Well
         Get
-            Dim Result As Well = m_ActiveWellSegment
-            Return Result
+            Return m_ActiveWellSegment
         End Get
         Set(value As Well)
             m_ActiveWellSegment = value

@@ -310,8 +310,7 @@ Public Class WellProperties : Inherits NodeProperties
     End Property
     Public Property RateMultiplier() As Double
         Get
-            Dim Result As Double = m_RateMultiplier
-            Return Result
+            Return m_RateMultiplier
         End Get
         Set(ByVal Value As Double)
             ' Same rule as ReservesMultiplier: non-finite input throws, and zero or negative input

@@ -307,8 +307,7 @@ Public Class WorkItem
     Private m_ParentSequenceProperties As WorkSequenceProperties
     Public Property ParentSequenceProperties() As WorkSequenceProperties
         Get
-            Dim ToReturn As WorkSequenceProperties = m_ParentSequenceProperties
-            Return ToReturn
+            Return m_ParentSequenceProperties
         End Get
         Set(ByVal Value As WorkSequenceProperties)
             m_ParentSequenceProperties = Value
