@@ -552,7 +552,7 @@ Partial Public Class FUTUREDatabase
 
     Public Shared ReadOnly Property MaxDBformatToOpen As Integer
         Get
-            Return DURATION_OF_PAUSE_FOR_EXECUTEAFTER  'this property holds the highest database format (PriorDbFormat) which can be upgraded by the present version of FUTURES
+            Return 1000  'this property holds the highest database format (PriorDbFormat) which can be upgraded by the present version of FUTURES
         End Get
     End Property
 

@@ -111,12 +111,9 @@ Public MustInherit Class GenericWriteableDatabase
         Get
             Select Case DatabaseType
                 Case DatabaseType.ftMicrosoftSQLServer, DatabaseType.ftOracle
-                    ' This reuses the pause constant, so 1000 commands per transaction.
-                    ' Changing DURATION_OF_PAUSE_FOR_EXECUTEAFTER also changes this batch
-                    ' size.
-                    Return DURATION_OF_PAUSE_FOR_EXECUTEAFTER  'Short profiling exercise seen this as optimum
+                    Return 1000  'Short profiling exercise seen this as optimum
                 Case DatabaseType.ftSqlServerCompact
-                    Return DURATION_OF_PAUSE_FOR_EXECUTEAFTER  'Short profiling exercise seen this as optimum
+                    Return 1000  'Short profiling exercise seen this as optimum
                 Case DatabaseType.ftSQLite
                     Return 10000
                 Case Else
