@@ -45,13 +45,13 @@ Public Module ConversionUtilities
         If Not OldUnits = NewUnits Then
             Select Case PhysicalQuantity
                 Case PhysicalQuantityList.ftPressure
-                    ConvertUnit = 0.06894757 ' (Same for Pressure or Pressure Gradient)
+                    ConvertUnit = ftPSItoBAR ' (Same for Pressure or Pressure Gradient)
                 Case PhysicalQuantityList.ftLiquidRate, PhysicalQuantityList.ftLiquidCumulative
-                    ConvertUnit = 0.158987 ' (Same for rates or cumulatives)
+                    ConvertUnit = ftSTBtoM3 ' (Same for rates or cumulatives)
                 Case PhysicalQuantityList.ftGasRate, PhysicalQuantityList.ftGasCumulative
-                    ConvertUnit = 28.31657936 ' (Same for rates or cumulatives)
+                    ConvertUnit = ftKSCFtoM3 ' (Same for rates or cumulatives)
                 Case PhysicalQuantityList.ftGOR
-                    ConvertUnit = 0.1781062562
+                    ConvertUnit = ftKSCFperSTBtoKM3perM3
                 Case PhysicalQuantityList.ftLiquidProdIndex
                     ConvertUnit = 2.30591158
                 Case PhysicalQuantityList.ftLength
@@ -64,9 +64,9 @@ Public Module ConversionUtilities
                 Case PhysicalQuantityList.ftCGR
                     ConvertUnit = 0.0056146259055  'CGR is condensate yield per qty of gas. So I measure something like stbo/MMscf originally and want to convert to m3o/m3of gas. Factor to do this is this number.
                 Case PhysicalQuantityList.ftInverseLiquid
-                    ConvertUnit = 6.2898224 ' i.e. 1/0.158987
+                    ConvertUnit = ftM3toSTB ' i.e. 1/0.158987
                 Case PhysicalQuantityList.ftInverseGas
-                    ConvertUnit = 35.315 '                 1/28.31657936
+                    ConvertUnit = ftKM3toKSCF '                 1/28.31657936
                 Case PhysicalQuantityList.ftGpp_A
                     ConvertUnit = 0.16787929602895724 ' 1 / (2 * (PI ^ 2) * 6.323503854 / 1449.1997856 * (0.3 ^ 2))
                 Case PhysicalQuantityList.ftGpp_F

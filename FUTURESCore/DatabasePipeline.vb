@@ -332,12 +332,12 @@ Public Class DatabasePipeline
 
         ReDim ConversionFactors(5)
         If FLO_defn = "GAS" Then
-            ConversionFactors(VFPDataTypes.FLO) = 0.035315
+            ConversionFactors(VFPDataTypes.FLO) = ftM3toKSCF
         Else
-            ConversionFactors(VFPDataTypes.FLO) = 6.2898224
+            ConversionFactors(VFPDataTypes.FLO) = ftM3toSTB
         End If
 
-        ConversionFactors(VFPDataTypes.PRES) = 14.503774
+        ConversionFactors(VFPDataTypes.PRES) = ftBARtoPSI
 
         ' Other WFR definitions stay unscaled with factor 1.
         If WFR_defn = "WGR" Then
@@ -350,15 +350,15 @@ Public Class DatabasePipeline
         If GFR_defn = "OGR" Or GFR_defn = "LGR" Then
             ConversionFactors(VFPDataTypes.GFR) = 178.10625637587003
         Else
-            ConversionFactors(VFPDataTypes.GFR) = 0.0056146259
+            ConversionFactors(VFPDataTypes.GFR) = ftM3perM3toKSCFperSTB
         End If
 
         ' Any other ALQ text, including "Other", is left unscaled.
         Select Case ALQ_defn
             Case "GRAT"
-                ConversionFactors(VFPDataTypes.ALQ) = 0.035315
+                ConversionFactors(VFPDataTypes.ALQ) = ftM3toKSCF
             Case "IGLR", "TGLR"
-                ConversionFactors(VFPDataTypes.ALQ) = 0.0056146259
+                ConversionFactors(VFPDataTypes.ALQ) = ftM3perM3toKSCFperSTB
             Case Else
                 ConversionFactors(VFPDataTypes.ALQ) = 1
         End Select
@@ -376,12 +376,12 @@ Public Class DatabasePipeline
 
         ReDim ConversionFactors(5)
         If FLO_defn = "GAS" Then
-            ConversionFactors(VFPDataTypes.FLO) = 28.31657936
+            ConversionFactors(VFPDataTypes.FLO) = ftKSCFtoM3
         Else
-            ConversionFactors(VFPDataTypes.FLO) = 0.158987
+            ConversionFactors(VFPDataTypes.FLO) = ftSTBtoM3
         End If
 
-        ConversionFactors(VFPDataTypes.PRES) = 0.06894757
+        ConversionFactors(VFPDataTypes.PRES) = ftPSItoBAR
 
         If WFR_defn = "WGR" Then
             ConversionFactors(VFPDataTypes.WFR) = 0.005614625905544132
@@ -392,14 +392,14 @@ Public Class DatabasePipeline
         If GFR_defn = "OGR" Or GFR_defn = "LGR" Then
             ConversionFactors(VFPDataTypes.GFR) = 0.005614625905544132
         Else
-            ConversionFactors(VFPDataTypes.GFR) = 178.1062562
+            ConversionFactors(VFPDataTypes.GFR) = ftKSCFperSTBtoM3perM3
         End If
 
         Select Case ALQ_defn
             Case "GRAT"
-                ConversionFactors(VFPDataTypes.ALQ) = 28.31657936
+                ConversionFactors(VFPDataTypes.ALQ) = ftKSCFtoM3
             Case "IGLR", "TGLR"
-                ConversionFactors(VFPDataTypes.ALQ) = 178.1062562
+                ConversionFactors(VFPDataTypes.ALQ) = ftKSCFperSTBtoM3perM3
             Case Else
                 ConversionFactors(VFPDataTypes.ALQ) = 1
         End Select

@@ -271,19 +271,19 @@ Partial Public Class DatabaseProductionProfile
         Get
             ' The metric value is the field value times 0.06894757; for example, 1000 becomes
             ' 68.94757.
-            Return Me.LocalReservoirPressure(Index) * 0.06894757
+            Return Me.LocalReservoirPressure(Index) * ftPSItoBAR
         End Get
     End Property
 
     Public ReadOnly Property ReservoirOrInPressure_Metric(ByVal Index As Integer) As Double
         Get
-            Return Me.ReservoirOrInPressure(Index) * 0.06894757
+            Return Me.ReservoirOrInPressure(Index) * ftPSItoBAR
         End Get
     End Property
 
     Public ReadOnly Property OutPressure_Metric(ByVal index As Integer) As Double
         Get
-            Return Me.OutPressure(index) * 0.06894757
+            Return Me.OutPressure(index) * ftPSItoBAR
         End Get
     End Property
 

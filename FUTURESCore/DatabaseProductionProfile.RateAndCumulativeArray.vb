@@ -441,7 +441,7 @@ Partial Public Class DatabaseProductionProfile
             m_GasFlag = Gas_Flag
             ' The gas flag fixed here chooses which factor every *_Metric member uses, until
             ' SetFieldToMetricFactor replaces it.
-            If m_GasFlag Then m_FieldToMetricFactor = 0.02831657936# Else m_FieldToMetricFactor = 0.158987 ' converts gas and oil field quantities to metric equivalents
+            If m_GasFlag Then m_FieldToMetricFactor = ftKSCFtoKM3 Else m_FieldToMetricFactor = ftSTBtoM3 ' converts gas and oil field quantities to metric equivalents
         End Sub
 
         Friend Sub CopyArraysTo(ByVal destinationRCArray As RateAndCumulativeArray,

@@ -227,7 +227,7 @@ Public Class DeclineModel_Cut
         Get
             Dim sb As New System.Text.StringBuilder("------OIL-CUT------")
             Dim IsMetric As Boolean = ParentModel.ParentMsEntity.ParentModel.Units = "Metric"
-            Dim Factor As Double = If(IsMetric, 0.158987, 1.0)
+            Dim Factor As Double = If(IsMetric, ftSTBtoM3, 1.0)
             Dim VolumeUnit As String = If(IsMetric, " MM m³", " MM stb")
             Select Case Equation
                 Case DeclineEquation.ftExponential : sb.Append(vbLf & "EXPONENTIAL")

@@ -108,7 +108,7 @@ Public Class DeclineModel_Gas
                 rateDisplayString = " km³/d"
                 ' Cubic metres per cubic foot, so kscf/d times this gives thousand m³/d: 1000
                 ' kscf/d shows as about 28 km³/d.
-                rccFactor = 0.02831657936
+                rccFactor = ftKSCFtoKM3
             Else
                 rateDisplayString = " kscf/d"
                 rccFactor = 1

@@ -980,7 +980,7 @@ Public Class DeclineModel_OilWater
                 Case "Metric"
                     dUNITSTRING = " m³/d"
                     ' Converts barrels per day to m³ per day (1 bbl = 0.158987 m³).
-                    dFACTOR = 0.158987
+                    dFACTOR = ftSTBtoM3
                 Case Else
                     dUNITSTRING = " b/d"
                     dFACTOR = 1.0#

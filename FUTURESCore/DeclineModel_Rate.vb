@@ -440,7 +440,7 @@ eek:
                     StbRemaining = " MM m³"
                     ' Cubic metres per barrel. The gas factor below is cubic metres per cubic
                     ' foot, so kscf becomes km³ with the same factor.
-                    AmountOfPhaseInMetricUnits = 0.158987
+                    AmountOfPhaseInMetricUnits = ftSTBtoM3
                 Else
                     StbPerDay = " b/d"
                     StbRemaining = " MM stb"
@@ -451,7 +451,7 @@ eek:
                 If CType(ParentModel.ParentMsEntity, EntityInModel).ParentModel.Units = "Metric" Then
                     StbPerDay = " km³/d"
                     StbRemaining = " B sm³"
-                    AmountOfPhaseInMetricUnits = 0.02831657936
+                    AmountOfPhaseInMetricUnits = ftKSCFtoKM3
                 Else
                     StbPerDay = " kscf/d"
                     StbRemaining = " B scf"

@@ -116,7 +116,7 @@ Public Class FGLRmodel
             If UsingMetricUnits Then
                 UnitsString = "m³/m³"
                 VolStringGas = " MM m³"
-                Dsp2VolFactor = 178.1062562
+                Dsp2VolFactor = ftKSCFperSTBtoM3perM3
                 decimals = 1
                 Dsp1Dsp2VolGasFactor = 0.000000158987
             Else

@@ -158,7 +158,7 @@ Public Class FPRDataArray
     Public Function JunctionPressures(useMetric As Boolean) As Double()
         If useMetric Then
             ' psi to bar: 1000 psi gives 68.94757 bar.
-            Return ConvertArrayToMetric(m_JunctionPressures, 0.06894757)
+            Return ConvertArrayToMetric(m_JunctionPressures, ftPSItoBAR)
         Else
             Return m_JunctionPressures
         End If
@@ -166,7 +166,7 @@ Public Class FPRDataArray
 
     Public Function BoundaryPressures(useMetric As Boolean) As Double()
         If useMetric Then
-            Return ConvertArrayToMetric(m_BoundaryPressures, 0.06894757)
+            Return ConvertArrayToMetric(m_BoundaryPressures, ftPSItoBAR)
         Else
             Return m_BoundaryPressures
         End If
@@ -175,7 +175,7 @@ Public Class FPRDataArray
     Public Function LiftGasPerOpDays(useMetric As Boolean) As Double()
         If useMetric Then
             ' Cubic feet to cubic metres: 1000 scf/d gives about 28.32 m³/d.
-            Return ConvertArrayToMetric(m_LiftGasPerOpDays, 0.02831657936)
+            Return ConvertArrayToMetric(m_LiftGasPerOpDays, ftKSCFtoKM3)
         Else
             Return m_LiftGasPerOpDays
         End If
@@ -183,7 +183,7 @@ Public Class FPRDataArray
 
     Public Function TotalGasPerOpDays(useMetric As Boolean) As Double()
         If useMetric Then
-            Return ConvertArrayToMetric(m_TotalGasPerOpDays, 0.02831657936)
+            Return ConvertArrayToMetric(m_TotalGasPerOpDays, ftKSCFtoKM3)
         Else
             Return m_TotalGasPerOpDays
         End If
@@ -215,7 +215,7 @@ Public Class FPRDataArray
 
     Public Function InjGasPerOpDays(useMetric As Boolean) As Double()
         If useMetric Then
-            Return ConvertArrayToMetric(m_InjGasPerOpDays, 0.02831657936)
+            Return ConvertArrayToMetric(m_InjGasPerOpDays, ftKSCFtoKM3)
         Else
             Return m_InjGasPerOpDays
         End If
@@ -223,7 +223,7 @@ Public Class FPRDataArray
     Public Function InjWaterPerOpDays(useMetric As Boolean) As Double()
         If useMetric Then
             ' Barrels to cubic metres: 100 bbl/d gives 15.8987 m³/d.
-            Return ConvertArrayToMetric(m_InjWaterPerOpDays, 0.158987)
+            Return ConvertArrayToMetric(m_InjWaterPerOpDays, ftSTBtoM3)
         Else
             Return m_InjWaterPerOpDays
         End If
@@ -231,7 +231,7 @@ Public Class FPRDataArray
 
     Public Function WaterPerOpDays(useMetric As Boolean) As Double()
         If useMetric Then
-            Return ConvertArrayToMetric(m_WaterPerOpDays, 0.158987)
+            Return ConvertArrayToMetric(m_WaterPerOpDays, ftSTBtoM3)
         Else
             Return m_WaterPerOpDays
         End If
@@ -239,7 +239,7 @@ Public Class FPRDataArray
 
     Public Function OilPerOpDays(useMetric As Boolean) As Double()
         If useMetric Then
-            Return ConvertArrayToMetric(m_OilPerOpDays, 0.158987)
+            Return ConvertArrayToMetric(m_OilPerOpDays, ftSTBtoM3)
         Else
             Return m_OilPerOpDays
         End If

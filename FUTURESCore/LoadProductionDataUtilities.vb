@@ -502,9 +502,9 @@ Public Module LoadProductionDataUtilities
                 ' 1 cubic metre is 6.2898224 barrels or 35.315 cubic feet, and 1 bar is 14.503774
                 ' psi. For example, 10 in Oil becomes 62.898224. Name, DatePoint and OperatingDays
                 ' are not scaled, and non-numeric cells are left as they are.
-                Case "Oil", "Water", "InjectionWater" : k = 6.2898224
-                Case "Gas", "LiftGas", "InjectionGas" : k = 35.315
-                Case "ReservoirOrInPressure", "OutPressure" : k = 14.503774
+                Case "Oil", "Water", "InjectionWater" : k = ftM3toSTB
+                Case "Gas", "LiftGas", "InjectionGas" : k = ftKM3toKSCF
+                Case "ReservoirOrInPressure", "OutPressure" : k = ftBARtoPSI
             End Select
 
             If k <> 1 Then

@@ -597,9 +597,9 @@ Implements IComparable
 
             Select Case UdfType
                 Case UdfTypes.Gas
-                    fieldToMetricFactor = 0.02831657936 '1000 scf to ksm3
+                    fieldToMetricFactor = ftKSCFtoKM3 '1000 scf to ksm3
                 Case UdfTypes.Liquid
-                    fieldToMetricFactor = 0.158987 'bbl to sm3
+                    fieldToMetricFactor = ftSTBtoM3 'bbl to sm3
                 Case UdfTypes.Other
                     fieldToMetricFactor = 1
             End Select

@@ -26,8 +26,8 @@ Public Class NetworkProperties
         Set(ByVal value As Double)
             ' Not (>=) rather than < lets NaN fail the test too and be replaced by atmospheric
             ' pressure; a lower value such as 10 becomes 14.6959488.
-            If Not (value >= 14.6959488) Then
-                value = 14.6959488
+            If Not (value >= ATMOSPHERIC_PRESSURE) Then
+                value = ATMOSPHERIC_PRESSURE
             End If
             m_BoundaryPressure = value
         End Set

@@ -31,7 +31,7 @@ Partial Public Class Node : Inherits Activity
             MaxBhpConstraint.ConstraintType = Constraint.ConstraintTypes.MoreThanOrEquals
             ' Standard atmosphere in psi, so this floor keeps the manifold pressure at or above
             ' atmospheric pressure.
-            MaxBhpConstraint.ValueofConstraint = 14.6959488 'atmospheric
+            MaxBhpConstraint.ValueofConstraint = ATMOSPHERIC_PRESSURE 'atmospheric
             MaxBhpConstraint.IsForReportingShadowPrices = False
             ParentModel.MeAsForecastRun.FlowAndPressureCalculation.AddConstraint(MaxBhpConstraint)
         End If

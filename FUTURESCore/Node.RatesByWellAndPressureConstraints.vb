@@ -496,13 +496,13 @@ Partial Public Class Node
         Dim PipelineEndExpression As LinearExpression
         PipelineEndPressureExpression = New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - PipelineEnd pressure")
         PipelineEndPressureExpression.AddVariable(1, m_ThpGVar)
-        PipelineEndPressureExpression.Constant_Set(14.6959488)
+        PipelineEndPressureExpression.Constant_Set(ATMOSPHERIC_PRESSURE)
         ' With turndown, the manifold pressure is built on the THP at full pump or compressor
         ' operation. PipelineEndPressureExpression is still built and used by the constraints.
         If ForecastProperties.IsPressureCalcWithTurndown Then
             PipelineEndPressureWithoutTurndownExpression = New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - PipelineEnd pressure at 100% pump/compressor operation")
             PipelineEndPressureWithoutTurndownExpression.AddVariable(1, m_ThpGwithoutTurndown)
-            PipelineEndPressureWithoutTurndownExpression.Constant_Set(14.6959488)
+            PipelineEndPressureWithoutTurndownExpression.Constant_Set(ATMOSPHERIC_PRESSURE)
             PipelineEndExpression = PipelineEndPressureWithoutTurndownExpression
         Else
             PipelineEndExpression = PipelineEndPressureExpression

@@ -181,7 +181,7 @@ Partial Public Class Node
                 BoundOnTHP = Me.ParentNetwork.ForecastProperties.BoundaryPressure
                 If BoundOnTHP < 500 Then BoundOnTHP = 500
             Else
-                BoundOnTHP = 14.6959488 'One atmosphere
+                BoundOnTHP = ATMOSPHERIC_PRESSURE 'One atmosphere
             End If
         End If
         Return BoundOnTHP

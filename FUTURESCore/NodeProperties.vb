@@ -464,7 +464,7 @@ Public Class NodeProperties : Inherits ActivityProperties
         Set(value As Double)
             ' Values below 14.6959488 are raised to it. NaN fails the comparison and is kept,
             ' which leaves the limit unset.
-            If value < 14.6959488 Then value = 14.6959488 'MinimumPosAbsPressure
+            If value < ATMOSPHERIC_PRESSURE Then value = ATMOSPHERIC_PRESSURE 'MinimumPosAbsPressure
             m_ManifoldPressureLimit = value
         End Set
     End Property
@@ -500,7 +500,7 @@ Public Class NodeProperties : Inherits ActivityProperties
         End Get
         Set(value As Double)
             ' Values below 14.6959488 are raised to it. NaN fails the comparison and is kept.
-            If value < 14.6959488 Then value = 14.6959488 'MinimumPosAbsPressure
+            If value < ATMOSPHERIC_PRESSURE Then value = ATMOSPHERIC_PRESSURE 'MinimumPosAbsPressure
             m_ThpLimit = value
         End Set
     End Property

@@ -1192,18 +1192,18 @@ Public Class PipelineTable
         Select Case paramIndex
             Case PipelineInputParameterTypes.FLO         ' stb/scf  etc 
                 If FLO = FLO_Setting.GAS Then
-                    Return 28.31657936 ' kscf to m^3
+                    Return ftKSCFtoM3 ' kscf to m^3
                 Else
-                    Return 0.158987 ' stb to m^3
+                    Return ftSTBtoM3 ' stb to m^3
                 End If
             Case PipelineInputParameterTypes.THP   ' maps to array index in VFP tables
-                Return 0.06894757 ' psi to bar
+                Return ftPSItoBAR ' psi to bar
             Case PipelineInputParameterTypes.GFR ' scf / stb
                 If (GFR = GFR_Setting.OGR) OrElse
                     (GFR = GFR_Setting.LGR) Then
                     Return 0.005614625905544132 ' stb/kscf to m^3/m^3
                 Else
-                    Return 178.1062562 ' kscf/stb to m^3/m^3
+                    Return ftKSCFperSTBtoM3perM3 ' kscf/stb to m^3/m^3
                 End If
             Case PipelineInputParameterTypes.WFR ' scf / stb
                 If (WFR = WFR_Setting.WGR) Then
@@ -1214,9 +1214,9 @@ Public Class PipelineTable
             Case PipelineInputParameterTypes.ALQ  ' maps to array index in VFP tables
                 Select Case ALQ
                     Case ALQ_Setting.TGLR, ALQ_Setting.IGLR
-                        Return 178.1062562 ' kscf/stb to m^3/m^3
+                        Return ftKSCFperSTBtoM3perM3 ' kscf/stb to m^3/m^3
                     Case ALQ_Setting.GRAT
-                        Return 28.31657936 ' kscf to m^3
+                        Return ftKSCFtoM3 ' kscf to m^3
                     Case Else
                         Return 1.0
                 End Select

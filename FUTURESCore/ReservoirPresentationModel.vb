@@ -183,7 +183,7 @@ Public Class ReservoirPresentationModel
             ' Blank or non-numeric text stores NaN, which clears the value rather than leaving it
             ' unchanged.
             If IsNumeric(value) Then
-                MyReservoirProperties.ReservesPressureDependency = 0.001 * ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.06894757, 1.0)
+                MyReservoirProperties.ReservesPressureDependency = 0.001 * ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftPSItoBAR, 1.0)
             Else
                 MyReservoirProperties.ReservesPressureDependency = Double.NaN
             End If
@@ -754,7 +754,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.MaterialBalance.OilCompressibilityAboveBubblePt, PhysicalQuantityList.ftOther, 14.503774389728312, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            UpdateMatBal(OilCompressibilityAboveBubblePoint:=ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.06894757, 1.0))
+            UpdateMatBal(OilCompressibilityAboveBubblePoint:=ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftPSItoBAR, 1.0))
         End Set
     End Property
 
@@ -763,7 +763,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.MaterialBalance.PoreCompressibility, PhysicalQuantityList.ftOther, 14.503774389728312, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            UpdateMatBal(PoreCompressibility:=ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.06894757, 1.0))
+            UpdateMatBal(PoreCompressibility:=ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftPSItoBAR, 1.0))
         End Set
     End Property
 
@@ -824,7 +824,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.OilValue, PhysicalQuantityList.ftOther, 6.289822438312567, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            MyReservoirProperties.OilValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.158987, 1.0)
+            MyReservoirProperties.OilValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftSTBtoM3, 1.0)
         End Set
     End Property
 
@@ -833,7 +833,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.WaterValue, PhysicalQuantityList.ftOther, 6.289822438312567, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            MyReservoirProperties.WaterValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.158987, 1.0)
+            MyReservoirProperties.WaterValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftSTBtoM3, 1.0)
         End Set
     End Property
 
@@ -842,7 +842,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.GasValue, PhysicalQuantityList.ftOther, 35.314999996525, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            MyReservoirProperties.GasValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.02831657936, 1.0)
+            MyReservoirProperties.GasValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftKSCFtoKM3, 1.0)
         End Set
     End Property
 
@@ -851,7 +851,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.WaterInjectionValue, PhysicalQuantityList.ftOther, 6.289822438312567, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            MyReservoirProperties.WaterInjectionValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.158987, 1.0)
+            MyReservoirProperties.WaterInjectionValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftSTBtoM3, 1.0)
         End Set
     End Property
 
@@ -860,7 +860,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.GasInjectionValue, PhysicalQuantityList.ftOther, 35.314999996525, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            MyReservoirProperties.GasInjectionValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.02831657936, 1.0)
+            MyReservoirProperties.GasInjectionValue = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftKSCFtoKM3, 1.0)
         End Set
     End Property
 
@@ -869,7 +869,7 @@ Public Class ReservoirPresentationModel
             Return ConvertFromFieldToGuiUnitsString(MyReservoirProperties.LiftGasCost, PhysicalQuantityList.ftOther, 35.314999996525, 1.0, "G12", 0)
         End Get
         Set(value As String)
-            MyReservoirProperties.LiftGasCost = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, 0.02831657936, 1.0)
+            MyReservoirProperties.LiftGasCost = ConvertFromGuiStringToFieldUnits(value, PhysicalQuantityList.ftOther, ftKSCFtoKM3, 1.0)
         End Set
     End Property
 

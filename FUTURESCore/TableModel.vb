@@ -137,7 +137,7 @@ Public MustInherit Class TableModel
             ' 0.158987 is cubic metres per barrel, and 1 leaves field units unchanged.
             If Parent.ParentMsEntity.ParentModel.Units = "Metric" Then
                 UnitString = " MM m³"
-                ConversionFactor = 0.158987
+                ConversionFactor = ftSTBtoM3
             Else
                 UnitString = " MMstb"
                 ConversionFactor = 1
@@ -160,7 +160,7 @@ Public MustInherit Class TableModel
             ' 0.02831657936 is cubic metres per cubic foot.
             If Parent.ParentMsEntity.ParentModel.Units = "Metric" Then
                 UnitString = " Bm³"
-                ConversionFactor = 0.02831657936
+                ConversionFactor = ftKSCFtoKM3
             Else
                 UnitString = " Bscf"
                 ConversionFactor = 1
