@@ -831,7 +831,7 @@ Implements IComparable
         ' ***********************************************************************
         If Double.IsNaN(Value) Then
             Return ""
-        ElseIf Value = -999.25 Then
+        ElseIf Value = ActivityProperties.VALUEFORUNCHANGED Then
             ' ConvertFromGuiStringToFieldUnits turns this text back into -999.25, because it
             ' matches "unchanged" in any case.
             Return "<Unchanged>"
@@ -849,7 +849,7 @@ Implements IComparable
         ' ***********************************************************************
         '  Purpose: Convert a double value from field to GUI units
         ' ***********************************************************************
-        If Double.IsNaN(Value) Or Value = -999.25 Then
+        If Double.IsNaN(Value) Or Value = ActivityProperties.VALUEFORUNCHANGED Then
             Return Value
         Else
             ' Only the multiplier of the active unit system is applied. Field values are rounded
@@ -879,7 +879,7 @@ Implements IComparable
             ' ToLower makes the match case-insensitive, so "<Unchanged>" written by
             ' ConvertFromFieldToGuiUnitsString round-trips.
             If Value.ToLower.Contains("unchanged") Then
-                Return -999.25
+                Return ActivityProperties.VALUEFORUNCHANGED
             Else
                 Return Double.NaN
             End If

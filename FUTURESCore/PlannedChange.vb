@@ -80,83 +80,83 @@ Public Class PlannedChange
             ' This uses the same condition as Execute, read from the node's current choke
             ' setting. If that setting differs when the reversal runs, its fractions are ignored.
             If Me.NodeForModification.ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed And Not Me.NodeForModification.NodeTypeIsBase Then
-                If .OilFractionToStepParent = -999.25 Then
-                    bp.OilFractionToStepParent = -999.25
+                If .OilFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED Then
+                    bp.OilFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED
                 Else
                     ' Execute sets carry-through = 1 - fraction, so the reversal fraction is 1 -
                     ' current carry-through. For example, carry-through 0.7 gives a reversal
                     ' fraction of 0.3, and applying that restores 0.7.
                     bp.OilFractionToStepParent = 1 - ap.TopChoke.OilCarryThroughFactor
                 End If
-                If .WaterFractionToStepParent = -999.25 Then
-                    bp.WaterFractionToStepParent = -999.25
+                If .WaterFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED Then
+                    bp.WaterFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED
                 Else
                     bp.WaterFractionToStepParent = 1 - ap.TopChoke.WaterCarryThroughFactor
                 End If
-                If .GasFractionToStepParent = -999.25 Then
-                    bp.GasFractionToStepParent = -999.25
+                If .GasFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED Then
+                    bp.GasFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED
                 Else
                     bp.GasFractionToStepParent = 1 - ap.TopChoke.GasCarryThroughFactor
                 End If
-                If .UdfFractionToStepParent = -999.25 Then
-                    bp.UdfFractionToStepParent = -999.25
+                If .UdfFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED Then
+                    bp.UdfFractionToStepParent = ActivityProperties.VALUEFORUNCHANGED
                 Else
                     bp.UdfFractionToStepParent = 1 - ap.TopChoke.UdfCarryThroughFactor
                 End If
             End If
 
-            If .LiquidConstraint <> -999.25 Then bp.LiquidConstraint = ap.LiquidConstraint
+            If .LiquidConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.LiquidConstraint = ap.LiquidConstraint
 
-            If .OilConstraint <> -999.25 Then bp.OilConstraint = ap.OilConstraint
+            If .OilConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.OilConstraint = ap.OilConstraint
 
-            If .WaterConstraint <> -999.25 Then bp.WaterConstraint = ap.WaterConstraint
+            If .WaterConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.WaterConstraint = ap.WaterConstraint
 
-            If .ProdGasConstraint <> -999.25 Then bp.ProdGasConstraint = ap.ProdGasConstraint
+            If .ProdGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.ProdGasConstraint = ap.ProdGasConstraint
 
-            If .TotalGasConstraint <> -999.25 Then bp.TotalGasConstraint = ap.TotalGasConstraint
+            If .TotalGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.TotalGasConstraint = ap.TotalGasConstraint
 
-            If .LiftGasConstraint <> -999.25 Then bp.LiftGasConstraint = ap.LiftGasConstraint
+            If .LiftGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.LiftGasConstraint = ap.LiftGasConstraint
 
-            If .LiftGasUsedConstraint <> -999.25 Then bp.LiftGasUsedConstraint = ap.LiftGasUsedConstraint
+            If .LiftGasUsedConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.LiftGasUsedConstraint = ap.LiftGasUsedConstraint
 
-            If .TGLRConstraint <> -999.25 Then bp.TGLRConstraint = ap.TGLRConstraint
+            If .TGLRConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.TGLRConstraint = ap.TGLRConstraint
 
-            If .UdfConstraint <> -999.25 Then bp.UdfConstraint = ap.UdfConstraint
+            If .UdfConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.UdfConstraint = ap.UdfConstraint
 
-            If Me.ForecastProperties.InjectionGasConstraint <> -999.25 Then bp.InjectionGasConstraint = ap.InjectionGasConstraint
+            If Me.ForecastProperties.InjectionGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.InjectionGasConstraint = ap.InjectionGasConstraint
 
-            If Me.ForecastProperties.InjectionWaterConstraint <> -999.25 Then bp.InjectionWaterConstraint = ap.InjectionWaterConstraint
+            If Me.ForecastProperties.InjectionWaterConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.InjectionWaterConstraint = ap.InjectionWaterConstraint
 
-            If Me.ForecastProperties.PowerSuppliedConstraint <> -999.25 Then bp.PowerSuppliedConstraint = ap.PowerSuppliedConstraint
+            If Me.ForecastProperties.PowerSuppliedConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.PowerSuppliedConstraint = ap.PowerSuppliedConstraint
 
-            If Me.ForecastProperties.GhgConstraint <> -999.25 Then bp.GhgConstraint = ap.GhgConstraint
+            If Me.ForecastProperties.GhgConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.GhgConstraint = ap.GhgConstraint
 
-            If .CO2FractionConstraint <> -999.25 Then bp.CO2FractionConstraint = ap.CO2FractionConstraint
+            If .CO2FractionConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.CO2FractionConstraint = ap.CO2FractionConstraint
 
-            If .H2SFractionConstraint <> -999.25 Then bp.H2SFractionConstraint = ap.H2SFractionConstraint
+            If .H2SFractionConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.H2SFractionConstraint = ap.H2SFractionConstraint
 
-            If .WaterCutConstraint <> -999.25 Then bp.WaterCutConstraint = ap.WaterCutConstraint
+            If .WaterCutConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.WaterCutConstraint = ap.WaterCutConstraint
 
-            If .TGORConstraint <> -999.25 Then bp.TGORConstraint = ap.TGORConstraint
+            If .TGORConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.TGORConstraint = ap.TGORConstraint
 
-            If .PGORConstraint <> -999.25 Then bp.PGORConstraint = ap.PGORConstraint
+            If .PGORConstraint <> ActivityProperties.VALUEFORUNCHANGED Then bp.PGORConstraint = ap.PGORConstraint
 
             ' Abandonment limits are held on the top choke, not directly on the node properties.
-            If .AbandonmentOilRate <> -999.25 Then bp.AbandonmentOilRate = ap.TopChoke.AbandonmentOilRate
+            If .AbandonmentOilRate <> ActivityProperties.VALUEFORUNCHANGED Then bp.AbandonmentOilRate = ap.TopChoke.AbandonmentOilRate
 
-            If .AbandonmentGasRate <> -999.25 Then bp.AbandonmentGasRate = ap.TopChoke.AbandonmentGasRate
+            If .AbandonmentGasRate <> ActivityProperties.VALUEFORUNCHANGED Then bp.AbandonmentGasRate = ap.TopChoke.AbandonmentGasRate
 
-            If .AbandonmentWaterCut <> -999.25 Then bp.AbandonmentWaterCut = ap.TopChoke.AbandonmentWaterCut
+            If .AbandonmentWaterCut <> ActivityProperties.VALUEFORUNCHANGED Then bp.AbandonmentWaterCut = ap.TopChoke.AbandonmentWaterCut
 
-            If .AbandonmentPGOR <> -999.25 Then bp.AbandonmentPGOR = ap.TopChoke.AbandonmentPGOR
+            If .AbandonmentPGOR <> ActivityProperties.VALUEFORUNCHANGED Then bp.AbandonmentPGOR = ap.TopChoke.AbandonmentPGOR
 
             If Me.NodeForModification.NodeTypeIsBase Then
-                If .NewPi <> -999.25 Then bp.NewPi = Me.NodeForModification.AsWellSegment.ForecastProperties.InitialLiquidPi
+                If .NewPi <> ActivityProperties.VALUEFORUNCHANGED Then bp.NewPi = Me.NodeForModification.AsWellSegment.ForecastProperties.InitialLiquidPi
             End If
 
-            If .NewBhp <> -999.25 Then bp.NewBhp = ap.ManifoldPressureLimit
+            If .NewBhp <> ActivityProperties.VALUEFORUNCHANGED Then bp.NewBhp = ap.ManifoldPressureLimit
 
-            If .NewThp <> -999.25 Then bp.NewThp = ap.ThpLimit
+            If .NewThp <> ActivityProperties.VALUEFORUNCHANGED Then bp.NewThp = ap.ThpLimit
 
             If .NewTransformationFactors Then
                 bp.NewTransformationFactors = True
@@ -187,14 +187,14 @@ Public Class PlannedChange
             bp.PowerUsedMultiplier /= .PowerUsedMultiplier
             bp.FuelConsumptionMultiplier /= .FuelConsumptionMultiplier
 
-            If .FuelGas_Per_kW <> -999.25 Then bp.FuelGas_Per_kW = ap.FuelGas_Per_kW
-            If .FuelOil_Per_kW <> -999.25 Then bp.FuelOil_Per_kW = ap.FuelOil_Per_kW
-            If .FuelGasRateConstant <> -999.25 Then bp.FuelGasRateConstant = ap.FuelGasRateConstant
-            If .FuelOilRateConstant <> -999.25 Then bp.FuelOilRateConstant = ap.FuelOilRateConstant
-            If .FlareRateConstant <> -999.25 Then bp.FlareRateConstant = ap.FlareRateConstant
-            If .FlareFraction <> -999.25 Then bp.FlareFraction = ap.FlareFraction
+            If .FuelGas_Per_kW <> ActivityProperties.VALUEFORUNCHANGED Then bp.FuelGas_Per_kW = ap.FuelGas_Per_kW
+            If .FuelOil_Per_kW <> ActivityProperties.VALUEFORUNCHANGED Then bp.FuelOil_Per_kW = ap.FuelOil_Per_kW
+            If .FuelGasRateConstant <> ActivityProperties.VALUEFORUNCHANGED Then bp.FuelGasRateConstant = ap.FuelGasRateConstant
+            If .FuelOilRateConstant <> ActivityProperties.VALUEFORUNCHANGED Then bp.FuelOilRateConstant = ap.FuelOilRateConstant
+            If .FlareRateConstant <> ActivityProperties.VALUEFORUNCHANGED Then bp.FlareRateConstant = ap.FlareRateConstant
+            If .FlareFraction <> ActivityProperties.VALUEFORUNCHANGED Then bp.FlareFraction = ap.FlareFraction
 
-            If .NewUptimeFactor <> -999.25 Then bp.NewUptimeFactor = ap.UptimeFactor
+            If .NewUptimeFactor <> ActivityProperties.VALUEFORUNCHANGED Then bp.NewUptimeFactor = ap.UptimeFactor
         End With
     End Sub
     ''' <summary>
@@ -210,7 +210,7 @@ Public Class PlannedChange
     ''' ApplyReverseChange leaves it as changed.
     ''' </summary>
     Friend Sub ExecuteMaxWellCountChange()
-        If Me.ForecastProperties.MaxWellCount <> -999.25 Then Me.NodeForModification.ForecastProperties.MaxWellCount = Me.ForecastProperties.MaxWellCount
+        If Me.ForecastProperties.MaxWellCount <> ActivityProperties.VALUEFORUNCHANGED Then Me.NodeForModification.ForecastProperties.MaxWellCount = Me.ForecastProperties.MaxWellCount
     End Sub
     ''' <summary>
     ''' True only for that client variant, on a base node, when this change's remarks parse as an
@@ -264,42 +264,42 @@ Public Class PlannedChange
         'Forecast Properties
         If Me.NodeForModification.ForecastProperties.TopChoke.FractionToStepParent = Choke.FractionToStepParentOptions.Fixed And Not Me.NodeForModification.NodeTypeIsBase Then
             With Me.NodeForModification.ForecastProperties.TopChoke
-                If Me.ForecastProperties.OilFractionToStepParent <> -999.25 Then .OilCarryThroughFactor = 1 - Me.ForecastProperties.OilFractionToStepParent
-                If Me.ForecastProperties.WaterFractionToStepParent <> -999.25 Then .WaterCarryThroughFactor = 1 - Me.ForecastProperties.WaterFractionToStepParent
-                If Me.ForecastProperties.GasFractionToStepParent <> -999.25 Then .GasCarryThroughFactor = 1 - Me.ForecastProperties.GasFractionToStepParent
-                If Me.ForecastProperties.UdfFractionToStepParent <> -999.25 Then .UdfCarryThroughFactor = 1 - Me.ForecastProperties.UdfFractionToStepParent
+                If Me.ForecastProperties.OilFractionToStepParent <> ActivityProperties.VALUEFORUNCHANGED Then .OilCarryThroughFactor = 1 - Me.ForecastProperties.OilFractionToStepParent
+                If Me.ForecastProperties.WaterFractionToStepParent <> ActivityProperties.VALUEFORUNCHANGED Then .WaterCarryThroughFactor = 1 - Me.ForecastProperties.WaterFractionToStepParent
+                If Me.ForecastProperties.GasFractionToStepParent <> ActivityProperties.VALUEFORUNCHANGED Then .GasCarryThroughFactor = 1 - Me.ForecastProperties.GasFractionToStepParent
+                If Me.ForecastProperties.UdfFractionToStepParent <> ActivityProperties.VALUEFORUNCHANGED Then .UdfCarryThroughFactor = 1 - Me.ForecastProperties.UdfFractionToStepParent
             End With
         End If
         With Me.NodeForModification.ForecastProperties
-            If Me.ForecastProperties.LiquidConstraint <> -999.25 Then .LiquidConstraint = Me.ForecastProperties.LiquidConstraint
-            If Me.ForecastProperties.OilConstraint <> -999.25 Then .OilConstraint = Me.ForecastProperties.OilConstraint
-            If Me.ForecastProperties.WaterConstraint <> -999.25 Then .WaterConstraint = Me.ForecastProperties.WaterConstraint
-            If Me.ForecastProperties.ProdGasConstraint <> -999.25 Then .ProdGasConstraint = Me.ForecastProperties.ProdGasConstraint
-            If Me.ForecastProperties.TotalGasConstraint <> -999.25 Then .TotalGasConstraint = Me.ForecastProperties.TotalGasConstraint
-            If Me.ForecastProperties.LiftGasConstraint <> -999.25 Then .LiftGasConstraint = Me.ForecastProperties.LiftGasConstraint
-            If Me.ForecastProperties.LiftGasUsedConstraint <> -999.25 Then .LiftGasUsedConstraint = Me.ForecastProperties.LiftGasUsedConstraint
-            If Me.ForecastProperties.TGLRConstraint <> -999.25 Then .TGLRConstraint = Me.ForecastProperties.TGLRConstraint
-            If Me.ForecastProperties.UdfConstraint <> -999.25 Then .UdfConstraint = Me.ForecastProperties.UdfConstraint
-            If Me.ForecastProperties.CO2FractionConstraint <> -999.25 Then .CO2FractionConstraint = Me.ForecastProperties.CO2FractionConstraint
-            If Me.ForecastProperties.H2SFractionConstraint <> -999.25 Then .H2SFractionConstraint = Me.ForecastProperties.H2SFractionConstraint
-            If Me.ForecastProperties.WaterCutConstraint <> -999.25 Then .WaterCutConstraint = Me.ForecastProperties.WaterCutConstraint
-            If Me.ForecastProperties.TGORConstraint <> -999.25 Then .TGORConstraint = Me.ForecastProperties.TGORConstraint
-            If Me.ForecastProperties.PGORConstraint <> -999.25 Then .PGORConstraint = Me.ForecastProperties.PGORConstraint
-            If Me.ForecastProperties.AbandonmentOilRate <> -999.25 Then .TopChoke.AbandonmentOilRate = Me.ForecastProperties.AbandonmentOilRate
-            If Me.ForecastProperties.AbandonmentGasRate <> -999.25 Then .TopChoke.AbandonmentGasRate = Me.ForecastProperties.AbandonmentGasRate
-            If Me.ForecastProperties.AbandonmentWaterCut <> -999.25 Then .TopChoke.AbandonmentWaterCut = Me.ForecastProperties.AbandonmentWaterCut
-            If Me.ForecastProperties.AbandonmentPGOR <> -999.25 Then .TopChoke.AbandonmentPGOR = Me.ForecastProperties.AbandonmentPGOR
-            If Me.ForecastProperties.NewBhp <> -999.25 Then .ManifoldPressureLimit = Me.ForecastProperties.NewBhp
-            If Me.ForecastProperties.NewThp <> -999.25 Then .ThpLimit = Me.ForecastProperties.NewThp
-            If Me.ForecastProperties.InjectionGasConstraint <> -999.25 Then .InjectionGasConstraint = Me.ForecastProperties.InjectionGasConstraint
-            If Me.ForecastProperties.InjectionWaterConstraint <> -999.25 Then .InjectionWaterConstraint = Me.ForecastProperties.InjectionWaterConstraint
-            If Me.ForecastProperties.PowerSuppliedConstraint <> -999.25 Then .PowerSuppliedConstraint = Me.ForecastProperties.PowerSuppliedConstraint
-            If Me.ForecastProperties.GhgConstraint <> -999.25 Then .GhgConstraint = Me.ForecastProperties.GhgConstraint
+            If Me.ForecastProperties.LiquidConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .LiquidConstraint = Me.ForecastProperties.LiquidConstraint
+            If Me.ForecastProperties.OilConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .OilConstraint = Me.ForecastProperties.OilConstraint
+            If Me.ForecastProperties.WaterConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .WaterConstraint = Me.ForecastProperties.WaterConstraint
+            If Me.ForecastProperties.ProdGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .ProdGasConstraint = Me.ForecastProperties.ProdGasConstraint
+            If Me.ForecastProperties.TotalGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .TotalGasConstraint = Me.ForecastProperties.TotalGasConstraint
+            If Me.ForecastProperties.LiftGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .LiftGasConstraint = Me.ForecastProperties.LiftGasConstraint
+            If Me.ForecastProperties.LiftGasUsedConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .LiftGasUsedConstraint = Me.ForecastProperties.LiftGasUsedConstraint
+            If Me.ForecastProperties.TGLRConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .TGLRConstraint = Me.ForecastProperties.TGLRConstraint
+            If Me.ForecastProperties.UdfConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .UdfConstraint = Me.ForecastProperties.UdfConstraint
+            If Me.ForecastProperties.CO2FractionConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .CO2FractionConstraint = Me.ForecastProperties.CO2FractionConstraint
+            If Me.ForecastProperties.H2SFractionConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .H2SFractionConstraint = Me.ForecastProperties.H2SFractionConstraint
+            If Me.ForecastProperties.WaterCutConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .WaterCutConstraint = Me.ForecastProperties.WaterCutConstraint
+            If Me.ForecastProperties.TGORConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .TGORConstraint = Me.ForecastProperties.TGORConstraint
+            If Me.ForecastProperties.PGORConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .PGORConstraint = Me.ForecastProperties.PGORConstraint
+            If Me.ForecastProperties.AbandonmentOilRate <> ActivityProperties.VALUEFORUNCHANGED Then .TopChoke.AbandonmentOilRate = Me.ForecastProperties.AbandonmentOilRate
+            If Me.ForecastProperties.AbandonmentGasRate <> ActivityProperties.VALUEFORUNCHANGED Then .TopChoke.AbandonmentGasRate = Me.ForecastProperties.AbandonmentGasRate
+            If Me.ForecastProperties.AbandonmentWaterCut <> ActivityProperties.VALUEFORUNCHANGED Then .TopChoke.AbandonmentWaterCut = Me.ForecastProperties.AbandonmentWaterCut
+            If Me.ForecastProperties.AbandonmentPGOR <> ActivityProperties.VALUEFORUNCHANGED Then .TopChoke.AbandonmentPGOR = Me.ForecastProperties.AbandonmentPGOR
+            If Me.ForecastProperties.NewBhp <> ActivityProperties.VALUEFORUNCHANGED Then .ManifoldPressureLimit = Me.ForecastProperties.NewBhp
+            If Me.ForecastProperties.NewThp <> ActivityProperties.VALUEFORUNCHANGED Then .ThpLimit = Me.ForecastProperties.NewThp
+            If Me.ForecastProperties.InjectionGasConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .InjectionGasConstraint = Me.ForecastProperties.InjectionGasConstraint
+            If Me.ForecastProperties.InjectionWaterConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .InjectionWaterConstraint = Me.ForecastProperties.InjectionWaterConstraint
+            If Me.ForecastProperties.PowerSuppliedConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .PowerSuppliedConstraint = Me.ForecastProperties.PowerSuppliedConstraint
+            If Me.ForecastProperties.GhgConstraint <> ActivityProperties.VALUEFORUNCHANGED Then .GhgConstraint = Me.ForecastProperties.GhgConstraint
         End With
 
         If Me.NodeForModification.NodeTypeIsBase Then
             With Me.NodeForModification.AsWellSegment.ForecastProperties
-                If Me.ForecastProperties.NewPi <> -999.25 Then .InitialLiquidPi = Me.ForecastProperties.NewPi
+                If Me.ForecastProperties.NewPi <> ActivityProperties.VALUEFORUNCHANGED Then .InitialLiquidPi = Me.ForecastProperties.NewPi
             End With
         End If
 
@@ -340,14 +340,14 @@ Public Class PlannedChange
         Me.NodeForModification.PowerUsedMultiplierAfterPlannedChanges *= Me.ForecastProperties.PowerUsedMultiplier
         Me.NodeForModification.FuelConsumptionMultiplierAfterPlannedChanges *= Me.ForecastProperties.FuelConsumptionMultiplier
         With Me.NodeForModification.ForecastProperties
-            If Me.ForecastProperties.FuelGas_Per_kW <> -999.25 Then .FuelGas_Per_kW = Me.ForecastProperties.FuelGas_Per_kW
-            If Me.ForecastProperties.FuelOil_Per_kW <> -999.25 Then .FuelOil_Per_kW = Me.ForecastProperties.FuelOil_Per_kW
-            If Me.ForecastProperties.FuelGasRateConstant <> -999.25 Then .FuelGasRateConstant = Me.ForecastProperties.FuelGasRateConstant
-            If Me.ForecastProperties.FuelOilRateConstant <> -999.25 Then .FuelOilRateConstant = Me.ForecastProperties.FuelOilRateConstant
-            If Me.ForecastProperties.FlareRateConstant <> -999.25 Then .FlareRateConstant = Me.ForecastProperties.FlareRateConstant
-            If Me.ForecastProperties.FlareFraction <> -999.25 Then .FlareFraction = Me.ForecastProperties.FlareFraction
+            If Me.ForecastProperties.FuelGas_Per_kW <> ActivityProperties.VALUEFORUNCHANGED Then .FuelGas_Per_kW = Me.ForecastProperties.FuelGas_Per_kW
+            If Me.ForecastProperties.FuelOil_Per_kW <> ActivityProperties.VALUEFORUNCHANGED Then .FuelOil_Per_kW = Me.ForecastProperties.FuelOil_Per_kW
+            If Me.ForecastProperties.FuelGasRateConstant <> ActivityProperties.VALUEFORUNCHANGED Then .FuelGasRateConstant = Me.ForecastProperties.FuelGasRateConstant
+            If Me.ForecastProperties.FuelOilRateConstant <> ActivityProperties.VALUEFORUNCHANGED Then .FuelOilRateConstant = Me.ForecastProperties.FuelOilRateConstant
+            If Me.ForecastProperties.FlareRateConstant <> ActivityProperties.VALUEFORUNCHANGED Then .FlareRateConstant = Me.ForecastProperties.FlareRateConstant
+            If Me.ForecastProperties.FlareFraction <> ActivityProperties.VALUEFORUNCHANGED Then .FlareFraction = Me.ForecastProperties.FlareFraction
         End With
-        If Me.ForecastProperties.NewUptimeFactor <> -999.25 Then Me.NodeForModification.ForecastProperties.UptimeFactor = Me.ForecastProperties.NewUptimeFactor
+        If Me.ForecastProperties.NewUptimeFactor <> ActivityProperties.VALUEFORUNCHANGED Then Me.NodeForModification.ForecastProperties.UptimeFactor = Me.ForecastProperties.NewUptimeFactor
         ' This is set only after every step succeeds, so an exception anywhere above leaves it
         ' False.
         Me.m_ImplementedFlag = True
