@@ -387,7 +387,7 @@ Partial Public Class FUTUREDatabase
         Try
             ' Only Model runs computed more than 400 days ago are considered.
             sql = "SELECT Run FROM Runs" &
-                    " WHERE RunType = 'Model' AND DateOfComputation < " & FormatDateForSQL(Now.AddDays(-400))
+                    " WHERE RunType = 'Model' AND DateOfComputation < " & FormatDateForSQL(Now.AddDays(-DaysToKeepUnfrozenFlowPressureData))
             RecordSet = OpenReadOnlyRecordSet(sql)
             If Not RecordSet.EOF Then
                 RecordSet.MoveFirst()

@@ -454,25 +454,25 @@ Partial Public Class ForecastRun
                     Dim splitResidual As Double = aNode.SplitCO2FractionResidual()
                     ' Split residuals use a fixed limit of 0.2 and apply only to non-base nodes.
                     ' Pressure residuals use each node's own MaxPressureResidual.
-                    If splitResidual > 0.2 Then
+                    If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
                         currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " CO2 fraction split); "
                     End If
                     splitResidual = aNode.SplitH2SFractionResidual()
-                    If splitResidual > 0.2 Then
+                    If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
                         currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " H2S fraction split); "
                     End If
                     splitResidual = aNode.SplitProdGasFractionResidual()
-                    If splitResidual > 0.2 Then
+                    If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
                         currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " ProdGas fraction split); "
                     End If
                     splitResidual = aNode.SplitSingleVariableFractionResidual()
-                    If splitResidual > 0.2 Then
+                    If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
                         currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " Single Variable fraction split); "

@@ -140,12 +140,12 @@ Partial Public Class ForecastRun
                 ResidualStatistics = GetPressureResidualStatistics()
                 ' Index 1 above 0.2 or index 2 above 1.0 forces another iteration; index 0 is
                 ' the average reported in the log.
-                If ResidualStatistics(1) > 0.2 Or ResidualStatistics(2) > 1.0# Then FullySolved = False
+                If ResidualStatistics(1) > MaxAveragePressureResidualFraction Or ResidualStatistics(2) > 1.0# Then FullySolved = False
 
                 'While in a network a node may have a constraint to curtail the production from a successor node, it is prohibited for
                 'the split between successor nodes to diverge from the expected product splits within a network.
-                If GetMaxCO2SplitResidualStatistics() > 0.2 Or GetMaxH2SSplitResidualStatistics() > 0.2 Or GetMaxProdGasSplitResidualStatistics() > 0.2 _
-                        Or GetMaxSplitSingleVariableFractionResidualStatistics() > 0.2 Then FullySolved = False
+                If GetMaxCO2SplitResidualStatistics() > MaxSplitFractionResidual Or GetMaxH2SSplitResidualStatistics() > MaxSplitFractionResidual Or GetMaxProdGasSplitResidualStatistics() > MaxSplitFractionResidual _
+                        Or GetMaxSplitSingleVariableFractionResidualStatistics() > MaxSplitFractionResidual Then FullySolved = False
 
                 For Each thisNw In Networks
                     For Each wl As Well In thisNw.ProducibleBaseNodes

@@ -180,7 +180,7 @@ Partial Public Class Node
         If Not Double.IsNaN(Me.MaxLiftGasRateInCalculations(False)) Then
             MaxGLRate = Me.MaxLiftGasRateInCalculations(False)
         Else
-            MaxGLRate = 5000.0R
+            MaxGLRate = DefaultWellMaxLiftGas
         End If
         ' Forty steps give 41 points, indices 0 to 40, which matches the array upper bounds.
         Const Number_of_Flow_Rates As Integer = 40

@@ -336,7 +336,7 @@ Partial Public Class Node
         ' each.
         If ForecastProperties.NumberOfGasLiftAllocationVariables > 0 Then
             Dim MaxUnitsLiftGasUsedThis = MaxLiftGasRateInCalculations
-            If Double.IsNaN(MaxUnitsLiftGasUsedThis) Then MaxUnitsLiftGasUsedThis = 5000 * RateMultiplierInCurrentTimeStep
+            If Double.IsNaN(MaxUnitsLiftGasUsedThis) Then MaxUnitsLiftGasUsedThis = DefaultWellMaxLiftGas * RateMultiplierInCurrentTimeStep
             Dim vertcount = 0
             For Each v In GasLiftAllocationVariables
                 vertcount += 1

@@ -544,7 +544,7 @@ Partial Public Class Node
             Dim OutletPressureDeviation As Double = Math.Abs(OutletPressure - OutletPressureBeyondChoke)
             ' After the first Simplex iteration, an outlet pressure more than 1 away from the
             ' pressure beyond the choke is not assessed, and 0 is returned.
-            If (ParentModel.MeAsForecastRun.SimplexIteration > 1) And OutletPressureDeviation > 1 Then
+            If (ParentModel.MeAsForecastRun.SimplexIteration > 1) And OutletPressureDeviation > TRIVIAL_PRESSURE_DIFFERENCE Then
                 Return 0
             End If
 

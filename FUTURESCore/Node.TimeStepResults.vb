@@ -146,7 +146,7 @@ Partial Public Class Node
 
         'If a MultiCompletion Well has choked and the choke has throttled Down then what is displayed as the outlet pressure need not be the outlet pressure of this Node beyond that choke:  it must be
         'the pressure into the parent network
-        If (NodeTypeIsBase() Or ForecastProperties.IsMultiCompletionWell) AndAlso ParentNetwork.NetworkType = NetworkTypeList.ftProduction AndAlso (ManifoldPressure - OutletPressureToUse) < 1 Then
+        If (NodeTypeIsBase() Or ForecastProperties.IsMultiCompletionWell) AndAlso ParentNetwork.NetworkType = NetworkTypeList.ftProduction AndAlso (ManifoldPressure - OutletPressureToUse) < TRIVIAL_PRESSURE_DIFFERENCE Then
             OutletPressureToUse = OutletPressureBeyondChoke
         End If
         m_ResultsProfile.OutPressure(TimeIndex - 1) = OutletPressureToUse

@@ -1820,7 +1820,7 @@ Public Class NodeProperties : Inherits ActivityProperties
     Public Property CO2_Per_Kscf As Double
         Get
             If m_CO2_Per_Kscf > 0 Then Return m_CO2_Per_Kscf
-            Return 0.0587
+            Return Node.CO2_PER_KSCF
         End Get
         Set(value As Double)
             m_CO2_Per_Kscf = value
@@ -1834,7 +1834,7 @@ Public Class NodeProperties : Inherits ActivityProperties
     Public Property CO2_Per_Stb As Double
         Get
             If m_CO2_Per_Stb > 0 Then Return m_CO2_Per_Stb
-            Return 0.417
+            Return Node.CO2_PER_STB
         End Get
         Set(value As Double)
             m_CO2_Per_Stb = value

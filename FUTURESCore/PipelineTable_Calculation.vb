@@ -643,7 +643,7 @@ Partial Class Node
                     ' falls back to 5000.
                     MaxLiftGasRate = .MaxLiftGasRateInCalculations(False) * .FactorToConvertRatesFromCalDayWithMultiplierToOpDayWithoutMultiplier
                     If Double.IsNaN(MaxLiftGasRate) Then
-                        MaxLiftGasRate = 5000.0
+                        MaxLiftGasRate = DefaultWellMaxLiftGas
                     End If
 
                     ' The maximum is split into equal steps; for example, 5000 over 10
@@ -754,7 +754,7 @@ Partial Class Node
                         If Not Double.IsNaN(MaxLiftGasRate) Then
                             GasStep = MaxLiftGasRate / .NumberOfGasLiftAllocationVariables
                         Else
-                            GasStep = 5000.0 / .NumberOfGasLiftAllocationVariables
+                            GasStep = DefaultWellMaxLiftGas / .NumberOfGasLiftAllocationVariables
                         End If
                     End With
                     RemainingLiftGas = LiftGasRate

@@ -224,7 +224,7 @@ Public Class PlannedChangePresentationModel
             If Me.IsEntityForModificationAWell = True Then
                 ' A stored value of 1E20 or more means no new PI was entered, so the field
                 ' shows as blank instead of as a number.
-                If Me.MyPlannedChangeProperties.NewPi < 1 * 10 ^ 20 Then
+                If Me.MyPlannedChangeProperties.NewPi < WellProperties.HIGH_PI Then
                     Return ConvertFromFieldToGuiUnitsString(Me.MyPlannedChangeProperties.NewPi, PhysicalQuantityList.ftLiquidProdIndex,
                                                         1, 1, "G12", 0)
                 Else
@@ -240,7 +240,7 @@ Public Class PlannedChangePresentationModel
                     ' Blank input stores the 1E20 marker, which the getter turns back into a
                     ' blank field. Any real PI must stay below 1E20 or it will also show as
                     ' blank.
-                    Me.MyPlannedChangeProperties.NewPi = 1 * 10 ^ 20
+                    Me.MyPlannedChangeProperties.NewPi = WellProperties.HIGH_PI
                 Else
                     Me.MyPlannedChangeProperties.NewPi = ConvertFromGuiStringToFieldUnits(Value, PhysicalQuantityList.ftLiquidProdIndex, 1, 1)
                 End If

@@ -669,7 +669,7 @@ Public Class PlannedChangeProperties
         Me.AbandonmentPGOR = RemoveDBNulls(RS.Fields("AbandonmentGOR").Value, ConstraintDefaultValue)
 
         ' Unlike the other fields, a null NewPi reads as 1E+20 and not as ConstraintDefaultValue.
-        Me.NewPi = RemoveDBNulls(RS.Fields("NewPi").Value, 10 ^ 20)             'This will be amended when saving the data to the database
+        Me.NewPi = RemoveDBNulls(RS.Fields("NewPi").Value, WellProperties.HIGH_PI)             'This will be amended when saving the data to the database
         Me.NewBhp = RemoveDBNulls(RS.Fields("NewBhp").Value, ConstraintDefaultValue)
         Me.NewThp = RemoveDBNulls(RS.Fields("NewThp").Value, ConstraintDefaultValue)
 

@@ -3468,7 +3468,7 @@ Partial Public Class Well
                 If Not Double.IsNaN(MaxLiftGasRate) Then
                     LiftGasRateLimit = MaxLiftGasRate
                 Else
-                    LiftGasRateLimit = 5000 * RateMultiplierInCurrentTimeStep
+                    LiftGasRateLimit = DefaultWellMaxLiftGas * RateMultiplierInCurrentTimeStep
                 End If
                 With ForecastProperties
                     Dim TestVariable As Double = LiftGasRateLimit / .NumberOfGasLiftAllocationVariables

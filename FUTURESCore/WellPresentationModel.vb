@@ -140,7 +140,7 @@ Public Class WellPresentationModel
                If IsInflowLinear Then
                    ' An InitialLiquidPI of 1E+20 or more is shown as an empty cell instead of a
                    ' number.
-                   If MyWellProperties.InitialLiquidPI < 1.0 * 10 ^ 20 Then
+                   If MyWellProperties.InitialLiquidPI < WellProperties.HIGH_PI Then
                        ' A gas-only production model or a gas-injection network switches the PI
                        ' to gas productivity-index units. The 1/1000 factor here and the setter's
                        ' 1000 undo each other, so a stored 5000 shows as 5 wherever that factor

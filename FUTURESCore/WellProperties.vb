@@ -995,7 +995,7 @@ Public Class WellProperties : Inherits NodeProperties
                         .LiquidCalculationType = [Enum].Parse(GetType(DeclineModel_OilWater.LiquidCalculationTypes), Utilities.RemoveDBNullsFromString(RS.Fields("DeclineLiquidCalculationType").Value, DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend.ToString))
                     End If
                     With .CutModel
-                        .TechnicalUR_SetWithoutChecks(Utilities.RemoveDBNulls(RS.Fields("UR_cut").Value, 10000.0))
+                        .TechnicalUR_SetWithoutChecks(Utilities.RemoveDBNulls(RS.Fields("UR_cut").Value, DeclineModel.DefaultUltimateRecovery))
                         .HydrocarbonCutOnPlateau = Utilities.RemoveDBNulls(RS.Fields("OilCutOnPlateau").Value, 1.0)
                         ' A null plateau fraction is how "no plateau" is stored. The
                         ' CumOilAtPlateauStart_cut column then loads into
@@ -1048,7 +1048,7 @@ Public Class WellProperties : Inherits NodeProperties
                     ' CutDeclineWithLiquidTrend, and liquid rates only when it is not
                     ' IndependentCutAndRateDeclines. The writer saves both sets regardless.
                     If Not .LiquidCalculationType = DeclineModel_OilWater.LiquidCalculationTypes.CutDeclineWithLiquidTrend Then
-                        .RateModel.TechnicalUR_SetWithoutChecks(Utilities.RemoveDBNulls(RS.Fields("UR_rate").Value, 10000.0))
+                        .RateModel.TechnicalUR_SetWithoutChecks(Utilities.RemoveDBNulls(RS.Fields("UR_rate").Value, DeclineModel.DefaultUltimateRecovery))
                         .RateModel.HydrocarbonRateOnPlateau(False) = Utilities.RemoveDBNulls(RS.Fields("OilRateOnPlateau").Value, 10000.0)
                         If IsDBNull(RS.Fields("PlateauFraction_rate").Value) Then
                             .RateModel.UsePlateau = False
