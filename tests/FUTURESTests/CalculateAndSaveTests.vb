@@ -224,7 +224,7 @@ Public Class CalculateAndSaveTests
     End Sub
 
     ''' <summary>
-    ''' Job 60 (issue 21): Home > Add New > Recurrent Payment, 100 a day typed, its start date (mid-month) and end date each
+    ''' Job 60: Home > Add New > Recurrent Payment, 100 a day typed, its start date (mid-month) and end date each
     ''' ticked (a click on the date box) and picked, OK clicked; File > Calculate and Save; Results > Payments: the payment
     ''' is paid from the month of its start to the month before its end, for the days between the two dates.
     ''' </summary>

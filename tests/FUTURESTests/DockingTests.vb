@@ -12,7 +12,7 @@ Public Class DockingTests
     End Function
 
     ''' <summary>
-    ''' Job 100 (issue 14): a double-click on the models dock's tab shows the model's window as a dialog over the main
+    ''' Job 100: a double-click on the models dock's tab shows the model's window as a dialog over the main
     ''' window, and closing the dialog docks the window again.
     ''' </summary>
     <Fact>

@@ -1,4 +1,4 @@
-' Editing a model's entities through the program's own main form (issue 9; jobs 28, 29): the Dialog Edit, Table Edit and
+' Editing a model's entities through the program's own main form (jobs 28, 29): the Dialog Edit, Table Edit and
 ' Add New menu items of frmMainV2 open Select<Type>Form, GUIEditEntities and GUIAddNewEntity's forms modally, and the
 ' tests act inside those dialogs as a user would.
 Imports System.Windows.Forms
@@ -238,7 +238,7 @@ Public Class EditFormTests
     End Sub
 
     ''' <summary>
-    ''' Job 28 (issue 25): Table Edit ▸ Network, the Boundary Pressure cell left unchanged: no message. "abc" typed into it:
+    ''' Job 28: Table Edit ▸ Network, the Boundary Pressure cell left unchanged: no message. "abc" typed into it:
     ''' leaving the cell gives the program's own message and keeps the cell current and in edit, the pressure unchanged; a
     ''' number typed then is the network's at OK.
     ''' </summary>
@@ -268,7 +268,7 @@ Public Class EditFormTests
     End Sub
 
     ''' <summary>
-    ''' Job 28 (issue 22): Table Edit ▸ Planned Change, the planned change renamed in its cell. Closing the window asks
+    ''' Job 28: Table Edit ▸ Planned Change, the planned change renamed in its cell. Closing the window asks
     ''' whether to save the edits: Cancel keeps the window open, and then its Cancel button undoes them with no question
     ''' and no error; No undoes them; Yes keeps them, also the name still being typed in its cell.
     ''' </summary>
@@ -299,7 +299,7 @@ Public Class EditFormTests
     End Sub
 
     ''' <summary>
-    ''' Jobs 28 and 99 (issue 14): a change made in the reservoir's, the well's and the work sequence's edit form (Home ▸
+    ''' Jobs 28 and 99: a change made in the reservoir's, the well's and the work sequence's edit form (Home ▸
     ''' Dialog Edit), then Cancel: the change is undone and the form closes, with no question and no error.
     ''' </summary>
     <Fact>
@@ -328,7 +328,7 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 28 (issue 30): Table Edit ▸ Reservoir, a decline model's Initial BSW typed into its cell: the oil cut on the plateau is one minus it, and the fraction of reserves in the plateau is left as it was.</summary>
+    ''' <summary>Job 28: Table Edit ▸ Reservoir, a decline model's Initial BSW typed into its cell: the oil cut on the plateau is one minus it, and the fraction of reserves in the plateau is left as it was.</summary>
     <Fact>
     Public Sub TableEditReservoirWritesTheInitialBSWToTheCut()
         WithNewModel(
@@ -355,7 +355,7 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 28 (issue 30): Table Edit ▸ Planned Change, text that is no number typed into the Power Used Multiplier cell (a text cell, which the grid lets through): the multiplier keeps its value.</summary>
+    ''' <summary>Job 28: Table Edit ▸ Planned Change, text that is no number typed into the Power Used Multiplier cell (a text cell, which the grid lets through): the multiplier keeps its value.</summary>
     <Fact>
     Public Sub TableEditPlannedChangeKeepsAMultiplierOnTextThatIsNoNumber()
         WithNewModel(

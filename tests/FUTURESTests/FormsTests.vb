@@ -220,7 +220,7 @@ Public Class FormsTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 32 (issue 28): "abc" typed into a forecast's reserves probability: leaving the cell gives the program's
+    ''' <summary>Job 32: "abc" typed into a forecast's reserves probability: leaving the cell gives the program's
     ''' message and keeps the cell current, so no probability of 0 is stored; 0.25 typed then is the forecast's at OK.</summary>
     <Fact>
     Public Sub ForecastProbabilityRefusesText()
@@ -672,7 +672,7 @@ Public Class FormsTests
 
     ''' <summary>
     ''' Job 99: on the Work Sequences tab a sequence is added (its edit form OK'd) and given an item; the item is right-clicked on the Gantt chart, an
-    ''' item added before it, the sequence edited and the edit cancelled (issue 22: its bars are still pressed with no error), the item deleted
+    ''' item added before it, the sequence edited and the edit cancelled (its bars are still pressed with no error), the item deleted
     ''' again, and the sequence deleted.
     ''' </summary>
     <Fact>

@@ -123,7 +123,7 @@ Public Class ImportTests
     End Sub
 
     ''' <summary>
-    ''' Job 49 (issue 14): Import ▸ Welltest Data ▸ Excel with a historical source that does not exist: OK says so, and the
+    ''' Job 49: Import ▸ Welltest Data ▸ Excel with a historical source that does not exist: OK says so, and the
     ''' form stays open with the entries made, to be put right.
     ''' </summary>
     <Fact>
@@ -364,7 +364,7 @@ Public Class ImportTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 56 (issue 28): an image stored again under the same name, the overwrite confirmed, from a file that
+    ''' <summary>Job 56: an image stored again under the same name, the overwrite confirmed, from a file that
     ''' another program holds locked: the import fails, and the image stored first is still in the database.</summary>
     <Fact>
     Public Sub AFailedOverwriteKeepsTheStoredImage()

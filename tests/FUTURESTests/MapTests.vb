@@ -244,7 +244,7 @@ Public Class MapTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 47 (issue 28): a group drawn on the map and then dragged to another place, which is stored in its entity.</summary>
+    ''' <summary>Job 47: a group drawn on the map and then dragged to another place, which is stored in its entity.</summary>
     <Fact>
     Public Sub DraggingAGroupStoresItsNewPlace()
         WithNetworkMap(

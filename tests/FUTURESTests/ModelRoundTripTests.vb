@@ -67,7 +67,7 @@ Public Class ModelRoundTripTests
     End Sub
 
     ''' <summary>
-    ''' Job 30 (issue 30), through Core's API: a variant forecast saved while its standard forecast is disabled keeps its
+    ''' Job 30, through Core's API: a variant forecast saved while its standard forecast is disabled keeps its
     ''' own flag: once the model is opened again and the standard forecast enabled, the variant is enabled too.
     ''' </summary>
     <Fact>

@@ -164,7 +164,7 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub FlowPressureChartsDateButtonDrawsThatDatesCurvesAlone()
-        ' Job 62 (issue 25): the FPR chart (F9), opened from the model's context menu as the first chart, draws each of the
+        ' Job 62: the FPR chart (F9), opened from the model's context menu as the first chart, draws each of the
         ' first date's 41 points once on each curve (the inflow line at 0, 25, ... 1000 stb/d); a mouse click on its date
         ' button (►) moves one report date on and draws that date's 41 in their place (the inflow line now ending at 984.5
         ' stb/d), and one on ◄ moves back to the first date's.
@@ -300,7 +300,7 @@ Public Class ResultsTests
 
     <Fact>
     Public Sub VOLTSExportGivesAShutInWellNoVolumes()
-        ' Job 67 (issue 28): a second well, shut in (uptime 0), exported to VOLTS after the producing well: its rows hold
+        ' Job 67: a second well, shut in (uptime 0), exported to VOLTS after the producing well: its rows hold
         ' no oil, gas or water, while the producing well's rows hold its volumes.
         Dim ShutIn As Well = Nothing
         WithCalculatedModel(
