@@ -406,13 +406,13 @@ Public Class EditProjectsListForm
 
         If frm.DialogResult = Windows.Forms.DialogResult.OK Then
             If frm.SelectionListingsListBox.SelectedItem IsNot Nothing Then
-                Dim str2 As SetOfProjects = CType(frm.SelectionListingsListBox.SelectedItem, SetOfProjects)
+                Dim ChosenSet As SetOfProjects = CType(frm.SelectionListingsListBox.SelectedItem, SetOfProjects)
                 Dim i As Integer
                 If frm.ApplyToProjectsOption.Checked Then
                     dgvProjects.Rows.Clear()
-                    dgvProjects.RowCount = str2.Count
-                    For i = 0 To str2.Count - 1
-                        dgvProjects("ProjectsColumn", i).Value = str2.Item(i)
+                    dgvProjects.RowCount = ChosenSet.Count
+                    For i = 0 To ChosenSet.Count - 1
+                        dgvProjects("ProjectsColumn", i).Value = ChosenSet.Item(i)
                     Next
                     ReadProjectIndexColumnFromRowIndex()
                 Else
@@ -424,9 +424,9 @@ Public Class EditProjectsListForm
                     Next
 
                     dgvProjectGroups.Rows.Clear()
-                    dgvProjectGroups.RowCount = str2.Count
-                    For i = 0 To str2.Count - 1
-                        dgvProjectGroups(GroupsColumn.Index, i).Value = str2.Item(i)
+                    dgvProjectGroups.RowCount = ChosenSet.Count
+                    For i = 0 To ChosenSet.Count - 1
+                        dgvProjectGroups(GroupsColumn.Index, i).Value = ChosenSet.Item(i)
                     Next
                     ReadGroupsIndexColumnFromRowIndex()
                     UpdateProjectGroupDropDown()

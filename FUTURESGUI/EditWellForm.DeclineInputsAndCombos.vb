@@ -365,9 +365,9 @@ Partial Class EditWellForm
         ' The list is rebuilt from scratch so that it reflects reservoirs added or renamed since
         ' the last fill.
         wf1_res.Items.Clear()
-        For Each Reservoir_Renamed As FUTURES.Core.Reservoir In MyModelEntity.ParentModel.Reservoirs
-            wf1_res.Items.Add(Reservoir_Renamed.Name)
-        Next Reservoir_Renamed
+        For Each res As FUTURES.Core.Reservoir In MyModelEntity.ParentModel.Reservoirs
+            wf1_res.Items.Add(res.Name)
+        Next res
         ' The current reservoir is shown after the list is filled. Its name is also reused in the
         ' pressure option label.
         wf1_res.Text = GUIWellSegment.ParentReservoir.Name

@@ -41,7 +41,7 @@ Partial Friend Class JPEGDeclinePlots
     Private Sub JPEGDeclinePlots_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         ' Any error jumps to the end, so the form still opens, but the list may not be filled.
-        On Error GoTo Err_Renamed
+        On Error GoTo LoadFailed
 
         FolderNameTextBox.Text = FUTURES.GUI.frmMainV2.Instance.MyFutureUserSettings.JpegDeclineDirectory
 
@@ -52,7 +52,7 @@ Partial Friend Class JPEGDeclinePlots
         optionWells_CheckedChanged(optionWells, New EventArgs())
         Exit Sub
 
-Err_Renamed:
+LoadFailed:
 
     End Sub
 

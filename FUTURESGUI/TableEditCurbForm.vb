@@ -33,16 +33,16 @@ Public Class TableEditCurbForm
 
         'initialize project column
         Dim projectsColumn = DirectCast(DGVEditTable.Columns("ProjectName"), DataGridViewComboBoxColumn)
-        Dim Dummy As String()
+        Dim ProjectNames As String()
         ' ReDim takes an upper bound, not a length, so this gives Count + 1 slots. For example, 3
         ' projects give indices 0 to 3, with slot 0 holding the blank "no project" choice.
-        ReDim Dummy(ParentModel.Projects.Count) 'ParentController.Projects has all known projects, dummy is but a helper variable
-        Dummy(0) = ""
+        ReDim ProjectNames(ParentModel.Projects.Count) 'ParentController.Projects has all known projects, ProjectNames is but a helper variable
+        ProjectNames(0) = ""
         For i = 1 To ParentModel.Projects.Count
             ' Each project must be an EntityInModelWithForecastProfile, or DirectCast throws.
-            Dummy(i) = DirectCast(ParentModel.Projects(i - 1), Core.EntityInModelWithForecastProfile).Name
+            ProjectNames(i) = DirectCast(ParentModel.Projects(i - 1), Core.EntityInModelWithForecastProfile).Name
         Next
-        projectsColumn.Items.AddRange(Dummy)
+        projectsColumn.Items.AddRange(ProjectNames)
 
         'initialize ProjectGroupOverriding if needed
         If ParentModel.ShowProjectGroupOverridingControlsToUser Then

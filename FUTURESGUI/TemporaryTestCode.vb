@@ -18,9 +18,9 @@ Module TemporaryTestCode
         Dim NDouble As Double = N
 
         Dim LP As New SimplexMethodLinearOptimizationProblem
-        Dim RightHandSide As New Constraint(Nothing)
+        Dim SumConstraint As New Constraint(Nothing)
         ' Every variable is added to LHS with coefficient 1, forming the sum constraint.
-        Dim LHS As LinearExpression = RightHandSide.ConstraintFunction
+        Dim LHS As LinearExpression = SumConstraint.ConstraintFunction
         Dim V As Variable
 
         Dim C As Constraint
@@ -41,11 +41,11 @@ Module TemporaryTestCode
 
         Next
 
-        RightHandSide.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
+        SumConstraint.ConstraintType = Constraint.ConstraintTypes.LessThanOrEquals
         ' Sum of all variables <= 0.5 * N, that is 50000 for N = 100000.
-        RightHandSide.ValueofConstraint = 0.5 * N
+        SumConstraint.ValueofConstraint = 0.5 * N
 
-        LP.AddConstraint(RightHandSide)
+        LP.AddConstraint(SumConstraint)
 
         LP.Solve()
 
