@@ -468,7 +468,7 @@ Public Class CalculateInflowPerformanceParameters
 
             ' THP mode needs a top pipeline and pressure calculation; otherwise only BHP mode can
             ' be chosen.
-            If Well_Properties.TopPipeline IsNot Nothing And DirectCast(Well_Properties, NodeProperties).IsCalculatingPressures Then
+            If Well_Properties.TopPipeline IsNot Nothing And Well_Properties.IsCalculatingPressures Then
                 RateAndThpRadioButton.Enabled = True
                 RateAndThpRadioButton.Checked = True 'Triggers CheckedChanged event.
                 ' Lift-gas entry is offered only when the pipeline table has more than one
@@ -483,7 +483,7 @@ Public Class CalculateInflowPerformanceParameters
             End If
 
             Dim Model As Model = Well_Properties.Well.ParentModel
-            Dim Proj As Project = CType(Me.Well_Properties.Well, Activity).Project
+            Dim Proj As Project = Me.Well_Properties.Well.Project
 
             ' This stops at the first run for this well's scenario whose project is absent or
             ' included in the forecast. If none matches, FR keeps the last run seen.
@@ -513,7 +513,7 @@ Public Class CalculateInflowPerformanceParameters
                 RefPres = Well_Properties.ManifoldPressureLimit
             End If
             If Double.IsNaN(RefPres) Then
-                RefPres = DirectCast(Well_Properties, NodeProperties).ParentNetworkProperties.BoundaryPressure
+                RefPres = Well_Properties.ParentNetworkProperties.BoundaryPressure
             End If
 
             If FR IsNot Nothing Then
@@ -565,21 +565,21 @@ Public Class CalculateInflowPerformanceParameters
             ' With no history before the start, the production model's potentials are used;
             ' otherwise the last historical rates are used. Lift gas is filled only when the
             ' pipeline table has lift gas.
-            If DirectCast(Well_Properties.Well, Activity).LastHistoricalPriorToStart.NoDataFound Then
+            If Well_Properties.Well.LastHistoricalPriorToStart.NoDataFound Then
                 PotentialGasRate = Well_Properties.ProductionModel.PotentialGasRateAtPredictionStart()
                 PotentialOilRate = Well_Properties.ProductionModel.PotentialOilRateAtPredictionStart()
                 PotentialWaterRate = Well_Properties.ProductionModel.PotentialWaterRateAtPredictionStart()
-                If m_PipelineTableHasLiftGas And Not Double.IsNaN(DirectCast(Well_Properties, ActivityProperties).LiftGasConstraint) Then
-                    LiftGas = DirectCast(Well_Properties, ActivityProperties).LiftGasConstraint
+                If m_PipelineTableHasLiftGas And Not Double.IsNaN(Well_Properties.LiftGasConstraint) Then
+                    LiftGas = Well_Properties.LiftGasConstraint
                 Else
                     LiftGas = 0
                 End If
             Else
-                PotentialGasRate = DirectCast(Well_Properties.Well, Activity).LastHistoricalPriorToStart.ProdGas.RatePerProductionDay(0)
-                PotentialOilRate = DirectCast(Well_Properties.Well, Activity).LastHistoricalPriorToStart.Oil.RatePerProductionDay(0)
-                PotentialWaterRate = DirectCast(Well_Properties.Well, Activity).LastHistoricalPriorToStart.Water.RatePerProductionDay(0)
+                PotentialGasRate = Well_Properties.Well.LastHistoricalPriorToStart.ProdGas.RatePerProductionDay(0)
+                PotentialOilRate = Well_Properties.Well.LastHistoricalPriorToStart.Oil.RatePerProductionDay(0)
+                PotentialWaterRate = Well_Properties.Well.LastHistoricalPriorToStart.Water.RatePerProductionDay(0)
                 If m_PipelineTableHasLiftGas Then
-                    LiftGas = DirectCast(Well_Properties.Well, Activity).LastHistoricalPriorToStart.LiftGas.RatePerProductionDay(0)
+                    LiftGas = Well_Properties.Well.LastHistoricalPriorToStart.LiftGas.RatePerProductionDay(0)
 
                 Else
                     LiftGas = 0

@@ -197,7 +197,7 @@ Public Class DBPipelineViewer
         ' Single quotes in DBItemID are doubled so the ID stays one SQL string literal.
         SQL = "Select DateLoaded, LoadedFromAddress, FileLastModified," & vbTab & "Owner," & vbTab & "Description FROM " & DBItemToView.MainTableSpecification.Name & " WHERE PipelineID ='" & Replace(DBItemID, "'", "''") & "'"
 
-        TS = CType(DBItemDataBase, GenericDatabase).OpenReadOnlyRecordSet(SQL)
+        TS = DBItemDataBase.OpenReadOnlyRecordSet(SQL)
         AuthorLabel.Text = GetLabelText(RemoveDBNullsFromString(TS.Fields(("Owner")).Value, ""))
         SourceRichTextBox.Text = GetLabelText(RemoveDBNullsFromString(TS.Fields(("LoadedFromAddress")).Value, "") & Environment.NewLine & Environment.NewLine & RemoveDBNullsFromString(TS.Fields(("Description")).Value, ""))
         DateAddedLabel.Text = GetLabelText(RemoveDBNullsFromString(TS.Fields(("DateLoaded")).Value, ""))

@@ -149,7 +149,7 @@ Friend Class EditCategorisationForm
             ' blank name are skipped, so blanking an existing category's name deletes that
             ' category.
             If row.Tag Is Nothing AndAlso Not String.IsNullOrWhiteSpace(newCategorisationName) Then
-                Dim newCategory As Category = New Category(ModelCategorisation, CStr(newCategorisationName))
+                Dim newCategory As Category = New Category(ModelCategorisation, newCategorisationName)
 
                 ' Tagging the row makes a second save rename this category instead of creating it
                 ' again.

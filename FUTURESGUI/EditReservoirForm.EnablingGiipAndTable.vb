@@ -307,7 +307,7 @@ Partial Friend Class EditReservoirForm
             ' Swaps the last two entries of the run's user edits, so those two records change
             ' order. This needs at least two entries. With fewer, the index is negative, the call
             ' throws, and the catch below reports it.
-            With CType(MyModelEntity.ParentModel, Run).UserEdits : .Reverse(.Count - 2, 2) : End With
+            With MyModelEntity.ParentModel.UserEdits : .Reverse(.Count - 2, 2) : End With
 
         Catch ex As Exception
             ErrorsFromGUI(True, ex, "", Nothing)

@@ -86,7 +86,7 @@ Friend Class EditRunEntityForm
         Me.UpdateUserEdit()
         ' Undoes the newest entry in the run's UserEdits list, whichever item it belongs to. The
         ' list must not be empty, because index Count - 1 is read.
-        With DirectCast(Me.MyModelEntity.ParentModel, Run).UserEdits
+        With Me.MyModelEntity.ParentModel.UserEdits
             .Item(.Count - 1).Undo()
         End With
     End Sub
@@ -97,8 +97,8 @@ Friend Class EditRunEntityForm
         ' Undoes from newest to oldest, down to and including lastUserEditIndexToUndo. Example:
         ' Count 7 and index 4 undo entries 6, 5, then 4. When the index is at least Count, nothing
         ' is undone.
-        For index As Integer = DirectCast(Me.MyModelEntity.ParentModel, Run).UserEdits.Count - 1 To Me.lastUserEditIndexToUndo Step -1
-            DirectCast(Me.MyModelEntity.ParentModel, Run).UserEdits(index).Undo()
+        For index As Integer = Me.MyModelEntity.ParentModel.UserEdits.Count - 1 To Me.lastUserEditIndexToUndo Step -1
+            Me.MyModelEntity.ParentModel.UserEdits(index).Undo()
         Next
     End Sub
 
@@ -464,7 +464,7 @@ Friend Class EditRunEntityForm
             If Me.ParentModel Is Nothing Then
                 Exit Sub
             End If
-            If DirectCast(Me.ParentModel, Run).IsClosing Then
+            If Me.ParentModel.IsClosing Then
                 Exit Sub
             End If
             ' Saves the form into the entity of the scenario being left, before the active
@@ -628,7 +628,7 @@ Friend Class EditRunEntityForm
         ' after this call. Without this call the floor stays 0 and every edit in the run is
         ' undone.
         If Me.GUIEntities.Count > 0 Then
-            Me.lastUserEditIndexToUndo = DirectCast(GUIEntities(0).ParentModel, Run).UserEdits.Count
+            Me.lastUserEditIndexToUndo = GUIEntities(0).ParentModel.UserEdits.Count
         End If
     End Sub
 
@@ -641,7 +641,7 @@ Friend Class EditRunEntityForm
         ' the base title, with "  (status)" appended past Open.
         Me.Text = "Edit " & entityType.Name & " Properties - " & Me.Text
         If Me.MyModelEntity.ApprovalStatus > EntityInModel.ApprovalStates.Working Then
-            Me.Text = Me.Text & "  (" & CStr(Me.MyModelEntity.ApprovalStatus.ToString) & ")"
+            Me.Text = Me.Text & "  (" & Me.MyModelEntity.ApprovalStatus.ToString & ")"
         End If
 
     End Sub
@@ -773,8 +773,8 @@ Friend Class EditRunEntityForm
                 .Font = System.Drawing.SystemFonts.MessageBoxFont
                 ' Versions are loaded only when the list is empty and the run was opened from a
                 ' database. They are loaded once per item, since SetModelEntity clears the source.
-                If .DataSource Is Nothing And DirectCast(Me.MyModelEntity.ParentModel, Run).DatabaseRunOpenedFrom(False) IsNot Nothing Then
-                    .DataSource = DirectCast(Me.MyModelEntity.ParentModel, Run).DatabaseRunOpenedFrom(False).GetPreviousVersions()
+                If .DataSource Is Nothing And Me.MyModelEntity.ParentModel.DatabaseRunOpenedFrom(False) IsNot Nothing Then
+                    .DataSource = Me.MyModelEntity.ParentModel.DatabaseRunOpenedFrom(False).GetPreviousVersions()
                     .DisplayMember = "DateLastModified"
                 End If
             End With

@@ -47,7 +47,7 @@ Public Class EditSpreadsheetExportForm
                 'loop through all rows and set values, try to catch all the errors and provide info about the row that fails.
                 Dim xEntity As Core.EntityInModel
                 For i As Integer = 0 To m_Run.SpreadsheetExports.Count - 1
-                    xEntity = CType(m_Run.SpreadsheetExports.Item(i), Core.EntityInModel)
+                    xEntity = m_Run.SpreadsheetExports.Item(i)
                     ' A failing export is reported without stopping the loop, so the other rows
                     ' still load.
                     Try
@@ -231,7 +231,7 @@ Public Class EditSpreadsheetExportForm
         ' Delete the next export is read at the same index. Example: with A, B, C and B's row
         ' removed, reads are at 0 (A kept), 1 (B deleted), 1 (C kept).
         For il As Integer = 0 To NumInCollection - 1 Step 1
-            xEntity = CType(m_Run.SpreadsheetExports(rowAt), Core.SpreadsheetExport)
+            xEntity = m_Run.SpreadsheetExports(rowAt)
             If SdgvSpreadsheetExports.RowIndexOfEntity(xEntity) = -1 Then
                 'it has been deleted
                 xEntity.Delete(Nothing)

@@ -514,7 +514,7 @@ Partial Friend Class EditWellForm
     Private Sub currencyComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles currencyComboBox.SelectedIndexChanged
         Try
             If m_Initialising Or m_ReadingFormDataFromEntity Then Exit Sub
-            GUIWellSegment.CurrencyUnit = CType(currencyComboBox.Text, String)
+            GUIWellSegment.CurrencyUnit = currencyComboBox.Text
             MyModelEntity.RaiseUserActionCompletionEvents(Me)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex)

@@ -2185,10 +2185,10 @@ ByVal sortMode As DataGridViewColumnSortMode)
                 ' A clash with an entity whose exact type is DuplicateTypeToCheck is not counted.
                 ' A clash with any other type, or with no known entity, is counted.
                 If ex.ExistingEntityWithSameName Is Nothing OrElse
-                        CObj(ex.ExistingEntityWithSameName).GetType IsNot DuplicateTypeToCheck Then
+                        ex.ExistingEntityWithSameName.GetType IsNot DuplicateTypeToCheck Then
                     DuplicateFound = True
                     If ex.ExistingEntityWithSameName IsNot Nothing Then
-                        TypeOfDuplicationFound = CObj(ex.ExistingEntityWithSameName).GetType
+                        TypeOfDuplicationFound = ex.ExistingEntityWithSameName.GetType
                     Else
                         ' When the clashing entity is unknown, the message names WorkItem.
                         TypeOfDuplicationFound = GetType(WorkItem)

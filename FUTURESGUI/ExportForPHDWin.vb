@@ -269,7 +269,7 @@ Friend Class ExportForPHDWin
         Dim connectionString As String 'Specifies the table to write data into
 
         'Set up query string to create record set comprising all the wells associated with the case to be exported
-        Dim CaseParentRunString As String = "SELECT DISTINCT Well AS Name, Reservoir FROM GUIWells WHERE Run = '" & CStr(ParentRun.ID).Replace("'", "''") & "'"
+        Dim CaseParentRunString As String = "SELECT DISTINCT Well AS Name, Reservoir FROM GUIWells WHERE Run = '" & ParentRun.ID.Replace("'", "''") & "'"
         rs = m_FutureDB.OpenReadOnlyRecordSet(CaseParentRunString)
 
         'Inform operator if no wells are present for the input run name

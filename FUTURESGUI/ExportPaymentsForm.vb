@@ -122,15 +122,15 @@ Public Class ExportPaymentsForm
         UcDateIntervalStep1.dgvTimeStepCollection.Columns(4).Visible = False
         ' Row 0's first cell is made editable so the start date can be typed.
         UcDateIntervalStep1.dgvTimeStepCollection(0, 0).ReadOnly = False
-        If frmMainV2.Instance.GetActiveModel(True) Is Nothing = False AndAlso CType(frmMainV2.Instance.GetActiveModel(True), Run).DatabaseRunOpenedFrom(False) Is Nothing = False Then
-            DatabaseTextBox.Text = CType(frmMainV2.Instance.GetActiveModel(True), Run).DatabaseRunOpenedFrom(False).Database.Address
+        If frmMainV2.Instance.GetActiveModel(True) Is Nothing = False AndAlso frmMainV2.Instance.GetActiveModel(True).DatabaseRunOpenedFrom(False) Is Nothing = False Then
+            DatabaseTextBox.Text = frmMainV2.Instance.GetActiveModel(True).DatabaseRunOpenedFrom(False).Database.Address
             ' Setting Text from code raises neither Validating nor Validated, so both handlers are
             ' run by hand to load the run and entity list.
             DatabaseTextBox_Validating(DatabaseTextBox, New System.ComponentModel.CancelEventArgs)
             ' This clears the run name whenever the database text differs from its Tag, so the run
             ' name must be set after this call, not before.
             DatabaseTextBox_Validated(DatabaseTextBox, New System.ComponentModel.CancelEventArgs)
-            RunNameTextBox.Text = CType(frmMainV2.Instance.GetActiveModel(True), Run).DatabaseRunOpenedFrom(False).LongName
+            RunNameTextBox.Text = frmMainV2.Instance.GetActiveModel(True).DatabaseRunOpenedFrom(False).LongName
             RunNameTextBox_Validating(RunNameTextBox, New System.ComponentModel.CancelEventArgs)
             RunTextBox_Validated(RunNameTextBox, New System.ComponentModel.CancelEventArgs)
             ' DataGridView indexing is (column, row): these fill row 0's start and end dates from

@@ -557,7 +557,7 @@ Public Class ForecastsForm
                     Continue For
                 End If
                 'Otherwise we need to rename and update according to the other columns.
-                ForecastDef.Name = CType(Me.dgvForecasts.Rows(forecastRowIndex), DataGridViewRow).Cells(0).Value
+                ForecastDef.Name = Me.dgvForecasts.Rows(forecastRowIndex).Cells(0).Value
 
                 ' All parent links are cleared here. The loop over the grid rows below then
                 ' rebuilds them purely from row order.

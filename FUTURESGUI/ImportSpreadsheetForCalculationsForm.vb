@@ -22,8 +22,8 @@ Friend Class ImportSpreadsheetForCalculationsForm
         'look for an open database to set as default
         'first try the active run
         Dim mdl As Model = frmMainV2.Instance.GetActiveModel(True)
-        ' A Nothing model casts to Nothing, which leaves the database box empty.
-        Dim activeRun As Run = CType(mdl, Run)
+        ' A Nothing model leaves the database box empty.
+        Dim activeRun As Run = mdl
         If activeRun IsNot Nothing Then
             If activeRun.DatabaseRunOpenedFrom(False) IsNot Nothing Then
                 Me.DatabaseBrowseControl.Text = activeRun.DatabaseRunOpenedFrom(False).Database.Address

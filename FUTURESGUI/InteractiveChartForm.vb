@@ -428,7 +428,7 @@ Partial Friend MustInherit Class InteractiveChartForm
     Protected Overrides Sub ParentModel_ActiveScenarioChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             MyBase.ParentModel_ActiveScenarioChanged(sender, e)
-            If Not CType(ParentModel, Core.Run).IsClosing And Visible Then
+            If Not ParentModel.IsClosing And Visible Then
                 UpdateCurveSetUp()
                 UpdateDeclineCurvesFromOtherWells()
                 Chart1.SyncVisibility()

@@ -34,7 +34,7 @@ Friend Class InteractiveFGLRChartForm
                 NewAdjstbleTeeChartLine.FunctionYtoPlotMultiplier = 178.1062562
             End If
 
-            NewAdjstbleTeeChartLine.Title = "FGLR_" & CType(FromWellProps, FUTURES.Core.EntityInScenario).Name
+            NewAdjstbleTeeChartLine.Title = "FGLR_" & FromWellProps.Name
             With NewAdjstbleTeeChartLine
                 .FastLine.Color = Drawing.Color.Gray
                 CType(.FastLine.Legend, TeeChart.Drawing.Shape).Visible = False
@@ -100,7 +100,7 @@ Friend Class InteractiveFGLRChartForm
 
         ' Well-test points appear only for wells, when the model enables them and test data
         ' exists.
-        If TypeOf MyModelEntity Is FUTURES.Core.Well And CType(MyModelEntity.ParentModel, FUTURES.Core.Model).ShowWellTestsInDeclineCharts AndAlso Not MyModelEntity.AsWellSegment.WellTestProfile.NoDataFound Then
+        If TypeOf MyModelEntity Is FUTURES.Core.Well And MyModelEntity.ParentModel.ShowWellTestsInDeclineCharts AndAlso Not MyModelEntity.AsWellSegment.WellTestProfile.NoDataFound Then
             Dim MySeries As New TeeChart.Styles.Points(Chart1.Chart) With {
                 .Title = "FGLR_Test",
                 .Color = FUTUREApplicationInGui.ChartColorForProductionGas

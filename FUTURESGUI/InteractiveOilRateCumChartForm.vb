@@ -185,7 +185,7 @@ Friend Class InteractiveOilRateCumChartForm
         ' they are not assigned in that pass, so they keep the previous entity's values, or 0 for
         ' the first entity.
         Dim L, U As Double   ' Used for injection forecast function range
-        For Each E As EntityInScenario In DirectCast(MyModelEntity, EntityInModel).GetEditableScenarioEntities
+        For Each E As EntityInScenario In MyModelEntity.GetEditableScenarioEntities
             Dim PS As IProductionSource = DirectCast(E, IProductionSource)
             If PS.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table Then
                 If Not PS.ProductionModel.Table.NotProperlySpecified Then
@@ -427,7 +427,7 @@ Friend Class InteractiveOilRateCumChartForm
 
         ' The oil and liquid lines share these bounds because both take cumulative oil as X.
         Dim L, U As Double   ' Used for oil forecast function range
-        For Each E As EntityInScenario In DirectCast(MyModelEntity, EntityInModel).GetEditableScenarioEntities
+        For Each E As EntityInScenario In MyModelEntity.GetEditableScenarioEntities
             Dim PS As IProductionSource = DirectCast(E, IProductionSource)
             L = PS.ProductionModel.ModelCumOilLowerBound
             U = PS.ProductionModel.ModelCumOilUpperBound

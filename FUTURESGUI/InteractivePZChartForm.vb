@@ -324,13 +324,13 @@ Friend Class InteractivePZChartForm
         If NetworkType = Core.NetworkTypeList.ftProduction Then
             For Each NewLine As AdjustableLineForInteractiveChart In GasRateAdjustableLines
                 Dim AssocWell As Core.IProductionSource = CType(NewLine.ParentEntity, Core.IProductionSource)
-                If CType(AssocWell, Core.IProductionSource).ProductionModel.UsingGasDecline = True Then
-                    If CType(AssocWell, Core.IProductionSource).ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
+                If AssocWell.ProductionModel.UsingGasDecline = True Then
+                    If AssocWell.ProductionModel.DeclineFitOption = Core.ProductionModel.DeclineFitOptions.UserSpecifiesParameters Then
                         NewLine.AdjustablePointsEnabled = True
                     Else
                         NewLine.AdjustablePointsEnabled = False
                     End If
-                    With CType(AssocWell, Core.IProductionSource).ProductionModel.GasDeclineModel
+                    With AssocWell.ProductionModel.GasDeclineModel
                         ' Creation order fixes the indexes used below. 0 is plateau start, 1 is
                         ' plateau end, 2 is the fit point and 3 is the secondary point.
                         If NewLine.AdjustablePoints.Count = 0 Then  'Add these points if they have not already be added
@@ -401,7 +401,7 @@ Friend Class InteractivePZChartForm
                     ' Non-decline models cannot be dragged. Only table models with data get new x
                     ' bounds. Other models keep the bounds set at construction.
                     NewLine.AdjustablePointsEnabled = False
-                    With CType(AssocWell, Core.IProductionSource).ProductionModel
+                    With AssocWell.ProductionModel
                         If .ProductionModelType = Core.ProductionModel.ProductionModelTypes.Table And Not .Table.NoDataAvailable Then
                             ' Tables indexed by injected gas use the injected-gas range for x.
                             If .Table.IndexVariable = Core.TableIndexVariables.ftInjectionGas Then

@@ -597,7 +597,7 @@ Friend Class InteractiveRateTimeChartForm
             Dim ds As Date = SourceEntity.ProductionModel.EarliestDateForDeclineStart ' start of earliest well
             If ds < #1/1/1900# Then ds = #1/1/1900#
             minx = ds.ToOADate
-            maxX = CType(MyScenEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
+            maxX = MyScenEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate
             Dim NewCurve As AdjustableLineForInteractiveChart
             If NetworkType = NetworkTypeList.ftWaterInjection Then
                 NewCurve = New AdjustableLineForInteractiveChart(Me, MyScenEntity, AddressOf SourceEntity.ProductionModel.ChartInjectionWaterRateFromOADate, minx, maxX)
@@ -789,7 +789,7 @@ Friend Class InteractiveRateTimeChartForm
                     MyCurve.Xminimum = ds.ToOADate
                     ' The curve domain runs from the decline start to the end of the last time
                     ' step.
-                    MyCurve.Xmaximum = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
+                    MyCurve.Xmaximum = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate
 
                     Dim MyDeclineModel As DeclineModel_Gas = SourceEntity.ProductionModel.GasDeclineModel 'Note: Gas on all types of wells uses this decline
                     Dim MyPoint As AdjustablePoint
@@ -854,7 +854,7 @@ Friend Class InteractiveRateTimeChartForm
                         ' already hold at least three points.
                         If MyCurve.AdjustablePoints.Count = 0 Then
                             MyCurve.Xminimum = ds.ToOADate
-                            MyCurve.Xmaximum = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
+                            MyCurve.Xmaximum = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate
 
                             Dim MyDeclineModel As DeclineModel_OilWater = SourceEntity.ProductionModel.OilWaterDeclineModel
                             Dim MyPoint As AdjustablePoint
@@ -963,12 +963,12 @@ Friend Class InteractiveRateTimeChartForm
                         Dim MyPoint As AdjustablePoint
                         Dim SetFxyFromXY As New AdjustablePoint.SubroutineToSetFunctionXandY(AddressOf MyDeclineModel.MovePointsOnRateTimeChart)
                         MyDeclineModel.MoveToPointOnCurves_CumHC(MyDeclineModel.CumHydrocarbonAtPlateauStart)
-                        Dim MyDate As Date = CType(MyDeclineModel.DateOfCurrentPointOnCurve, Date)
+                        Dim MyDate As Date = MyDeclineModel.DateOfCurrentPointOnCurve
                         ' Each plateau date is clamped into the range from ds to the final
                         ' time-step end. A plateau ending after the forecast end therefore sits on
                         ' the last date.
-                        If MyDate > CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date) Then
-                            MyDate = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date)
+                        If MyDate > MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate Then
+                            MyDate = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
                         End If
                         If MyDate < ds Then MyDate = ds
                         MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
@@ -976,16 +976,15 @@ Friend Class InteractiveRateTimeChartForm
 
                         MyDeclineModel.MoveToPointOnCurves_CumHC(MyDeclineModel.CumHydrocarbonAtPlateauEnd)
 
-                        MyDate = CType(MyDeclineModel.DateOfCurrentPointOnCurve, Date)
-                        If MyDate > CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date) Then
-                            MyDate = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date)
+                        MyDate = MyDeclineModel.DateOfCurrentPointOnCurve
+                        If MyDate > MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate Then
+                            MyDate = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
                         End If
                         If MyDate < ds Then MyDate = ds
                         MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
                         ' The third point uses the last time-step end of the model that owns the
-                        ' decline's parent entity. ParentMsEntity must be an EntityInModel or the
-                        ' cast throws.
-                        MyDate = CType(CType(MyDeclineModel.ParentModel.ParentMsEntity, EntityInModel).ParentModel.TimeSteps.Specifications.Last.EndDate, Date)
+                        ' decline's parent entity.
+                        MyDate = MyDeclineModel.ParentModel.ParentMsEntity.ParentModel.TimeSteps.Specifications.Last.EndDate
                         MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
                     Else
 
@@ -1037,7 +1036,7 @@ Friend Class InteractiveRateTimeChartForm
                 ElseIf SourceEntity.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Decline And SourceEntity.ProductionModel.GasOptionWithDecline = ProductionModel.GasOptionsWithDecline.GorTrend Then
                     MyCurve.ClearAllAdjustablePoints()
                     MyCurve.Xminimum = ds.ToOADate
-                    MyCurve.Xmaximum = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
+                    MyCurve.Xmaximum = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate
                     With SourceEntity.ProductionModel.OilWaterDeclineModel
                         Dim MyPoint As AdjustablePoint
                         Dim SetFxyFromXY As New AdjustablePoint.SubroutineToSetFunctionXandY(AddressOf SourceEntity.ProductionModel.OilWaterDeclineModel.MoveGasPointsOnRateTimeChartUsingGorTrend)
@@ -1066,7 +1065,7 @@ Friend Class InteractiveRateTimeChartForm
                         End If
                         MyPoint.EnsureVisible()
 
-                        Dim MyDate As Date = CType(MyCurve.ParentEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date)
+                        Dim MyDate As Date = MyCurve.ParentEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
                         MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
                         MyPoint.EnsureVisible()
                     End With
@@ -1178,9 +1177,9 @@ Friend Class InteractiveRateTimeChartForm
                                 Dim MyPoint As AdjustablePoint
                                 Dim SetFxyFromXY As New AdjustablePoint.SubroutineToSetFunctionXandY(AddressOf SourceEntity.ProductionModel.OilWaterDeclineModel.MoveWaterPointOnRateTimeChart)
                                 .MoveToPointOnCurves_CumHC(.CutModel.CumHydrocarbonAtPlateauStart)
-                                Dim MyDate As Date = CType(.DateOfCurrentPointOnCurve, Date)
-                                If MyDate > CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date) Then
-                                    MyDate = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date)
+                                Dim MyDate As Date = .DateOfCurrentPointOnCurve
+                                If MyDate > MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate Then
+                                    MyDate = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
                                 End If
                                 ' The point date is kept between ds and the final time-step end.
                                 If MyDate < ds Then MyDate = ds
@@ -1193,10 +1192,10 @@ Friend Class InteractiveRateTimeChartForm
                             With SourceEntity.ProductionModel.OilWaterDeclineModel
                                 Dim MyPoint As AdjustablePoint
                                 Dim SetFxyFromXY As New AdjustablePoint.SubroutineToSetFunctionXandY(AddressOf SourceEntity.ProductionModel.OilWaterDeclineModel.MoveLiquidPointOnRateTimeChart)
-                                .MoveToPointOnCurves_CumHC(CType(.PrimaryDeclineModel, DeclineModel).CumHydrocarbonAtPlateauStart)
-                                Dim MyDate As Date = CType(.DateOfCurrentPointOnCurve, Date)
-                                If MyDate > CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date) Then
-                                    MyDate = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate, Date)
+                                .MoveToPointOnCurves_CumHC(.PrimaryDeclineModel.CumHydrocarbonAtPlateauStart)
+                                Dim MyDate As Date = .DateOfCurrentPointOnCurve
+                                If MyDate > MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate Then
+                                    MyDate = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate
                                 End If
                                 If MyDate < ds Then MyDate = ds
                                 MyPoint = New AdjustablePoint(MyCurve, SetFxyFromXY, MyDate.ToOADate)
@@ -1242,7 +1241,7 @@ Friend Class InteractiveRateTimeChartForm
                     MyCurve.ClearAllAdjustablePoints()
                     ' The water curve domain runs from ds to the end of the last time step.
                     MyCurve.Xminimum = ds.ToOADate
-                    MyCurve.Xmaximum = CType(MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate, Double)
+                    MyCurve.Xmaximum = MyScenarioEntity.ParentScenario.ParentModel.TimeSteps.Specifications.Last.EndDate.ToOADate
 
                     Dim MyDeclineModel As DeclineModel_Gas = SourceEntity.ProductionModel.GasDeclineModel
                     Dim MyPoint As AdjustablePoint

@@ -68,7 +68,7 @@ Partial Friend Class LoadProductionTable
 
             Dim tb As TextBox
             tb = sender
-            If e.KeyCode = CType(Keys.Escape, Integer) Then
+            If e.KeyCode = Keys.Escape Then
                 tb.Text = tb.Tag
             End If
 
@@ -286,8 +286,8 @@ Partial Friend Class LoadProductionTable
             If DatabaseTextBox.Text <> "" Then
                 DatabaseTextBox.Tag = DatabaseTextBox.Text
             ElseIf frmMainV2.Instance.GetActiveModel() IsNot Nothing AndAlso
-                 CType(frmMainV2.Instance.GetActiveModel(), Run).DatabaseRunOpenedFrom IsNot Nothing Then
-                DatabaseTextBox.Text = CType(frmMainV2.Instance.GetActiveModel(), Run).DatabaseRunOpenedFrom.Database.Address
+                 frmMainV2.Instance.GetActiveModel().DatabaseRunOpenedFrom IsNot Nothing Then
+                DatabaseTextBox.Text = frmMainV2.Instance.GetActiveModel().DatabaseRunOpenedFrom.Database.Address
                 UpdateRunControls()
             End If
 

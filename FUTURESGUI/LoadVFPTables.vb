@@ -116,7 +116,7 @@ Friend Class LoadVFPTables
         Try
 
             'Update database location textbox based on active run
-            Dim launchedFromRun As Run = TryCast(frmMainV2.Instance.GetActiveModel(True), Run)
+            Dim launchedFromRun As Run = frmMainV2.Instance.GetActiveModel(True)
 
             ' Only used to pre-fill the database; failures are ignored at the catch below.
             If launchedFromRun?.DatabaseRunOpenedFrom(False) IsNot Nothing Then

@@ -74,7 +74,7 @@ Friend NotInheritable Class LoadWellTestFunctionality
         End If
 
         For Each modelToReview In FUTUREApplication.Instance.Models
-            If DirectCast(modelToReview, Run).ID = DirectCast(historicalSource, DatabaseItem).ID Then
+            If modelToReview.ID = historicalSource.ID Then
                 resolvedModel = modelToReview
                 Return True
             End If

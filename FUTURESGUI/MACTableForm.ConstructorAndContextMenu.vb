@@ -26,7 +26,7 @@ Partial Friend Class MACTableForm
             If dgv.GetSelectedVisibleCellCount > 0 Then
                 ' The row Tag holds the row's entity. Approval status and the single-row menu
                 ' texts are taken from it.
-                activeEntity = CType(dgv.SelectedVisibleCells(0).OwningRow, DataGridViewBand).Tag
+                activeEntity = dgv.SelectedVisibleCells(0).OwningRow.Tag
                 ' A cell Tag takes precedence over the row Tag for the entity type. That type
                 ' decides which categorisations are offered below.
                 If dgv.SelectedVisibleCells(0).Tag IsNot Nothing Then
@@ -205,7 +205,7 @@ Partial Friend Class MACTableForm
         GetSelectedRowEntities = New List(Of EntityInModel)
 
         For Each cell As DataGridViewCell In GetActiveDGV.SelectedVisibleCells
-            activeEntity = TryCast(CType(cell.OwningRow, DataGridViewBand).Tag, EntityInModel)
+            activeEntity = TryCast(cell.OwningRow.Tag, EntityInModel)
             If activeEntity IsNot Nothing AndAlso Not GetSelectedRowEntities.Contains(activeEntity) Then GetSelectedRowEntities.Add(activeEntity)
         Next
 

@@ -40,7 +40,7 @@ Partial Class MACTableForm
             If GetActiveDGV IsNot WellsDGV Then
                 Throw New ApplicationException("Filter should be disabled. Please contact support - tel 555-0100 or email support@vendor.example. ")
             End If
-            Dim CurrentEntity = DirectCast(DirectCast(WellsDGV.CurrentRow, DataGridViewRow).Tag, Well)
+            Dim CurrentEntity = DirectCast(WellsDGV.CurrentRow.Tag, Well)
             If sender Is FilterEnabledEqualsToolStripMenuItem Then
                 WellEnabledFilter.TextFilterType = FilterForDgv.TextFilterTypes.tft_Is
             Else
@@ -301,7 +301,7 @@ Partial Class MACTableForm
                 ' entity. The HashSet drops duplicates when several cells share one row.
                 If alfp.Count = 0 Then
                     For Each cell In dgv.SelectedVisibleCells
-                        mod1 = DirectCast(DirectCast(cell.OwningRow, DataGridViewBand).Tag, EntityInModel)
+                        mod1 = DirectCast(cell.OwningRow.Tag, EntityInModel)
                         If mod1 IsNot Nothing Then alfp.Add(mod1)
                     Next
                 End If
@@ -469,7 +469,7 @@ Partial Class MACTableForm
 
     Private Sub ViewParentNetworkToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ViewParentNetworkToolStripMenuItem.Click
         Try
-            Dim nod = DirectCast(DirectCast(GetActiveDGV.SelectedVisibleCells(0).OwningRow, DataGridViewBand).Tag, Node)
+            Dim nod = DirectCast(GetActiveDGV.SelectedVisibleCells(0).OwningRow.Tag, Node)
             ' Throws if nothing is selected; the error goes to ErrorsFromGUI. A row without a Node
             ' tag leaves nod as Nothing and nothing is shown.
             If nod IsNot Nothing Then ParentModelGUI.DisplayMapView(nod.parentEntity)

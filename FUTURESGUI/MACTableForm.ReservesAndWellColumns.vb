@@ -275,7 +275,7 @@ Partial Friend Class MACTableForm
 
   Private Sub CreateColumns(ByVal DGVToRefresh As EvvezoDataGridView)
     ' Matched on the control Name, so each of the three grids must have a distinct name.
-    Select Case CType(DGVToRefresh, Control).Name
+    Select Case DGVToRefresh.Name
       Case WellsDGV.Name
         CreateWellsColumns()
       Case NodesDGV.Name

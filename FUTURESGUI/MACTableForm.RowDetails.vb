@@ -23,7 +23,7 @@ Partial Friend Class MACTableForm
 
             ' While refresh is suspended or the run is closing, the table is left exactly as it
             ' is.
-            If SuspendRefresh OrElse CType(ParentModel, Run).IsClosing Then
+            If SuspendRefresh OrElse ParentModel.IsClosing Then
                 Exit Sub
             End If
 
@@ -270,7 +270,7 @@ Partial Friend Class MACTableForm
     Private Sub RefreshRowDetails(ByVal iRow As Integer, ByVal dGVToRefresh As EvvezoDataGridView, Optional ByVal OmitReservesAndCumsAtStart As Boolean = False)
 
         If SuspendRefresh Then Exit Sub
-        If CType(ParentModel, Run).IsClosing Then Exit Sub
+        If ParentModel.IsClosing Then Exit Sub
         If iRow < 0 Then Exit Sub
         If iRow >= dGVToRefresh.RowCount Then Exit Sub
 

@@ -44,7 +44,7 @@ Partial Public Class ResampleDataAndResultsForm
         ' Prefills the sources and the date range from the active model when it was opened from a
         ' database run.
         If m IsNot Nothing AndAlso m.DatabaseRunOpenedFrom(False) IsNot Nothing Then
-            DatabaseBrowseControl.Text = CType(m.DatabaseRunOpenedFrom(False).Database, GenericDatabase).Address
+            DatabaseBrowseControl.Text = m.DatabaseRunOpenedFrom(False).Database.Address
             ModelBrowseControl.Text = m.DatabaseRunOpenedFrom(False).LongName
             UcDateIntervalStep1.dgvTimeStepCollection(0, 0).Value = m.StartDate
             UcDateIntervalStep1.dgvTimeStepCollection(1, 0).Value = m.EndDate

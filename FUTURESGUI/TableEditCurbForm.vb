@@ -39,8 +39,7 @@ Public Class TableEditCurbForm
         ReDim ProjectNames(ParentModel.Projects.Count) 'ParentController.Projects has all known projects, ProjectNames is but a helper variable
         ProjectNames(0) = ""
         For i = 1 To ParentModel.Projects.Count
-            ' Each project must be an EntityInModelWithForecastProfile, or DirectCast throws.
-            ProjectNames(i) = DirectCast(ParentModel.Projects(i - 1), Core.EntityInModelWithForecastProfile).Name
+            ProjectNames(i) = ParentModel.Projects(i - 1).Name
         Next
         projectsColumn.Items.AddRange(ProjectNames)
 
@@ -53,7 +52,7 @@ Public Class TableEditCurbForm
             ' rejects a bound value that is missing from its items.
             columnProjectGroupOverriding.Items.Add("")
             For Each projectgroup In ParentModel.ProjectGroups
-                columnProjectGroupOverriding.Items.Add(DirectCast(projectgroup, Core.EntityInModelWithForecastProfile).Name)
+                columnProjectGroupOverriding.Items.Add(projectgroup.Name)
             Next
         End If
 
@@ -81,7 +80,7 @@ Public Class TableEditCurbForm
         ' A blank entry lets a curb stay unlinked to any activity group.
         GroupColumn.Items.Add("")
         For Each Grp In ParentModel.ActivityGroups
-            GroupColumn.Items.Add(DirectCast(Grp, Core.EntityInModelWithForecastProfile).Name)
+            GroupColumn.Items.Add(Grp.Name)
         Next
 
         'initialize ActivityGroupStart Column

@@ -649,7 +649,7 @@ Public Class TableEditFormUnbound
         If DropDownGroupMenuItem Is Nothing Then Exit Sub
         Dim SingleColumnMenuItem As ToolStripMenuItem
         Toggle(DropDownGroupMenuItem.Checked)
-        Dim dropdown As ToolStripDropDownItem = CType(DropDownGroupMenuItem, ToolStripDropDownItem)
+        Dim dropdown As ToolStripDropDownItem = DropDownGroupMenuItem
         ' A double-click on a group forces every column in it to the group's new state, overriding
         ' individual toggles.
         For Each SingleColumnMenuItem In dropdown.DropDownItems 'only makes change for whole group not single column

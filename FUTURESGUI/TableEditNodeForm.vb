@@ -21,11 +21,10 @@ Public Class TableEditNodeForm
     End Sub
     ''' <summary>
     ''' Fills the lists of the columns that need model data. The "Pipeline Name" column must be a
-    ''' DataGridViewTextBoxBrowseColumn, and ParentModel.Database a GenericDatabase, or these casts
-    ''' throw InvalidCastException.
+    ''' DataGridViewTextBoxBrowseColumn, or this cast throws InvalidCastException.
     ''' </summary>
     Protected Overrides Sub SetupTable()
-        CType(DGVEditTable.Columns("Pipeline Name"), DataGridViewTextBoxBrowseColumn).SetDatabaseAddressAndItemType(CType(ParentModel.Database, GenericDatabase).Address, EvvezoBrowser.TypesToOpen.Pipelines)
+        CType(DGVEditTable.Columns("Pipeline Name"), DataGridViewTextBoxBrowseColumn).SetDatabaseAddressAndItemType(ParentModel.Database.Address, EvvezoBrowser.TypesToOpen.Pipelines)
         SetupComboBoxes()
     End Sub
     ''' <summary>

@@ -52,11 +52,10 @@ Partial Public Class TableEditWellSegmentForm
     Protected Overrides Sub SetupTable()
         SetupReservoirComboBox()
         SetupParentNodeComboBox()
-        ' Both casts expect these columns to be DataGridViewTextBoxBrowseColumn and the
-        ' database to be a GenericDatabase. Otherwise they throw InvalidCastException, and a
-        ' misspelled column name returns Nothing.
-        CType(DGVEditTable.Columns("Tubing Name"), DataGridViewTextBoxBrowseColumn).SetDatabaseAddressAndItemType(CType(ParentModel.Database, GenericDatabase).Address, EvvezoBrowser.TypesToOpen.Pipelines)
-        CType(DGVEditTable.Columns("Name of Spectre"), DataGridViewTextBoxBrowseColumn).SetDatabaseAddressAndItemType(CType(ParentModel.Database, GenericDatabase).Address, EvvezoBrowser.TypesToOpen.Spectres)
+        ' Both casts expect these columns to be DataGridViewTextBoxBrowseColumn. Otherwise they
+        ' throw InvalidCastException, and a misspelled column name returns Nothing.
+        CType(DGVEditTable.Columns("Tubing Name"), DataGridViewTextBoxBrowseColumn).SetDatabaseAddressAndItemType(ParentModel.Database.Address, EvvezoBrowser.TypesToOpen.Pipelines)
+        CType(DGVEditTable.Columns("Name of Spectre"), DataGridViewTextBoxBrowseColumn).SetDatabaseAddressAndItemType(ParentModel.Database.Address, EvvezoBrowser.TypesToOpen.Spectres)
         SetupOtherComboBoxes()
     End Sub
 

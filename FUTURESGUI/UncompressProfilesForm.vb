@@ -33,8 +33,8 @@ Public Class UncompressProfilesForm
         If m?.DatabaseRunOpenedFrom() IsNot Nothing Then
             ' When the active model was opened from a stored run, the dialog starts on that
             ' database and run.
-            DatabaseBrowseControl.Text = CType(m.DatabaseRunOpenedFrom.Database, GenericDatabase).Address
-            DBItemBrowseControl.Text = CType(m.DatabaseRunOpenedFrom, DatabaseItem).LongName
+            DatabaseBrowseControl.Text = m.DatabaseRunOpenedFrom.Database.Address
+            DBItemBrowseControl.Text = m.DatabaseRunOpenedFrom.LongName
         End If
 
         m_initializing = False

@@ -23,7 +23,7 @@ Friend Class finalform
         ' When the model belongs to the database for new runs, nothing is prefilled and the model
         ' box stays disabled until a database is chosen.
         If Me.m_Run.Database IsNot FUTUREApplication.Instance.DBForNewRuns Then
-            DatabaseBrowseControl.Text = CType(m_Run.Database, GenericDatabase).Address
+            DatabaseBrowseControl.Text = m_Run.Database.Address
             ModelBrowseControl.Text = m_Run.LongName
         Else
             Me.ModelBrowseControl.Enabled = False

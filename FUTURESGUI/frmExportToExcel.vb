@@ -372,11 +372,11 @@ Friend Class frmExportToExcel
             EvvezoListTable1.RowCount = 0
             EvvezoListTable2.RowCount = 0
             If Not frmMainV2.Instance.GetActiveModel(True) Is Nothing Then
-                If Not CType(frmMainV2.Instance.GetActiveModel(True), Run).DatabaseRunOpenedFrom(False) Is Nothing Then
+                If Not frmMainV2.Instance.GetActiveModel(True).DatabaseRunOpenedFrom(False) Is Nothing Then
                     ' DBBox must be set before the run text, because the TextChanged handler reads
                     ' the database address from DBBox.
-                    DBBox.Text = CType(frmMainV2.Instance.GetActiveModel(True), Run).DatabaseRunOpenedFrom(False).Database.Address
-                    RunSelectedTextBox.Text = CType(frmMainV2.Instance.GetActiveModel(True), Run).DatabaseRunOpenedFrom(False).LongName
+                    DBBox.Text = frmMainV2.Instance.GetActiveModel(True).DatabaseRunOpenedFrom(False).Database.Address
+                    RunSelectedTextBox.Text = frmMainV2.Instance.GetActiveModel(True).DatabaseRunOpenedFrom(False).LongName
                 End If
             End If
             ' Called here because PlotOptionChanged was skipped for the defaults set during

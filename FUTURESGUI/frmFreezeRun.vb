@@ -23,13 +23,13 @@ Friend Class frmFreezeRun
             ofd.ShowDialog(frmMainV2.Instance)
             ' An empty file name means the dialog was cancelled, and the database is left as it
             ' was.
-            If Len(CStr(ofd.FileName)) = 0 Then
+            If Len(ofd.FileName) = 0 Then
                 Cursor = Cursors.Default
                 SetMicePointers(Cursor)
                 Exit Sub
             End If
             ' Fires DBBox_TextChanged, which reloads m_DB and clears the run.
-            DBBox.Text = CStr(ofd.FileName)
+            DBBox.Text = ofd.FileName
             ofd = Nothing
             Cursor = Cursors.Default
             SetMicePointers(Cursor)

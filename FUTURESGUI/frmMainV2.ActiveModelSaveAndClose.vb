@@ -70,7 +70,7 @@ Partial Public Class frmMainV2
                 ' Is Nothing binds before = False. A missing model makes the ?. result Nothing, so
                 ' the branch is skipped.
                 If myActiveModel?.DatabaseRunOpenedFrom Is Nothing = False Then
-                    FindExplorerInMDI(CType(GetActiveModel(True).Database, Core.GenericDatabase).Address)
+                    FindExplorerInMDI(GetActiveModel(True).Database.Address)
                 End If
             End If
 
@@ -294,7 +294,7 @@ Partial Public Class frmMainV2
 
             Dim myModel As Core.Model = TryCast(sender, Core.Model)
             ' Only a Run supplies a LongName. Any other sender, or a blank name, shows "Model".
-            Dim myModelName As String = TryCast(myModel, Core.Run)?.LongName
+            Dim myModelName As String = myModel?.LongName
 
             If myModelName Is Nothing OrElse myModelName = "" Then
                 myModelName = "Model"
@@ -768,7 +768,7 @@ Partial Public Class frmMainV2
                     activeMap.ParentModel().CreateUserEditUndoPoint(activeMap.EntityRepresented)
                     ' The item ID string is parsed as a Guid. A badly formed ID throws and is
                     ' reported by the Catch.
-                    activeMap.EntityRepresented.MapModel.BackgroundImageGuid = New Guid(CType(importedImage, DatabaseItem).ID)
+                    activeMap.EntityRepresented.MapModel.BackgroundImageGuid = New Guid(importedImage.ID)
                 End If
             Else
                 EvvezoTaskDialog.ShowInformationMessage(Me, "The active model must be saved to a database first.", "", "", "")

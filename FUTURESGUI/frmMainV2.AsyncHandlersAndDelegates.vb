@@ -15,9 +15,9 @@ Partial Public Class frmMainV2
             Dim currentRun As FUTURES.Core.DatabaseRun = Nothing
             Dim activeModel As FUTURES.Core.Model = GetActiveModel(True)
 
-            ' With no active model the cast yields Nothing and ?. skips the call, so the
+            ' With no active model ?. skips the call, so the
             ' dialog receives Nothing.
-            currentRun = CType(activeModel, FUTURES.Core.Run)?.DatabaseRunOpenedFrom(False)
+            currentRun = activeModel?.DatabaseRunOpenedFrom(False)
             Using openPrevVerFrm As New OpenPreviousVersionForm(currentRun)
                 If openPrevVerFrm.ShowDialog(Me) = DialogResult.OK Then
                     SetToWaitCursor()

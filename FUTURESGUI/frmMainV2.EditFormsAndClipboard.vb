@@ -469,7 +469,7 @@ Partial Public Class frmMainV2
                     If futureDB.Address = dbFileAddress Then
                         ' The open database is disposed first, and the thread pauses for one
                         ' second before the file is deleted.
-                        CType(futureDB, GenericDatabase).Dispose()
+                        futureDB.Dispose()
                         Thread.Sleep(1000)
                         Exit For
                     End If

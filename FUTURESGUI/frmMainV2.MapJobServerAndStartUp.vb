@@ -23,8 +23,8 @@ Partial Public Class frmMainV2
 
             ' The setter is called only when the menu state differs from the map, so re-clicking
             ' to the same state does nothing.
-            If DisplayedMapGUI IsNot Nothing AndAlso DisplayedMapGUI.mapGUI.IsBackgroundImageLocked <> CBool(LockBackgroundImageToolStripMenuItem.Checked) Then
-                DisplayedMapGUI.mapGUI.IsBackgroundImageLocked = CBool(LockBackgroundImageToolStripMenuItem.Checked)
+            If DisplayedMapGUI IsNot Nothing AndAlso DisplayedMapGUI.mapGUI.IsBackgroundImageLocked <> LockBackgroundImageToolStripMenuItem.Checked Then
+                DisplayedMapGUI.mapGUI.IsBackgroundImageLocked = LockBackgroundImageToolStripMenuItem.Checked
             End If
 
         Catch ex As Exception

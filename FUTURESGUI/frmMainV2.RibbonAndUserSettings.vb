@@ -313,7 +313,7 @@ Partial Public Class frmMainV2
                 If ActiveDock Is ModelsDockPage Then
                     ' With no active model the null-conditional gives Nothing and the database
                     ' fallback below is used.
-                    Dim futureModel As DatabaseRun = CType(GetActiveModel(False), Run)?.DatabaseRunOpenedFrom(False)
+                    Dim futureModel As DatabaseRun = GetActiveModel(False)?.DatabaseRunOpenedFrom(False)
                     If futureModel IsNot Nothing Then
                         permissionForm.Initialize(futureModel)
                         dbItemSet = True

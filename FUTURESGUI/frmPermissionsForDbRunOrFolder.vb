@@ -28,7 +28,7 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        FormTools.ApplyOSFontFiltered(CType(Me, Form), addButton, addAllButton, removeButton, removeAllButton, addButton2, addAllButton2, removeButton2, removeAllButton2)
+        FormTools.ApplyOSFontFiltered(Me, addButton, addAllButton, removeButton, removeAllButton, addButton2, addAllButton2, removeButton2, removeAllButton2)
     End Sub
 
     Private Sub browse1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles browse1.Click
@@ -389,7 +389,7 @@ Partial Friend Class frmPermissionsForDbRunOrFolder
                     ' The ID and user name are embedded as quoted literals, so single quotes are
                     ' doubled. The current user is excluded, so that user never appears in any
                     ' list; for example, the name O'Neil is written as O''Neil.
-                    Dim t As DataTable = m_DB.OpenDataTable("SELECT * FROM RunAccessLists WHERE Run = '" & Replace(CStr(idb.ID), "'", "''") & "' AND FutureUser <> '" & Replace(FUTUREApplication.Instance.UserName, "'", "''") & "'", Nothing)
+                    Dim t As DataTable = m_DB.OpenDataTable("SELECT * FROM RunAccessLists WHERE Run = '" & Replace(idb.ID, "'", "''") & "' AND FutureUser <> '" & Replace(FUTUREApplication.Instance.UserName, "'", "''") & "'", Nothing)
                     Dim i As Integer
                     For i = 0 To t.Rows.Count - 1
                         ' Each row lands in exactly one of writeList or readList depending on its

@@ -229,7 +229,7 @@ Public Class frmReconcileEntities
                 For Each mnu As ToolStripMenuItem In Me.CopyFromToolStripMenuItem.DropDownItems
                     ' Disables the entry for the selected run itself, since copying a run onto
                     ' itself does nothing. Header text and menu text are both the model name.
-                    If mnu.Text = CStr(.Columns.Item(.SelectedCells.Item(0).ColumnIndex).HeaderText) Then
+                    If mnu.Text = .Columns.Item(.SelectedCells.Item(0).ColumnIndex).HeaderText Then
                         mnu.Enabled = False
                         Exit For
                     End If
