@@ -17,7 +17,7 @@ Friend Class ImportSpreadsheetForCalculationsForm
         Me.ExcelFileBrowseControl.Initialize("ExcelImportFiles", ftrBrowserMode.Open, "Select Excel File To Use As Template")
         Me.DatabaseBrowseControl.Initialize("Databases", ftrBrowserMode.Open, "Specify database to store spreadsheet")
         ' Save mode, because this control names a new item rather than opening one.
-        Me.DBItemBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", CType(8, FUTUREDatabase.RecentFolderTypes), EvvezoBrowser.TypesToOpen.All, False)
+        Me.DBItemBrowseControl.Initialize(ftrBrowserMode.SaveAs, "", FUTUREDatabase.RecentFolderTypes.SaveTemplate, EvvezoBrowser.TypesToOpen.All, False)
 
         'look for an open database to set as default
         'first try the active run

@@ -67,8 +67,8 @@ Partial Public Class TableEditWellSegmentForm
                     TotalNumIsAdjustable = True
                     Dim JoinableNode As Node = ParentModel.NodeFoundFromName(CStr(currentRow.Cells("Parent Node").Value), False, False)
                     ' Table look-up is offered only for non-incremental profiles whose parent
-                    ' node's network has NetworkType 0.
-                    If CStr(currentRow.Cells("Profile Type").Value) <> "Incremental" And JoinableNode.ParentNetwork.NetworkType = 0 Then
+                    ' node's network is a production network.
+                    If CStr(currentRow.Cells("Profile Type").Value) <> "Incremental" And JoinableNode.ParentNetwork.NetworkType = NetworkTypeList.ftProduction Then
                         LookupAreaIsAllowed = True
                     End If
 
