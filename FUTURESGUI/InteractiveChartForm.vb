@@ -878,8 +878,7 @@ Partial Friend MustInherit Class InteractiveChartForm
     Private ReadOnly Property SeriesFormatsFileNameOrPrevious() As String
         Get
             Dim ClassName = Me.GetType.ToString
-            Dim myfilename As String = FileUtilities.GetCurrentOrPreviousFileInUserApplicationDataDirectory(ClassName & "Formats.ten")
-            Return myfilename
+            Return FileUtilities.GetCurrentOrPreviousFileInUserApplicationDataDirectory(ClassName & "Formats.ten")
         End Get
     End Property
 
