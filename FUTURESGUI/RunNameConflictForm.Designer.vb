@@ -1,4 +1,4 @@
-Partial Friend Class rename_Renamed
+Partial Friend Class RunNameConflictForm
 #Region "Windows Form Designer generated code "
 	Inherits FutureBaseModalForm
 	'Form overrides dispose to clean up the component list.
@@ -27,7 +27,7 @@ Partial Friend Class rename_Renamed
     <System.Diagnostics.DebuggerStepThrough()> _
 	Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(rename_Renamed))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(RunNameConflictForm))
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.newNameBox = New System.Windows.Forms.TextBox()
         Me.RenameOption = New System.Windows.Forms.RadioButton()
@@ -118,7 +118,7 @@ Partial Friend Class rename_Renamed
         Me.Label1.TabIndex = 2
         Me.Label1.Text = "There is an existing run in the database with the name "
         '
-        'rename_Renamed
+        'RunNameConflictForm
         '
         Me.CancelButton = Me.CancelButton_Renamed
         Me.ClientSize = New System.Drawing.Size(312, 309)
@@ -135,7 +135,7 @@ Partial Friend Class rename_Renamed
         Me.Location = New System.Drawing.Point(3, 29)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "rename_Renamed"
+        Me.Name = "RunNameConflictForm"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
         Me.Text = "Run name conflict"

@@ -1,7 +1,7 @@
 Imports FUTURES.GUI.Utilities
 Imports System.Environment
 
-Partial Friend Class rename_Renamed
+Partial Friend Class RunNameConflictForm
 
     Public Cancelled As Boolean
 
@@ -26,19 +26,19 @@ Partial Friend Class rename_Renamed
     End Sub
 
 #Region "Upgrade Support "
-	Private Shared m_vb6FormDefInstance As rename_Renamed
+	Private Shared m_vb6FormDefInstance As RunNameConflictForm
 	Private Shared m_InitializingDefInstance As Boolean
-	Public Shared Property DefInstance() As rename_Renamed
+	Public Shared Property DefInstance() As RunNameConflictForm
 		Get
 			If m_vb6FormDefInstance Is Nothing OrElse m_vb6FormDefInstance.IsDisposed Then
 				' This flag makes the constructor register the new instance as the default one.
 				m_InitializingDefInstance = True
-                m_vb6FormDefInstance = New rename_Renamed
+                m_vb6FormDefInstance = New RunNameConflictForm
 				m_InitializingDefInstance = False
 			End If
 			DefInstance = m_vb6FormDefInstance
 		End Get
-		Set(ByVal Value As rename_Renamed)
+		Set(ByVal Value As RunNameConflictForm)
 			m_vb6FormDefInstance = Value
 		End Set
 	End Property

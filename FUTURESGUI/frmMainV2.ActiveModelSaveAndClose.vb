@@ -479,7 +479,7 @@ Partial Public Class frmMainV2
             End If
 
             Dim DatabaseRun As DatabaseRun
-            Dim DatabaseRunForm As rename_Renamed
+            Dim DatabaseRunForm As RunNameConflictForm
             Dim IsAskSaveAsFormVisible As Boolean
             Dim displayLocked As Boolean
 
@@ -517,7 +517,7 @@ Partial Public Class frmMainV2
                 End If
 
                 If IsAskSaveAsFormVisible Or DatabaseRun.WritePermission = False Or IsAlert = True Or displayLocked = True Then
-                    DatabaseRunForm = New rename_Renamed
+                    DatabaseRunForm = New RunNameConflictForm
 
                     With DatabaseRunForm
                         .Label1.Text = .Label1.Text & ModelToSave.Name & ". "
