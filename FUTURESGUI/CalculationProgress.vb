@@ -18,7 +18,7 @@ Public Class CalculationProgress
     Public Sub New(MsRunBeingCalculated As Core.Model)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
-        ' Apply OS font before anything else (see AAA_FormTools.vb)
+        ' Apply OS font before anything else (see FormTools.vb)
         FormTools.ApplyOSFont(Me)
         ' Add any initialization after the InitializeComponent() call.
         m_MultiScenarioRunBeingCalculated = MsRunBeingCalculated
