@@ -32,33 +32,33 @@ Partial Public Class Node
             Else
                 LiftGasRate = 0
             End If
-            Dim oilgas As Double
-            Dim oilwater As Double
-            Dim oiloil As Double
+            Dim oilPerFlo As Double
+            Dim gasPerFlo As Double
+            Dim waterPerFlo As Double
             If NodeTypeIsBase Then
                 ' The three ratios give oil, gas and water per unit of the table's FLO variable,
-                ' as used in the loop below: oilgas is oil, oilwater is gas and oiloil is water.
+                ' as used in the loop below.
                 ' With FLO OIL, OFR 0.5, PGFR 0.3 and WFR 0.2, the ratios are 1, 0.6 and 0.4.
                 Dim WellSegment As Well = Me
                 If .FLO = PipelineTable.FLO_Setting.OIL Then
-                    oilgas = 1.0R
-                    oilwater = WellSegment.PGFR / WellSegment.OFR
-                    oiloil = WellSegment.WFR / WellSegment.OFR
+                    oilPerFlo = 1.0R
+                    gasPerFlo = WellSegment.PGFR / WellSegment.OFR
+                    waterPerFlo = WellSegment.WFR / WellSegment.OFR
                 ElseIf .FLO = PipelineTable.FLO_Setting.GAS Then
-                    oilgas = WellSegment.OFR / WellSegment.PGFR
-                    oilwater = 1.0R
-                    oiloil = WellSegment.WFR / WellSegment.PGFR
+                    oilPerFlo = WellSegment.OFR / WellSegment.PGFR
+                    gasPerFlo = 1.0R
+                    waterPerFlo = WellSegment.WFR / WellSegment.PGFR
                 ElseIf .FLO = PipelineTable.FLO_Setting.LIQUID Then
                     ' The liquid fraction is taken as 1 - PGFR. With PGFR 0.3, OFR 0.5 and WFR
                     ' 0.2, the ratios are 0.714, 0.429 and 0.286.
                     Dim LiqTotalRt As Double = 1.0R - WellSegment.PGFR
-                    oilgas = WellSegment.OFR / LiqTotalRt
-                    oilwater = WellSegment.PGFR / LiqTotalRt
-                    oiloil = WellSegment.WFR / LiqTotalRt
+                    oilPerFlo = WellSegment.OFR / LiqTotalRt
+                    gasPerFlo = WellSegment.PGFR / LiqTotalRt
+                    waterPerFlo = WellSegment.WFR / LiqTotalRt
                 ElseIf .FLO = PipelineTable.FLO_Setting.WATER Then
-                    oilgas = WellSegment.OFR / WellSegment.WFR
-                    oilwater = WellSegment.PGFR / WellSegment.WFR
-                    oiloil = 1.0R
+                    oilPerFlo = WellSegment.OFR / WellSegment.WFR
+                    gasPerFlo = WellSegment.PGFR / WellSegment.WFR
+                    waterPerFlo = 1.0R
                 End If
             Else
                 oil = Me.RatesToParentCD.Oil * FactorToConvertRatesFromCalDayWithMultiplierToOpDayWithoutMultiplier
@@ -68,47 +68,47 @@ Partial Public Class Node
                 ' enters the pressure calls separately.
                 Dim gasminuslifgasratio As Double = TotalGas - LiftGasRate
                 If .FLO = PipelineTable.FLO_Setting.OIL Then
-                    oilgas = 1.0R
-                    oilwater = gasminuslifgasratio / oil
-                    oiloil = water / oil
+                    oilPerFlo = 1.0R
+                    gasPerFlo = gasminuslifgasratio / oil
+                    waterPerFlo = water / oil
                 ElseIf .FLO = PipelineTable.FLO_Setting.GAS Then
-                    oilwater = 1.0R
+                    gasPerFlo = 1.0R
                     ' With no produced gas the ratio cannot be formed from current rates, so the
                     ' last-known rates are used instead. If those hold no gas either, oil and
                     ' water are zero and the table carries gas only.
                     If gasminuslifgasratio > 0 Then
-                        oilgas = oil / gasminuslifgasratio
-                        oiloil = water / gasminuslifgasratio
+                        oilPerFlo = oil / gasminuslifgasratio
+                        waterPerFlo = water / gasminuslifgasratio
                     Else
                         If PipelineTableCalculation.Gas_lm > 0 Then
-                            oilgas = PipelineTableCalculation.Oil_lm / PipelineTableCalculation.Gas_lm
-                            oiloil = PipelineTableCalculation.Water_lm / PipelineTableCalculation.Gas_lm
+                            oilPerFlo = PipelineTableCalculation.Oil_lm / PipelineTableCalculation.Gas_lm
+                            waterPerFlo = PipelineTableCalculation.Water_lm / PipelineTableCalculation.Gas_lm
                         Else
-                            oilgas = 0.0R
-                            oiloil = 0.0R
+                            oilPerFlo = 0.0R
+                            waterPerFlo = 0.0R
                         End If
                     End If
 
                 ElseIf .FLO = PipelineTable.FLO_Setting.LIQUID Then
                     Dim TotalRate As Double = oil + water
                     If TotalRate > 0 Then
-                        oilgas = oil / TotalRate
-                        oilwater = gasminuslifgasratio / TotalRate
-                        oiloil = water / TotalRate
+                        oilPerFlo = oil / TotalRate
+                        gasPerFlo = gasminuslifgasratio / TotalRate
+                        waterPerFlo = water / TotalRate
                     Else ' sink node with no inflowing flow. Use the current rates from lm
                         Dim totlm As Double = PipelineTableCalculation.Oil_lm + PipelineTableCalculation.Water_lm
                         ' If the last-known liquid is also zero, all three ratios stay at 0 and
                         ' every table point has zero rates.
                         If totlm > 0 Then
-                            oilgas = PipelineTableCalculation.Oil_lm / totlm
-                            oilwater = PipelineTableCalculation.Gas_lm / totlm
-                            oiloil = PipelineTableCalculation.Water_lm / totlm
+                            oilPerFlo = PipelineTableCalculation.Oil_lm / totlm
+                            gasPerFlo = PipelineTableCalculation.Gas_lm / totlm
+                            waterPerFlo = PipelineTableCalculation.Water_lm / totlm
                         End If
                     End If
                 ElseIf .FLO = PipelineTable.FLO_Setting.WATER Then
-                    oilgas = oil / water
-                    oilwater = gasminuslifgasratio / water
-                    oiloil = 1.0R
+                    oilPerFlo = oil / water
+                    gasPerFlo = gasminuslifgasratio / water
+                    waterPerFlo = 1.0R
                 End If
             End If
             Dim BoundaryPressureForTable As Double
@@ -127,9 +127,9 @@ Partial Public Class Node
 
             For Index As Integer = 0 To .NFLO - 1
                 Dim ratenow As Double = .FloVals(Index)
-                oil = oilgas * ratenow
-                gas = oilwater * ratenow
-                water = oiloil * ratenow
+                oil = oilPerFlo * ratenow
+                gas = gasPerFlo * ratenow
+                water = waterPerFlo * ratenow
                 Dim RateMultiplier As Double = Me.RateMultiplierInCurrentTimeStep
                 OilPerOpDay(Index) = oil * RateMultiplier
                 TotalGasPerOpDay(Index) = gas * RateMultiplier
