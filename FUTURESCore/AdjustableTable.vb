@@ -170,7 +170,7 @@ Public Class AdjustableTable
         Dim CumOilAtStart As Double = Parent.ParentAsSource.CumOilAtPredStart()
         Dim FactorToConvertOutOfOperatingDayVariable, OpDaysInIntervalBeingAdjusted, CumProdDuringAdjInterval As Double
         Dim CumProdToDateAfterInterval As Double
-        Dim tabseg As AdjustableTable.TableSegment, ArbitraryBSW_0, ArbitraryBSW_1 As Double
+        Dim tabseg As AdjustableTable.TableSegment, OilRate1, OilRate0 As Double
         Dim OADateOfLeftPoint(UpperInd), LiquidRateOfLeftPoint(UpperInd) As Double
         ' With zero uptime no operating days pass, so dates cannot be turned into cumulatives and
         ' the drag is ignored.
@@ -195,10 +195,10 @@ Public Class AdjustableTable
         WhetherPointNeedsSpecialHandling(IndexOfPointBeingDragged) = True
         IndexOfSegmentBeingDraggedBackwardsFrom = Utilities.FindIndexLessThanOrEqualToDoubleToLocateInOrderedArray(OADates, StartOADate, False)
         If WhetherPointNeedsSpecialHandling(IndexOfSegmentBeingDraggedBackwardsFrom) Or WhetherPointNeedsSpecialHandling(IndexOfSegmentBeingDraggedBackwardsFrom + 1) Then
-            ' ArbitraryBSW_1 takes the left point's rate in operating-day units, and
-            ' ArbitraryBSW_0 takes the right point's rate.
-            ArbitraryBSW_1 = FactorToConvertOutOfOperatingDayVariable * RateVals(IndexOfSegmentBeingDraggedBackwardsFrom)
-            ArbitraryBSW_0 = FactorToConvertOutOfOperatingDayVariable * RateVals(IndexOfSegmentBeingDraggedBackwardsFrom + 1)
+            ' OilRate0 takes the left point's rate in operating-day units, and
+            ' OilRate1 takes the right point's rate.
+            OilRate0 = FactorToConvertOutOfOperatingDayVariable * RateVals(IndexOfSegmentBeingDraggedBackwardsFrom)
+            OilRate1 = FactorToConvertOutOfOperatingDayVariable * RateVals(IndexOfSegmentBeingDraggedBackwardsFrom + 1)
             ' Operating days are calendar days times uptime, so 30 days at 0.9 uptime is 27.
             OpDaysInIntervalBeingAdjusted = UorD * (OADates(IndexOfSegmentBeingDraggedBackwardsFrom + 1) - OADates(IndexOfSegmentBeingDraggedBackwardsFrom))
             tabseg = New TableSegment
@@ -210,17 +210,17 @@ Public Class AdjustableTable
                     ' becomes oil rate over liquid rate.
                     OilCut0 = OilRateFromOADate(OADates(IndexOfSegmentBeingDraggedBackwardsFrom)) / LiquidRateFromOADate(OADates(IndexOfSegmentBeingDraggedBackwardsFrom))
                     OilCut1 = OilRateFromOADate(OADates(IndexOfSegmentBeingDraggedBackwardsFrom + 1)) / LiquidRateFromOADate(OADates(IndexOfSegmentBeingDraggedBackwardsFrom + 1))
-                    LiquidRate0 = ArbitraryBSW_1 / OilCut0
-                    LiquidRate1 = ArbitraryBSW_0 / OilCut1
+                    LiquidRate0 = OilRate0 / OilCut0
+                    LiquidRate1 = OilRate1 / OilCut1
                 Else
                     LiquidRate0 = LiquidRateFromOADate(OADates(IndexOfSegmentBeingDraggedBackwardsFrom))
                     LiquidRate1 = LiquidRateFromOADate(OADates(IndexOfSegmentBeingDraggedBackwardsFrom + 1))
-                    OilCut0 = ArbitraryBSW_1 / LiquidRate0
-                    OilCut1 = ArbitraryBSW_0 / LiquidRate1
+                    OilCut0 = OilRate0 / LiquidRate0
+                    OilCut1 = OilRate1 / LiquidRate1
                 End If
                 tabseg.SetUpFromOpDays_LinearInLiquidRate(OpDaysInIntervalBeingAdjusted, LiquidRate0, LiquidRate1, OilCut0, OilCut1)
             Else
-                tabseg.SetUpFromOpDays_LinearInRefFluidRate(OpDaysInIntervalBeingAdjusted, ArbitraryBSW_1, ArbitraryBSW_0)
+                tabseg.SetUpFromOpDays_LinearInRefFluidRate(OpDaysInIntervalBeingAdjusted, OilRate0, OilRate1)
             End If
             OpDaysInIntervalBeingAdjusted = UorD * (StartOADate - OADates(IndexOfSegmentBeingDraggedBackwardsFrom))
             CumProdToDateAfterInterval = tabseg.RefFluidCumulativeFromOperatingDays(OpDaysInIntervalBeingAdjusted)
@@ -237,8 +237,8 @@ Public Class AdjustableTable
             ' Point 0 is always rebuilt, so the first X follows the dragged dates even when points
             ' 0 and 1 are unchanged.
             If WhetherPointNeedsSpecialHandling(i) Or WhetherPointNeedsSpecialHandling(i + 1) Or i = 0 Then
-                ArbitraryBSW_1 = FactorToConvertOutOfOperatingDayVariable * RateVals(i)
-                ArbitraryBSW_0 = FactorToConvertOutOfOperatingDayVariable * RateVals(i + 1)
+                OilRate0 = FactorToConvertOutOfOperatingDayVariable * RateVals(i)
+                OilRate1 = FactorToConvertOutOfOperatingDayVariable * RateVals(i + 1)
                 OpDaysInIntervalBeingAdjusted = UorD * (OADates(i + 1) - OADates(i))
                 tabseg = New TableSegment
                 If Me.IsLinearInLiquidRate Then
@@ -246,17 +246,17 @@ Public Class AdjustableTable
                     If FUTUREApplication.Instance.CoreSettings.KeepBSWfixedWhenAdjustingOilRate Then
                         OilCut0 = OilRateFromOADate(OADates(i)) / LiquidRateFromOADate(OADates(i))
                         OilCut1 = OilRateFromOADate(OADates(i + 1)) / LiquidRateFromOADate(OADates(i + 1))
-                        LiquidRate0 = ArbitraryBSW_1 / OilCut0
-                        LiquidRate1 = ArbitraryBSW_0 / OilCut1
+                        LiquidRate0 = OilRate0 / OilCut0
+                        LiquidRate1 = OilRate1 / OilCut1
                     Else
                         LiquidRate0 = LiquidRateFromOADate(OADates(i))
                         LiquidRate1 = LiquidRateFromOADate(OADates(i + 1))
-                        OilCut0 = ArbitraryBSW_1 / LiquidRate0
-                        OilCut1 = ArbitraryBSW_0 / LiquidRate1
+                        OilCut0 = OilRate0 / LiquidRate0
+                        OilCut1 = OilRate1 / LiquidRate1
                     End If
                     tabseg.SetUpFromOpDays_LinearInLiquidRate(OpDaysInIntervalBeingAdjusted, LiquidRate0, LiquidRate1, OilCut0, OilCut1)
                 Else
-                    tabseg.SetUpFromOpDays_LinearInRefFluidRate(OpDaysInIntervalBeingAdjusted, ArbitraryBSW_1, ArbitraryBSW_0)
+                    tabseg.SetUpFromOpDays_LinearInRefFluidRate(OpDaysInIntervalBeingAdjusted, OilRate0, OilRate1)
                 End If
                 CumProdDuringAdjInterval = tabseg.RefFluidCumOverInterval
             Else
@@ -268,8 +268,8 @@ Public Class AdjustableTable
         Next
         For i = IndexOfSegmentBeingDraggedBackwardsFrom + 2 To UpperInd
             If WhetherPointNeedsSpecialHandling(i - 1) Or WhetherPointNeedsSpecialHandling(i) Then
-                ArbitraryBSW_1 = FactorToConvertOutOfOperatingDayVariable * RateVals(i - 1)
-                ArbitraryBSW_0 = FactorToConvertOutOfOperatingDayVariable * RateVals(i)
+                OilRate0 = FactorToConvertOutOfOperatingDayVariable * RateVals(i - 1)
+                OilRate1 = FactorToConvertOutOfOperatingDayVariable * RateVals(i)
                 OpDaysInIntervalBeingAdjusted = UorD * (OADates(i) - OADates(i - 1))
                 tabseg = New TableSegment
                 If Me.IsLinearInLiquidRate Then
@@ -277,17 +277,17 @@ Public Class AdjustableTable
                     If FUTUREApplication.Instance.CoreSettings.KeepBSWfixedWhenAdjustingOilRate Then
                         OilCut0 = OilRateFromOADate(OADates(i - 1)) / LiquidRateFromOADate(OADates(i - 1))
                         OilCut1 = OilRateFromOADate(OADates(i)) / LiquidRateFromOADate(OADates(i))
-                        LiquidRate0 = ArbitraryBSW_1 / OilCut0
-                        LiquidRate1 = ArbitraryBSW_0 / OilCut1
+                        LiquidRate0 = OilRate0 / OilCut0
+                        LiquidRate1 = OilRate1 / OilCut1
                     Else
                         LiquidRate0 = LiquidRateFromOADate(OADates(i - 1))
                         LiquidRate1 = LiquidRateFromOADate(OADates(i))
-                        OilCut0 = ArbitraryBSW_1 / LiquidRate0
-                        OilCut1 = ArbitraryBSW_0 / LiquidRate1
+                        OilCut0 = OilRate0 / LiquidRate0
+                        OilCut1 = OilRate1 / LiquidRate1
                     End If
                     tabseg.SetUpFromOpDays_LinearInLiquidRate(OpDaysInIntervalBeingAdjusted, LiquidRate0, LiquidRate1, OilCut0, OilCut1)
                 Else
-                    tabseg.SetUpFromOpDays_LinearInRefFluidRate(OpDaysInIntervalBeingAdjusted, ArbitraryBSW_1, ArbitraryBSW_0)
+                    tabseg.SetUpFromOpDays_LinearInRefFluidRate(OpDaysInIntervalBeingAdjusted, OilRate0, OilRate1)
                 End If
                 CumProdDuringAdjInterval = tabseg.RefFluidCumOverInterval
             Else
