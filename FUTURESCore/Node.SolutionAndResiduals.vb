@@ -714,13 +714,13 @@ Partial Public Class Node
         Dim WaterToParent As Double = RatesToParentCD.Water
         Dim WaterToOther As Double = RatesCD.Water - WaterToParent
 
-        Dim TotalMaxGasRate As Double = OilToParent + WaterToParent + FlowToParent
+        Dim TotalMaxParentRate As Double = OilToParent + WaterToParent + FlowToParent
 
         Dim TotalMaxOtherRate As Double = OilToOther + WaterToOther + FlowToOther
 
         ' Fractions are compared only when each outlet carries more than 1 unit in total,
         ' which avoids dividing by near-zero totals.
-        If TotalMaxGasRate > 1 AndAlso TotalMaxOtherRate > 1 Then
+        If TotalMaxParentRate > 1 AndAlso TotalMaxOtherRate > 1 Then
 
             Dim io As Double
             Dim fo As Double
@@ -729,13 +729,13 @@ Partial Public Class Node
             Dim ig As Double
             Dim fg As Double
 
-            io = OilToParent / TotalMaxGasRate
+            io = OilToParent / TotalMaxParentRate
             fo = OilToOther / TotalMaxOtherRate
             SplitSingleVariableFractionResidual = FractionalDifference(io, fo)
-            iw = WaterToParent / TotalMaxGasRate
+            iw = WaterToParent / TotalMaxParentRate
             fw = WaterToOther / TotalMaxOtherRate
             SplitSingleVariableFractionResidual = Max(SplitSingleVariableFractionResidual, FractionalDifference(iw, fw))
-            ig = FlowToParent / TotalMaxGasRate
+            ig = FlowToParent / TotalMaxParentRate
             fg = FlowToOther / TotalMaxOtherRate
             SplitSingleVariableFractionResidual = Max(SplitSingleVariableFractionResidual, FractionalDifference(ig, fg))
 
