@@ -216,7 +216,7 @@ GetOut:
     Public Overrides ReadOnly Property Deff_PerCalendarYear As Double
         Get
             'if the starting point is at the end of the plateau or before it, it doesnt take into accout the declining rate during the plateau - will use thus when starting in the plateau end...
-            Dim ClaimCum As Double = Me.CumHydrocarbon
+            Dim SavedCum As Double = Me.CumHydrocarbon
             Dim rate As Double = Me.dQ_dX
             ' A non-positive rate skips the move, which avoids dividing by zero, and returns 0.
             If rate <= 0 Then GoTo eek
@@ -224,7 +224,7 @@ GetOut:
                                                            365.25 * Me.ParentModel.Uptime)
             Dim rate2 As Double = Me.dQ_dX
             Dim Deff As Double = 1 - (rate2 / rate)
-            Me.MoveToPointOnCurves_CumHC(ClaimCum)
+            Me.MoveToPointOnCurves_CumHC(SavedCum)
 
             Return Deff
 eek:
