@@ -219,7 +219,7 @@ GetOut:
             Dim SavedCum As Double = Me.CumHydrocarbon
             Dim rate As Double = Me.dQ_dX
             ' A non-positive rate skips the move, which avoids dividing by zero, and returns 0.
-            If rate <= 0 Then GoTo eek
+            If rate <= 0 Then GoTo NonPositiveRate
             Me.MoveToPointOnCurves_OpDaysSincePlateauStart(Me.CumulativeOperatingDaysFromStartOfPlateau +
                                                            365.25 * Me.ParentModel.Uptime)
             Dim rate2 As Double = Me.dQ_dX
@@ -227,7 +227,7 @@ GetOut:
             Me.MoveToPointOnCurves_CumHC(SavedCum)
 
             Return Deff
-eek:
+NonPositiveRate:
             Return 0
         End Get
     End Property
