@@ -722,11 +722,11 @@ Public Class ForecastDefinition
 
     Public ReadOnly Property SpreadsheetExports() As System.Collections.ObjectModel.ReadOnlyCollection(Of SpreadsheetExport)
         Get
-            Dim SssexList As New List(Of SpreadsheetExport)
-            For Each Sssex As SpreadsheetExport In ParentModel.SpreadsheetExports
-                If ReferenceEquals(Sssex.ParentForecast, Me) Then SssexList.Add(Sssex)
+            Dim ssExportList As New List(Of SpreadsheetExport)
+            For Each ssExport As SpreadsheetExport In ParentModel.SpreadsheetExports
+                If ReferenceEquals(ssExport.ParentForecast, Me) Then ssExportList.Add(ssExport)
             Next
-            Return SssexList.AsReadOnly
+            Return ssExportList.AsReadOnly
 
         End Get
 
@@ -938,8 +938,8 @@ Public Class ForecastDefinition
 
         Next
 
-        For Each Sssex As SpreadsheetExport In SpreadsheetExports
-            Sssex.Delete(Nothing)
+        For Each ssExport As SpreadsheetExport In SpreadsheetExports
+            ssExport.Delete(Nothing)
 
         Next
 
