@@ -36,13 +36,13 @@ Partial Public Class FUTUREDatabase
             ' I presume lack of head folder indicates a brand new database. Hence we
             ' presume runs table is empty, hence don't need to do funny business to
             ' update folder id in runs table etc
-            Dim BrandSpanker = New SqlInsertion(Me)
-            BrandSpanker.TableName = "FutureFolders"
-            BrandSpanker.AddField("FolderName", "DB:", FutureDataType.ftString)
-            BrandSpanker.AddField("FolderParent", -1.0, FutureDataType.ftdouble)
-            BrandSpanker.AddField("DateCreated", Now, FutureDataType.ftDate)
-            BrandSpanker.AddField("LastModified", Now, FutureDataType.ftDate)
-            BrandSpanker.SubmitSingleRecordImmediately()
+            Dim RootRowInsertion = New SqlInsertion(Me)
+            RootRowInsertion.TableName = "FutureFolders"
+            RootRowInsertion.AddField("FolderName", "DB:", FutureDataType.ftString)
+            RootRowInsertion.AddField("FolderParent", -1.0, FutureDataType.ftdouble)
+            RootRowInsertion.AddField("DateCreated", Now, FutureDataType.ftDate)
+            RootRowInsertion.AddField("LastModified", Now, FutureDataType.ftDate)
+            RootRowInsertion.SubmitSingleRecordImmediately()
         End If
         ' This is reached with an open record set only when the head folder already existed.
         If Not RecSet Is Nothing Then
@@ -71,12 +71,12 @@ Partial Public Class FUTUREDatabase
         RecSet = OpenReadOnlyRecordSet(SqlQueryText)
         ' EOF and BOF together mean the query returned no rows.
         If RecSet.EOF And RecSet.BOF Then
-            Dim BrandSpanker = New SqlInsertion(Me)
-            BrandSpanker.TableName = "UserGroups"
-            BrandSpanker.AddField("UserGroupName", "All Users", FutureDataType.ftString)
-            BrandSpanker.AddField("ParentID", -1.0, FutureDataType.ftdouble)
-            BrandSpanker.AddField("CreatedBy", "System", FutureDataType.ftString)
-            BrandSpanker.SubmitSingleRecordImmediately()
+            Dim RootRowInsertion = New SqlInsertion(Me)
+            RootRowInsertion.TableName = "UserGroups"
+            RootRowInsertion.AddField("UserGroupName", "All Users", FutureDataType.ftString)
+            RootRowInsertion.AddField("ParentID", -1.0, FutureDataType.ftdouble)
+            RootRowInsertion.AddField("CreatedBy", "System", FutureDataType.ftString)
+            RootRowInsertion.SubmitSingleRecordImmediately()
         End If
         If Not RecSet Is Nothing Then
             RecSet.Close()
@@ -87,14 +87,14 @@ Partial Public Class FUTUREDatabase
         SqlQueryText = "SELECT ID FROM UserGroups WHERE UserGroupName = 'All User Groups'"
         RecSet = OpenReadOnlyRecordSet(SqlQueryText)
         If RecSet.EOF And RecSet.BOF Then
-            Dim BrandSpanker = New SqlInsertion(Me)
-            BrandSpanker.TableName = "UserGroups"
-            BrandSpanker.AddField("UserGroupName", "All User Groups", FutureDataType.ftString)
-            BrandSpanker.AddField("ParentID", -1.0, FutureDataType.ftdouble)
-            BrandSpanker.AddField("CreatedBy", "System", FutureDataType.ftString)
-            BrandSpanker.AddField("LastModified", Now, FutureDataType.ftDate)
-            BrandSpanker.AddField("LastModifiedBy", "System", FutureDataType.ftString)
-            BrandSpanker.SubmitSingleRecordImmediately()
+            Dim RootRowInsertion = New SqlInsertion(Me)
+            RootRowInsertion.TableName = "UserGroups"
+            RootRowInsertion.AddField("UserGroupName", "All User Groups", FutureDataType.ftString)
+            RootRowInsertion.AddField("ParentID", -1.0, FutureDataType.ftdouble)
+            RootRowInsertion.AddField("CreatedBy", "System", FutureDataType.ftString)
+            RootRowInsertion.AddField("LastModified", Now, FutureDataType.ftDate)
+            RootRowInsertion.AddField("LastModifiedBy", "System", FutureDataType.ftString)
+            RootRowInsertion.SubmitSingleRecordImmediately()
         End If
         If Not RecSet Is Nothing Then
             RecSet.Close()
@@ -123,14 +123,14 @@ Partial Public Class FUTUREDatabase
             ' I presume lack of head asset group indicates a brand new database. Hence we
             ' presume runs table is empty, hence don't need to do funny business to
             ' update asset id in runs table etc
-            Dim BrandSpanker = New SqlInsertion(Me)
-            BrandSpanker.TableName = "Assets"
-            BrandSpanker.AddField("AssetName", "All Assets", FutureDataType.ftString)
-            BrandSpanker.AddField("AssetParent", -1.0, FutureDataType.ftdouble)
-            BrandSpanker.AddField("AssetType", "Corporate", FutureDataType.ftString)
-            BrandSpanker.AddField("DateAdded", Now, FutureDataType.ftDate)
-            BrandSpanker.AddField("AddedBy", "System", FutureDataType.ftString)
-            BrandSpanker.SubmitSingleRecordImmediately()
+            Dim RootRowInsertion = New SqlInsertion(Me)
+            RootRowInsertion.TableName = "Assets"
+            RootRowInsertion.AddField("AssetName", "All Assets", FutureDataType.ftString)
+            RootRowInsertion.AddField("AssetParent", -1.0, FutureDataType.ftdouble)
+            RootRowInsertion.AddField("AssetType", "Corporate", FutureDataType.ftString)
+            RootRowInsertion.AddField("DateAdded", Now, FutureDataType.ftDate)
+            RootRowInsertion.AddField("AddedBy", "System", FutureDataType.ftString)
+            RootRowInsertion.SubmitSingleRecordImmediately()
         End If
         If Not RecSet Is Nothing Then
             RecSet.Close()
