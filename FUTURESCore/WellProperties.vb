@@ -809,10 +809,10 @@ Public Class WellProperties : Inherits NodeProperties
                             With ImplementationWork.ParentSequenceProperties
                                 With .Item(PosInSourceSequence)
                                     If .CurrentPlaceInSequence > ImplementationWork.CurrentPlaceInSequence Then
-                                        Dim posINdESTINATION As Integer
-                                        For posINdESTINATION = 0 To DestinationSequenceProperties.Count - 1
-                                            If DestinationSequenceProperties.Item(posINdESTINATION).Name = .Name And PlaceInDestinationSequence > posINdESTINATION Then
-                                                PlaceInDestinationSequence = posINdESTINATION
+                                        Dim posInDestination As Integer
+                                        For posInDestination = 0 To DestinationSequenceProperties.Count - 1
+                                            If DestinationSequenceProperties.Item(posInDestination).Name = .Name And PlaceInDestinationSequence > posInDestination Then
+                                                PlaceInDestinationSequence = posInDestination
                                             End If
                                         Next
                                     End If
