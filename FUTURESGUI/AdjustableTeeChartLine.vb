@@ -658,9 +658,9 @@ Public Class AdjustableTeeChartLine
             Me.m_DragPoint.Style = Me.m_DragPointStyleSpecified
             ' Secondary points are re-centred between their bracketing points only once the drag
             ' ends, and before Adjusted is raised, so listeners see final positions.
-            For Each industralPoint As AdjustablePoint In Me.AdjustablePoints
-                If Not industralPoint.IsSecondary Then Continue For
-                industralPoint.MoveToMidOfBracketingPoints()
+            For Each adjPoint As AdjustablePoint In Me.AdjustablePoints
+                If Not adjPoint.IsSecondary Then Continue For
+                adjPoint.MoveToMidOfBracketingPoints()
             Next
             RaiseEvent Adjusted(Me, New System.EventArgs)
             Me.m_AdjustablePointBeingDragged = Nothing

@@ -176,8 +176,8 @@ Module FileUtilities
     Friend Function GetSetOfStringsFromFile(FileAddress As String) As HashSet(Of String)
         Dim format = New XmlSerializer(GetType(HashSet(Of String)))
         ' The encoding must match WriteSetOfStringsToFile.
-        Using TreassuryStream As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(FileAddress, System.Text.Encoding.Unicode)
-            Return DirectCast(format.Deserialize(TreassuryStream), HashSet(Of String))
+        Using aStreamReader As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(FileAddress, System.Text.Encoding.Unicode)
+            Return DirectCast(format.Deserialize(aStreamReader), HashSet(Of String))
         End Using
     End Function
 

@@ -192,7 +192,7 @@ Public Class LoadWellTestFromExcelForm
     Protected Sub ConvertFromMetric(dt As DataTable)
 
         Dim _conversionFactor As Double
-        Dim very As Object
+        Dim cellValue As Object
 
         For _colNum As Integer = 0 To dt.Columns.Count - 1
 
@@ -209,8 +209,8 @@ Public Class LoadWellTestFromExcelForm
             If _conversionFactor <> 1.0 Then
 
                 For _rowNum As Integer = 0 To dt.Rows.Count - 1
-                    very = dt.Rows(_rowNum).Item(_colNum)
-                    If IsNumeric(very) Then dt.Rows(_rowNum).Item(_colNum) = _conversionFactor * CDbl(very)
+                    cellValue = dt.Rows(_rowNum).Item(_colNum)
+                    If IsNumeric(cellValue) Then dt.Rows(_rowNum).Item(_colNum) = _conversionFactor * CDbl(cellValue)
                 Next
 
             End If

@@ -394,22 +394,22 @@ Partial Public Class ResampleDataAndResultsForm
         Dim water_c As String = volume_c
 
         Dim udf_c As String = Nothing
-        Dim breaths_c As String = Nothing
+        Dim udfCumulative_c As String = Nothing
         ' m_UdfConvFactor is set here as a side effect, so it follows the UDF type chosen for
         ' labelling. For General it is 1, and its units are "units/day" and "units".
         Select Case m_formValues.UdfType
             Case UdfTypes.Gas
                 m_UdfConvFactor = m_gasConvFactor
                 udf_c = gas_s
-                breaths_c = gasMass_s
+                udfCumulative_c = gasMass_s
             Case UdfTypes.Liquid
                 m_UdfConvFactor = m_liquidConvFactor
                 udf_c = liquid_s
-                breaths_c = volume_c
+                udfCumulative_c = volume_c
             Case UdfTypes.Other
                 m_UdfConvFactor = 1
                 udf_c = "units/day"
-                breaths_c = "units"
+                udfCumulative_c = "units"
         End Select
 
 
@@ -468,7 +468,7 @@ Partial Public Class ResampleDataAndResultsForm
         ' The UDF label comes from m_formValues.UdfName, so these three column titles change with
         ' the chosen UDF.
         result(50) = m_formValues.UdfName + " Rate (" + udf_c + ")"
-        result(51) = m_formValues.UdfName + " Cumulative (" + breaths_c + ")"
+        result(51) = m_formValues.UdfName + " Cumulative (" + udfCumulative_c + ")"
         result(52) = m_formValues.UdfName + " Capacity (" + udf_c + ")"
         result(53) = "Power Supplied (" + powerUnit_s + ")"
         result(54) = "Power Used (" + powerUnit_s + ")"

@@ -666,17 +666,17 @@ Partial Public Class TableEditFormDataBound
                 'just in case value copied and pasted is of different types
             End Try
             Dim EditedTable As EvvezoDataGridView
-            Dim CasteCell As DataGridViewCell
+            Dim PastedCell As DataGridViewCell
             If sender.GetType Is GetType(EvvezoDataGridView) Then
                 EditedTable = CType(sender, EvvezoDataGridView)
-                CasteCell = EditedTable.Item(e.ColumnIndex, e.RowIndex)
+                PastedCell = EditedTable.Item(e.ColumnIndex, e.RowIndex)
             End If
 
             If IsEntryValid(CStr(e.ValueForPasting), EditedTable, e.ColumnIndex, e.RowIndex) Then
-                CasteCell.ErrorText = ""
+                PastedCell.ErrorText = ""
             Else
                 e.Cancel = True
-                CasteCell.ErrorText = "Pasted value is invalid and has been ignored"
+                PastedCell.ErrorText = "Pasted value is invalid and has been ignored"
 
             End If
         Catch ex As Exception

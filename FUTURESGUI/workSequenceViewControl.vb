@@ -185,8 +185,8 @@ Public Class workSequenceViewControl
             ' Estimates the plot height from the control height. Each bar gets half of one row's
             ' share. Example: height 359 gives 211.58 pixels. With Left 0 to 2.01 that is 211.58 /
             ' 3.01 / 2, about 35.
-            Dim HappyChartHeight As Double = 0.8484 * GanttChart.Height - 93
-            WorkSequenceSeries.Pointer.VertSize = 0.5 * HappyChartHeight / (.Maximum + 1 - .Minimum)
+            Dim EstimatedPlotHeight As Double = 0.8484 * GanttChart.Height - 93
+            WorkSequenceSeries.Pointer.VertSize = 0.5 * EstimatedPlotHeight / (.Maximum + 1 - .Minimum)
         End With
     End Sub
 
