@@ -274,11 +274,11 @@ Partial Friend Class EditReservoirForm
                     ' Example: oil 10,000,000, fgiip 2,000,000,000, cgr 0.001 gives 2,000,000
                     ' condensate and 8,000,000 oil. With gor 500 that is 4,000,000,000 solution
                     ' gas, and GIIP shows (4e9 + 2e9) / 1e6 = 6000.
-                    Dim solutionGas As Double = oilVolmcf - (fgiip * cgr)
-                    If solutionGas < 0.0# Then
-                        solutionGas = 0.0#
+                    Dim oilWithSolutionGas As Double = oilVolmcf - (fgiip * cgr)
+                    If oilWithSolutionGas < 0.0# Then
+                        oilWithSolutionGas = 0.0#
                     End If
-                    sgiip = solutionGas * gor
+                    sgiip = oilWithSolutionGas * gor
 
                     GIIPTextBox.Text = ConvertFromFieldToGuiUnitsString((sgiip + fgiip) / 1000000.0#, FUTURES.Core.PhysicalQuantityList.ftGasCumulative, 0.001, 1.0)
                 End If

@@ -109,7 +109,7 @@ Public Class InteractiveProjectChart
             Dim TotCount As Integer
 
             Dim clrItem As Color
-            Dim dtsRealHEIHTS As TimeSpan
+            Dim dtsTotalLength As TimeSpan
             Dim dtsExtraLength As TimeSpan = TimeSpan.FromDays(30)
 
             Call ClearTheSeries()
@@ -262,7 +262,7 @@ Public Class InteractiveProjectChart
                 ' The last finish is padded by 30 days before rounding to a month boundary. A last
                 ' finish of 20 Apr is rounded from 20 May.
                 dtEndDate = Core.Utilities.BeginningOfNextMonth(dtEndDate + dtsExtraLength)
-                dtsRealHEIHTS = dtEndDate - dtStartDate
+                dtsTotalLength = dtEndDate - dtStartDate
             End With
 
             ' Set the end width of the chart
@@ -270,7 +270,7 @@ Public Class InteractiveProjectChart
                 With GanttChartSequences
                     .Axes.Bottom.Minimum = dtStartDate.ToOADate
                     ' Adding the span back to the start gives dtEndDate again.
-                    .Axes.Bottom.Maximum = dtStartDate.Add(dtsRealHEIHTS).ToOADate
+                    .Axes.Bottom.Maximum = dtStartDate.Add(dtsTotalLength).ToOADate
                     ' Rows run from 0 to TotCount - 1. The designer sets the minimum to -1, which
                     ' leaves a margin row above the first bar.
                     .Axes.Left.Maximum = TotCount

@@ -128,8 +128,8 @@ Public Class MapScenarioNames
 
         ' Then save the new settings
         For row = 0 To dgvScenarioMatch.RowCount - 1
-            Dim targetScenarioName As String = CStr(dgvScenarioMatch.Item("SourceModelColumn", row).Value)
-            Dim s As Core.Scenario = SourceModel.ScenarioFoundFromName(targetScenarioName)
+            Dim sourceScenarioName As String = CStr(dgvScenarioMatch.Item("SourceModelColumn", row).Value)
+            Dim s As Core.Scenario = SourceModel.ScenarioFoundFromName(sourceScenarioName)
             ' Rows whose selection matches no source scenario are skipped, and that target stays
             ' unmapped.
             If s IsNot Nothing Then

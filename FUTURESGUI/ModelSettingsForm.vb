@@ -139,13 +139,13 @@ Friend Class ModelSettingsForm
             End If
 
             UcDateIntervalStep1.ActualSetOfTimespecification.CopySettingTo(m_Run.TimeSteps)
-            Dim firstOpenDate As Date
+            Dim lastSpecificationEndDate As Date
             ' The model's end date is clamped so it never runs past the end of the last time
             ' specification. It is never extended. This must follow CopySettingTo, or the copy
             ' would overwrite the clamp.
-            firstOpenDate = UcDateIntervalStep1.ActualSetOfTimespecification.Specifications.Last.EndDate
-            If firstOpenDate < m_Run.TimeSteps.EndDate Then
-                m_Run.TimeSteps.EndDate = firstOpenDate
+            lastSpecificationEndDate = UcDateIntervalStep1.ActualSetOfTimespecification.Specifications.Last.EndDate
+            If lastSpecificationEndDate < m_Run.TimeSteps.EndDate Then
+                m_Run.TimeSteps.EndDate = lastSpecificationEndDate
             End If
 
             If TrackCompositionCheck.CheckState = CheckState.Checked Then

@@ -61,21 +61,21 @@ Public Class XMLEditorForm
 
         Try
 
-            Dim imagefile As String = FileUtilities.ShowOpenFileDialog("Open XML File", "", frmMainV2.Instance.MyFutureUserSettings.GetMRU("XMLFiles"), True, True)
+            Dim xmlFile As String = FileUtilities.ShowOpenFileDialog("Open XML File", "", frmMainV2.Instance.MyFutureUserSettings.GetMRU("XMLFiles"), True, True)
 
-            If Not String.IsNullOrWhiteSpace(imagefile) Then
+            If Not String.IsNullOrWhiteSpace(xmlFile) Then
 
                 ' The dialog can return a path that is gone by now; throwing sends it to
                 ' ErrorsFromGUI like any other load failure.
-                If Not System.IO.File.Exists(imagefile) Then
-                    Throw New FUTUREException(String.Format("'{0}' does not exist.", imagefile))
+                If Not System.IO.File.Exists(xmlFile) Then
+                    Throw New FUTUREException(String.Format("'{0}' does not exist.", xmlFile))
                 End If
 
                 ' The wait cursor is set only after the checks, and Finally always restores the
                 ' default one, even when it was never set.
                 Utilities.SetToWaitCursor()
 
-                Me.SetText(FUTURES.Core.XMLUtilities.ReadFileToString(imagefile))
+                Me.SetText(FUTURES.Core.XMLUtilities.ReadFileToString(xmlFile))
 
 
             End If
