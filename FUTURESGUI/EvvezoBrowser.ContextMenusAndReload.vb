@@ -428,8 +428,8 @@ Partial Public Class EvvezoBrowser
             msg = "Are you sure you want to delete the " + CStr(selectedItems.Count) + " selected item?"
         End If
 
-        Dim Resposta As DialogResult = EvvezoTaskDialog.EvvezoMessageBox.Show(msg, "Confirm Delete From FUTURES Database", MessageBoxButtons.YesNo)
-        If Resposta = DialogResult.Yes Then
+        Dim Answer As DialogResult = EvvezoTaskDialog.EvvezoMessageBox.Show(msg, "Confirm Delete From FUTURES Database", MessageBoxButtons.YesNo)
+        If Answer = DialogResult.Yes Then
             For Each item In selectedItems
                 item.DeleteFromDatabase()
             Next

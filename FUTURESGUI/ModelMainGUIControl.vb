@@ -995,9 +995,9 @@ Public Class ModelMainGUIControl
         Try
             ' The entity type is derived from the clicked item's text. Changing the Text of these
             ' menu items changes which type is edited.
-            Dim vtpEntité As Type = Utilities.GetEntityTypeFromToolStripItemText(sender)
-            If vtpEntité Is Nothing Then Exit Sub
-            frmMainV2.Instance.ShowSelectForm(vtpEntité, False, ActiveEntity)
+            Dim EntityType As Type = Utilities.GetEntityTypeFromToolStripItemText(sender)
+            If EntityType Is Nothing Then Exit Sub
+            frmMainV2.Instance.ShowSelectForm(EntityType, False, ActiveEntity)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex)
         End Try
@@ -1010,9 +1010,9 @@ Public Class ModelMainGUIControl
         Try
             ' The type to create is derived from the clicked item's text. Renaming an Add menu
             ' item changes what gets added.
-            Dim vtpEntité As Type = Utilities.GetEntityTypeFromToolStripItemText(sender)
-            If vtpEntité Is Nothing Then Exit Sub
-            frmMainV2.Instance.GUIAddNewEntity(vtpEntité)
+            Dim EntityType As Type = Utilities.GetEntityTypeFromToolStripItemText(sender)
+            If EntityType Is Nothing Then Exit Sub
+            frmMainV2.Instance.GUIAddNewEntity(EntityType)
         Catch ex As Exception
             Utilities.ErrorsFromGUI(True, ex)
         End Try
