@@ -265,7 +265,7 @@ Public Class AutoImportEntitiesInModel
     ''' </summary>
     Private Sub EnsureEntitiesExist(columnIndexOfName As Integer, entityType As Type, groupUndo As UserEdit)
         For Each row As DataRow In m_sourceDT.Rows
-            Dim entName = CStr(Utilities.RemoveDBNullsFromString(row(columnIndexOfName), ""))
+            Dim entName = Utilities.RemoveDBNullsFromString(row(columnIndexOfName), "")
             ModelToApplyTo.FindOrCreateEntityInModel(entName, entityType, groupUndo)
         Next
     End Sub

@@ -43,7 +43,7 @@ Public Class DatabaseAutoImport
 
     Private Sub ReadXMLStringFromDatabase()
         Dim strSQL As String = String.Format("SELECT XMLString FROM AutoImports WHERE AutoImportGUID = '{0}'", Convert.ToString(CObj(ID)).Replace("'", "''"))
-        Dim AutoImportDetailsTable As DataTable = CType(Database, GenericDatabase).OpenDataTable(strSQL, Nothing)
+        Dim AutoImportDetailsTable As DataTable = Database.OpenDataTable(strSQL, Nothing)
         If AutoImportDetailsTable.Rows.Count > 0 Then
             ' A null column becomes an empty string, so a later access does not query again.
             m_XMLString = RemoveDBNullsFromString(AutoImportDetailsTable.Rows(0)("XMLString"), "")

@@ -86,7 +86,7 @@ Partial Public Class DatabaseImage
   Private Sub ReadImageFileFromDatabase()
     ' Quotes in the ID are doubled so it stays inside the SQL literal.
     Dim sql = "SELECT ImageFile FROM Images WHERE ImageGUID = '" & ID.ToString.Replace("'", "''") & "'"
-    Dim DT As DataTable = CType(Database, GenericDatabase).OpenDataTable(sql, Nothing)
+    Dim DT As DataTable = Database.OpenDataTable(sql, Nothing)
     If DT.Rows.Count > 0 Then  ' don't throw an error. youd have to verify that ID is found in all cases.
       ImageFile = CType(DT.Rows(0)("ImageFile"), Byte())
     Else

@@ -271,7 +271,7 @@ Partial Public Class DatabaseProductionProfile
                     ' NB MATHS
                     ' Total production over period starting at t0 - Cum(t0) and ending at t1 is cum(t1) - cum(t0)
                     ' Averaged daily rate = (cum(t1) - cum(t0))/(t1-t0)
-                    Return (Cumulative(IndexOfEnd) - Cumulative(IndexOfStart)) / CDbl((ParentProfile.Dates(IndexOfEnd) - ParentProfile.Dates(IndexOfStart)).TotalDays)
+                    Return (Cumulative(IndexOfEnd) - Cumulative(IndexOfStart)) / (ParentProfile.Dates(IndexOfEnd) - ParentProfile.Dates(IndexOfStart)).TotalDays
                 Else
                     'Averaged daily rate is simply a weighted average that takes into account the possibility that the intervals between cumulative dates may differ
                     Dim SubIntervalRate As Double
@@ -282,7 +282,7 @@ Partial Public Class DatabaseProductionProfile
                     ' This stops at IndexOfEnd - 1 because the rate at Index covers the span up to
                     ' Index + 1.
                     For Index = IndexOfStart To IndexOfEnd - 1
-                        SubIntervalDurationInQuestion = CDbl((ParentProfile.Dates(Index + 1) - ParentProfile.Dates(Index)).TotalDays)
+                        SubIntervalDurationInQuestion = (ParentProfile.Dates(Index + 1) - ParentProfile.Dates(Index)).TotalDays
                         SubIntervalRate = RatePerCalendarDay(Index)
                         TotalWeightedRate += SubIntervalRate * SubIntervalDurationInQuestion
                         SumOfSubIntervalDurations += SubIntervalDurationInQuestion
@@ -313,7 +313,7 @@ Partial Public Class DatabaseProductionProfile
                         ' NB MATHS
                         ' total production starting at t0 - Cum(t0) and ending at t1 is cum(t1) - cum(t0)
                         ' Averaged daily rate = (cum(t1) - cum(t0))/(t1-t0)
-                        RatePerCalendarDay = (Cumulative(Index + 1) - Cumulative(Index)) / CDbl((ParentProfile.Dates(Index + 1) - ParentProfile.Dates(Index)).TotalDays)
+                        RatePerCalendarDay = (Cumulative(Index + 1) - Cumulative(Index)) / (ParentProfile.Dates(Index + 1) - ParentProfile.Dates(Index)).TotalDays
                     End If
                 Else
                     RatePerCalendarDay = m_RatePerCalendarDay(Index)

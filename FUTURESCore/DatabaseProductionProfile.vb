@@ -189,8 +189,8 @@ Partial Public Class DatabaseProductionProfile
 	Public ReadOnly Property WellInformation_NodeName() As String
 		Get
 			Dim WellInParentModel As Well = EntityAsWellInParentModel
-			' ParentNode is cast so that its Name can be read as a forecast-profile entity.
-			If WellInParentModel Is Nothing = False Then Return CType(WellInParentModel.ParentNode, EntityInModelWithForecastProfile).Name
+			' ParentNode is a Node, so its Name is that of a forecast-profile entity.
+			If WellInParentModel Is Nothing = False Then Return WellInParentModel.ParentNode.Name
 			Return m_WellInformation_NodeName
 		End Get
 	End Property

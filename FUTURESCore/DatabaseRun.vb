@@ -84,7 +84,7 @@ Public Class DatabaseRun
                 m_CategorisationLookup = New Dictionary(Of String, String)
                 If RunType = RunTypes.Model Then
                     Dim sql As String = $"SELECT Name, ParentCategorisationName FROM Categories WHERE Run = '{ID}'"
-                    Dim table As DataTable = CType(Database, GenericDatabase).OpenDataTable(sql)
+                    Dim table As DataTable = Database.OpenDataTable(sql)
                     For Each row As DataRow In table.Rows
                         m_CategorisationLookup.Add(CStr(row("Name")), CStr(row("ParentCategorisationName")))
                     Next
@@ -101,7 +101,7 @@ Public Class DatabaseRun
                 m_Categorisations = New List(Of String)
                 If RunType = RunTypes.Model Then
                     Dim sql As String = $"SELECT Name FROM Categorisations WHERE Run = '{ID}' ORDER BY NAME"
-                    Dim table As DataTable = CType(Database, GenericDatabase).OpenDataTable(sql)
+                    Dim table As DataTable = Database.OpenDataTable(sql)
                     For Each row As DataRow In table.Rows
                         m_Categorisations.Add(CStr(row("Name")))
                     Next
@@ -270,7 +270,7 @@ Public Class DatabaseRun
     Public Shared Function EntryInRunsTableCompleted(InDatabase As FUTUREDatabase, IdOfRun As String) As Boolean
         If InDatabase.BackgroundSqlThreadsToBeUsed = False Then Return True
         Dim sql As String = $"SELECT Count(Run) as CountOfRun FROM Runs WHERE Run = '{IdOfRun}'"
-        Dim table As System.Data.DataTable = CType(InDatabase, GenericDatabase).OpenDataTable(sql)
+        Dim table As System.Data.DataTable = InDatabase.OpenDataTable(sql)
         Dim countOfRecords As Integer = table.Rows(0).Item(0)
         If countOfRecords > 0 Then Return True
         Return False
@@ -1082,11 +1082,11 @@ Public Class DatabaseRun
                         End If
                     Next
                     Dim PreviousCommand As String = "SELECT DISTINCT Name FROM CumulativesandPressures WHERE Run = '" & ID & "'"
-                    Dim PreviousTable As DataTable = CType(Database, GenericDatabase).OpenDataTable(PreviousCommand)
+                    Dim PreviousTable As DataTable = Database.OpenDataTable(PreviousCommand)
                     Dim SetupDone As Boolean = False
                     For Each PreviousRow As DataRow In PreviousTable.Rows
                         Dim PreviousID As String = CStr(PreviousRow(0))
-                        OldDatatable = CType(Database, GenericDatabase).OpenDataTable(OldCommand & " AND " & "Name" & " = " & Database.FormatValueForSQL(PreviousID, FutureDataType.ftString))
+                        OldDatatable = Database.OpenDataTable(OldCommand & " AND " & "Name" & " = " & Database.FormatValueForSQL(PreviousID, FutureDataType.ftString))
                         If OldDatatable.Rows.Count > 0 Then
                             Dim NameOfOldColumn As String
                             If SetupDone = False Then
@@ -1150,7 +1150,7 @@ Public Class DatabaseRun
                         End If
                     Next
 
-                    OldDatatable = CType(Database, GenericDatabase).OpenDataTable(OldCommand)
+                    OldDatatable = Database.OpenDataTable(OldCommand)
                     If OldDatatable.Rows.Count > 0 Then
                         Dim NameOfOldColumn As String
                         ReDim PreviousMemberOriginalDatabaseColumns(OldDatatable.Columns.Count - 1)
@@ -1233,7 +1233,7 @@ Public Class DatabaseRun
 
                 'Copy GUINetwork backgrounds
                 OldCommand = "SELECT DISTINCT BackgroundImageGuid From GUINetworks WHERE Run = '" & ID & "'"
-                OldDatatable = CType(Database, GenericDatabase).OpenDataTable(OldCommand)
+                OldDatatable = Database.OpenDataTable(OldCommand)
                 For Each row As DataRow In OldDatatable.Rows
                     Dim ImageId As String = RemoveDBNullsFromString(row.Item("BackgroundImageGuid"), Guid.Empty.ToString)
                     If ImageId <> Guid.Empty.ToString Then
@@ -1248,7 +1248,7 @@ Public Class DatabaseRun
 
             'Excel based output 
             OldCommand = "SELECT DISTINCT DbSpreadsheetID From SpreadsheetCalculations WHERE Run = '" & ID & "'"
-            OldDatatable = CType(Database, GenericDatabase).OpenDataTable(OldCommand)
+            OldDatatable = Database.OpenDataTable(OldCommand)
             For Each row As DataRow In OldDatatable.Rows
                 Dim SpreadsheetId As String = RemoveDBNullsFromString(row.Item("DbSpreadsheetID"), Guid.Empty.ToString)
                 If SpreadsheetId <> Guid.Empty.ToString Then
@@ -1269,7 +1269,7 @@ Public Class DatabaseRun
                 OldCommand = $"SELECT DISTINCT TubingName AS PipelineID From GUIWells WHERE Run = '{ID}' " &
                     $"UNION SELECT DISTINCT PipelineTableEntity AS PipelineID From GUIPlatforms WHERE Run = '{ID}' " &
                     $"UNION SELECT DISTINCT PipelineTable AS PipelineID From GUIPlannedChanges WHERE Run = '{ID}'"
-                OldDatatable = CType(Database, GenericDatabase).OpenDataTable(OldCommand)
+                OldDatatable = Database.OpenDataTable(OldCommand)
                 For Each row As DataRow In OldDatatable.Rows
                     Dim PipelineId As String = RemoveDBNullsFromString(row.Item("PipelineID"))
                     Dim pipe As DatabasePipeline = Database.DatabasePipelineFromId(PipelineId)

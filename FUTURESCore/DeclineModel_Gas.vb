@@ -573,7 +573,7 @@ Public Class DeclineModel_Gas
         ' Nothing needs honouring, so this counts as success. OmitChecks also skips honouring and
         ' reports success.
         If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return True
-        If CType(Me.ParentModel.ParentMsEntity, EntityInModel).ParentModel.OmitChecks Then Return True
+        If Me.ParentModel.ParentMsEntity.ParentModel.OmitChecks Then Return True
         ' A missing prior profile, or an anchor at or beyond TechnicalUR, returns False and leaves
         ' the trend unchanged. The option setter uses False to restore the previous option.
         Dim CumAtPointThatCgrWgrStartHonours As Double = CumProdGasAtPointThatCgrWgrStartHonours()
@@ -645,7 +645,7 @@ Public Class DeclineModel_Gas
         ' see Cgr function above for imp comments..
         Dim Wgr_AtPointThatPredStartHonours As Double
         If Me.CgrWgrStartOption = ParameterSpecification.UserSpecified Then Return True
-        If CType(Me.ParentModel.ParentMsEntity, EntityInModel).ParentModel.OmitChecks Then Return True
+        If Me.ParentModel.ParentMsEntity.ParentModel.OmitChecks Then Return True
         Dim CumAtPointThatCgrWgrStartHonours As Double = CumProdGasAtPointThatCgrWgrStartHonours()
         ' if no Well test, get out
         If Double.IsNaN(CumAtPointThatCgrWgrStartHonours) Then Return False

@@ -190,7 +190,7 @@ GetOut:
                 If Math.Abs(Qlast) = 0 Or Double.IsNaN(Qlast) Then Qlast = .TotalGas.RatePerProductionDay(0) - .LiftGas.RatePerProductionDay(0)
             End If
             If CumQ < Qlast Then
-                If CType(Me.ParentModel.ParentMsEntity, EntityInModel).ParentModel.UseProdPerCalDayInDeclineChart Then Qlast = CumQ / Me.ParentModel.Uptime
+                If Me.ParentModel.ParentMsEntity.ParentModel.UseProdPerCalDayInDeclineChart Then Qlast = CumQ / Me.ParentModel.Uptime
             End If
             ' This catches zero, negatives and NaN, so a non-positive rate is never returned.
             If Not (Qlast > 0) Then Qlast = 0.001
@@ -435,7 +435,7 @@ NonPositiveRate:
                 PhaseName = "OIL"
                 ' Only the exact string "Metric" selects metric units; anything else gives field
                 ' units.
-                If CType(ParentModel.ParentMsEntity, EntityInModel).ParentModel.Units = "Metric" Then
+                If ParentModel.ParentMsEntity.ParentModel.Units = "Metric" Then
                     StbPerDay = " m³/d"
                     StbRemaining = " MM m³"
                     ' Cubic metres per barrel. The gas factor below is cubic metres per cubic
@@ -448,7 +448,7 @@ NonPositiveRate:
                 End If
             Else
                 PhaseName = "GAS"
-                If CType(ParentModel.ParentMsEntity, EntityInModel).ParentModel.Units = "Metric" Then
+                If ParentModel.ParentMsEntity.ParentModel.Units = "Metric" Then
                     StbPerDay = " km³/d"
                     StbRemaining = " B sm³"
                     AmountOfPhaseInMetricUnits = ftKSCFtoKM3

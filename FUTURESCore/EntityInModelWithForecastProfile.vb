@@ -1410,8 +1410,8 @@ Public MustInherit Class EntityInModelWithForecastProfile
             ' One membership row is submitted per weighted node. Run and NodeOrGroup are set once
             ' and reused for every row.
             For Each Node_Weightpair As KeyValuePair(Of Node, DoubleFluidSet) In WeightedNodesForHistoricals.InternalDictionary
-                ' Each key must be an EntityInModelWithForecastProfile for this cast to succeed.
-                .ChangeValue("Well", DirectCast(Node_Weightpair.Key, EntityInModelWithForecastProfile).Name)
+                ' Each key is a Node, and its Name is written as the well.
+                .ChangeValue("Well", Node_Weightpair.Key.Name)
                 .ChangeValue("ShareOfOil", Node_Weightpair.Value.Oil)
                 .ChangeValue("ShareOfGas", Node_Weightpair.Value.ProducedGas)
                 .ChangeValue("ShareOfTotalGas", Node_Weightpair.Value.TotalGas)

@@ -446,7 +446,7 @@ Partial Public Class ForecastRun
                     Dim nodeResidual As Double = aNode.PressureResidual
                     If nodeResidual > aNode.ForecastProperties.MaxPressureResidual Then
                         highResidualCount += 1
-                        currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
+                        currentReportText = currentReportText & "'" & aNode.Name & "' (" &
                         ConversionUtilities.Round_Value(nodeResidual).ToString("G4") & " psi); "
                     End If
                 End If
@@ -456,25 +456,25 @@ Partial Public Class ForecastRun
                     ' Pressure residuals use each node's own MaxPressureResidual.
                     If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
-                        currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
+                        currentReportText = currentReportText & "'" & aNode.Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " CO2 fraction split); "
                     End If
                     splitResidual = aNode.SplitH2SFractionResidual()
                     If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
-                        currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
+                        currentReportText = currentReportText & "'" & aNode.Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " H2S fraction split); "
                     End If
                     splitResidual = aNode.SplitProdGasFractionResidual()
                     If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
-                        currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
+                        currentReportText = currentReportText & "'" & aNode.Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " ProdGas fraction split); "
                     End If
                     splitResidual = aNode.SplitSingleVariableFractionResidual()
                     If splitResidual > MaxSplitFractionResidual Then
                         highResidualCount += 1
-                        currentReportText = currentReportText & "'" & DirectCast(aNode, EntityInModelWithForecastProfile).Name & "' (" &
+                        currentReportText = currentReportText & "'" & aNode.Name & "' (" &
                         ConversionUtilities.Round_Value(splitResidual).ToString("G4") & " Single Variable fraction split); "
                     End If
                 End If

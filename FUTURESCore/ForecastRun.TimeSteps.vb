@@ -220,7 +220,7 @@ Partial Public Class ForecastRun
             Do While ExportsToDo.Count > 0
                 Dim FirstExport As SpreadsheetExport = ExportsToDo(0)
                 ExportsToDo.RemoveAt(0)
-                Dim NewCalculation As New SpreadsheetCalculation(Me, "FUTURE-generated Spreadsheet Calculation for " & DirectCast(FirstExport, EntityInModel).Name & " etc " & Now.ToShortTimeString)
+                Dim NewCalculation As New SpreadsheetCalculation(Me, "FUTURE-generated Spreadsheet Calculation for " & FirstExport.Name & " etc " & Now.ToShortTimeString)
                 NewCalculations.Add(NewCalculation)
                 FirstExport.ParentCalculation = NewCalculation
                 With NewCalculation

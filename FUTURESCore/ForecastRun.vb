@@ -412,7 +412,7 @@ Partial Public Class ForecastRun
 
         For Each SourceProjectGroup As ProjectGroup In Me.ParentModel.ProjectGroups
 
-            Dim projectGroup As New ProjectGroup(DirectCast(Me, Model), SourceProjectGroup.Name)
+            Dim projectGroup As New ProjectGroup(Me, SourceProjectGroup.Name)
 
             SourceProjectGroup.CopySettingsTo(projectGroup)
 
@@ -420,7 +420,7 @@ Partial Public Class ForecastRun
 
 
         For Each SourceProject As Project In Me.ParentModel.Projects
-            Dim project As New Project(DirectCast(Me, Model), SourceProject.Name)
+            Dim project As New Project(Me, SourceProject.Name)
 
             SourceProject.CopySettingsTo(project)
 
@@ -429,14 +429,14 @@ Partial Public Class ForecastRun
 
         For Each sourceActivityGroup As ActivityGroup In Me.ParentModel.ActivityGroups
 
-            Dim activityGroup As New ActivityGroup(DirectCast(Me, Model), sourceActivityGroup.Name)
+            Dim activityGroup As New ActivityGroup(Me, sourceActivityGroup.Name)
 
             sourceActivityGroup.CopySettingsTo(activityGroup)
 
         Next
 
         For Each SourceCategorisation As Categorisation In Me.ParentModel.Categorisations
-            Dim Categorisation As New Categorisation(DirectCast(Me, Model), SourceCategorisation.Name)
+            Dim Categorisation As New Categorisation(Me, SourceCategorisation.Name)
             SourceCategorisation.CopySettingsTo(Categorisation)
 
             For Each sourceCategory As Category In SourceCategorisation.Categories
@@ -446,7 +446,7 @@ Partial Public Class ForecastRun
 
 
         For Each SourceHCField As HCField In Me.ParentModel.HCFields
-            Dim field As New HCField(DirectCast(Me, Model), SourceHCField.Name)
+            Dim field As New HCField(Me, SourceHCField.Name)
             SourceHCField.CopySettingsTo(field)
 
 
@@ -454,14 +454,14 @@ Partial Public Class ForecastRun
 
         For Each SourceReservoir As Reservoir In Me.ParentModel.Reservoirs
 
-            Dim reservoir As New Reservoir(DirectCast(Me, Model), SourceReservoir.Name)
+            Dim reservoir As New Reservoir(Me, SourceReservoir.Name)
             SourceReservoir.CopySettingsTo(reservoir)
             If SourceReservoir.HCField IsNot Nothing Then reservoir.HCField = HCFieldFoundFromName(SourceReservoir.HCField.Name, False)
         Next
 
         For Each SourceNetwork As Network In Me.ParentModel.GetNetworksWithProductionFirst
 
-            Dim network As New Network(DirectCast(Me, Model), SourceNetwork.Name, SourceNetwork.NetworkType)
+            Dim network As New Network(Me, SourceNetwork.Name, SourceNetwork.NetworkType)
 
             ' The head node exists before settings and related entities are copied into the
             ' network.
@@ -471,7 +471,7 @@ Partial Public Class ForecastRun
         Next
 
         For Each SourceConnector As Connector In Me.ParentModel.Connectors
-            Dim connector As New Connector(DirectCast(Me, Model), SourceConnector.Name)
+            Dim connector As New Connector(Me, SourceConnector.Name)
             SourceConnector.CopySettingsTo(connector)
         Next
 
@@ -499,12 +499,12 @@ Partial Public Class ForecastRun
         Next
 
         For Each SourceWorkSequence In Me.ParentModel.WorkSequences
-            Dim workSequence As New WorkSequence(DirectCast(Me, Model), SourceWorkSequence.Name, False)
+            Dim workSequence As New WorkSequence(Me, SourceWorkSequence.Name, False)
             SourceWorkSequence.CopySettingsTo(workSequence)
         Next
 
         For Each SourceReportingGroup In Me.ParentModel.ReportingGroups
-            Dim reportingGroup As New ReportingGroup(DirectCast(Me, Model), SourceReportingGroup.Name)
+            Dim reportingGroup As New ReportingGroup(Me, SourceReportingGroup.Name)
             SourceReportingGroup.CopySettingsTo(reportingGroup)
         Next
 
@@ -514,7 +514,7 @@ Partial Public Class ForecastRun
             ' Only curbs with no NodeForModification are created here.
             If SourceCurb.NodeForModification Is Nothing Then
                 Dim Curb As Curb
-                Curb = New Curb(DirectCast(Me, Model), SourceCurb.Name)
+                Curb = New Curb(Me, SourceCurb.Name)
                 SourceCurb.CopySettingsTo(Curb)
                 ' Re-pointed by name so that the curb refers to this run's entity and not to the
                 ' parent model's.
@@ -523,12 +523,12 @@ Partial Public Class ForecastRun
         Next
 
         For Each SourceInterTankFlow As InterTankFlow In Me.ParentModel.InterTankFlows
-            Dim ITF As New InterTankFlow(DirectCast(Me, Model), SourceInterTankFlow.Name)
+            Dim ITF As New InterTankFlow(Me, SourceInterTankFlow.Name)
             SourceInterTankFlow.CopySettingsTo(ITF)
         Next
 
         For Each sourceSpreadsheet As SpreadsheetCalculation In Me.ParentModel.SpreadsheetCalculations
-            Dim spreadsheet As New SpreadsheetCalculation(DirectCast(Me, Model), sourceSpreadsheet.Name)
+            Dim spreadsheet As New SpreadsheetCalculation(Me, sourceSpreadsheet.Name)
             sourceSpreadsheet.CopySettingsTo(spreadsheet)
 
             For Each SourceInput As SpreadsheetInput In sourceSpreadsheet.SpreadsheetInputOrExports

@@ -307,7 +307,7 @@ Partial Public Class Model
         ' Nothing ID becomes an empty string.
         Dim SQLSt As String = "SELECT Category, Entity FROM CategoryMembership WHERE  Run = '" & If(DatabaseRunOpenedFromID, "").Replace("'", "''") & "' ORDER BY Category"
 
-        m_DataTableOfAllCategoryMembers = CType(Database, GenericDatabase).OpenDataTable(SQLSt, Nothing)
+        m_DataTableOfAllCategoryMembers = Database.OpenDataTable(SQLSt, Nothing)
 
     End Sub
 
@@ -450,8 +450,8 @@ Partial Public Class Model
                                 ' name may come out in any order.
                                 Dim result As Integer = x.Generation.CompareTo(y.Generation)
                                 If result = 0 Then
-                                    result = String.Compare(CType(x, EntityInModelWithForecastProfile).Name,
-                                                            CType(y, EntityInModelWithForecastProfile).Name,
+                                    result = String.Compare(x.Name,
+                                                            y.Name,
                                                             StringComparison.CurrentCultureIgnoreCase)
                                 End If
                                 Return result
@@ -533,7 +533,7 @@ Partial Public Class Model
         'Since the table data may also be used for network flow modelling in stochastic scenarios, the table data should be read before the forecast scenario threads are started
         For Each Reservoir In Reservoirs
             For Each ReservoirWell In Reservoir.WellSegments
-                For Each WellScenario In CType(ReservoirWell, Well).ScenarioEntities
+                For Each WellScenario In ReservoirWell.ScenarioEntities
                     Dim WS As WellProperties = CType(WellScenario, WellProperties)
                     If WS.ProductionModel.ProductionModelType = ProductionModel.ProductionModelTypes.Table And WS.ProductionModel.TableIsAdjustable = False Then
                         Try

@@ -310,7 +310,7 @@ Partial Public Class Model
 
         ' The column stores the negation of UseProjectGroupsOverriding. WritePropertiesToDatabase
         ' inverts it the same way, so change both together.
-        UseProjectGroupsOverriding = Not CBool(RemoveDBNullsFromBoolean(RS.Fields("HideProjGpOverriding").Value, False))
+        UseProjectGroupsOverriding = Not RemoveDBNullsFromBoolean(RS.Fields("HideProjGpOverriding").Value, False)
         VariantSalesFlag = RemoveDBNullsFromBoolean(RS.Fields("VariantSalesFlag").Value, False)
 
         ' An unknown or null rule falls back to public access. The same applies to the write rule
@@ -385,7 +385,7 @@ Partial Public Class Model
             .AddField("UseCompressedProfiles", UseCompressedProfiles, FutureDataType.ftBoolean)
             .AddField("AlwaysProduceAtTableRates", PrimaryWellControlIsAlwaysProdModelRates, FutureDataType.ftBoolean)
 
-            .AddField("HideProjGpOverriding", Not CBool(UseProjectGroupsOverriding), FutureDataType.ftBoolean)
+            .AddField("HideProjGpOverriding", Not UseProjectGroupsOverriding, FutureDataType.ftBoolean)
             .AddField("AT_LinearInterpInLiquid", AdjTableLinearInterpolationInLiquid, FutureDataType.ftBoolean)
 
             .AddField("DisableInteractiveDecline_b", DisableInteractiveDecline_b, FutureDataType.ftBoolean)

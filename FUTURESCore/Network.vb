@@ -409,7 +409,7 @@ Public Class Network : Inherits EntityInModel : Implements IEntityWithMapGUI
             Dim NC As New Node(ParentModel, Name & " head node", True)
             SetHeadNode(NC)
             'next line ensures the head node is both the Node which supplies the first stage of lift gas and it is also where the 'lift gas constraint is applied
-            For Each NPScenario As NodeProperties In DirectCast(NC.ScenarioEntities, List(Of EntityInScenario))
+            For Each NPScenario As NodeProperties In NC.ScenarioEntities
                 NPScenario.IsLiftGasSupply = True
             Next
             'Note automatically names head node to: Name & " head node"

@@ -455,7 +455,7 @@ Partial Public Class Node
         If CutOrCopy = CutCopyStates.ftCut And Me.ParentModel Is AnotherNode.ParentModel Then
             'Do not create a new paste
             Me.ParentNode = AnotherNode
-            Me.PictogramProps.UpdateCoordinates(CSng(Me.LeftCoordinate + X_Offset), CSng(Me.TopCoordinate + Y_Offset), True)
+            Me.PictogramProps.UpdateCoordinates(Me.LeftCoordinate + X_Offset, Me.TopCoordinate + Y_Offset, True)
         Else
             Dim ThisNodeNewName As String = Me.Name
             Dim AnotherNodesEquivalentNode As Node
@@ -510,7 +510,7 @@ Partial Public Class Node
             If IsNewNode Then
                 ' Only non-base nodes get pasted coordinates.
                 If Not Me.NodeTypeIsBase Then _
-                    ThisNodePasteCopy.PictogramProps.UpdateCoordinates(CSng(Me.LeftCoordinate + X_Offset), CSng(Me.TopCoordinate + Y_Offset), True)
+                    ThisNodePasteCopy.PictogramProps.UpdateCoordinates(Me.LeftCoordinate + X_Offset, Me.TopCoordinate + Y_Offset, True)
             End If
 
 

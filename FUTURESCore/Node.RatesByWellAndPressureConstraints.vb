@@ -373,7 +373,7 @@ Partial Public Class Node
     Protected ReadOnly Property OilTermForManifoldExpression As LinearExpression
         Get
             'not part of optimization but for output report
-            Dim CalculatedExpression As New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - oil for manifold",
+            Dim CalculatedExpression As New LinearExpression(Me.Name & " - oil for manifold",
                                                             dBhp_dOil * FactorToConvertRatesFromCalDayWithMultiplierToOpDayWithoutMultiplier,
                                                             RateToFromParentExpressions.Oil)
             Return CalculatedExpression
@@ -383,7 +383,7 @@ Partial Public Class Node
     Protected ReadOnly Property WaterTermForManifoldExpression As LinearExpression
         Get
             'not part of optimization but for output report
-            Dim CalculatedExpression As New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - water for manifold")
+            Dim CalculatedExpression As New LinearExpression(Me.Name & " - water for manifold")
             ' For network types other than production and water injection the expression is left
             ' with no terms.
             Select Case ParentNetwork.NetworkType
@@ -400,7 +400,7 @@ Partial Public Class Node
 
     Protected Overridable ReadOnly Property GasTermForManifoldExpression As LinearExpression
         Get
-            Dim CalculatedExpression As New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - gas for manifold")
+            Dim CalculatedExpression As New LinearExpression(Me.Name & " - gas for manifold")
             ' Lift gas is taken out of the total-gas term here because, with a VFP table,
             ' SetUpPressureExpressionsForNonBaseNode adds it back separately through the
             ' dBhp_dLiftGas gradients. Keeping it in both places would count it twice in the
@@ -494,13 +494,13 @@ Partial Public Class Node
             Exit Sub
         End If
         Dim PipelineEndExpression As LinearExpression
-        PipelineEndPressureExpression = New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - PipelineEnd pressure")
+        PipelineEndPressureExpression = New LinearExpression(Me.Name & " - PipelineEnd pressure")
         PipelineEndPressureExpression.AddVariable(1, m_ThpGVar)
         PipelineEndPressureExpression.Constant_Set(ATMOSPHERIC_PRESSURE)
         ' With turndown, the manifold pressure is built on the THP at full pump or compressor
         ' operation. PipelineEndPressureExpression is still built and used by the constraints.
         If ForecastProperties.IsPressureCalcWithTurndown Then
-            PipelineEndPressureWithoutTurndownExpression = New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - PipelineEnd pressure at 100% pump/compressor operation")
+            PipelineEndPressureWithoutTurndownExpression = New LinearExpression(Me.Name & " - PipelineEnd pressure at 100% pump/compressor operation")
             PipelineEndPressureWithoutTurndownExpression.AddVariable(1, m_ThpGwithoutTurndown)
             PipelineEndPressureWithoutTurndownExpression.Constant_Set(ATMOSPHERIC_PRESSURE)
             PipelineEndExpression = PipelineEndPressureWithoutTurndownExpression
@@ -508,7 +508,7 @@ Partial Public Class Node
             PipelineEndExpression = PipelineEndPressureExpression
         End If
         'Manifold pressure
-        m_ManifoldPressureLinearExpression = New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " pressure at manifold (BHP)")
+        m_ManifoldPressureLinearExpression = New LinearExpression(Me.Name & " pressure at manifold (BHP)")
         With m_ManifoldPressureLinearExpression
             ' Same structure as the instantaneous approximation: THP gradient times the pipeline
             ' end pressure, plus the rate terms and BhpConstant.
@@ -553,7 +553,7 @@ Partial Public Class Node
     ''' </summary>
     ''' <remarks>Fuel gas is not yet included (it would have to be allocated to shared import wells, for example)</remarks>
     Public Overridable Function GetObjectiveFunctionTerm() As LinearExpression
-        Dim CalculatedExpression As New LinearExpression(DirectCast(Me, EntityInModelWithForecastProfile).Name & " - objective function term")
+        Dim CalculatedExpression As New LinearExpression(Me.Name & " - objective function term")
         With ForecastProperties
             ' Only a sales point earns fluid value. GHG and power enter as costs with a negative
             ' sign.
@@ -571,7 +571,7 @@ Partial Public Class Node
                     ' 12345 gives about 0.998765, so flow to the step parent is valued about 0.12%
                     ' below its nominal value. IDs must stay below 9999990 for the factor to
                     ' remain positive.
-                    Dim BitToSubtractIdBeforeFullCalculation As Double = 1 - FUTUREApplication.Instance.NameToID(DirectCast(Me, EntityInModelWithForecastProfile).Name) / 9999990.0
+                    Dim BitToSubtractIdBeforeFullCalculation As Double = 1 - FUTUREApplication.Instance.NameToID(Me.Name) / 9999990.0
                     'Give objective a small penalty equal to the parent ID of this node as a fraction of the maximum allowable ID of the parent.  (This is pretty hacky...)
                     'This encourages use of 'tertiary' parents only if they add to production or help with constraints.  
                     'It assumes that all secondary children have lower IDs than their secondary parents, which should be the case if they are entered in the Sdr input file
@@ -629,7 +629,7 @@ Partial Public Class Node
         If Not (ParentNode Is Nothing) AndAlso (ParentNode.IsProducible And ParentNode.ForecastProperties.IsCalculatingPressures) Then
             ParentHasToBeHonoured = True
             Dim ParentConstraint As New Constraint(Me)
-            ParentConstraint.Name = DirectCast(Me, EntityInModelWithForecastProfile).Name & " THP and parent BHP"
+            ParentConstraint.Name = Me.Name & " THP and parent BHP"
             ' Compares this node's pipeline-end pressure with the parent's manifold pressure,
             ' against zero.
             ParentConstraint.ConstraintFunction.AddLinearExpression(1, PipelineEndPressureExpression)
@@ -656,7 +656,7 @@ Partial Public Class Node
         'Set THP to fixed limit if one exists (e.g. for a bean in an input development scenario)
         If Not Double.IsNaN(ForecastProperties.ThpLimit) Then
             Dim ConstraintAtForecastTHP As New Constraint(Me)
-            ConstraintAtForecastTHP.Name = DirectCast(Me, EntityInModelWithForecastProfile).Name & " THP fixed limit"
+            ConstraintAtForecastTHP.Name = Me.Name & " THP fixed limit"
             ConstraintAtForecastTHP.ConstraintFunction.AddLinearExpression(1, PipelineEndPressureExpression)
             ConstraintAtForecastTHP.ValueofConstraint = ForecastProperties.ThpLimit
             ConstraintAtForecastTHP.ConstraintType = ForecastProperties.ThpLimitType
@@ -685,7 +685,7 @@ Partial Public Class Node
         'Setting limit pressure if no other pressure-dependent constraint exists
         If Not (LimitAppliedIsNotLessConstrainingThanNetworkBoundary Or ParentHasToBeHonoured Or StepParentHasToBeHonoured) Then
             Dim ConstraintAtNetworkBoundaryPressure As New Constraint(Me)
-            ConstraintAtNetworkBoundaryPressure.Name = DirectCast(Me, EntityInModelWithForecastProfile).Name & " THP subject to network boundary pressure"
+            ConstraintAtNetworkBoundaryPressure.Name = Me.Name & " THP subject to network boundary pressure"
             ConstraintAtNetworkBoundaryPressure.ConstraintFunction.AddLinearExpression(1, PipelineEndPressureExpression)
             ConstraintAtNetworkBoundaryPressure.ValueofConstraint = ParentNetwork.ForecastProperties.BoundaryPressure
             Select Case ParentNetwork.NetworkType

@@ -223,7 +223,7 @@ Partial Public Class Node
                     ' This compares against the start of the current step, whereas the stored well
                     ' counts use the TimeStepArray date. Only lower nodes contribute, never this
                     ' node itself.
-                    If CDate(subnode.AsWellSegment.ForecastProperties.TerminationDate) <= CDate(ParentModel.MeAsForecastRun.Date_StartOfCurrentTimeStep) Then
+                    If subnode.AsWellSegment.ForecastProperties.TerminationDate <= ParentModel.MeAsForecastRun.Date_StartOfCurrentTimeStep Then
                         If subnode.ForecastProperties.Status = NodeStates.Enabled Or subnode.ForecastProperties.Status = NodeStates.ShutInForCurrentTimestep Then
                             contributionBelow += subnode.AsWellSegment.ForecastProperties.WellCountContribution
                         End If

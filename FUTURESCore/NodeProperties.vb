@@ -1370,7 +1370,7 @@ Public Class NodeProperties : Inherits ActivityProperties
 
     Protected Overrides Sub WritePropertiesToSqlInsertion(ByVal SharedSqlInsertion As SqlInsertion)
         With SharedSqlInsertion
-            .ChangeValue("Node", DirectCast(Node, EntityInModelWithForecastProfile).Name)
+            .ChangeValue("Node", Node.Name)
             .ChangeValue("ReversibleParentFlow", ReversibleParentFlow)
             .ChangeValue("ReversibleStepParentFlow", ReversibleStepParentFlow)
             .ChangeValue("MaxLiquidRate", LiquidConstraint)

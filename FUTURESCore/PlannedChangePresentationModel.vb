@@ -39,9 +39,8 @@ Public Class PlannedChangePresentationModel
             End If
 
             If Not Me.MyPlannedChangeProperties.NewParentNode Is Nothing Then
-                ' The name is read through EntityInModelWithForecastProfile, so the stored
-                ' parent must be of that type for the cast to succeed.
-                Return CType(Me.MyPlannedChangeProperties.NewParentNode, EntityInModelWithForecastProfile).Name
+                ' The stored parent is a Node, so its Name is that of a forecast-profile entity.
+                Return Me.MyPlannedChangeProperties.NewParentNode.Name
             Else
                 ' Blank means no new parent is set, which is different from the "#NA" shown
                 ' for head nodes.
@@ -144,7 +143,7 @@ Public Class PlannedChangePresentationModel
             End If
 
             If Not Me.MyPlannedChangeProperties.NewStepParent Is Nothing Then
-                Return CType(Me.MyPlannedChangeProperties.NewStepParent, EntityInModelWithForecastProfile).Name
+                Return Me.MyPlannedChangeProperties.NewStepParent.Name
             Else
                 Return ""
             End If

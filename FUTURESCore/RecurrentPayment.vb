@@ -38,7 +38,7 @@ Public Class RecurrentPayment
     Friend Overrides Sub ReadPropertiesFromRecordSet(RS As FutureRecordSet, RunID As String, DatabaseToRead As FUTUREDatabase)
         With RS
             Me.Name = CStr(.Fields("PaymentName").Value)
-            Me.ParentNode = CType(Me.ParentModel.NodeFoundFromName(CStr(.Fields("ParentNode").Value), True, True), Node)
+            Me.ParentNode = Me.ParentModel.NodeFoundFromName(CStr(.Fields("ParentNode").Value), True, True)
             ' These null defaults match the field initialiser for CashFlowName. A null currency
             ' becomes "USD", whatever the model currency was.
             Me.CurrencyUnit = Utilities.RemoveDBNullsFromString(.Fields("CurrencyUnit").Value, "USD")

@@ -771,12 +771,12 @@ Public Class Scenario
             Case WorkItem.WorkItemTypes.Change
                 For Each ThisChange As PlannedChange In ParentModel.PlannedChanges
                     Dim ThisChangeProps As PlannedChangeProperties = CType(ThisChange(Me), PlannedChangeProperties)
-                    If DirectCast(ThisChangeProps, ActivityProperties).IsAssignableToWorkSequence Then Return ThisChangeProps
+                    If ThisChangeProps.IsAssignableToWorkSequence Then Return ThisChangeProps
                 Next
             Case WorkItem.WorkItemTypes.Curb
                 For Each ThisCurb As Curb In ParentModel.Curbs
                     Dim ThisCurbProps As CurbProperties = CType(ThisCurb(Me), CurbProperties)
-                    If DirectCast(ThisCurbProps, ActivityProperties).IsAssignableToWorkSequence Then Return ThisCurbProps
+                    If ThisCurbProps.IsAssignableToWorkSequence Then Return ThisCurbProps
                 Next
             Case WorkItem.WorkItemTypes.ActivityGroup
                 For Each ThisGroup As ActivityGroup In ParentModel.ActivityGroups

@@ -651,7 +651,7 @@ Public Class SetOfTimeStepsSpecifications
                     ' they are therefore not equal calendar fractions.
                     Dim StepSize As Double = (m_DatesOfAllSteps(AllStepIndex) - m_DatesOfAllSteps(PreviousAllStepsIndex)).TotalDays / CDbl(NumberOfSubstepsPerPrimaryStep)
                     For SubstepIndex = 1 To NumberOfSubstepsPerPrimaryStep - 1
-                        m_DatesOfAllSteps(PreviousAllStepsIndex + SubstepIndex) = m_DatesOfAllSteps(PreviousAllStepsIndex).AddDays(CDbl(SubstepIndex * StepSize))
+                        m_DatesOfAllSteps(PreviousAllStepsIndex + SubstepIndex) = m_DatesOfAllSteps(PreviousAllStepsIndex).AddDays(SubstepIndex * StepSize)
                     Next
                 End If
 

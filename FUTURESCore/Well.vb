@@ -197,7 +197,7 @@ Partial Public Class Well
     Friend Shared Function CompareByValueMultiplierDescendingThenParentNameThenName(w1 As Well, w2 As Well) As Integer
         Dim n As Integer = w2.ForecastProperties.ValueMultiplier.CompareTo(w1.ForecastProperties.ValueMultiplier)
         If n = 0 Then
-            n = CType(w1.ParentNode, EntityInModel).Name.CompareTo(CType(w2.ParentNode, EntityInModel).Name)
+            n = w1.ParentNode.Name.CompareTo(w2.ParentNode.Name)
             If n = 0 Then
                 n = w1.Name.CompareTo(w2.Name)
             End If
@@ -3614,7 +3614,7 @@ Partial Public Class Well
             IncrementalProfile = "Simple"
         End If
         ' Enum.Parse throws on text that is not a member name.
-        m_ProfileType = CType([Enum].Parse(GetType(ProfileTypes), RemoveDBNullsFromString(CType(RS.Fields("ProfileType").Value, Object), IncrementalProfile)), ProfileTypes)
+        m_ProfileType = CType([Enum].Parse(GetType(ProfileTypes), RemoveDBNullsFromString(RS.Fields("ProfileType").Value, IncrementalProfile)), ProfileTypes)
 
         IncrementRecipient = CType([Enum].Parse(GetType(IncrementRecipients), RemoveDBNullsFromString(RS.Fields("IncrementRecipient").Value, "Reservoir")), IncrementRecipients)
         If IncrementRecipient = IncrementRecipients.IndividualWell Then
@@ -3718,7 +3718,7 @@ Partial Public Class Well
             .ChangeValue("OmitFromImpactReport", OmitFromImpactReport)
             .ChangeValue("Reservoir", ParentReservoir.Name)
             .ChangeValue("Network", ParentNetwork.Name)
-            .ChangeValue("Parent", CType(ParentNode, EntityInModel).Name)
+            .ChangeValue("Parent", ParentNode.Name)
             .ChangeValue("InStochasticReserves", InStochasticReserves)
             .ChangeValue("InStochasticRates", InStochasticRates)
 
@@ -3746,19 +3746,19 @@ Partial Public Class Well
             .ChangeValue("DBfromWhichHistCumsRead", IdOfSpectrefromWhichHistCumsRead)
             .ChangeValue("DateOnProduction", DateOfFirstHistoricals)
             If Project IsNot Nothing Then
-                .ChangeValue("Project", CType(Project, EntityInModel).Name)
+                .ChangeValue("Project", Project.Name)
             Else
                 .ChangeValue("Project", Nothing)
             End If
             If ProjectGroupOverriding IsNot Nothing Then
-                .ChangeValue("ProjectGroupOverriding", CType(ProjectGroupOverriding, EntityInModel).Name)
+                .ChangeValue("ProjectGroupOverriding", ProjectGroupOverriding.Name)
             Else
                 .ChangeValue("ProjectGroupOverriding", Nothing)
             End If
             .ChangeValue("CurrencyUnit", CurrencyUnit)
             .ChangeValue("CashFlow", CashFlowName)
             If ActivityGroup IsNot Nothing Then
-                .ChangeValue("ActivityGroup", CType(ActivityGroup, EntityInModel).Name)
+                .ChangeValue("ActivityGroup", ActivityGroup.Name)
             Else
                 .ChangeValue("ActivityGroup", Nothing)
             End If
@@ -3876,7 +3876,7 @@ Partial Public Class Well
             Else ' Destination is in a different model
                 ' In another model, the well goes under the node with its parent's name, or
                 ' else the head node of the first network of the same type.
-                Dim DestinationNode As Node = DestinationReservoir.ParentModel.NodeFoundFromName(CType(ParentNode, EntityInModelWithForecastProfile).Name, False, False)
+                Dim DestinationNode As Node = DestinationReservoir.ParentModel.NodeFoundFromName(ParentNode.Name, False, False)
                 If DestinationNode Is Nothing Then
                     For Each DestinationNetwork As Network In DestinationReservoir.ParentModel.Networks
                         If DestinationNetwork.NetworkType = ParentNetwork.NetworkType Then
@@ -3919,7 +3919,7 @@ Partial Public Class Well
             If destinationHcField.ParentModel Is ParentModel Then 'Pasting/cutting to another Field within this models ProductionFacility.
                 Throw New ApplicationException("It is not possible, within the same Model, to paste a Well to a Field. Paste it, instead, to a Node or Reservoir.")
             Else ' Destination is in a different model - paste to the equivalent reservoir in the field or the first reservoir in the destination field.
-                Dim destinationEquivalentNode As Node = destinationHcField.ParentModel.NodeFoundFromName(CType(ParentNode, EntityInModelWithForecastProfile).Name, False, False)
+                Dim destinationEquivalentNode As Node = destinationHcField.ParentModel.NodeFoundFromName(ParentNode.Name, False, False)
 
                 If destinationEquivalentNode Is Nothing Then
                     For Each DestinationNetwork As Network In destinationHcField.ParentModel.Networks
@@ -3935,7 +3935,7 @@ Partial Public Class Well
                 ' If no same-named reservoir is found in this field, the field's first
                 ' reservoir is used.
                 If destinationEquivalentReservoir Is Nothing OrElse destinationEquivalentReservoir.HCField IsNot destinationHcField Then
-                    If destinationHcField.Reservoirs.Count < 1 Then Throw New ApplicationException("Cannot paste well to Field '" & CType(destinationHcField, EntityInModelWithForecastProfile).Name & "' since the Field has no Reservoirs defined.")
+                    If destinationHcField.Reservoirs.Count < 1 Then Throw New ApplicationException("Cannot paste well to Field '" & destinationHcField.Name & "' since the Field has no Reservoirs defined.")
                     destinationEquivalentReservoir = destinationHcField.Reservoirs(0)
                 End If
 
@@ -3966,14 +3966,14 @@ Partial Public Class Well
         ElseIf Destination.GetType Is GetType(Project) Then
             Dim DestinationProject As Project = CType(Destination, Project)
 
-            If CType(DestinationProject, EntityInModel).ParentModel Is ParentModel Then 'Pasting/cutting to another project within this models ProductionFacility
+            If DestinationProject.ParentModel Is ParentModel Then 'Pasting/cutting to another project within this models ProductionFacility
                 If CutOrCopy = CutCopyStates.ftCut Then
                     Dim TemplateEdit As New UserEdit(Me, Parent_Edit)
                     Me.Project = DestinationProject
                 Else
 
                     Dim NewEntityName As String = Name
-                    CType(DestinationProject, EntityInModel).ParentModel.NameCheck(NewEntityName, Nothing, True)
+                    DestinationProject.ParentModel.NameCheck(NewEntityName, Nothing, True)
                     Dim newWellSegment As New Well(ParentNode, ParentReservoir, NewEntityName)
                     CopySettingsAndRelatedEntitiesTo(newWellSegment)
                     newWellSegment.Project = DestinationProject
@@ -3982,9 +3982,9 @@ Partial Public Class Well
                     TemplateEdit.NewlyCreatedEntityFlag = True
                 End If
             Else ' Destination is in a different model
-                Dim destinationEquivalentNode As Node = CType(DestinationProject, EntityInModel).ParentModel.NodeFoundFromName(CType(ParentNode, EntityInModelWithForecastProfile).Name, False, False)
+                Dim destinationEquivalentNode As Node = DestinationProject.ParentModel.NodeFoundFromName(ParentNode.Name, False, False)
                 If destinationEquivalentNode Is Nothing Then
-                    For Each DestinationNetwork As Network In CType(DestinationProject, EntityInModel).ParentModel.Networks
+                    For Each DestinationNetwork As Network In DestinationProject.ParentModel.Networks
                         If DestinationNetwork.NetworkType = ParentNetwork.NetworkType Then
                             destinationEquivalentNode = DestinationNetwork.HeadNode
                             Exit For
@@ -3993,21 +3993,21 @@ Partial Public Class Well
                 End If
                 If destinationEquivalentNode Is Nothing Then Throw New ApplicationException("Unable to paste well '" & Name & "' since there are no suitable networks in the destination run")
 
-                Dim destinationReservoir As Reservoir = CType(DestinationProject, EntityInModel).ParentModel.ReservoirFoundFromName(ParentReservoir.Name, False)
+                Dim destinationReservoir As Reservoir = DestinationProject.ParentModel.ReservoirFoundFromName(ParentReservoir.Name, False)
                 If destinationReservoir Is Nothing Then
                     ' Falls back to the destination model's first reservoir.
-                    destinationReservoir = CType(DestinationProject, EntityInModel).ParentModel.Reservoirs(0)
+                    destinationReservoir = DestinationProject.ParentModel.Reservoirs(0)
                 End If
 
                 Dim newEntityName As String = Name
-                Dim potentialWellSegment As Well = CType(DestinationProject, EntityInModel).ParentModel.WellSegmentFoundFromName(newEntityName, False)
+                Dim potentialWellSegment As Well = DestinationProject.ParentModel.WellSegmentFoundFromName(newEntityName, False)
                 Dim newWellSegment As Well
                 If potentialWellSegment IsNot Nothing Then
                     ' A paste to a project in another model always reuses a same-named well.
                     newWellSegment = potentialWellSegment
                     Dim TemplateEdit As New UserEdit(newWellSegment, Parent_Edit)
                 Else
-                    CType(DestinationProject, EntityInModel).ParentModel.NameCheck(newEntityName, Nothing, True)
+                    DestinationProject.ParentModel.NameCheck(newEntityName, Nothing, True)
                     newWellSegment = New Well(destinationEquivalentNode, destinationReservoir, newEntityName)
                     Dim TemplateEdit As New UserEdit(newWellSegment, Parent_Edit)
                     TemplateEdit.NewlyCreatedEntityFlag = True

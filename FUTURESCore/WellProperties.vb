@@ -1461,7 +1461,7 @@ Public Class WellProperties : Inherits NodeProperties
             .ChangeValue("GasBreakThroughStart", ProductionModel.FGLRmodel.GasBreakThroughStart)
             .ChangeValue("GasOptionWithDecline", ProductionModel.GasOptionWithDecline.ToString)
 
-            .ChangeValue("UR_Gasrate", DirectCast(ProductionModel.GasDeclineModel, DeclineModel_Rate).TechnicalUR)
+            .ChangeValue("UR_Gasrate", ProductionModel.GasDeclineModel.TechnicalUR)
             If ProductionModel.GasDeclineModel.UsePlateau Then
                 .ChangeValue("PlateauFraction_Gasrate", ProductionModel.GasDeclineModel.PlateauFraction)
             Else

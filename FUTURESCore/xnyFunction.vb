@@ -92,7 +92,7 @@ Public Class xnyFunction
         Me.m_nActive = 0
 
         For i As Integer = 0 To Me.m_n - 1
-            Me.N_Xpoints(i) = CInt(UBound(BoundariesInput(i)) + 1)
+            Me.N_Xpoints(i) = UBound(BoundariesInput(i)) + 1
             ' A dimension with a single point is inactive and takes no part in indexing or
             ' interpolation.
             If Me.N_Xpoints(i) > 1 Then Me.m_nActive += 1
