@@ -170,7 +170,7 @@ Public Class AdjustableTable
         Dim CumOilAtStart As Double = Parent.ParentAsSource.CumOilAtPredStart()
         Dim FactorToConvertOutOfOperatingDayVariable, OpDaysInIntervalBeingAdjusted, CumProdDuringAdjInterval As Double
         Dim CumProdToDateAfterInterval As Double
-        Dim tabseg As AdjustableTable.TableSegment, OilRate1, OilRate0 As Double
+        Dim tabseg As AdjustableTable.TableSegment, OilRate0, OilRate1 As Double
         Dim OADateOfLeftPoint(UpperInd), LiquidRateOfLeftPoint(UpperInd) As Double
         ' With zero uptime no operating days pass, so dates cannot be turned into cumulatives and
         ' the drag is ignored.

@@ -293,7 +293,7 @@ Partial Public Class frmMainV2
             End If
 
             Dim myModel As Core.Model = TryCast(sender, Core.Model)
-            ' Only a Run supplies a LongName. Any other sender, or a blank name, shows "Model".
+            ' Only a Model sender supplies a LongName. Any other sender, or a blank name, shows "Model".
             Dim myModelName As String = myModel?.LongName
 
             If myModelName Is Nothing OrElse myModelName = "" Then

@@ -15,8 +15,7 @@ Partial Public Class frmMainV2
             Dim currentRun As FUTURES.Core.DatabaseRun = Nothing
             Dim activeModel As FUTURES.Core.Model = GetActiveModel(True)
 
-            ' With no active model ?. skips the call, so the
-            ' dialog receives Nothing.
+            ' With no active model ?. skips the call, so the dialog receives Nothing.
             currentRun = activeModel?.DatabaseRunOpenedFrom(False)
             Using openPrevVerFrm As New OpenPreviousVersionForm(currentRun)
                 If openPrevVerFrm.ShowDialog(Me) = DialogResult.OK Then
