@@ -283,7 +283,7 @@ Partial Friend Class EditWellForm
                 If FUTUREApplication.Instance.CoreSettings.InputForDeclinesIsOnPlateauNotPredictionStart Then
                     cumGasAtStart = decline.CumHydrocarbonAtPlateauEnd
                 Else
-                    cumGasAtStart = GUIWellSegment.CumTotalGasAtPredStart
+                    cumGasAtStart = GUIWellSegment.CumTotalGasAtPredStart - GUIWellSegment.CumLiftGasAtPredStart
                 End If
                 WgrAtStart = ConvertFromGuiStringToFieldUnits(WgrAtStartTextBox.Text, PhysicalQuantityList.ftCGR, 0.001, 0.001)
             Else

@@ -162,6 +162,28 @@ Public Class EditFormTests
     End Sub
 
     <Fact>
+    Public Sub DialogEditWellAnchorsTheWgrTrendAtProducedGasAsTheCgrTrend()
+        WithNewModel(
+            Sub(M)
+                Dim W = M.Reservoirs.First.WellSegments.First
+                Dim G = DirectCast(W(M.Scenarios.First), WellProperties).ProductionModel.GasDeclineModel
+                ' History gave the well 3 Bscf of gas at prediction start, 1 Bscf of it lift gas.
+                W.ResultsProfile.TotalGas.Cumulative(0) = 3000000
+                W.ResultsProfile.LiftGas.Cumulative(0) = 1000000
+                WithDialogs(Sub() Main.EditWellElementToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                    Sub(F)
+                        Dim E = DirectCast(F, EditWellForm)
+                        Click(E.wf2_opt_gas)
+                        Enter(E.urOrDeclineGasRateTextBox, "6")
+                        Enter(E.CgrAtEndTextBox, "20") : Enter(E.CgrAtStartTextBox, "10")
+                        Enter(E.WgrAtEndTextBox, "20") : Enter(E.WgrAtStartTextBox, "10")
+                        Assert.Equal({G.Cgr_Initial, G.Cgr_Terminal}, {G.Wgr_Initial, G.Wgr_Terminal})
+                        Click(E.OK_Button)
+                    End Sub)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EveryAddNewDialogEditAndTableEditItemOpensItsForm()
         WithNewModel(
             Sub(M)
