@@ -88,8 +88,8 @@ Partial Public Class frmMainV2
             Dim count = 0
             ' Each pass collects the nodes that have no lower WellSegments across every network.
             ' Only the first pass (count = 0) shows the prompt; later passes delete without
-            ' asking. The loop ends when a pass finds no nodes or after 101 passes (count runs 0
-            ' to 100).
+            ' asking. The loop ends when the user answers No, when a pass finds no nodes or after
+            ' 101 passes (count runs 0 to 100).
             Do
                 ' Both sets are emptied at the start of each pass, so a pass only counts and
                 ' deletes the nodes found in that pass. Because they are HashSets, a node reached
@@ -108,6 +108,8 @@ Partial Public Class frmMainV2
                         For Each NodeCand In NodeSet
                             NodeCand.Delete(DeleteTransaction)
                         Next
+                    Else
+                        Exit Do
                     End If
                 End If
                 count += 1

@@ -338,6 +338,20 @@ Public Class FormsTests
             End Sub)
     End Sub
 
+    ''' <summary>Home > Delete Empty Entities answered No to each prompt: the empty node it found stays.</summary>
+    <Fact>
+    Public Sub DeleteEmptyEntitiesKeepsTheNodesWhenAnsweredNo()
+        WithModel(
+            Sub(M, GUI)
+                Dim N = M.AddNewEntity(GetType(Node)).AsNode
+                N.ParentNode = M.ActiveNetwork.HeadNode ' as Add Node places it
+                Answer = "No"
+                frmMainV2.Instance.DeleteEmptyEntitiesToolStripButton.PerformClick()
+                Assert.Contains(Dialogs, Function(D) D.Contains("Nodes with no lower WellSegments"))
+                Assert.False(N.IsDeleted)
+            End Sub)
+    End Sub
+
     ''' <summary>Jobs 26, 97, 98 and 23: in the Approval Manager a well is submitted, filtered on, put in a reporting group;
     ''' a selection of names is saved to a file and read back; the ribbon's Reset all to Working; the model's Delete on the well selected.</summary>
     <Fact>
