@@ -228,7 +228,7 @@ Partial Public Class FUTUREDatabase
         If TempStringList.Count = 0 Then
             WriteTempStringListToDatabase = ""
         Else
-            TempListInserter = New SqlInsertion(Me)
+            TempListInserter = New SqlInsertion(Me) With {.TableName = "TempStringLists"}
 
             MyID = System.Guid.NewGuid.ToString()
             TempListInserter.AddField("ListId", MyID, FutureDataType.ftString)
