@@ -221,7 +221,7 @@ SuccessfulOracleHome:
                 If Me.UseDevartOracleDirectMode Then
                     Return "Data Source=" & ServerName & ";User Id=" & UserName & ";Password=" & DatabasePassword & ";Direct=True;Port=" & Port.ToString & ";SID=" & DatabaseName & ";License Key=" & GenericDatabase.DevartOracleLicenseKey()
                 Else
-                    Return "Data Source=" & ServerName & ";User Id=" & UserName & ";Password=" & DatabasePassword & DatabaseName & ";License Key=" & GenericDatabase.DevartOracleLicenseKey()
+                    Return "Data Source=" & ServerName & ";User Id=" & UserName & ";Password=" & DatabasePassword & ";License Key=" & GenericDatabase.DevartOracleLicenseKey()
                 End If
 
             Case DatabaseType.ftMicrosoftSQLServer

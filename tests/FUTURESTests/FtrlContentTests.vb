@@ -36,4 +36,15 @@ Public Class FtrlContentTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnOracleClientLoginSendsThePasswordAlone()
+        FUTUREApplication.GetNewOrExistingInstance("")
+        Dim Login As New FtrlContent With {.ServerName = "ORCLTNS", .DatabaseName = "orcl", .UserName = "planner", .DatabasePassword = "secret",
+            .DatabaseType = DatabaseType.ftOracle, .UseDevartOracleDirectMode = False}
+        Using Conn = Login.CreateConnection()
+            Dim Parts As New Data.Common.DbConnectionStringBuilder With {.ConnectionString = Conn.ConnectionString}
+            Assert.Equal("secret", Parts("Password"))
+        End Using
+    End Sub
+
 End Class
