@@ -835,7 +835,7 @@ Public Class AdjustableTable
                 Return 1.0
             Case TableIndexVariables.ftOADate
                 Throw New NotImplementedException("Todo. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
-            Case TableIndexVariables.ftWater, TableIndexVariables.ftProdGas
+            Case TableIndexVariables.ftWater, TableIndexVariables.ftProdGas, TableIndexVariables.ftInjectionGas, TableIndexVariables.ftInjectionWater
                 Return 0.0
             Case Else
                 Throw New NotSupportedException("Unexpected index variable. Please contact Evvezo - tel +00 00 0000 0000 or email support@vendor.example. ")
