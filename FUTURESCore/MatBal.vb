@@ -751,8 +751,8 @@ Public Class MatBal
         If 1 - YN2 - YOther <> 0 Then
             PcHpur = -246.1 * YN2 + 400 * YOther
             TpcHpur = -162 * YN2 + 1270 * YOther
-            TpcResult = (TpcWG - YN2 * 227.2 - YOther * 1165) / (1 - YN2 - YOther) + PcHpur
-            PpcResult = (PcWG - YN2 * 493.1 - YOther * 3200) / (1 - YN2 - YOther) + TpcHpur
+            TpcResult = (TpcWG - YN2 * 227.2 - YOther * 1165) / (1 - YN2 - YOther) + TpcHpur
+            PpcResult = (PcWG - YN2 * 493.1 - YOther * 3200) / (1 - YN2 - YOther) + PcHpur
         Else
             TpcResult = TpcWG
             PpcResult = PcWG

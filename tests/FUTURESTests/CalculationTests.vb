@@ -100,6 +100,28 @@ Public Class CalculationTests
     End Sub
 
     ''' <summary>
+    ''' A reservoir gas of gravity 0.7 with 5 % CO2 and 10 % N2 (methane 0.65, as the reservoir's edit form writes it): the
+    ''' forecast's material balance corrects the pseudocritical temperature by nitrogen's temperature term (-16.2 °R) and
+    ''' the pseudocritical pressure by its pressure term (-24.61 psia).
+    ''' </summary>
+    <Fact>
+    Public Sub NitrogenCorrectsEachPseudocriticalPropertyByItsOwnTerm()
+        InTempDatabase(
+            Sub(F)
+                Dim M = NewSavedModel(F, Sub(N)
+                                             With DirectCast(N.Reservoirs.First()(N.Scenarios(0)), ReservoirProperties).GasComposition
+                                                 .C(1, 0) = 0.65 : .CO2(0) = 0.05 : .N2(0) = 0.1 : .SpecificGravity(0) = 0.7
+                                             End With
+                                         End Sub, {1000})
+                Dim MB = Calculated(M).Reservoirs.First.ForecastProperties.MaterialBalance
+                Dim Values = {MB.PseudocriticalTemperature, MB.PseudocriticalPressure}
+                M.Delete()
+                Assert.Equal(362.94, Values(0), 2)
+                Assert.Equal(647.2, Values(1), 2)
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Planned changes cap the head node's oil at 800/d after one year and at 100/d after three. A program calling Core
     ''' calculates the run up to an interim date (after two years), then on to its end: the later change applies too.
     ''' </summary>
