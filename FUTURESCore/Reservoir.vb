@@ -341,8 +341,8 @@ Partial Public Class Reservoir
                     If Destination.HCFieldFoundFromName(Me.HCField.Name, False) Is Nothing Then
                         'copy from source into destination ensuring no overwrite
                         Me.HCField.PasteToModel(Destination, CutCopyStates.ftCopy, Parent_Edit, False)
-                        Destination.HCFieldFoundFromName(Me.HCField.Name, False)
                     End If
+                    NewReservoir.HCField = Destination.HCFieldFoundFromName(Me.HCField.Name, False)
                 End If
             End If
             'Copy settings of the Reservoir (includes related Containers, tags, Attachments)

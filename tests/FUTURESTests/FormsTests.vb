@@ -321,6 +321,33 @@ Public Class FormsTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Job 22 between models: a reservoir in field "Field A", chosen in the Approval Manager, copied with the ribbon's Copy
+    ''' and pasted with Paste into a second model shown beside it; the reservoir's copy lies in that model's copy of the field.
+    ''' </summary>
+    <Fact>
+    Public Sub ReservoirPastedIntoAnotherModelKeepsItsField()
+        WithModel(
+            Sub(M, GUI)
+                Dim R = M.Reservoirs.First
+                R.Name = "Copied reservoir"
+                R.HCField = New HCField(M, "Field A")
+                frmMainV2.Instance.RaiseModelChanged(New FUTURESEventArgs(M))
+                Dim T = GUI.GetModelViews.OfType(Of MACTableForm).Single
+                GUI.ModelTabControlAdv.SelectedTab = DirectCast(T.Parent, TabPage)
+                Choose(T.WellsDGV, R) : frmMainV2.Instance.CopyToolStripSplitButton.PerformButtonClick()
+                Dim Other = API.CreateNewModel("Other", M.Database)
+                frmMainV2.Instance.AddModelGUI(Other)
+                Application.DoEvents()
+                Assert.Same(frmMainV2.Instance.GetModelGUI(Other), frmMainV2.Instance.ActiveDockedControl)
+                frmMainV2.Instance.PasteToolStripSplitButton.PerformButtonClick()
+                Dim Field = Other.HCFieldFoundFromName("Field A", False)
+                Assert.NotNull(Field)
+                Assert.Same(Field, Other.ReservoirFoundFromName("Copied reservoir", False).HCField)
+                Assert.Empty(Dialogs)
+            End Sub)
+    End Sub
+
     ''' <summary>Job 23: a node deleted with the Delete button of Select Nodes, after the confirmation.</summary>
     <Fact>
     Public Sub SelectFormDeletesTheSelectedEntity()
