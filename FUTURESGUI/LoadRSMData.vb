@@ -342,10 +342,13 @@ Friend Class LoadRSMData
 
         Else
             ' Each field skips its first character and takes the next ColumnWidth-1. With width
-            ' 13, field 2 is characters 27 to 38. A trailing partial field is dropped by the
-            ' Floor, and a line shorter than one width gives an empty array.
+            ' 13, field 2 is characters 27 to 38. A line shorter than the widest seen so far is
+            ' padded with blanks to that width, so indexing by a header's column number does not
+            ' go out of range on a blank or short row. Beyond that width a trailing partial field
+            ' is dropped by the Floor.
+            lineToParse = lineToParse.PadRight(ColumnWidth * MaxNumberOfColumnsEncountered)
             numberOfColumns = Math.Floor(lineToParse.Length / ColumnWidth)
-            If numberOfColumns < MaxNumberOfColumnsEncountered Then MaxNumberOfColumnsEncountered = numberOfColumns
+            If numberOfColumns > MaxNumberOfColumnsEncountered Then MaxNumberOfColumnsEncountered = numberOfColumns
             ReDim whiteSpaceDelims(numberOfColumns - 1)
             i = 0
 

@@ -275,11 +275,21 @@ Public Class ImportTests
     ''' (two wells, four dates) whose data runs to the end of the file is stored as written, in a spectre named after it.</summary>
     <Fact>
     Public Sub LoadsAFieldUnitRsmFileEndingInItsLastRow()
+        LoadsAFieldUnitRsmFile(",,,,,,")
+    End Sub
+
+    ''' <summary>The same with its multiplier row holding a single blank cell, shorter than the rows around it.</summary>
+    <Fact>
+    Public Sub LoadsAFieldUnitRsmFileWithAShortMultiplierRow()
+        LoadsAFieldUnitRsmFile("")
+    End Sub
+
+    Private Sub LoadsAFieldUnitRsmFile(MultiplierRow As String)
         WithModel(
             Sub(M, Db)
                 Dim Rsm = Path.ChangeExtension(Db.Address, ".RSM")
                 ' Each cell 13 characters wide, its first a space.
-                File.WriteAllLines(Rsm, {"SUMMARY", "DATE,WOPT,WOPT,WWPT,WWPT,WBHP,WBHP", ",STB,STB,STB,STB,PSIA,PSIA", ",,,,,,", "," & W1 & ",W2," & W1 & ",W2," & W1 & ",W2",
+                File.WriteAllLines(Rsm, {"SUMMARY", "DATE,WOPT,WOPT,WWPT,WWPT,WBHP,WBHP", ",STB,STB,STB,STB,PSIA,PSIA", MultiplierRow, "," & W1 & ",W2," & W1 & ",W2," & W1 & ",W2",
                                          "1-JAN-2020,0,0,0,0,3000,3100", "1-FEB-2020,250,100,10,5,2900,3000", "1-MAR-2020,600,200,20,10,2800,2900",
                                          "1-APR-2020,1000,300,40,15,2700,2800"}.Select(Function(L) " " & String.Join(" ", L.Split(","c).Select(Function(C) C.PadRight(12)))))
                 Dismissing(Sub() frmMainV2.Instance.ProdDataFromRSMToolStripButton.PerformClick(), "No",
