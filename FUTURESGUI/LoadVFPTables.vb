@@ -10,6 +10,8 @@ Friend Class LoadVFPTables
     '
 
     Private DbPipelineForSubmission As FUTURES.Core.DatabasePipeline
+    ' The existing pipeline that DbPipelineForSubmission replaces, or Nothing.
+    Private DbPipelineToOverwrite As FUTURES.Core.DatabasePipeline
 
     ' enumeration of tubing/pipeline table types (based on the first character
     ' after the 'VFP')
@@ -141,6 +143,7 @@ Friend Class LoadVFPTables
         End If
 
         Dim dbPipe As FUTURES.Core.DatabasePipeline = db.DatabasePipelineFromLongName(dbPipeLongName, False)
+        DbPipelineToOverwrite = Nothing
 
         If dbPipe Is Nothing Then
             dbPipe = New FUTURES.Core.DatabasePipeline(db, dbPipeLongName)
@@ -149,10 +152,11 @@ Friend Class LoadVFPTables
             If dbPipe.DatabaseItemType <> "Pipeline" Then
                 Throw New FUTURES.Core.FUTUREException(String.Format("'{0}' exists in the database but is not a Pipeline file.", dbPipeLongName))
             Else
-                ' The default button is No. An existing pipeline is deleted only after
-                ' confirmation, and a fresh object is then built for the same name at 326.
+                ' The default button is No. An existing pipeline is replaced only after
+                ' confirmation: a fresh object is built for the same name below, and the old one
+                ' is deleted only once the new table has been read, just before it is written.
                 If EvvezoTaskDialog.EvvezoMessageBox.Show("Are you sure you want to overwrite the existing pipeline?", "Confirm Overwrite", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.Yes Then
-                    dbPipe.DeleteFromDatabase()
+                    DbPipelineToOverwrite = dbPipe
                 Else
                     Throw New FUTURES.Core.FUTUREException("Please specify a different pipeline name or folder in the database.")
                 End If
@@ -677,6 +681,7 @@ Friend Class LoadVFPTables
                             .ALQ_values = FluidPropertyArray(5).ToArray
                         End If
                         .BHP_values = BHPArray
+                        DbPipelineToOverwrite?.DeleteFromDatabase()
                         .WritePropertiesToDatabase()
                     End With
                 End If
@@ -1014,6 +1019,7 @@ Friend Class LoadVFPTables
                 .WFR_values = ALQValues(3)
                 .NWFR = valueCounts(4)
                 .BHP_values = BHPArr
+                DbPipelineToOverwrite?.DeleteFromDatabase()
                 .WritePropertiesToDatabase()
             End With
 

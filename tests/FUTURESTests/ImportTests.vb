@@ -465,23 +465,44 @@ Public Class ImportTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 57: the pipeline loaded again under its name, the overwrite confirmed, from a file that holds no VFP
+    ''' table: the import fails, and the pipeline loaded first is still in the database.</summary>
+    <Fact>
+    Public Sub AFailedOverwriteKeepsTheStoredPipeline()
+        WithModel(
+            Sub(M, Db)
+                LoadedVfp(Db, "'GOR' 'THP' ''", "100 /")
+                Dim Vfp = Path.ChangeExtension(Db.Address, ".vfp")
+                File.WriteAllText(Vfp, "100 200 /")
+                LoadVfp(Db, Vfp, "Yes")
+                Assert.Contains(Messages, Function(x) x.Contains("overwrite the existing pipeline"))
+                Db.PauseUntilBackgroundTransactionsExecuted("")
+                Assert.Equal(1, Count(Db, "SELECT COUNT(*) FROM PipelineTables WHERE Name = 'Tubing'"))
+            End Sub)
+    End Sub
+
     ''' <summary>Loads a VFPPROD table of 2 rates by 2 tubing-head pressures, field units, with the gas fraction, THP and
     ''' lift names and the gas fraction values given, into the new pipeline "Tubing" (LoadVFPTables).</summary>
     Private Function LoadedVfp(Db As FUTUREDatabase, GfrThpAlq As String, GfrValues As String) As DatabasePipeline
         Dim Vfp = Path.ChangeExtension(Db.Address, ".vfp")
         File.WriteAllLines(Vfp, {"VFPPROD", "-- table datum FLO WFR GFR THP ALQ UNITS", "1 2000.0 'OIL' 'WCT' " & GfrThpAlq & " 'FIELD' 'BHP' /",
                                  "100 200 /", "10 20 /", "0 /", GfrValues, "0 /", "1 1 1 1 150 160 /", "2 1 1 1 170 180 /"})
+        LoadVfp(Db, Vfp)
+        Dim Pipe = Db.DatabasePipelineFromLongName("Tubing", False)
+        Assert.True(Pipe IsNot Nothing, String.Join("|", Messages))
+        Return Pipe
+    End Function
+
+    ''' <summary>Loads the file Vfp into the pipeline "Tubing" (LoadVFPTables), the message boxes answered with Answer.</summary>
+    Private Sub LoadVfp(Db As FUTUREDatabase, Vfp As String, Optional Answer As String = "")
         Using F As New LoadVFPTables
             F.Show()
             F.DatabaseBrowseControl.Text = Db.Address
             F.VFPFileNameTextBox.Text = Vfp
             F.PipelineBrowseControl.Text = "Tubing"
-            Dismissing(Sub() F.OKButton.PerformClick())
+            Dismissing(Sub() F.OKButton.PerformClick(), Answer)
         End Using
-        Dim Pipe = Db.DatabasePipelineFromLongName("Tubing", False)
-        Assert.True(Pipe IsNot Nothing, String.Join("|", Messages))
-        Return Pipe
-    End Function
+    End Sub
 
     ''' <summary>Runs one of the "Create from Excel" forms on a one-row range; the form closes itself with OK on success.</summary>
     Private Sub CreateFromExcel(F As CreateEntitiesFromExcel, ParamArray Row As Object())
