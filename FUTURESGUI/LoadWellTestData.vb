@@ -31,8 +31,8 @@ Friend Class LoadWellTestData
     ''' data, then inserts one row per well per distinct test date.
     ''' </summary>
     Private Sub CommandButtonOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandButtonOK.Click
-        ' These are sentinels for the min and max test dates. If no row is accepted, they reach
-        ' SetStartDate and SetEndDate unchanged.
+        ' These are sentinels for the min and max test dates. If no row is accepted, they stay
+        ' unchanged and the spectre's dates are left as they were.
         Dim FirstDateOfTest As Date = Date.MaxValue
         Dim LastDateOfTest As Date = Date.MinValue
         Dim histModel As Model = Nothing
@@ -192,8 +192,10 @@ Friend Class LoadWellTestData
             WellList = Nothing
             secondWellRecord = Nothing
             historicalSource = Nothing
-            outputSpectre.SetStartDate(FirstDateOfTest)
-            outputSpectre.SetEndDate(LastDateOfTest)
+            If count > 0 Then
+                outputSpectre.SetStartDate(FirstDateOfTest)
+                outputSpectre.SetEndDate(LastDateOfTest)
+            End If
             outputSpectre.WriteSpectrePropertiesToDB("Loaded from external database " & OFMDatabaseBrowseControl.Text & vbCr & "on " & Today.ToFUTUREStoredDateAndTimeFormat(), OFMDatabaseBrowseControl.Text)
             outputSpectre.SubmitProfilesWriteCompleteCommand()
             outputSpectre.UpdateSizeOfSpectreOrForecastToDB(count)

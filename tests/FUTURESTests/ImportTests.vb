@@ -245,6 +245,32 @@ Public Class ImportTests
             End Sub)
     End Sub
 
+    ''' <summary>Job 48 run twice, the second time with Keep: no test is newer than those stored, so none is added, and the
+    ''' spectre keeps the dates of the tests it holds.</summary>
+    <Fact>
+    Public Sub KeepingWellTestsWithNoneNewerKeepsTheSpectreDates()
+        WithModel(
+            Sub(M, Db)
+                Dim Source = SourceDb(Db, "CREATE TABLE Tests (Well TEXT, DateOfTest DATETIME, OilRate REAL, WaterRate REAL, TotalGasRate REAL, LiftGasRate REAL, FBHP REAL, FTHP REAL, Choke REAL)",
+                                      "INSERT INTO Tests VALUES ('{2}', {0}, 100, 10, 50, 5, 2000, 300, 32), ('{2}', {1}, 90, 12, 45, 5, 1900, 290, 32)")
+                For Each Keep In {False, True}
+                    Using F As New LoadWellTestData
+                        F.Show()
+                        F.OFMDatabaseBrowseControl.Text = Source
+                        F.QueryNameTextBox.Text = "Tests"
+                        F.FuturesDBBrowseControl.Text = Db.Address
+                        F.WelltestSpectreBrowseControl.Text = "Tests"
+                        F.HistoricalSpectreBrowseControl.Text = M.LongName
+                        F.OptionKeep.Checked = Keep
+                        Dismissing(Sub() F.CommandButtonOK.PerformClick())
+                    End Using
+                Next
+                Dim Run = Db.DatabaseRunFromLongName("Tests")
+                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+                Assert.Equal({#2020-01-01#, #2020-02-01#}, {Run.StartDate, Run.EndDate})
+            End Sub)
+    End Sub
+
     ''' <summary>Job 50: a simulator summary (RSM, tab-separated as written for Excel) of W1's cumulatives in metric units
     ''' into a spectre named after the file, the file's fields validated as a user leaving them; stored in field units (STB,
     ''' MSCF).</summary>
