@@ -198,9 +198,10 @@ Public Class CalculateInflowPerformanceParameters
             ReservoirPressure = Double.NaN
         End If
 
-        ' The positive form inside Not makes NaN inputs fail too. Water rate is not part of this
-        ' check, and a blank lift gas was already set to zero.
-        If Not (RefPressure > 0 And ProdGasRate >= 0 And OilRate >= 0 And ReservoirPressure > 0) Then
+        ' The positive form inside Not makes NaN inputs fail too, and a blank lift gas was already
+        ' set to zero. The pseudo-pressure fit divides by the gas rate, so it needs one above zero.
+        If Not (RefPressure > 0 And ProdGasRate >= 0 And OilRate >= 0 And WaterRate >= 0 And ReservoirPressure > 0) Or
+            (Well_Properties.InflowEquation = WellProperties.InflowEquationTypes.GasPseudoPressure And Not ProdGasRate > 0) Then
             ResultsLabel.Text = "Nothing (you need to supply values to all relevant parameters)"
             m_ConversionSuccessful = False
             OK_Button.Enabled = False

@@ -161,6 +161,39 @@ Public Class EditFormTests
             End Sub)
     End Sub
 
+    ''' <summary>The well's Calculate... inflow dialog offers no result (OK off) from a blank water rate, nor an A and F fit from a zero gas rate.</summary>
+    <Fact>
+    Public Sub CalculateInflowParametersNeedsEveryRateItUses()
+        WithNewModel(
+            Sub(M)
+                Dim Rates = Sub(F As Form, Oil As String, Water As String, Gas As String, Usable As Boolean)
+                                Dim C = DirectCast(F, CalculateInflowPerformanceParameters)
+                                C.RateAndBhpRadioButton.Checked = True
+                                C.ReferencePressureTextBox.Text = "1000" : C.ReservoirPressureTextBox.Text = "3000"
+                                C.OilRateTextBox.Text = Oil : C.WaterRateTextBox.Text = Water : C.ProdGasRateTextBox.Text = Gas
+                                Assert.True(Usable = C.OK_Button.Enabled, C.ResultsLabel.Text)
+                            End Sub
+                WithDialogs(Sub() Main.EditWellElementToolStripMenuItem.PerformClick(), AddressOf SelectAll,
+                    Sub(F)
+                        Dim E = DirectCast(F, EditWellForm)
+                        Click(E.CalculateLinearInflowParametersButton)
+                        Click(E.GppRadioButton)
+                        Click(E.CalculateInflowParametersButton)
+                        Click(E.OK_Button)
+                    End Sub,
+                    Sub(F)
+                        Rates(F, "100", "50", "500", True)
+                        Rates(F, "100", "", "500", False)
+                        F.Close()
+                    End Sub,
+                    Sub(F)
+                        Rates(F, "100", "50", "500", True)
+                        Rates(F, "100", "50", "0", False)
+                        F.Close()
+                    End Sub)
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub DialogEditWellAnchorsTheWgrTrendAtProducedGasAsTheCgrTrend()
         WithNewModel(
