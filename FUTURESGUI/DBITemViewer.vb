@@ -12,6 +12,7 @@ Public Class DBItemViewer : Inherits FutureGUIDockableControl
     Private m_AllowOverwrite As Boolean = False
     Private m_DGVFilterColumn As DataGridViewColumn
     Protected m_initializing As Boolean
+    Private m_UnitsShown As Object 'the units choice the grid was last read in
 
     Public ReadOnly Property DBItemToView() As DatabaseItem
         Get
@@ -85,6 +86,7 @@ Public Class DBItemViewer : Inherits FutureGUIDockableControl
             DataChanged = False
             UpdateFilterBox()
             ReadDataFromDB()
+            m_UnitsShown = UnitsDropDownComboBox.SelectedItem
             ReadDBItemProperties()
         End If
 
@@ -220,11 +222,18 @@ Public Class DBItemViewer : Inherits FutureGUIDockableControl
 
     Private Sub UnitsDropDownComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles UnitsDropDownComboBox.SelectedIndexChanged
         Try
-            ' This skips the reload while a subclass sets the units during setup.
+            ' This skips the reload while the units are set in code: by a subclass during setup, or
+            ' put back below.
             If (m_initializing) Then Return
             If (DataChanged) Then
                 Dim answer As DialogResult = EvvezoMessageBox.Show("Data changes will not be reflected until the data is saved. Continue anyway?", "Changes Not Saved", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
-                If (answer = DialogResult.Cancel) Then Return
+                If (answer = DialogResult.Cancel) Then
+                    ' The grid is not read again, so the choice goes back to the units it shows.
+                    m_initializing = True
+                    UnitsDropDownComboBox.SelectedItem = m_UnitsShown
+                    m_initializing = False
+                    Return
+                End If
             End If
             ' The reload re-reads from the database, which discards grid edits that have not been
             ' saved.

@@ -358,6 +358,30 @@ Public Class FileAndExplorerTests
     End Sub
 
     ''' <summary>
+    ''' Job 89: a double-click on a pipeline table shows it in a DBPipelineViewer; with a cell edited, a change of units
+    ''' cancelled at the unsaved-changes prompt leaves the units shown with the table's.
+    ''' </summary>
+    <Fact>
+    Public Sub PipelineViewerKeepsItsUnitsWhenTheirChangeIsCancelled()
+        WithDatabase(
+            Sub(Db)
+                Dim Pipe As New DatabasePipeline(Db, "Tubing") With {.LoadedFromAddress = "tubing.vfp", .FLO_values = {100, 200}, .THP_values = {10, 20},
+                    .WFR_values = {0}, .GFR_values = {100}, .ALQ_values = {0}, .BHP_values = {150, 160, 170, 180}}
+                Pipe.ReadVFPVariableTypes("1 2000.0 'OIL' 'WCT' 'GOR' 'THP' '' 'FIELD' 'BHP' /", DatabasePipeline.VFPTableTypes.Prod)
+                Pipe.WritePropertiesToDatabase()
+                Dim B = Explore(Db)
+                UI(Sub() B.ReloadData())
+                DoubleClick(B, "Tubing")
+                Dim V = WaitFor(Function() Main.ReportsDockPage.GetDockedControls.OfType(Of DBPipelineViewer).SingleOrDefault)
+                Dim Units = UI(Function() CStr(V.UnitsDropDownComboBox.SelectedItem))
+                UI(Sub() V.DBItemDataGridView.Rows(0).Cells(4).Value = "155")
+                Main.BeginInvoke(Sub() V.UnitsDropDownComboBox.SelectedItem = If(Units = "Field", "Metric", "Field"))
+                Answer("Changes Not Saved", "Cancel")
+                Assert.Equal({Units, "155"}, UI(Function() {CStr(V.UnitsDropDownComboBox.SelectedItem), CStr(V.DBItemDataGridView.Rows(0).Cells(4).Value)}))
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Jobs 91, 92, 96: Copy and Paste of a model into a folder puts a copy there, "Copy as path" puts its long name on
     ''' the clipboard, and Delete (confirmed) removes it.
     ''' </summary>
