@@ -45,7 +45,7 @@ Public Class UncompressProfilesForm
         Get
             ' Blocks the calling thread until any running background load has finished, so the
             ' returned list is complete for the current run and selection.
-            If m_UpdatingProfilesCollectionThread IsNot Nothing Then m_UpdatingProfilesCollectionThread.Join()
+            m_UpdatingProfilesCollectionThread?.Join()
             Return m_ProfilesCollection.AsReadOnly
         End Get
     End Property
@@ -135,7 +135,7 @@ Public Class UncompressProfilesForm
 
     Private Sub UpdateProfilesCollection_Async()
         ' A newer load replaces any running one; the older thread is interrupted first.
-        If m_UpdatingProfilesCollectionThread IsNot Nothing Then m_UpdatingProfilesCollectionThread.Interrupt()
+        m_UpdatingProfilesCollectionThread?.Interrupt()
         m_UpdatingProfilesCollectionThread = New Thread(AddressOf UpdateProfilesCollection)
         m_UpdatingProfilesCollectionThread.Name = "Running UpdateProfileCollection (reading profiles from database)"
         m_UpdatingProfilesCollectionThread.Start()
@@ -143,15 +143,20 @@ Public Class UncompressProfilesForm
 
     Friend Sub UpdateProfilesCollection() ' Sub runs on a separate thread, do not set/read gui elements.
         ' An interrupt from a newer load or from Close lands in the empty Catch and ends this load
-        ' quietly.
+        ' quietly. The lock lets one thread at a time fill the list, and a load that a newer one
+        ' has replaced by the time it gets the lock leaves the list to the newer one.
         Try
-            m_ProfilesCollection.Clear()
-            If m_DbRun IsNot Nothing Then
-                AddProfilesToCollection(m_DbRun)
-            End If
+            SyncLock m_ProfilesCollection
+                If m_UpdatingProfilesCollectionThread Is Thread.CurrentThread Then
+                    m_ProfilesCollection.Clear()
+                    If m_DbRun IsNot Nothing Then
+                        AddProfilesToCollection(m_DbRun)
+                    End If
+                End If
+            End SyncLock
             ' Clearing the field marks the load as finished, so ProfilesCollection no longer
-            ' joins.
-            m_UpdatingProfilesCollectionThread = Nothing
+            ' joins. It is cleared only while it still holds this thread, not a newer load.
+            Interlocked.CompareExchange(m_UpdatingProfilesCollectionThread, Nothing, Thread.CurrentThread)
         Catch
             'Thread aborted
         End Try

@@ -341,6 +341,21 @@ Public Class ResultsTests
             Sub(M) M.UseCompressedProfiles = True)
     End Sub
 
+    <Fact>
+    Public Sub UncompressFormOpenedWithTheWellChosenListsItOnce()
+        ' Job 71: opened with the well chosen, the form's load reads it from the list and then loads again at once; the
+        ' profiles to uncompress hold the well once, whichever load ends last.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim WellName = M.Reservoirs.First.WellSegments.First.Name
+                Dim f As New UncompressProfilesForm With {.NamesToBeSelectedAtFormLoad = New SortedSet(Of String)({WellName})}
+                f.Show()
+                Assert.Equal({WellName}, f.ProfilesCollection.Select(Function(p) p.EntityName))
+                f.Close()
+            End Sub,
+            Sub(M) M.UseCompressedProfiles = True)
+    End Sub
+
     ''' <summary> A historical spectre "History" holding the well's forecast profile as its history (written as the
     ''' Aggregate Profiles handler writes a spectre), made the model's historical spectre. </summary>
     Private Shared Function WithHistory(M As Model, Run As DatabaseRun) As DatabaseRun
