@@ -206,8 +206,9 @@ Friend Class frmFutureProfileChart
             End If
             Dim showPointsInsteadOfLines As Boolean
             ' Pressures are drawn as separate points for this run type, or when the entity has no
-            ' liquid, gas or injection rates at all; otherwise they are drawn as lines.
-            If Profile.ParentRun.RunType = Core.DatabaseRun.RunTypes.HistoricalSpectre Or
+            ' liquid, gas or injection rates at all; otherwise they are drawn as lines. A profile
+            ' with no parent run is not taken as of this run type.
+            If Profile.ParentRun?.RunType = Core.DatabaseRun.RunTypes.HistoricalSpectre Or
                     (Profile.Liquid.HasAllZeroRates And Profile.TotalGas.HasAllZeroRates And Profile.InjectionGas.HasAllZeroRates And Profile.InjectionWater.HasAllZeroRates) Then
                 'Show points instead of lines
                 showPointsInsteadOfLines = True

@@ -230,6 +230,19 @@ Public Class ResultsTests
     End Sub
 
     <Fact>
+    Public Sub ProfileChartTakesTheForecastInMemorysProfile()
+        ' Job 61: the well's profile as the calculated forecast in memory holds it, with no parent run set, is charted.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim Profile = FUTUREApplication.Instance.GetForecastRunFromMemory(Run.GetProfileRuns.Single.ID).GetProductionProfile(M.Reservoirs.First.WellSegments.First.Name)
+                Assert.Null(Profile.ParentRun)
+                Using Chart As New frmFutureProfileChart
+                    Assert.True(Chart.AddProfilesForOneEntity(Profile))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ChartsExportedAsPicturesAreJpegsOfEachChosenWell()
         ' Job 64: "Export as Pictures" -> JPEGDeclinePlots lists the model's wells; the chosen well's log rate-time chart
         ' is saved per scenario as "<scenario> <well> - LogRatesTime.jpg".
