@@ -15,7 +15,7 @@ Partial Public Class frmProfileOnScreen
         ModelBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
 
         DB2BrowseControl.Initialize("Databases", ftrBrowserMode.Open, "")
-        ModelBrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
+        Model2BrowseControl.Initialize(ftrBrowserMode.Open, "", FUTUREDatabase.RecentFolderTypes.OpenRun, EvvezoBrowser.TypesToOpen.All, False)
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub

@@ -230,6 +230,20 @@ Public Class ResultsTests
     End Sub
 
     <Fact>
+    Public Sub ProductionProfileFormSetsUpTheSecondModelPickerAsTheFirst()
+        ' Job 61: the second model picker, on the same database as the first, browses as the first does: its browse
+        ' dialog is titled with that database.
+        WithCalculatedModel(
+            Sub(M, Run, Dir)
+                Dim f As New frmProfileOnScreen With {.PreselectedModel = M}
+                f.Show() : Application.DoEvents()
+                f.RunBelowButton.Checked = True : Application.DoEvents()
+                Assert.Equal(f.ModelBrowseControl.FileDialogTitle, f.Model2BrowseControl.FileDialogTitle)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ProfileChartTakesTheForecastInMemorysProfile()
         ' Job 61: the well's profile as the calculated forecast in memory holds it, with no parent run set, is charted.
         WithCalculatedModel(
