@@ -223,32 +223,10 @@ Public Class ImportTests
             End Sub)
     End Sub
 
-    ''' <summary>Job 48: well tests from a production database's table into a new WellTest spectre.</summary>
+    ''' <summary>Job 48: well tests from a production database's table into a new WellTest spectre; loaded again with Keep,
+    ''' no test is newer than those stored, so none is added, and the spectre keeps the dates of the tests it holds.</summary>
     <Fact>
     Public Sub LoadsWellTestsFromADatabase()
-        WithModel(
-            Sub(M, Db)
-                Dim Source = SourceDb(Db, "CREATE TABLE Tests (Well TEXT, DateOfTest DATETIME, OilRate REAL, WaterRate REAL, TotalGasRate REAL, LiftGasRate REAL, FBHP REAL, FTHP REAL, Choke REAL)",
-                                      "INSERT INTO Tests VALUES ('{2}', {0}, 100, 10, 50, 5, 2000, 300, 32), ('{2}', {1}, 90, 12, 45, 5, 1900, 290, 32)")
-                Using F As New LoadWellTestData
-                    F.Show()
-                    F.OFMDatabaseBrowseControl.Text = Source
-                    F.QueryNameTextBox.Text = "Tests"
-                    F.FuturesDBBrowseControl.Text = Db.Address
-                    F.WelltestSpectreBrowseControl.Text = "Tests"
-                    F.HistoricalSpectreBrowseControl.Text = M.LongName
-                    Dismissing(Sub() F.CommandButtonOK.PerformClick())
-                End Using
-                Dim Run = Db.DatabaseRunFromLongName("Tests")
-                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
-                Assert.Equal(2, Count(Db, "SELECT COUNT(*) FROM CumulativesandPressures WHERE Run = '" & Run.ID & "' AND Name = '" & W1 & "'"))
-            End Sub)
-    End Sub
-
-    ''' <summary>Job 48 run twice, the second time with Keep: no test is newer than those stored, so none is added, and the
-    ''' spectre keeps the dates of the tests it holds.</summary>
-    <Fact>
-    Public Sub KeepingWellTestsWithNoneNewerKeepsTheSpectreDates()
         WithModel(
             Sub(M, Db)
                 Dim Source = SourceDb(Db, "CREATE TABLE Tests (Well TEXT, DateOfTest DATETIME, OilRate REAL, WaterRate REAL, TotalGasRate REAL, LiftGasRate REAL, FBHP REAL, FTHP REAL, Choke REAL)",
@@ -264,10 +242,11 @@ Public Class ImportTests
                         F.OptionKeep.Checked = Keep
                         Dismissing(Sub() F.CommandButtonOK.PerformClick())
                     End Using
+                    Dim Run = Db.DatabaseRunFromLongName("Tests")
+                    Assert.True(Run IsNot Nothing, String.Join("|", Messages))
+                    Assert.Equal(2, Count(Db, "SELECT COUNT(*) FROM CumulativesandPressures WHERE Run = '" & Run.ID & "' AND Name = '" & W1 & "'"))
+                    Assert.Equal({#2020-01-01#, #2020-02-01#}, {Run.StartDate, Run.EndDate})
                 Next
-                Dim Run = Db.DatabaseRunFromLongName("Tests")
-                Assert.True(Run IsNot Nothing, String.Join("|", Messages))
-                Assert.Equal({#2020-01-01#, #2020-02-01#}, {Run.StartDate, Run.EndDate})
             End Sub)
     End Sub
 
