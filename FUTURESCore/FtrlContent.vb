@@ -371,8 +371,8 @@ SuccessfulOracleHome:
     End Sub
 
     ''' <summary>
-    ''' Reads by plain text search, taking only the first occurrence. Entity-escaped text is
-    ''' returned as written, not decoded.
+    ''' Reads by plain text search, taking only the first occurrence. The entities the writer
+    ''' escapes (&amp;, &lt;, &gt;) are decoded, so a value reads back as it was written.
     ''' </summary>
     Private Function ReadElementString(ByVal XmlText As String, ByVal ElementName As String) As String
         ' InStr is 1-based and Substring is 0-based. For "<a>x</a>" and element "a", NodeStart = 1
@@ -382,7 +382,7 @@ SuccessfulOracleHome:
         ' NodeStart is always above 0, even when the tag is absent, so only a missing closing tag
         ' produces "".
         If NodeStart > 0 And NodeEnd > 0 Then
-            Return XmlText.Substring(NodeStart, NodeEnd - NodeStart)
+            Return Net.WebUtility.HtmlDecode(XmlText.Substring(NodeStart, NodeEnd - NodeStart))
         Else
             Return ""
         End If

@@ -4,7 +4,7 @@ Imports FUTURES.Core
 Imports Xunit
 
 ''' <summary>A .ftrl login file is written encrypted with its file password (FutureUtilities.Encryption) and
-''' reads back only with that password.</summary>
+''' reads back only with that password, its values as they were written (an &amp; or &lt; in a password too).</summary>
 Public Class FtrlContentTests
 
     <Fact>
@@ -13,10 +13,10 @@ Public Class FtrlContentTests
         Dim FilePath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".ftrl")
         Try
             Dim Written As New FtrlContent With {.FileAddress = FilePath, .FilePassword = "file pass 1", .ServerName = "dbhost\SQL1",
-                .DatabaseName = "FuturesDb", .UserName = "planner", .DatabasePassword = "db;secret", .Port = 1433, .DatabaseType = DatabaseType.ftMicrosoftSQLServer}
+                .DatabaseName = "FuturesDb", .UserName = "planner", .DatabasePassword = "db;s&cret<1>", .Port = 1433, .DatabaseType = DatabaseType.ftMicrosoftSQLServer}
             Written.WriteToFile()
             Dim Raw As String = System.Text.Encoding.UTF8.GetString(File.ReadAllBytes(FilePath))
-            Assert.DoesNotContain("db;secret", Raw)
+            Assert.DoesNotContain("db;s&cret<1>", Raw)
             Assert.DoesNotContain("dbhost", Raw)
 
             Dim Read As New FtrlContent With {.FileAddress = FilePath, .FilePassword = "file pass 1"}
@@ -24,7 +24,7 @@ Public Class FtrlContentTests
             Assert.Equal("dbhost\SQL1", Read.ServerName)
             Assert.Equal("FuturesDb", Read.DatabaseName)
             Assert.Equal("planner", Read.UserName)
-            Assert.Equal("db;secret", Read.DatabasePassword)
+            Assert.Equal("db;s&cret<1>", Read.DatabasePassword)
             Assert.Equal(1433, Read.Port)
             Assert.Equal(DatabaseType.ftMicrosoftSQLServer, Read.DatabaseType)
 
