@@ -738,6 +738,7 @@ Friend Class frmExportToExcel
                       "Gas inj rate (ksm3/day)", _
                       "ReservoirOrInPressure (bars)", _
                       "OutPressure (bars)", _
+                      "Flowing wells", "Producing wells", "Injecting wells", "Shut-in wells", "Abandoned wells", _
                       "Gas C1 (mole fraction)", "Gas C2 (mole fraction)", _
                       "Gas C3 (mole fraction)", "Gas C4 (mole fraction)", _
                       "Gas C5 (mole fraction)", "Gas C6 (mole fraction)", _
@@ -762,6 +763,7 @@ Friend Class frmExportToExcel
                       "Gas inj rate (ksm3/day)", _
                       "ReservoirOrInPressure (bars)", _
                       "OutPressure (bars)", _
+                      "Flowing wells", "Producing wells", "Injecting wells", "Shut-in wells", "Abandoned wells", _
                       "Gas C1 (mole fraction)", "Gas C2 (mole fraction)", _
                       "Gas C3 (mole fraction)", "Gas C4 (mole fraction)", _
                       "Gas C5 (mole fraction)", "Gas C6 (mole fraction)", _
@@ -770,8 +772,8 @@ Friend Class frmExportToExcel
                       "Gas Specific gravity (relative to air)", "Oil surface density (kg/m3)", _
                       "Gas Other (mole fraction)"}}
                 End If
-                ' labels is a one-row 2-D array, so Length is its column count, 33. The heading
-                ' row therefore spans zero-based columns 3 to 35.
+                ' labels is a one-row 2-D array, so Length is its column count, 38. The heading
+                ' row therefore spans zero-based columns 3 to 40.
                 ColumnHeadingsOnThisPage = labels.Length
                 myRangeToFill = .Range(4, 3, 4, ColumnHeadingsOnThisPage + 2)
                 FillRangeWithArray(myRangeToFill, False, labels, 0, 0)
@@ -803,6 +805,7 @@ Friend Class frmExportToExcel
                                   "Gas inj rate (kscf/day)", _
                                   "ReservoirOrInPressure (psi)", _
                                   "OutPressure (psi)", _
+                                  "Flowing wells", "Producing wells", "Injecting wells", "Shut-in wells", "Abandoned wells", _
                                   "Gas C1 (mole fraction)", "Gas C2 (mole fraction)", _
                                   "Gas C3 (mole fraction)", "Gas C4 (mole fraction)", _
                                   "Gas C5 (mole fraction)", "Gas C6 (mole fraction)", _
@@ -829,6 +832,7 @@ Friend Class frmExportToExcel
                                   "Gas inj rate (kscf/day)", _
                                   "ReservoirOrInPressure (psi)", _
                                   "OutPressure (psi)", _
+                                  "Flowing wells", "Producing wells", "Injecting wells", "Shut-in wells", "Abandoned wells", _
                                   "Gas C1 (mole fraction)", "Gas C2 (mole fraction)", _
                                   "Gas C3 (mole fraction)", "Gas C4 (mole fraction)", _
                                   "Gas C5 (mole fraction)", "Gas C6 (mole fraction)", _
