@@ -60,23 +60,35 @@ Friend Class frmUsersAndAdmins
 				Exit Sub
 			End If
 
-            ' The table is emptied and then refilled row by row from the grid. A user removed from
-            ' the grid therefore loses every privilege.
-            m_FutureDB.Execute("DELETE FROM UserWindowsIDs", True)
-            For i = 0 To dgvUsers.RowCount - 1
-                With New SqlInsertion(m_FutureDB)
-                    .TableName = "UserWindowsIDs"
-                    .AddField("FutureUser", dgvUsers("clmUserName", i).Value, FutureDataType.ftString)
-                    .AddField("Administrator", dgvUsers("clmAdministrator", i).Value, FutureDataType.ftBoolean)
-                    .AddField("Approver", dgvUsers("clmApprover", i).Value, FutureDataType.ftBoolean)
-                    .AddField("Endorser", dgvUsers("clmEndorser", i).Value, FutureDataType.ftBoolean)
-                    .AddField("SubmitWells", dgvUsers("clmSubmitWells", i).Value, FutureDataType.ftBoolean)
-                    .AddField("SubmitNodes", dgvUsers("clmSubmitNodes", i).Value, FutureDataType.ftBoolean)
-                    .AddField("SubmitModifications", dgvUsers("clmSubmitMods", i).Value, FutureDataType.ftBoolean)
-                    .AddField("Calculate", dgvUsers("clmCalculate", i).Value, FutureDataType.ftBoolean)
-                    .SubmitSingleRecordImmediately()
-                End With
-            Next i
+            ' The table is emptied and then refilled row by row from the grid, in one transaction that
+            ' is committed only once every row is in, so a failure leaves the stored list as it was.
+            ' A user removed from the grid therefore loses every privilege.
+            Using UsersConnection As IDbConnection = m_FutureDB.CreateADONETConnection, UsersTransaction As IDbTransaction = UsersConnection.BeginTransaction
+                Using DeleteCommand As IDbCommand = UsersConnection.CreateCommand
+                    DeleteCommand.CommandText = "DELETE FROM UserWindowsIDs"
+                    DeleteCommand.Transaction = UsersTransaction
+                    DeleteCommand.ExecuteNonQuery()
+                End Using
+                For i = 0 To dgvUsers.RowCount - 1
+                    With New SqlInsertion(m_FutureDB)
+                        .TableName = "UserWindowsIDs"
+                        .AddField("FutureUser", dgvUsers("clmUserName", i).Value, FutureDataType.ftString)
+                        .AddField("Administrator", dgvUsers("clmAdministrator", i).Value, FutureDataType.ftBoolean)
+                        .AddField("Approver", dgvUsers("clmApprover", i).Value, FutureDataType.ftBoolean)
+                        .AddField("Endorser", dgvUsers("clmEndorser", i).Value, FutureDataType.ftBoolean)
+                        .AddField("SubmitWells", dgvUsers("clmSubmitWells", i).Value, FutureDataType.ftBoolean)
+                        .AddField("SubmitNodes", dgvUsers("clmSubmitNodes", i).Value, FutureDataType.ftBoolean)
+                        .AddField("SubmitModifications", dgvUsers("clmSubmitMods", i).Value, FutureDataType.ftBoolean)
+                        .AddField("Calculate", dgvUsers("clmCalculate", i).Value, FutureDataType.ftBoolean)
+                        Using InsertCommand As IDbCommand = .CreateParameterisedCommandWithSingleRecordValue()
+                            InsertCommand.Connection = UsersConnection
+                            InsertCommand.Transaction = UsersTransaction
+                            InsertCommand.ExecuteNonQuery()
+                        End Using
+                    End With
+                Next i
+                UsersTransaction.Commit()
+            End Using
             ' Runs after the table is rewritten, so the stored flags already include the new list.
             m_FutureDB.UpdateAdminStatus()
 			Close()
