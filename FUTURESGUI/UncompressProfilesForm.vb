@@ -143,8 +143,9 @@ Public Class UncompressProfilesForm
 
     Friend Sub UpdateProfilesCollection() ' Sub runs on a separate thread, do not set/read gui elements.
         ' An interrupt from a newer load or from Close lands in the empty Catch and ends this load
-        ' quietly. The lock lets one thread at a time fill the list, and a load that a newer one
-        ' has replaced by the time it gets the lock leaves the list to the newer one.
+        ' quietly; any other error is reported on the UI thread. The lock lets one thread at a
+        ' time fill the list, and a load that a newer one has replaced by the time it gets the
+        ' lock leaves the list to the newer one.
         Try
             SyncLock m_ProfilesCollection
                 If m_UpdatingProfilesCollectionThread Is Thread.CurrentThread Then
@@ -157,8 +158,11 @@ Public Class UncompressProfilesForm
             ' Clearing the field marks the load as finished, so ProfilesCollection no longer
             ' joins. It is cleared only while it still holds this thread, not a newer load.
             Interlocked.CompareExchange(m_UpdatingProfilesCollectionThread, Nothing, Thread.CurrentThread)
-        Catch
-            'Thread aborted
+        Catch ex As ThreadInterruptedException
+            'Thread interrupted
+        Catch ex As Exception
+            ' BeginInvoke does not wait: the UI thread may be joining this one in ProfilesCollection.
+            If IsHandleCreated Then BeginInvoke(New Action(Sub() Utilities.ErrorsFromGUI(True, ex, "", Nothing)))
         End Try
     End Sub
 
