@@ -55,12 +55,10 @@ Public Class FutureBaseModalForm
 
     ' Hiding a modal form ends ShowDialog with Cancel in .NET, which enables the windows it disabled again. Mono ends it
     ' too, but with no dialog result it raises no FormClosed, and only that enables them again: a hidden modal form gets
-    ' Cancel at once, or, where it hides only while it works on (KeepsDialogWhileHidden), when its dialog ends.
-    Protected KeepsDialogWhileHidden As Boolean
-
+    ' Cancel at once, or, if it still has no result when it closes, then.
     Protected Overrides Sub OnVisibleChanged(e As EventArgs)
         MyBase.OnVisibleChanged(e)
-        If IsHiddenDialogWithNoResultUnderMono AndAlso Not KeepsDialogWhileHidden Then DialogResult = DialogResult.Cancel
+        If IsHiddenDialogWithNoResultUnderMono Then DialogResult = DialogResult.Cancel
     End Sub
 
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)

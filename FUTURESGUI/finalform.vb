@@ -234,28 +234,35 @@ Friend Class finalform
 
             Dim progressTextFilter As IProgress(Of String) = New Progress(Of String)(Sub(s) jobProgress.UpdateCalcProgress(s))
             Dim progressStatusFilter As IProgress(Of ValueTuple(Of Integer, String)) = New Progress(Of ValueTuple(Of Integer, String))(Sub(t) jobProgress.UpdateStatus(t))
-            AddHandler modelToCalculate.ReportTimeStepStarted, Sub(sender, e) progressTextFilter.Report(e.Message)
+            Dim reportTimeStep As Run.ReportTimeStepStartedEventHandler = Sub(sender, e) progressTextFilter.Report(e.Message)
+            AddHandler modelToCalculate.ReportTimeStepStarted, reportTimeStep
+            Try
+                ' Calculate runs on a pool thread. The Progress objects were created on the UI thread,
+                ' so their callbacks are posted back to it and can update the progress dialog.
+                Dim calculationTask As Task(Of Boolean) = Task.Factory.StartNew(Function() modelToCalculate.Calculate(starttime, progressStatusFilter, switchOffRestrictedCalculations, cancelToken))
+                Dim dialogTask As Task(Of DialogResult) = jobProgress.ShowDialogAsync(owner)
+                ' Whichever finishes first wins. If the dialog closes first (its Cancel), the
+                ' calculation is still waited for below.
+                Dim finishedTask As Task = Await Task.WhenAny(calculationTask, dialogTask)
+                ' The calculation ended on its own, so close the progress dialog and wait for it to go
+                ' before any summary is shown.
+                If finishedTask Is calculationTask Then
+                    jobProgress.Close()
+                    Await dialogTask
+                End If
+                ' A cancelled calculation returns once it has stopped; a failed one throws its error
+                ' here, to the caller, and no summary is shown.
+                Await calculationTask
 
-            ' Calculate runs on a pool thread. The Progress objects were created on the UI thread,
-            ' so their callbacks are posted back to it and can update the progress dialog.
-            Dim calculationTask As Task(Of Boolean) = Task.Factory.StartNew(Function() modelToCalculate.Calculate(starttime, progressStatusFilter, switchOffRestrictedCalculations, cancelToken))
-            Dim dialogTask As Task(Of DialogResult) = jobProgress.ShowDialogAsync(owner)
-            ' Whichever finishes first wins. If the dialog closes first, execution carries on
-            ' without waiting for the calculation task.
-            Dim finishedTask As Task = Await Task.WhenAny(calculationTask, dialogTask)
-            ' The calculation ended on its own, so close the progress dialog and wait for it to go
-            ' before any summary is shown.
-            If finishedTask Is calculationTask Then
-                jobProgress.Close()
-                Await dialogTask
-            End If
-
-            ' The outcome is read from the token source, not from Calculate's return value.
-            If cts.IsCancellationRequested Then
-                EvvezoTaskDialog.ShowInformationMessage(frmMainV2.Instance, "Calculation was cancelled.", "", "", "")
-            Else
-                ShowCalculationSummary(modelToCalculate, starttime)
-            End If
+                ' The outcome is read from the token source, not from Calculate's return value.
+                If cts.IsCancellationRequested Then
+                    EvvezoTaskDialog.ShowInformationMessage(frmMainV2.Instance, "Calculation was cancelled.", "", "", "")
+                Else
+                    ShowCalculationSummary(modelToCalculate, starttime)
+                End If
+            Finally
+                RemoveHandler modelToCalculate.ReportTimeStepStarted, reportTimeStep
+            End Try
         End Using
 
     End Function
@@ -356,13 +363,11 @@ Friend Class finalform
             m_Run.ExecuteSpreadsheetExportsFlag = Me.SpreadsheetExportsCheckBox.Checked
             m_Run.IsReportingDiagnostics = Me.ReportDiagnosticsCheckBox.Checked
 
-            ' The dialog is only hidden during the run. The progress dialog is owned by the main
-            ' form, and this form is closed in Finally below.
-            KeepsDialogWhileHidden = True
-            Me.Hide()
+            ' The dialog stays shown (disabled) during the run and owns the progress dialog, so
+            ' its ShowDialog ends only with the result set below. It is closed in Finally below.
             Dim dateOfLastComputation As Date = Me.m_Run.DateOfLastComputation
             If Me.RunOnThisComputerRadioButton.Checked Then
-                Await CalculateModelWithCancelGUIAsync(frmMainV2.Instance, m_Run, dateOfLastComputation, New Threading.CancellationTokenSource)
+                Await CalculateModelWithCancelGUIAsync(Me, m_Run, dateOfLastComputation, New Threading.CancellationTokenSource)
             Else
                 CreateAndSubmitCalculationJob()
             End If

@@ -1,6 +1,7 @@
 ' Calculate and Save (job 9) from its ribbon button on the main window (MainWindow.vb): finalform's OK with "This
 ' computer" (CalculationProgress, Model.Calculate; the reserves report; the model's lock released; the payments report of
-' a recurrent payment dated in its edit form, job 60) or "Remote Server" (a job in the database's Jobs table, run by the
+' a recurrent payment dated in its edit form, job 60; the calculation's error, or its Cancel, reported; a changed model
+' closed with "Calculate and Save") or "Remote Server" (a job in the database's Jobs table, run by the
 ' job server and watched to its end, or reported stale once the server taking it falls silent); and the same through
 ' FUTURES.Core's API (job 103): a model with a reservoir, a well on an oil-rate decline and a node, in a new .ftrs made
 ' and saved at once (the new database is not yet due for its maintenance), calculated, and its well's forecast read
@@ -88,14 +89,14 @@ Public Class CalculateAndSaveTests
     End Sub
 
     ''' <summary>
-    ''' Job 9: File > Calculate and Save, "This Computer", OK. The calculation's progress shows (the calculation waits at
-    ''' its first step until it is seen), then the summary, answered.
+    ''' Job 9: File > Calculate and Save (or, Shown, finalform already coming), "This Computer", OK. The calculation's
+    ''' progress shows (the calculation waits at its first step until it is seen), then the summary, answered.
     ''' </summary>
-    Private Shared Sub CalculateAndSave(M As Model)
+    Private Shared Sub CalculateAndSave(M As Model, Optional Shown As Boolean = False)
         Dim Seen As New Threading.ManualResetEventSlim
         AddHandler M.ReportTimeStepStarted, Sub() Seen.Wait(60000)
-        Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
-        Main.BeginInvoke(Sub() Final.final_ok.PerformClick())
+        Dim Final = Opens(Of finalform)(If(Shown, Nothing, New Action(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())))
+        Click(Final.final_ok)
         Opens(Of CalculationProgress)(Nothing)
         Seen.Set()
         Answer("Evvezo FUTURES", "OK") ' Model calculations completed
@@ -104,8 +105,31 @@ Public Class CalculateAndSaveTests
     End Sub
 
     ''' <summary>
+    ''' A left click on B as input brings it: posted to the window's queue, it comes through the message loop of the dialog
+    ''' showing B, as a user's click does (a call by BeginInvoke runs while that loop waits for messages).
+    ''' </summary>
+    Private Shared Sub Click(B As Control)
+        Dim Forms = GetType(Control).Assembly, Msg = Forms.GetType("System.Windows.Forms.Msg")
+        Dim Post = Forms.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, {GetType(IntPtr), Msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        UI(Sub()
+               Post.Invoke(Nothing, {B.Handle, [Enum].ToObject(Msg, &H201), New IntPtr(1), New IntPtr(5 << 16 Or 5)}) ' WM_LBUTTONDOWN at (5, 5)
+               Post.Invoke(Nothing, {B.Handle, [Enum].ToObject(Msg, &H202), IntPtr.Zero, New IntPtr(5 << 16 Or 5)}) ' WM_LBUTTONUP
+           End Sub)
+    End Sub
+
+    ''' <summary>Home > Edit Forecasts, the grid's forecasts changed (Change), OK.</summary>
+    Private Shared Sub EditForecasts(Change As Action(Of DataGridView))
+        Dim F = Opens(Of ForecastsForm)(Sub() Main.ForecastsToolStripButton.PerformClick())
+        UI(Sub()
+               Change(F.dgvForecasts)
+               F.btnOk.PerformClick()
+           End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Job 9 (CalculateAndSave); Results > Oil Reserves > By Wells lists both wells with their reserves; the model,
-    ''' closed (File > Close), opens again (Open Model) writable: its lock was released.
+    ''' changed (Edit Forecasts, OK) and closed (File > Close) with "Calculate and Save", is calculated again and closed
+    ''' once done, holding no handler of the runs' progress, and opens again (Open Model) writable: its lock was released.
     ''' </summary>
     <Fact>
     Public Sub CalculatesAndSavesFromTheRibbon()
@@ -118,15 +142,61 @@ Public Class CalculateAndSaveTests
                 Assert.Equal(M.WellElements.Select(Function(W) W.Name).OrderBy(Function(N) N), Rows.Select(Function(R) CStr(R(0))).OrderBy(Function(N) N))
                 Assert.All(Rows, Sub(R) Assert.InRange(CDbl(R(4)), 0.1, CDbl(R(2))))
                 Dim LongName = M(False).LongName, Db = M.Database
-                UI(Sub()
-                       Main.ActiveDock = Main.ModelsDockPage ' the Models side tab, back from Reports
-                       Main.CloseToolStripButton.PerformClick()
-                   End Sub)
+                UI(Sub() Main.ActiveDock = Main.ModelsDockPage) ' the Models side tab, back from Reports
+                EditForecasts(Sub(G) Return)
+                Main.BeginInvoke(Sub() Main.CloseToolStripButton.PerformClick())
+                Answer("Closing Model", "Calculate and Save")
+                CalculateAndSave(M, Shown:=True)
                 Assert.True(M.IsDeleted)
+                Dim Progress = DirectCast(GetType(Run).GetField("ReportTimeStepStartedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(M), [Delegate])
+                Assert.All(Progress.GetInvocationList, Sub(H) Assert.Same(GetType(CalculateAndSaveTests).Assembly, H.Method.DeclaringType.Assembly)) ' only the tests' own
                 UI(Sub() Main.OpenModelToolStripDropDownButton.DropDownItems.Cast(Of ToolStripItem).First(Function(I) I.Text.EndsWith(LongName & "  [in " & Db.Address & "]")).PerformClick())
                 Dim Opened = WaitFor(Function() FUTUREApplication.Instance.Models.FirstOrDefault(Function(x) x.Database Is Db))
                 Assert.Equal("Calc", Opened.Name)
                 Assert.False(Opened.OpenedReadOnly)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9 with the model's forecast disabled (Edit Forecasts, its Enabled box unticked): the calculation's error is
+    ''' reported, and no summary of a completed calculation is shown.
+    ''' </summary>
+    <Fact>
+    Public Sub CalculateAndSaveReportsTheCalculationsError()
+        WithSavedModel(
+            Sub(M)
+                EditForecasts(Sub(G) G.Rows(0).Cells(1).Value = False)
+                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
+                Click(Final.final_ok)
+                Answer("Invalid input", "OK") ' All Forecasts are currently disabled
+                WaitFor(Function() Final.IsDisposed)
+                Assert.DoesNotContain(OpenForms, Function(F) F.Text = "Evvezo FUTURES")
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Job 9 cancelled (the progress dialog's Cancel): "Calculation was cancelled." shows once the calculation has stopped,
+    ''' not while it goes on (held here at its end, where it asks the views of its database to update).
+    ''' </summary>
+    <Fact>
+    Public Sub CalculateAndSaveCancelledReportsOnceTheCalculationStopped()
+        WithSavedModel(
+            Sub(M)
+                Dim AtEnd As New Threading.ManualResetEventSlim, Held As New Threading.ManualResetEventSlim
+                AddHandler M.Database.GuiNeedsUpdating, Sub()
+                                                             If Not Main.InvokeRequired Then Return ' the calculation's, on its own thread
+                                                             AtEnd.Set()
+                                                             Held.Wait(60000)
+                                                         End Sub
+                Dim Final = Opens(Of finalform)(Sub() Main.SaveWithCalcOnFileTabToolStripButton.PerformClick())
+                Click(Final.final_ok)
+                Click(Opens(Of CalculationProgress)(Nothing).cancelBtn)
+                Assert.True(AtEnd.Wait(60000))
+                Threading.Thread.Sleep(500)
+                Assert.DoesNotContain(OpenForms, Function(F) F.Text = "Evvezo FUTURES")
+                Held.Set()
+                Answer("Evvezo FUTURES", "OK") ' Calculation was cancelled.
+                WaitFor(Function() Final.IsDisposed)
             End Sub)
     End Sub
 
