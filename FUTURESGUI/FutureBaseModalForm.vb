@@ -55,14 +55,9 @@ Public Class FutureBaseModalForm
 
     ' Hiding a modal form ends ShowDialog with Cancel in .NET, which enables the windows it disabled again. Mono ends it
     ' too, but with no dialog result it raises no FormClosed, and only that enables them again: a hidden modal form gets
-    ' Cancel at once, or, if it still has no result when it closes, then.
+    ' Cancel at once.
     Protected Overrides Sub OnVisibleChanged(e As EventArgs)
         MyBase.OnVisibleChanged(e)
-        If IsHiddenDialogWithNoResultUnderMono Then DialogResult = DialogResult.Cancel
-    End Sub
-
-    Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
-        MyBase.OnFormClosing(e)
         If IsHiddenDialogWithNoResultUnderMono Then DialogResult = DialogResult.Cancel
     End Sub
 
